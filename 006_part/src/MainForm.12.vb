@@ -1,0 +1,1033 @@
+Imports System.Net
+Imports System.Threading
+Imports System.Globalization
+Imports System.Text
+Imports System.IO
+
+Partial Public Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Private Function MapNetworkDrive(ByVal uncPath As String, ByVal driveLetter As Char, ByVal persistent As Boolean, Optional ByVal userName As String = Nothing, Optional ByVal password As String = Nothing) As Boolean
+        If String.IsNullOrEmpty(uncPath) Then
+            Throw New ArgumentException("No UNC path specified", "UncPath")
+        End If
+        Dim NR As New NetResource
+        NetResource.dwType = 1UI
+        NetResource.lpLocalName = CChar(driveLetter) + ":"
+        NetResource.lpRemoteName = uncPath
+        ' Nothing makes this 0, so a non-persistent mapping passes no flags.
+        Dim numtries As UInt32 = Nothing
+        If persistent = True Then
+            numtries = 1UI
+            'Used to make sure persistent connections are created/deleted upon reboot
+        End If
+
+        Try
+            ' Returns True only when the call returns 0. A nonzero result or an exception returns
+            ' False.
+            Dim var As UInt32 = AppPaths.WNetAddConnection2(NR, password, userName, numtries)
+            If var <> 0 Then
+                Return False
+            End If
+        Catch
+            Return False
+        End Try
+        Return True
+    End Function
+
+
+    Private Function GetDefaultFontName() As String
+
+        Dim s As String
+        If customFonts IsNot Nothing Then
+            s = customFonts.Families(UBound(customFonts.Families)).Name
+        End If
+        Return s
+
+    End Function
+    Public Function ReplaceAll(ByVal text As String, ByVal original As String, ByVal replacement As String) As String
+
+        Dim pos As Integer = 0
+        Dim s2 As String = LCase(original)
+        Dim cnt As Integer = 0
+
+        ' Matching ignores case. Each pass takes the exact casing of the first match and replaces
+        ' every occurrence of that casing, so "Ab ab" with "AB" takes two passes. The 5001-pass
+        ' cap ends the loop when replacement itself contains original.
+        While LCase(text).Contains(s2)
+            cnt += 1
+            pos = InStr(LCase(text), s2)
+            Dim tmp As String = Mid(text, pos, s2.Length)
+            text = text.Replace(tmp, replacement)
+            If cnt > 5000 Then Exit While
+        End While
+
+        Return text
+
+    End Function
+    Private Sub WriteLogLine(ByVal s As String)
+
+        Try
+
+            ' The file is opened and closed for every line, so nothing stays locked between lines.
+            ' If the LOG folder is missing or the write fails, the line is dropped silently.
+            logWriter = File.AppendText(AppPaths.AppDir + "\LOG\log.txt")
+            Dim dt As DateTime = DateTime.Now
+            ' Timestamp is hh:mm:ss.cc with hundredths. Example: 478 ms gives Floor(47.8) = 47, so
+            ' "09:05:03.47", and 5 ms gives "00".
+            logWriter.WriteLine(Strings.Right("0" + dt.Hour.ToString, 2) + ":" + Strings.Right("0" + dt.Minute.ToString, 2) + ":" + Strings.Right("0" + dt.Second.ToString, 2) + "." + Strings.Right("0000" + Convert.ToInt32(Math.Floor(dt.Millisecond / 10)).ToString(), 2) + "  " + dt.ToShortDateString + ":  " + s)
+            logWriter.Flush()
+            logWriter.Close()
+            logWriter.Dispose()
+
+        Catch
+            ' Close and Dispose are tried separately so that one failing does not skip the other.
+            Try
+                logWriter.Close()
+            Catch
+            End Try
+            Try
+                logWriter.Dispose()
+            Catch
+            End Try
+        End Try
+
+
+    End Sub
+    Private Sub RunWithRestoredPriority()
+
+        appSection = ""
+        appVisible = True
+        appFocused = False
+
+        appLaunched = False
+
+        Dim p As Process = Process.GetCurrentProcess()
+        savedPriorityClass = p.PriorityClass
+        savedPriorityBoost = p.PriorityBoostEnabled
+
+        appLoading = False
+
+        ' ReadXmlText errors are logged, not rethrown, so the saved priority class and boost are
+        ' always put back afterwards.
+        Try
+            ReadXmlText()
+        Catch ex As Exception
+            WriteLog(ex.Message + vbCrLf + ex.StackTrace)
+        End Try
+
+        appLoaded = False
+        appLoading = False
+
+        p.PriorityBoostEnabled = savedPriorityBoost
+        p.PriorityClass = savedPriorityClass
+
+    End Sub
+    Private Sub ConfigureSingleApp()
+
+        appVisible = True
+        appFocused = False
+        appLaunched = False
+        Dim p As Process = Process.GetCurrentProcess()
+
+        savedPriorityClass = p.PriorityClass
+
+        savedPriorityBoost = p.PriorityBoostEnabled
+
+        appLoading = False
+        Dim o As Integer
+        Dim sa() As GameEntry
+        ' While ReadXmlText runs, the game list is copied aside and replaced by one entry for
+        ' section "App_" + appSection. Afterwards the list is copied back and gameCount restored.
+        ' If games was empty beforehand, the temporary entry stays.
+        ReDim sa(UBound(games))
+        If UBound(sa) >= 0 Then Array.Copy(games, sa, UBound(sa) + 1)
+        o = gameCount
+        gameCount = 0
+        ReDim games(0)
+
+        games(0).Section = "App_" + appSection
+        Dim d As String = games(0).Section
+        games(0).Name = IniReader.ReadValue(d, "name", "")
+
+
+        ' hidemedia defaults to "true", so a missing key hides backglass, DMD and topper.
+        If IsSettingOff(IniReader.ReadValue(d, "hidemedia", "true")) Then
+            games(0).HideBackglass = True
+            games(0).HideDmd = True
+            games(0).HideTopper = True
+        End If
+
+        Try
+            ReadXmlText()
+        Catch ex As Exception
+            WriteLog(ex.Message + vbCrLf + ex.StackTrace)
+        End Try
+
+
+        gameCount = o
+
+        If UBound(sa) >= 0 Then
+            ReDim games(UBound(sa))
+            Array.Copy(sa, games, UBound(sa) + 1)
+        End If
+
+        p.PriorityBoostEnabled = savedPriorityBoost
+        p.PriorityClass = savedPriorityClass
+
+    End Sub
+    Private Sub DoNothing()
+
+
+
+    End Sub
+    ''' <summary>
+    ''' True for "true", "on", "yes" or "1" in any letter case; False for anything else, including
+    ''' empty text.
+    ''' </summary>
+    Private Function IsSettingOff(ByVal abF As String) As Boolean
+        Dim s1 As String = LCase(abF)
+        Return If((s1 = "true" OrElse s1 = "on" OrElse s1 = "yes") OrElse s1 = "1", True, False)
+    End Function
+    ''' <summary>
+    ''' Same rule as IsSettingOff; keep the two in step.
+    ''' </summary>
+    Shared Function IsSettingOffStatic(ByVal abF As String) As Boolean
+        Dim s1 As String = LCase(abF)
+        Return If((s1 = "true" OrElse s1 = "on" OrElse s1 = "yes") OrElse s1 = "1", True, False)
+    End Function
+    Private Sub DeleteDirectoryTree(ByVal flder As String)
+
+        ' Deletion is best effort. Read-only attributes are cleared before deleting, every error
+        ' is ignored, and the folder itself is removed only when no subfolders remain.
+        If Not TryOpenDirectory(flder) Then
+            Return
+        End If
+
+        Dim filePath As String
+        Dim dir As String
+        For Each filePath In Directory.GetFiles(flder)
+            Try
+                File.SetAttributes(filePath, FileAttributes.Normal)
+            Catch
+            End Try
+            Try
+                File.Delete(filePath)
+            Catch
+            End Try
+        Next
+
+        Try
+
+            For Each dir In Directory.GetDirectories(flder)
+                DeleteDirectoryTree(dir)
+                Try
+                    For Each d As String In Directory.GetDirectories(flder)
+                        DeleteDirectoryTree(d)
+                    Next
+                Catch
+                End Try
+            Next
+
+        Catch
+        End Try
+
+        Try
+            If UBound(Directory.GetDirectories(flder)) < 0 Then
+                Try
+                    Directory.Delete(flder)
+                Catch
+                End Try
+            End If
+        Catch
+        End Try
+
+
+    End Sub
+    Private Function ExtractArchive(ByVal archivePath As String, ByVal workingDir As String, ByVal flatten As Boolean) As Boolean
+
+
+        Dim p As New Process()
+        Try
+            p.StartInfo.WorkingDirectory = workingDir
+            ' "e" extracts all files into workingDir without their folders, while "x" keeps the
+            ' archive's folder structure. -y answers every prompt with yes.
+            If flatten = True Then
+                p.StartInfo.Arguments = "e -bd -y " + ChrW(34) + archivePath + ChrW(34)
+            Else
+                p.StartInfo.Arguments = "x -bd -y " + ChrW(34) + archivePath + ChrW(34)
+            End If
+            p.StartInfo.FileName = AppPaths.AppDir + "\7za.exe"
+            p.StartInfo.CreateNoWindow = True
+            p.StartInfo.UseShellExecute = True
+            p.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+            p.StartInfo.CreateNoWindow = True
+            p.Start()
+            ' Returns True once 7za.exe has exited, whatever its exit code, and False only when
+            ' the start fails. WaitForExit has no timeout, so the caller blocks until extraction
+            ' ends.
+            p.WaitForExit()
+            Return True
+        Catch
+        End Try
+
+        Return False
+    End Function
+    Public Sub WriteLog(ByVal s As String)
+        SyncLock logLock
+            Try
+                ' Each CRLF-separated part becomes its own timestamped line. The lock keeps
+                ' concurrent callers from using logWriter at the same time.
+                For Each sv As String In Split(s, vbCrLf)
+                    WriteLogLine(sv)
+                Next
+            Catch
+            End Try
+        End SyncLock
+    End Sub
+
+    Private Sub OnFadeTimerTick(sender As Object, e As EventArgs)
+
+        ' No exception leaves this handler.
+        Try
+            ' Each tick steps by about one 30.5th of the target, and at least 1. Example: a target
+            ' of 100 gives 100 / 30.5 = 3.28, rounded to 3, so a fade in from 0 takes 34 ticks.
+            ' Any target up to 45 steps by 1.
+            Dim cnt As Integer = Convert.ToInt32(targetVolume / 30.5)
+
+            If cnt < 1 Then cnt = 1
+
+            If Not fadingOut Then
+
+                ' Fade in clamps at the target, then resumes paused music only when no video item
+                ' is playing.
+                If currentVolume < targetVolume Then
+
+                    currentVolume += cnt
+                    If currentVolume > targetVolume Then
+                        currentVolume = targetVolume
+                    End If
+                    Try
+                        Controller.SetParameter(Controller.ControlParameter.Volume, currentVolume)
+                    Catch
+                    End Try
+
+                    If musicItem <> 0 Then
+                        If GetItemStatus(musicItem) = Controller.ControlState.Paused Then
+                            Dim canResume As Boolean = True
+
+                            If videoItem <> 0 Then
+                                If GetItemStatus(videoItem) = Controller.ControlState.Playing Then
+                                    canResume = False
+                                End If
+                            End If
+
+                            If canResume = True Then
+                                ' Blocks this tick until commandBusy clears.
+                                Do Until commandBusy = False
+                                    Pause(1)
+                                Loop
+                                ResetItemIfNotSet(musicItem)
+                            End If
+                        End If
+                    End If
+                End If
+
+            Else 'fade out
+                If currentVolume > 0 Then
+
+                    currentVolume -= cnt
+
+                    ' While the held item plays, the fade stops here. The volume is kept at 1 or
+                    ' more and is not sent to the controller, so the music item is never deleted
+                    ' during that time.
+                    If holdItem <> 0 AndAlso holdWhilePlaying Then
+                        If GetItemStatus(holdItem) = Controller.ControlState.Playing Then
+                            If currentVolume <= 0 Then currentVolume = 1
+                            Exit Sub
+                        End If
+                    End If
+                    If currentVolume < 0 Then currentVolume = 0
+                    Try
+                        Controller.SetParameter(Controller.ControlParameter.Volume, currentVolume)
+                    Catch
+                    End Try
+
+                    If musicItem <> 0 Then
+                        ' The music item is deleted only once the volume has reached exactly 0
+                        ' while it is still playing.
+                        If currentVolume = 0 And GetItemStatus(musicItem) = Controller.ControlState.Playing Then
+                            DeleteItemIfNotSet(musicItem)
+                        End If
+                    End If
+
+                End If
+            End If
+        Catch
+        End Try
+    End Sub
+
+    Private Sub DrawTextOutline(ByVal a As SpriteTextRenderer, ByVal t As String, ByVal w As Single, ByVal h As Single, ByVal nSize As Integer, bold As Boolean, ByVal FC As Color, ByVal SC As Color)
+        If Not graphicsReady Then Return
+        If DisplaySettings.GraphicMode < 610 Then
+            Dim hx As Integer
+            Dim hy As Integer
+            ' Eight shadow copies in SC are drawn around (w, h), 2 pixels apart below mode 610 and
+            ' 4 pixels apart from 610 up. The text in FC goes on top.
+            For hx = -2 To 2 Step 2
+                For hy = -2 To 2 Step 2
+                    'skip center point which will be drawn later
+                    If hy <> 0 OrElse hx <> 0 Then
+                        a.DrawTextAligned(t, w + hx, h + hy, nSize, bold, SC)
+                    End If
+                Next hy
+            Next hx
+
+        Else
+
+            If Not (DisplaySettings.GraphicsStretch <> 0 OrElse DisplaySettings.NoPanView) OrElse DisplaySettings.ScreenRotated Then
+                Dim hx As Integer
+                Dim hy As Integer
+                For hx = -4 To 4 Step 4
+                    For hy = -4 To 4 Step 4
+                        ' From mode 610 the center copy in SC is drawn too, except when stretch or
+                        ' NoPanView is set and the screen is not rotated.
+                        If Not (hy = 0 AndAlso hx = 0 AndAlso (DisplaySettings.GraphicsStretch <> 0 OrElse DisplaySettings.NoPanView)) OrElse DisplaySettings.ScreenRotated Then
+                            a.DrawTextAligned(t, w + hx, h + hy, nSize, bold, SC)
+                        End If
+                    Next hy
+                Next hx
+
+            Else
+
+                Dim hx As Integer
+                Dim hy As Integer
+                For hx = -4 To 4 Step 4
+                    For hy = -4 To 4 Step 4
+                        If Not (hy = 0 AndAlso hx = 0 AndAlso (DisplaySettings.GraphicsStretch <> 0 OrElse DisplaySettings.NoPanView)) OrElse DisplaySettings.ScreenRotated Then
+                            a.DrawTextAligned(t, w + hx, h + hy, nSize, bold, SC)
+                        End If
+                    Next hy
+                Next hx
+
+            End If
+        End If
+        ' The top copy is always drawn non-bold; bold affects only the shadow copies.
+        a.DrawText(t, w, h, nSize, False, FC)
+
+    End Sub
+
+    ''' <summary>
+    ''' Draws exactly as DrawTextOutline does; change both together.
+    ''' </summary>
+    Private Sub DrawTextBorder(ByVal a As SpriteTextRenderer, ByVal t As String, ByVal w As Single, ByVal h As Single, ByVal nSize As Integer, bold As Boolean, ByVal FC As Color, ByVal SC As Color)
+        If Not graphicsReady Then Return
+        If DisplaySettings.GraphicMode < 610 Then
+            Dim hx As Integer
+            Dim hy As Integer
+            For hx = -2 To 2 Step 2
+                For hy = -2 To 2 Step 2
+                    'skip center point which will be drawn later
+                    If hy <> 0 OrElse hx <> 0 Then
+                        a.DrawTextAligned(t, w + hx, h + hy, nSize, bold, SC)
+                    End If
+                Next hy
+            Next hx
+
+        Else
+
+            If Not (DisplaySettings.GraphicsStretch <> 0 OrElse DisplaySettings.NoPanView) OrElse DisplaySettings.ScreenRotated Then
+                Dim hx As Integer
+                Dim hy As Integer
+                For hx = -4 To 4 Step 4
+                    For hy = -4 To 4 Step 4
+                        If Not (hy = 0 AndAlso hx = 0 AndAlso (DisplaySettings.GraphicsStretch <> 0 OrElse DisplaySettings.NoPanView)) OrElse DisplaySettings.ScreenRotated Then
+                            a.DrawTextAligned(t, w + hx, h + hy, nSize, bold, SC)
+                        End If
+                    Next hy
+                Next hx
+
+            Else
+
+                Dim hx As Integer
+                Dim hy As Integer
+                For hx = -4 To 4 Step 4
+                    For hy = -4 To 4 Step 4
+                        If Not (hy = 0 AndAlso hx = 0 AndAlso (DisplaySettings.GraphicsStretch <> 0 OrElse DisplaySettings.NoPanView)) OrElse DisplaySettings.ScreenRotated Then
+                            a.DrawTextAligned(t, w + hx, h + hy, nSize, bold, SC)
+                        End If
+                    Next hy
+                Next hx
+
+            End If
+        End If
+        a.DrawText(t, w, h, nSize, False, FC)
+
+    End Sub
+    Private Function ParseHexColor(ByVal a As String, ByVal c As System.Drawing.Color) As System.Drawing.Color
+        ' Only 8-character input is parsed. The first two characters are skipped and alpha is
+        ' always 255, so "FF102030" gives RGB 16, 32, 48. Bad hex or any other length returns c.
+        If Len(a) = 8 Then
+            Dim hx As Byte = 0
+            Dim hy As Byte = 0
+            Dim lo As Byte = 0
+
+            Try
+                hx = CByte("&H" + Mid(a, 3, 2))
+                hy = CByte("&H" + Mid(a, 5, 2))
+                lo = CByte("&H" + Mid(a, 7, 2))
+            Catch
+                Return c
+            End Try
+
+
+            Return System.Drawing.Color.FromArgb(255, CInt(hx), CInt(hy), CInt(lo))
+        Else
+            Return c
+        End If
+
+    End Function
+    Private Function GetLongPathName(ByVal a As String) As String
+
+
+        Dim b As StringBuilder = New StringBuilder(512)
+        Dim l As Integer = b.Capacity
+
+        If a.Length > 1 AndAlso a(1) = ":"c Then
+
+            Dim ch As Char = a(0)
+            If (ch >= "a"c AndAlso ch <= "z"c) OrElse (ch >= "A"c AndAlso ch <= "Z"c) Then
+
+                Dim Test As Integer = AppPaths.WNetGetConnection(a.Substring(0, 2), b, l)
+
+                ' Only a result of 1201 returns the buffer; any other result gives "". The buffer
+                ' holds the connection name for the drive alone, so the part of the path after
+                ' "X:" is not in the result. Paths without a drive letter come back unchanged.
+                If Test = 1201 Then
+                    Return b.ToString()
+                Else
+                    Return ""
+                End If
+            End If
+        End If
+
+        Return a
+
+    End Function
+    Private Sub LoadPlugins()
+
+
+        WriteLog("Loading PlugIns")
+        Dim i As Integer
+        Dim s As String
+        Dim bool(20) As Boolean
+
+        ' Slots PlugIn_1 to PlugIn_20 are read; element 0 of bool stays unused.
+        For i = 1 To 20
+            bool(i) = IniReader.ReadValue("PlugIn_" + (i).ToString, "Enabled", False)
+        Next
+
+        For Each s In Directory.GetFiles(AppPaths.AppDir + "\PlugIns", "*.dll")
+            For i = 1 To 20
+                ' A DLL loads once for each enabled slot whose name matches its file name,
+                ' ignoring case. Two slots naming the same file load it twice.
+                If bool(i) = True AndAlso IniReader.ReadValue("PlugIn_" + (i).ToString, "name", "").ToLower = LCase(Mid(s, InStrRev(s, "\") + 1)) Then
+                    Dim instance As New Object
+                    If Config.LoadPlugin(s, instance) Then
+                        ' The plugin being set up is always the last element of Plugins, and every
+                        ' failure path below drops that last element again.
+                        ReDim Preserve Config.Plugins(UBound(Config.Plugins) + 1)
+                        Config.Plugins(UBound(Config.Plugins)) = instance
+
+                        Dim b As Boolean = False
+                        Try
+                            ' Plugin details are logged before initializing. If reading them
+                            ' throws, b is set and the same line is logged again after a
+                            ' successful initialize.
+                            Try
+                                WriteLog("Loaded Plugin:" + ChrW(34) + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Name").ToString + ChrW(34) + " Version " + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Version").ToString + " By " + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Author").ToString)
+                            Catch
+                                b = True
+                            End Try
+                            If Config.InitializePlugin(Config.Plugins(UBound(Config.Plugins)), "7.23", s) Then
+                                If b = True Then WriteLog("Loaded Plugin:" + ChrW(34) + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Name").ToString + ChrW(34) + " Version " + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Version").ToString + " By " + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Author").ToString)
+                                WriteLog("PlugIn: " + ChrW(34) + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Name").ToString + ChrW(34) + " Initialized OK")
+
+                                Try
+                                    ' PluginVersions gets an entry only for a plugin that
+                                    ' initialized. On failure here both arrays lose their last
+                                    ' entry.
+                                    ReDim Preserve Config.PluginVersions(UBound(Config.PluginVersions) + 1)
+                                    Config.PluginVersions(UBound(Config.PluginVersions)) = ParseVersionNumber(Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "PluginVersion"))
+                                    WriteLog("Using Plugin System Version: " + Config.PluginVersions(UBound(Config.PluginVersions)).ToString)
+                                Catch
+                                    WriteLog("Exception. PlugIn Did not initialize. Invalid plugin Version. Disabling PlugIn")
+                                    ReDim Preserve Config.Plugins(UBound(Config.Plugins) - 1)
+                                    ReDim Preserve Config.PluginVersions(UBound(Config.PluginVersions) - 1)
+                                End Try
+
+                            Else
+                                WriteLog("PlugIn Did not initialize. Disabling PlugIn")
+                                ReDim Preserve Config.Plugins(UBound(Config.Plugins) - 1)
+                            End If
+                        Catch
+                            WriteLog("Exception initializing plugin. Disabling PlugIn")
+                            ReDim Preserve Config.Plugins(UBound(Config.Plugins) - 1)
+                        End Try
+                    Else
+                        WriteLog("Could Not Load Plugin: " + i.ToString)
+                    End If
+                End If
+            Next
+        Next
+
+
+    End Sub
+    Public Function ParseVersionNumber(ByVal a As Object) As Double
+
+        Dim c As Double
+        Try
+            ' Comma or dot both work as the decimal mark, so "7,23" becomes 7.23. Unparseable
+            ' input returns 0, because Nothing converts to 0 for a Double.
+            c = Double.Parse(a.ToString.Replace(",", "."), CultureInfo.InvariantCulture)
+        Catch
+            Return Nothing
+        End Try
+
+        Return c
+
+    End Function
+    Private Sub DrawFadeOverlay()
+
+        ' Adds 10 per call, capped at 255; from 0 it reaches 255 after 26 calls.
+        fadeAlpha += 10
+        Dim jj As Boolean = If(fadeAlpha > 255, True, False)
+        If jj Then
+            fadeAlpha = 255
+        End If
+        Dim foc As Boolean = If(overlayRenderer IsNot Nothing AndAlso graphicsReady, True, False)
+        If foc Then
+            overlayRenderer.FillRectangle(New Rectangle(0, 0, DisplaySettings.GraphicsWidth, DisplaySettings.GraphicsHeight), TextHelper.AlphaColor(fadeAlpha))
+        End If
+    End Sub
+    ''' <summary>
+    ''' False hides the pointer by saving the current Arrow and Hand cursor paths and pointing both
+    ''' at BlackDot.cur. True writes the saved paths back and clears the backup. Does nothing unless
+    ''' hideCursorEnabled is set, and every error is swallowed.
+    ''' </summary>
+    Private Sub ToggleCursorHiding(ByVal a As Boolean)
+
+        If Not hideCursorEnabled Then Exit Sub
+
+        Try
+
+            ' Runs once per process: any backup still left in Software\PinballX is written back to
+            ' Control Panel\Cursors and cleared before anything else. This step runs even when
+            ' KeepCursor is set.
+            If Not cursorsRestored Then
+
+                If RegistryAccess.GetValue(GlobalData.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "").ToString <> "" Then
+                    RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", RegistryAccess.GetValue(GlobalData.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "").ToString, False)
+                    RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "", True)
+                End If
+
+
+                If RegistryAccess.GetValue(GlobalData.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "").ToString <> "" Then
+                    RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", RegistryAccess.GetValue(GlobalData.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "").ToString, False)
+                    RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "", True)
+                End If
+
+                cursorsRestored = True
+
+            End If
+
+            If AppPaths.KeepCursor = True Then Exit Sub
+
+
+
+
+            AppPaths.ArrowCursor = RegistryAccess.GetValue(GlobalData.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", "").ToString
+            AppPaths.HandCursor = RegistryAccess.GetValue(GlobalData.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", "").ToString
+
+            If AppPaths.ArrowCursor <> "" Then
+                RegistryAccess.CreateKey(GlobalData.RegistryContext.CurrentUser, "Software\PinballX")
+            End If
+
+
+            If a = False Then
+
+                ' This guard keeps a second hide call from overwriting the saved cursor paths in
+                ' Software\PinballX with the BlackDot.cur path, which would lose the user's own
+                ' cursors.
+                If cursorHidden = False Then
+                    If AppPaths.ArrowCursor <> "" Then
+                        RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", AppPaths.ArrowCursor, True)
+                    End If
+
+                    If AppPaths.HandCursor <> "" Then
+                        RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, "Software\PinballX", "Hand", AppPaths.HandCursor, True)
+                    End If
+
+                    If AppPaths.ArrowCursor <> "" Then
+                        RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", AppPaths.AppDir + "\BlackDot.cur", False)
+                    End If
+
+                    If AppPaths.HandCursor <> "" Then
+                        RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", AppPaths.AppDir + "\BlackDot.cur", True)
+                    End If
+
+                    AppPaths.SystemParametersInfo(87, 0, Nothing, 3)
+                    ' Parks the pointer at seven main screen widths to the right of the origin.
+                    Cursor.Position = New Point(MonitorList.Forms2.MainScreen.Width * 7, 0)
+                    Cursor.Hide()
+
+                    cursorHidden = True
+                End If
+            Else
+                If cursorHidden = True Then
+                    cursorHidden = False
+
+                    AppPaths.ArrowCursor = RegistryAccess.GetValue(GlobalData.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "").ToString
+                    AppPaths.HandCursor = RegistryAccess.GetValue(GlobalData.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "").ToString
+
+                    If AppPaths.ArrowCursor <> "" Then
+                        RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", AppPaths.ArrowCursor, False)
+                        RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "", True)
+                    End If
+
+                    If AppPaths.HandCursor <> "" Then
+                        RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", AppPaths.HandCursor, False)
+                        RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "", True)
+                    End If
+
+                    AppPaths.SystemParametersInfo(87, 0, Nothing, 3)
+                End If
+
+                ' Show runs on every restore call, even when this method did not hide the cursor.
+                Cursor.Show()
+                PumpMessages()
+            End If
+        Catch
+        End Try
+
+    End Sub
+
+    Private Sub CheckForUpdate()
+
+        Try
+            Dim myRequest As WebClient
+
+            myRequest = New WebClient()
+
+            Randomize()
+            ' A random number followed by eleven letters from A to Y makes each request URL
+            ' differ.
+            Dim str As String = Convert.ToInt32(Rnd() * 100000000).ToString
+            Dim i As Integer
+            For i = 0 To 10
+                str += ChrW(AscW("A") + Convert.ToInt32(Rnd() * 24))
+            Next
+
+            Dim returnString As String = ""
+
+            Try
+                returnString = myRequest.DownloadString("http://updates.example/version.php?rnd=" + str)
+            Catch
+            End Try
+
+            ' The reply must contain "<version>" after its first character. A failed download
+            ' leaves the reply empty and no update is flagged. The version is the text between
+            ' that tag and the next "<", so "x<version>7.30</version>" gives 7.30.
+            If InStr(returnString, "<version>") > 1 Then
+                Dim str2 As Integer = InStr(returnString, "<version>")
+                str2 = InStr(str2, returnString, ">") + 1
+                Dim str3 As Integer = InStr(str2, returnString, "<")
+
+                Dim s As Double = 0
+
+                Try
+                    s = ParseVersionNumber(Mid(returnString, str2, str3 - str2))
+                Catch
+                End Try
+
+                ' Versions are compared as numbers, so "7.3" counts as newer and "7.10" (7.1) as
+                ' older. Keep the literal in step with the version passed to plugins in
+                ' LoadPlugins.
+                If s > ParseVersionNumber("7.23") Then
+                    updateAvailable = True
+                    latestVersion = Mid(returnString, str2, str3 - str2)
+                End If
+
+            End If
+
+
+            myRequest.Dispose()
+
+            Return
+        Catch
+        End Try
+
+    End Sub
+    Private Sub ShowVersionExpired()
+        shuttingDown = True
+        exitRequested = True
+        ReleaseResources()
+        startupHelper.Finish(AppContext.GetInstance().GetMainForm())
+        startupHelper = Nothing
+
+        ' Taskbar and cursor are restored only when the screen is not rotated.
+        If Not DisplaySettings.ScreenRotated Then
+            AppPaths.ShowTaskbar(True)
+            ToggleCursorHiding(True)
+        End If
+
+        PumpMessages()
+
+
+        Activate()
+        PumpMessages()
+        Refresh()
+
+        FormBorderStyle = FormBorderStyle.Sizable
+        MinimizeBox = True
+        PumpMessages()
+        ' The window is made sizable and minimized, with messages pumped, before the message box
+        ' is shown.
+        WindowState = FormWindowState.Minimized
+        PumpMessages()
+        PumpMessages()
+        PumpMessages()
+        Thread.Sleep(100)
+        PumpMessages()
+
+        MsgBox("Version Expired. Please Download New Version.", 0, Nothing)
+    End Sub
+    Private Sub ResetTickCounters()
+
+        lastTick = System.Environment.TickCount
+        lastInputTick = System.Environment.TickCount
+        lastDrawTick = System.Environment.TickCount
+
+    End Sub
+    Private Sub ResetTickCountersOffset()
+
+        Dim xx As Integer
+
+        xx = System.Environment.TickCount
+        lastTick = xx
+        lastInputTick = xx
+        ' lastDrawTick is set 10 ms behind the others, so checks against it see 10 ms more
+        ' elapsed.
+        lastDrawTick = xx - 10
+
+    End Sub
+    Public Sub LoadRomFindList()
+
+        If Not File.Exists(AppPaths.AppDir + "\PinEmHi.ini") Then
+            Exit Sub
+        End If
+
+        ' Holds at most 7001 mappings. When no mapping is found, this full-size empty array stays
+        ' in place. A missing ini file leaves romMappings untouched.
+        romMappings = New RomMapping(7000) {}
+
+        Dim i As Integer = -1
+        Dim f As StreamReader = File.OpenText(AppPaths.AppDir + "\PinEmHi.ini")
+        Dim b As Boolean = False
+        While Not f.EndOfStream
+            Dim s As String = f.ReadLine()
+            If Not b Then
+                If InStr(LCase(s), "[romfind]") > 0 Then
+                    b = True
+                End If
+            Else
+                ' After the [romfind] header, every later line with exactly one "=" becomes a
+                ' mapping: emulator on the left, rom on the right, both trimmed. Lines with no "="
+                ' or several are skipped.
+                Dim temp() As String = Split(s, "=")
+                If UBound(temp) = 1 Then
+                    i += 1
+                    romMappings(i).Emulator = Trim(temp(0))
+                    romMappings(i).Rom = Trim(temp(1))
+                End If
+            End If
+        End While
+        f.Close()
+
+        ' High score folders are created only when at least one mapping was read, and creation
+        ' errors are ignored.
+        If i >= 0 Then
+
+            If Not Directory.Exists(AppPaths.AppDir + "\High Scores") Then
+                Try
+                    EnsureDirectory(AppPaths.AppDir + "\High Scores")
+                Catch
+                End Try
+            End If
+
+            If Not Directory.Exists(AppPaths.AppDir + "\High Scores\Future Pinball") Then
+                Try
+                    EnsureDirectory(AppPaths.AppDir + "\High Scores\Future Pinball")
+                Catch
+                End Try
+            End If
+
+            If Not Directory.Exists(AppPaths.AppDir + "\High Scores\Visual Pinball") Then
+                Try
+                    EnsureDirectory(AppPaths.AppDir + "\High Scores\Visual Pinball")
+                Catch
+                End Try
+            End If
+
+
+            If i < 0 Then
+                ReDim romMappings(0)
+            Else
+                ReDim Preserve romMappings(i)
+            End If
+        End If
+
+    End Sub
+    Private Function LookupRomList(ByVal a As String) As String
+
+        Dim s As String
+        Dim x As New IniFile2(AppPaths.AppDir + "\PinEmHi.ini")
+
+        ' Writes the current Visual Pinball and Future Pinball paths into PinEmHi.ini on every
+        ' call. A missing FPRamPath becomes "C:\".
+        x.WriteValue("Paths", "vp", visualPinballPath + "\")
+        x.WriteValue("Paths", "fp", IniReader.ReadValue("FuturePinball", "FPRamPath", "C:") + "\")
+
+        Dim d As String = ""
+        ' A .txt high score file is read directly; any other extension runs pinemhi.exe with a as
+        ' its arguments.
+        If LCase(Replace(Path.GetExtension(highScoreFile), ".", "")) = "txt" Then
+            If IsValidFilePath(highScoreFile) = True Then
+                Dim t1 As StreamReader = File.OpenText(highScoreFile)
+                Dim name As String = ""
+                Dim temp() As String = Split(t1.ReadToEnd(), vbCrLf)
+                t1.Close()
+                t1.Dispose()
+                t1 = Nothing
+                Dim ub0 As Integer = UBound(temp)
+                Dim st As Integer = ub0 - 10
+                Dim en As Integer = 5
+                ' Files with fewer than 11 lines are accepted only with 5 or 6 lines. These yield
+                ' at most the first line's score, without a name.
+                If st < 0 Then
+                    If ub0 <= 5 And ub0 >= 4 Then
+                        st = 0
+                    Else
+                        Return ""
+                    End If
+                End If
+                If ub0 = 4 Then en = 4
+
+                Dim i As Integer = 0
+                Dim id(-1) As String
+                Dim c(-1) As String
+
+                Dim cnt As Integer = -1
+
+                For Each s2 As String In temp
+
+                    If s2 <> "" Then
+                        If IsNumeric(s2) = True And st >= 0 And i + en <= ub0 And i >= st Then
+                            Dim l As Long = -1000
+                            Try
+                                l = Long.Parse(s2)
+                                cnt += 1
+                                ReDim Preserve id(cnt)
+                                ReDim Preserve c(cnt)
+                                id(cnt) = l.ToString
+                                c(cnt) = "---"
+                                If Not i + 5 > ub0 And ub0 - 10 >= 0 Then c(cnt) = temp(i + 5)
+                            Catch ex As Exception
+                                WriteLog(ex.Message)
+                            End Try
+                        End If
+                    End If
+                    i += 1
+
+                Next
+
+                If UBound(id) >= 0 Then
+
+                    Dim st1 As String = ""
+                    Dim run As Integer = 0
+                    For Each s2 As String In id
+                        run += 1
+                        If ub0 - 10 >= 0 Then
+
+                            ' With 11 or more lines each entry reads like "1) ABC      12345".
+                            ' Shorter files give bare scores.
+                            st1 += run.ToString + ") " + c(run - 1) + "      " + s2 + vbCrLf
+                        Else
+                            st1 += s2 + vbCrLf
+                        End If
+                    Next
+
+                    d = st1
+
+                Else
+                    d = ""
+                End If
+            Else
+                d = ""
+            End If
+        Else
+
+            Dim i As New Process()
+            i.StartInfo.WorkingDirectory = AppPaths.AppDir
+            i.StartInfo.FileName = "pinemhi.exe"
+            i.StartInfo.Arguments = a
+            i.StartInfo.UseShellExecute = False
+            i.StartInfo.RedirectStandardOutput = True
+            i.StartInfo.CreateNoWindow = True
+
+            Try
+                i.Start()
+
+                s = i.StandardOutput.ReadToEnd()
+
+                ' Output reporting an invalid command or an unsupported rom, in any letter case,
+                ' yields an empty string, as does a failure to start the tool.
+                If InStr(LCase(s), LCase("Not a valid command/usage")) > 0 Then
+                    Return ""
+                End If
+
+                If InStr(LCase(s), LCase("Not supported rom")) > 0 Then
+                    Return ""
+                End If
+
+                d = s
+
+            Catch
+                d = ""
+            End Try
+
+        End If
+
+        Return d
+
+    End Function
+    Private Function IsValidFilePath(ByVal a As String) As Boolean
+        If Len(a) < 3 Then
+            Return False
+        End If
+
+        If Mid(a, 1, 2) <> "\\" AndAlso Mid(a, 2, 1) <> ":" Then
+            Return False
+        End If
+
+        Try
+            If File.Exists(a) Then
+                Return True
+            End If
+        Catch
+        End Try
+
+        Return False
+
+    End Function
+End Class

@@ -1,0 +1,921 @@
+Imports System.ComponentModel
+Imports System.IO
+Imports System.IO.Compression
+Imports System.Runtime.InteropServices
+Imports System.Security.Principal
+Imports System.Text
+
+Partial Public Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Set on the first poll of a press and cleared only on release, so one press reports at most
+    ''' once. A press that starts outside the zone cannot fire by being dragged into it.
+    ''' </summary>
+    Public Function DetectEdgeSwipe() As Boolean
+        If Not InputState.IsMouseDown() Then
+            edgeSwipeActive = False
+            Return False
+        End If
+        If edgeSwipeActive Then
+            Return False
+        End If
+        edgeSwipeActive = True
+        ' In dual-monitor full-screen mode every gesture is ignored, but the latch above is still
+        ' set.
+        If DisplaySettings.DualMonitorFullScreen Then
+            Return False
+        End If
+        Dim intPos As Integer = System.Windows.Forms.Cursor.Position.X
+        Dim intStart As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.X
+        Dim intSize As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Width
+        Dim intCross As Integer, intCrossStart As Integer, intCrossSize As Integer
+        ' Range check is on X only and admits X = start + width, one pixel past the right edge.
+        If intPos > intStart + intSize Then
+            Return False
+        ElseIf intPos < intStart Then
+            Return False
+        End If
+        intCross = System.Windows.Forms.Cursor.Position.Y
+        intCrossStart = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Y
+        intCrossSize = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Height
+        If intCross < intCrossStart Then
+            Return False
+        End If
+        ' On a rotated screen the swipe axis is Y along the height, counted from 0 rather than
+        ' from the monitor's top.
+        If DisplaySettings.Rotation <> 0 Then
+            intPos = System.Windows.Forms.Cursor.Position.Y
+            intSize = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Height
+            intStart = 0
+            intCross = System.Windows.Forms.Cursor.Position.X
+            intCrossSize = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Width
+            intCrossStart = 0
+        End If
+        ' At 90 degrees the cross axis is mirrored, so the test below always measures toward the
+        ' same physical edge.
+        If DisplaySettings.Rotation = 90 Then
+            intCross = intCrossSize - intCross
+        End If
+        intPos -= intStart
+        intCross -= intCrossStart
+        ' The press must lie in the last fifth of the cross axis, e.g. cross > 864 on a 1080-pixel
+        ' side.
+        If Not intCross > intCrossSize * 0.8 Then
+            Return False
+        End If
+        ' Along the swipe axis the zone is the last quarter, e.g. pos > 1440 on 1920; at 270
+        ' degrees it is the first quarter, pos < 480.
+        If Not DisplaySettings.Rotation = 270 Then
+            If intPos > intSize - intSize / 4 Then
+                Return True
+            End If
+        Else
+            If intPos < intSize / 4 Then
+                Return True
+            End If
+        End If
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Same one-shot latch as DetectEdgeSwipe, so a held press fires once.
+    ''' </summary>
+    Public Function DetectMiddleSwipe() As Boolean
+        If Not InputState.IsMouseDown() Then
+            middleSwipeActive = False
+            Return False
+        End If
+        If middleSwipeActive Then
+            Return False
+        End If
+        middleSwipeActive = True
+        If DisplaySettings.DualMonitorFullScreen Then
+            Return False
+        End If
+        Dim intPos As Integer = System.Windows.Forms.Cursor.Position.X
+        Dim intStart As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.X
+        Dim intSize As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Width
+        If intPos > intStart + intSize Then
+            Return False
+        ElseIf intPos < intStart Then
+            Return False
+        End If
+        If DisplaySettings.Rotation <> 0 Then
+            intPos = System.Windows.Forms.Cursor.Position.Y
+            intSize = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Height
+            intStart = 0
+        End If
+        intPos -= intStart
+        ' The middle half of the axis, exclusive at both ends, e.g. 480 < pos < 1440 on 1920.
+        If intPos < intSize - intSize / 4 And intPos > intSize / 4 Then
+            Return True
+        End If
+        Return False
+    End Function
+
+    Public Function PollExitHold() As Boolean
+        ' Outside alternate mode a right-button corner press exits at once, without waiting for
+        ' the hold timer.
+        If Not alternateExitMode Then
+            If IsCornerHeld() Then
+                Return True
+            End If
+        End If
+        ' A tick value of 0 means polling has not started yet.
+        If lastExitPollTick = 0 Then
+            lastExitPollTick = Environment.TickCount
+        End If
+        If InputState.IsKeyDown(Keys.RButton) Then
+        End If
+        ' Samples at most every 200 ms, so hold timing advances in roughly 200 ms steps.
+        If Environment.TickCount - lastExitPollTick < 200 Then
+            Return False
+        End If
+        lastExitPollTick = Environment.TickCount
+        ' The first sample inside the corner only starts the timer. A sample outside resets it, so
+        ' the hold must be continuous for at least 2700 ms.
+        If IsCornerClick() Then
+            If exitHoldStart = 0 Then
+                exitHoldStart = Environment.TickCount
+            Else
+                If alternateExitMode Then
+                    If Not Environment.TickCount - exitHoldStart < 2700 Then
+                        exitHoldStart = 0
+                        ' The timer is cleared before returning, so the next exit needs a fresh
+                        ' full hold.
+                        Return True
+                    End If
+                Else
+                    If Not Environment.TickCount - exitHoldStart < 2700 Then
+                        exitHoldStart = 0
+                        Return True
+                    End If
+                End If
+            End If
+        Else
+            exitHoldStart = 0
+        End If
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Left-button press in a screen corner. The corner box is 1/6 of each side, or 1/5 in
+    ''' alternate mode. On 1920x1080 that is 320x180, or 384x216.
+    ''' </summary>
+    Public Function IsCornerClick() As Boolean
+        If Not InputState.IsKeyDown(Keys.LButton) Then
+            Return False
+        ElseIf DisplaySettings.DualMonitorFullScreen Then
+            Return False
+        End If
+        Dim intX As Integer = System.Windows.Forms.Cursor.Position.X
+        Dim intY As Integer = System.Windows.Forms.Cursor.Position.Y
+        Dim intLeft As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.X
+        Dim intWidth As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Width
+        Dim intHeight As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Height
+        Dim intDivider As Integer
+        If intX > intLeft + intWidth Then
+            Return False
+        ElseIf intX < intLeft Then
+            Return False
+        End If
+        ' Only X is made relative to the monitor; Y is compared without subtracting the monitor's
+        ' top edge.
+        intX -= intLeft
+        intDivider = 6
+        If alternateExitMode Then
+            intDivider = 5
+        End If
+        ' Rotation picks the corner: 0 top-left, 90 top-right, 270 bottom-left. Any other rotation
+        ' never matches.
+        Select Case DisplaySettings.Rotation
+            Case 0
+                If intX < intWidth / intDivider And intY < intHeight / intDivider Then
+                    Return True
+                End If
+            Case 90
+                If intX > intWidth - intWidth / intDivider And intY < intHeight / intDivider Then
+                    Return True
+                End If
+            Case 270
+                If intX < intWidth / intDivider And intY > intHeight - intHeight / intDivider Then
+                    Return True
+                End If
+        End Select
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Requires the application to be active and the right button pressed. The corner box is always
+    ''' 1/6 of each side.
+    ''' </summary>
+    Public Function IsCornerHeld() As Boolean
+        If Not AppPaths.IsAppActive() Then
+            Return False
+        ElseIf Not InputState.IsKeyPressed(Keys.RButton) Then
+            Return False
+        End If
+        InputState.IsKeyPressed(Keys.RButton)
+        If DisplaySettings.DualMonitorFullScreen Then
+            Return False
+        End If
+        Dim intX As Integer = System.Windows.Forms.Cursor.Position.X
+        Dim intY As Integer = System.Windows.Forms.Cursor.Position.Y
+        Dim intLeft As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.X
+        Dim intWidth As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Width
+        Dim intHeight As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Height
+        If intX > intLeft + intWidth Then
+            Return False
+        ElseIf intX < intLeft Then
+            Return False
+        End If
+        intX -= intLeft
+        Select Case DisplaySettings.Rotation
+            Case 0
+                If intX < intWidth / 6 And intY < intHeight / 6 Then
+                    Return True
+                End If
+            Case 90
+                If intX > intWidth - intWidth / 6 And intY < intHeight / 6 Then
+                    Return True
+                End If
+            Case 270
+                If intX < intWidth / 6 And intY > intHeight - intHeight / 6 Then
+                    Return True
+                End If
+        End Select
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' One-shot corner test. The latch means a held press reports once, and the 1/6 corner box
+    ''' matches IsCornerHeld.
+    ''' </summary>
+    Public Function DetectCornerPress() As Boolean
+        If Not InputState.IsMouseDown() Then
+            cornerPressActive = False
+            Return False
+        End If
+        If cornerPressActive Then
+            Return False
+        End If
+        cornerPressActive = True
+        If DisplaySettings.DualMonitorFullScreen Then
+            Return False
+        End If
+        Dim intX As Integer = System.Windows.Forms.Cursor.Position.X
+        Dim intY As Integer = System.Windows.Forms.Cursor.Position.Y
+        Dim intLeft As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.X
+        Dim intWidth As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Width
+        Dim intHeight As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Height
+        If intX > intLeft + intWidth Then
+            Return False
+        ElseIf intX < intLeft Then
+            Return False
+        End If
+        intX -= intLeft
+        Select Case DisplaySettings.Rotation
+            Case 0
+                If intX < intWidth / 6 And intY < intHeight / 6 Then
+                    Return True
+                End If
+            Case 90
+                If intX > intWidth - intWidth / 6 And intY < intHeight / 6 Then
+                    Return True
+                End If
+            Case 270
+                If intX < intWidth / 6 And intY > intHeight - intHeight / 6 Then
+                    Return True
+                End If
+        End Select
+        Return False
+    End Function
+
+    Public Function TryInitializeHandle() As Boolean
+        Try
+            ' On failure the handle is left as Nothing, so callers can test it instead of handling
+            ' the exception.
+            objDevice = New DeviceHandle(DeviceHandle.HandleType.Primary)
+        Catch
+            Try
+                objDevice = Nothing
+            Catch
+            End Try
+            Return False
+        End Try
+        Return True
+    End Function
+
+    Public Function IsRunningAsAdministrator() As Boolean
+        Dim blnAdmin As Boolean
+        ' Any failure to read the identity is reported as not administrator.
+        Try
+            blnAdmin = New WindowsPrincipal(WindowsIdentity.GetCurrent()).IsInRole(WindowsBuiltInRole.Administrator)
+        Catch
+            blnAdmin = False
+        End Try
+        Return blnAdmin
+    End Function
+
+    Public Function GetOperatingSystemName(ByVal blnIncludeMemory As Boolean) As String
+        Dim strOSName As String = Nothing
+        Dim lngWinDirSize As Long = 0
+        Try
+            Try
+                Dim dirWindows As New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.Windows))
+                ' Cache key built from the Windows folder's last-write time, with separators
+                ' removed, e.g. 45000.5 gives 450005. When it matches the stored key the cached
+                ' name is reused; a parse error falls through to the registry read.
+                lngWinDirSize = Long.Parse(TextHelper.Replace(TextHelper.Replace(TextHelper.Replace(dirWindows.LastWriteTime.ToOADate().ToString(), " ", ""), ".", ""), ":", ""))
+                If IniReader.Get_Value_Long("internal", "LastWinDirSize", 1L) = lngWinDirSize Then
+                    strOSName = IniReader.Get_Value("internal", "OSName", "")
+                End If
+            Catch
+            End Try
+            If strOSName = "" Then
+                ' Runs when the cache misses or holds an empty name. CSDVersion is appended only
+                ' when present.
+                strOSName = TextHelper.Replace(RegistryAccess.GetValue(GlobalData.RegistryContext.LocalMachine, "SOFTWARE\Microsoft\Windows NT\CurrentVersion", "ProductName", "").ToString(), "10", "11")
+                Dim strCSDVersion As String = RegistryAccess.GetValue(GlobalData.RegistryContext.LocalMachine, "SOFTWARE\Microsoft\Windows NT\CurrentVersion", "CSDVersion", "").ToString()
+                If strCSDVersion <> "" Then
+                    strOSName = strOSName & " " & strCSDVersion
+                End If
+            End If
+            ' Pointer size reflects the running process, so a 32-bit process reports 32-bit on any
+            ' system.
+            If IntPtr.Size = 8 Then
+                strOSName &= " 64-bit"
+            Else
+                strOSName &= " 32-bit"
+            End If
+            If blnIncludeMemory Then
+                Try
+                    Dim lngMemory As Long
+                    GetTotalMemory(lngMemory)
+                    If lngMemory > 0L Then
+                        ' Divided by 1024 twice with rounding, e.g. 17179869184 gives 16777216 and
+                        ' then 16.
+                        lngMemory = Convert.ToInt64(lngMemory / 1024)
+                        Dim strMemory As String = Convert.ToInt32(lngMemory / 1024).ToString()
+                        If TextHelper.InStr(strMemory, ".") > 0 Then
+                            strMemory = TextHelper.Mid(strMemory, 1, TextHelper.InStr(strMemory, ".") + 1)
+                        End If
+                        strOSName = strOSName & " (" & strMemory & "GB)"
+                    End If
+                Catch
+                End Try
+            End If
+            Return strOSName
+        Catch
+            Return "Unknown Operating System"
+        End Try
+    End Function
+
+    Protected Overrides Sub Finalize()
+        MyBase.Finalize()
+    End Sub
+
+    'START FOR FUNCTION(s) FOR SETUP WIZARD AND IDENTIFY SETTINGS
+
+    Private Function CompressToBase64(ByVal strText As String) As String
+        Dim ms As New MemoryStream()
+        ' A space is appended before encoding, so the uploaded text always ends with one extra
+        ' space.
+        Dim arrBytes() As Byte = Encoding.UTF8.GetBytes(strText & " ")
+        Dim zip As New GZipStream(ms, CompressionMode.Compress)
+        zip.Write(arrBytes, 0, TextHelper.UBound(arrBytes) + 1)
+        ' The gzip stream must be closed before ToArray so its footer is flushed into the memory
+        ' stream; otherwise the payload is truncated.
+        zip.Close()
+        Dim strResult As String = Convert.ToBase64String(ms.ToArray())
+        ms.Close()
+        zip.Dispose()
+        ms.Dispose()
+        Return strResult
+    End Function
+
+    ''' <summary>
+    ''' Three posts in order: settings INI, rewritten wizard XML, then a completion marker. Each one
+    ''' counts as accepted only if the reply contains "||". Any failure or application exit stops
+    ''' the sequence and returns False.
+    ''' </summary>
+    Private Function UploadSetupWizardSettings(ByVal client As ExtendedWebClient) As Boolean
+        Dim getString As String = ""
+        getString = "s=" & STR_PRODUCTID & "&streamdata=" & TextHelper.UrlEncode(CompressToBase64(IniReader.Data_Get())) & "&settingsini=1&status=upload"
+        Dim getStringResult As String = ""
+        Try
+            getStringResult = UploadStringAndWait(client, "https://online.example/PublishStream.aspx", getString)
+        Catch
+        End Try
+        If TextHelper.InStr(getStringResult, "||") = 0 Then
+            Return False
+        End If
+
+
+        Dim r As StreamReader = File.OpenText(AppPaths.AppFolder & "\config\setupwizard_en.xml")
+        getStringResult = r.ReadToEnd()
+        r.Close()
+
+        If AppPaths.IsExiting = True Then
+            Return False
+        End If
+
+        ' The file is processed line by line, so each tag must sit on its own line for the
+        ' matching below.
+        Dim arrTags() As String = TextHelper.Split(getStringResult, TextHelper.NewLine)
+
+        Dim blnAllowInsert As Boolean = True
+        Dim strXMLWizard As New StringBuilder
+
+        For Each strTag As String In arrTags
+            ' Spaces are stripped before matching, so "< section" and "<section" both match.
+            If TextHelper.InStr(TextHelper.Replace(TextHelper.Trim(strTag), " ", ""), "<section") > 0 Then
+
+                If TextHelper.InStr(TextHelper.Replace(TextHelper.Trim(strTag), " ", ""), " mode=" & Chr(34) & " advanced" & Chr(34) & "") > 0 Then
+                    blnAllowInsert = True
+
+                Else
+                    blnAllowInsert = True
+
+                End If
+
+            End If
+            If TextHelper.InStr(TextHelper.Replace(TextHelper.Trim(strTag), " ", ""), "<setting") > 0 Then
+                ' The wizardmode setting is rewritten to offer only these two options and closed
+                ' here. Insertion stays off until the next setting or section line, so its
+                ' original options and closing tag are dropped.
+                If TextHelper.InStr(TextHelper.Replace(TextHelper.Trim(strTag), " ", ""), "=" & Chr(34) & "wizardmode" & Chr(34) & "") > 0 Then
+                    'This is the original WizardMode section, we are going to junk most of it
+
+                    strXMLWizard.Append(strTag & TextHelper.NewLine)
+                    strXMLWizard.Append("<option name=" & Chr(34) & "Advanced" & Chr(34) & "/>" & TextHelper.NewLine)
+                    strXMLWizard.Append("<option name=" & Chr(34) & "Custom" & Chr(34) & "/>" & TextHelper.NewLine)
+
+                    strXMLWizard.Append("</setting>" & TextHelper.NewLine)
+                    blnAllowInsert = False
+                Else
+                    blnAllowInsert = True
+
+                End If
+            End If
+            If blnAllowInsert = True Then
+                strXMLWizard.Append(strTag & TextHelper.NewLine)
+            End If
+        Next
+
+        If AppPaths.IsExiting = True Then
+            Return False
+        End If
+
+
+        ' The rewritten XML is compressed and URL-encoded the same way as the INI payload.
+        Dim getXMLWizardStream As String = TextHelper.UrlEncode(CompressToBase64(strXMLWizard.ToString()))
+
+        getString = "s=" & STR_PRODUCTID & "&streamdata=" & getXMLWizardStream & "&settingsxml=1&status=upload"
+        If AppPaths.IsExiting = True Then
+            Return False
+        End If
+        getStringResult = ""
+        Try
+            getStringResult = UploadStringAndWait(client, "https://online.example/PublishStream.aspx", getString)
+        Catch
+        End Try
+        If TextHelper.InStr(getStringResult, "||") = 0 Then
+            Return False
+        End If
+
+
+        If AppPaths.IsExiting = True Then
+            Return False
+        End If
+
+
+        getString = "s=" & STR_PRODUCTID & "&streamdata=1&settingsuploadcomplete=1&status=upload"
+        getStringResult = ""
+        Try
+            getStringResult = UploadStringAndWait(client, "https://online.example/PublishStream.aspx", getString)
+        Catch
+        End Try
+        If TextHelper.InStr(getStringResult, "||") = 0 Then
+            Return False
+        End If
+
+        Return True
+
+    End Function
+
+    'END FOR FUNCTION(s) FOR SETUP WIZARD AND IDENTIFY SETTINGS
+
+#Disable Warning CA1416 ' Validate platform compatibility
+    ''' <summary>
+    ''' The bitmap from the file is handed to TrimTransparentBorders. It is either returned itself
+    ''' or disposed after copying.
+    ''' </summary>
+    Public Function LoadTrimmedImage(ByVal theFile As String) As Bitmap
+        Return TrimTransparentBorders(New Bitmap(theFile))
+    End Function
+#Enable Warning CA1416 ' Validate platform compatibility
+
+#Disable Warning CA1416 ' Validate platform compatibility
+    ''' <summary>
+    ''' Finds the opaque area by sampling every 4th pixel, searching at most a third inward from
+    ''' each edge. Alpha 0 counts as transparent.
+    ''' </summary>
+    Public Function TrimTransparentBorders(ByVal inBitmap As Bitmap) As Bitmap
+        Dim intWidth As Integer = inBitmap.Width
+        Dim intHeight As Integer = inBitmap.Height
+        Dim xStart As Integer = 0, yStart As Integer = 0
+        Try
+            Dim blnSet As Boolean = False
+            ' The bound is rounded, e.g. width 100 gives 33, so x = 0, 4, ..., 32. If nothing
+            ' opaque is found, the counter ends one step past, at 36.
+            For xStart = 0 To Convert.ToInt32(intWidth / 3) Step 4
+                For y As Integer = 0 To intHeight - 1 Step 4
+                    If inBitmap.GetPixel(xStart, y).A = 0 Then
+                        Continue For
+                    Else
+                        blnSet = True
+                        Exit For
+                    End If
+                Next
+                If blnSet Then
+                    Exit For
+                End If
+            Next
+            blnSet = False
+            For yStart = 0 To Convert.ToInt32(intHeight / 3) Step 4
+                For x As Integer = 0 To intWidth - 1 Step 4
+                    If inBitmap.GetPixel(x, yStart).A = 0 Then
+                        Continue For
+                    Else
+                        blnSet = True
+                        Exit For
+                    End If
+                Next
+                If blnSet Then
+                    Exit For
+                End If
+            Next
+
+            blnSet = False
+            ' Scans from the right edge inward to the rounded two-thirds point, e.g. 99 down to 67
+            ' for width 100. Only rows from yStart down are checked.
+            For intWidth = inBitmap.Width - 1 To Convert.ToInt32(inBitmap.Width - (inBitmap.Width / 3)) Step -4
+                For y As Integer = yStart To intHeight - 1 Step 4
+                    If inBitmap.GetPixel(intWidth, y).A = 0 Then
+                        Continue For
+                    Else
+                        blnSet = True
+                        Exit For
+                    End If
+                Next
+                If blnSet Then
+                    Exit For
+                End If
+            Next
+
+            blnSet = False
+            ' Scans from the bottom edge inward, checking only columns from xStart.
+            For intHeight = inBitmap.Height - 1 To Convert.ToInt32(inBitmap.Height - (inBitmap.Height / 3)) Step -4
+                For x As Integer = xStart To inBitmap.Width - 1 Step 4
+                    If inBitmap.GetPixel(x, intHeight).A = 0 Then
+                        Continue For
+                    Else
+                        blnSet = True
+                        Exit For
+                    End If
+                Next
+                If blnSet Then
+                    Exit For
+                End If
+            Next
+
+        Catch
+            ' Any error during sampling returns the input bitmap unchanged.
+            Return inBitmap
+        End Try
+
+        ' Returns the input as is when no edge moved. Otherwise it pads back out to cover the
+        ' 4-pixel sampling gap.
+        If Not xStart = 0 OrElse Not yStart = 0 OrElse Not intWidth = inBitmap.Width - 1 OrElse Not intHeight = inBitmap.Height - 1 Then
+            intWidth += 1
+            intHeight += 1
+            If xStart > 0 Then
+                ' Moves the left and top edges back by up to 5 pixels, e.g. an opaque hit at 20
+                ' gives 15.
+                xStart = xStart - 4
+            End If
+            If yStart > 0 Then
+                yStart = yStart - 4
+            End If
+            If xStart > 0 Then
+                xStart -= 1
+            End If
+            If yStart > 0 Then
+                yStart -= 1
+            End If
+            ' Moves the right and bottom edges out by up to 6 pixels including the +1 above, never
+            ' past the image size. For example, 79 becomes 85 on a 100-pixel side.
+            If intWidth < inBitmap.Width Then
+                intWidth = intWidth + 4
+            End If
+            If intHeight < inBitmap.Height Then
+                intHeight = intHeight + 4
+            End If
+            If intWidth < inBitmap.Width Then
+                intWidth = intWidth + 1
+            End If
+            If intHeight < inBitmap.Height Then
+                intHeight = intHeight + 1
+            End If
+            Dim intWidthFinal As Integer = intWidth - xStart
+            Dim intHeightFinal As Integer = intHeight - yStart
+            ' Rounds the final size up to an even number, e.g. 37 becomes 38.
+            While Not Convert.ToInt32(intWidthFinal / 2) = intWidthFinal / 2
+                intWidthFinal += 1
+            End While
+            While Not Convert.ToInt32(intHeightFinal / 2) = intHeightFinal / 2
+                intHeightFinal += 1
+            End While
+            Dim TrimmedBitmap As New Bitmap(intWidthFinal, intHeightFinal)
+            Dim TrimmedG As Graphics = Graphics.FromImage(TrimmedBitmap)
+            ' Drawing at negative offsets shifts the kept area to the origin of the new bitmap.
+            TrimmedG.DrawImage(inBitmap, -xStart, -yStart, inBitmap.Width, inBitmap.Height)
+            TrimmedG.Dispose()
+            ' The input is disposed here, so callers must use only the returned bitmap.
+            inBitmap.Dispose()
+            Return TrimmedBitmap
+        Else
+
+            Return inBitmap
+        End If
+
+
+    End Function
+#Enable Warning CA1416 ' Validate platform compatibility
+
+
+    Public Sub CreateShowDesktopShortcut()
+
+        Try
+            Dim strDesktopPath As String
+            ' The file is written to the temp folder and opened through the shell, which is
+            ' expected to run its Taskbar command and toggle the desktop.
+            strDesktopPath = Path.GetTempPath & "\ShowDesktop.scf"
+            Dim writer As StreamWriter = File.CreateText(strDesktopPath)
+            writer.WriteLine("[Shell]")
+            writer.WriteLine("Command = 2")
+            writer.WriteLine("IconFile=explorer.exe,3")
+            writer.WriteLine("[Taskbar]")
+            writer.WriteLine("Command=ToggleDesktop")
+            writer.Flush()
+            writer.Close()
+            writer.Dispose()
+            Dim p As Process = New Process()
+            p.StartInfo.FileName = strDesktopPath
+            p.Start()
+        Catch
+
+        End Try
+
+    End Sub
+
+    'START - FOR FUNCTIONS THE GET THE CPU INFORMATION
+
+    Private Function GetProcessorName() As String
+        ' The flag is set before the lookup, so a failed or empty result is cached too and is not
+        ' retried.
+        If blnCPUNameCalled = True Then
+            Return strCPUName
+        End If
+        blnCPUNameCalled = True
+
+        Try
+            If RegistryAccess.GetValue(GlobalData.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "ProcessorNameString", "").ToString() <> "" Then
+                ' Null characters and trailing spaces are removed. Runs of spaces are then
+                ' collapsed over four passes, e.g. 5 spaces become 3 and then 1.
+                strCPUName = TextHelper.Replace(TextHelper.Replace(TextHelper.Replace(TextHelper.Replace(TextHelper.RTrim(TextHelper.Replace(RegistryAccess.GetValue(GlobalData.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "ProcessorNameString", "").ToString(), TextHelper.NullChar, "")), "   ", " "), "   ", " "), "  ", " "), "  ", " ")
+
+            ElseIf RegistryAccess.GetValue(GlobalData.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "Identifier", "").ToString() <> "" Then
+                strCPUName = TextHelper.Replace(TextHelper.Replace(TextHelper.Replace(TextHelper.Replace(TextHelper.RTrim(TextHelper.Replace(RegistryAccess.GetValue(GlobalData.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "Identifier", "").ToString(), TextHelper.NullChar, "")), "   ", " "), "   ", " "), "  ", " "), "  ", " ")
+            End If
+        Catch
+
+        End Try
+        strCPUName = TextHelper.RTrim(strCPUName)
+        Return strCPUName
+    End Function
+
+#Disable Warning CA1416 ' Validate platform compatibility
+    Public Function CountCpuCores() As Integer
+        Dim ReturnLength As Integer = 0
+        ' The first call passes no buffer only to learn the required byte length; its result is
+        ' ignored.
+        GetLogicalProcessorInformation(IntPtr.Zero, ReturnLength)
+
+        Dim MyBuffer As IntPtr = Marshal.AllocHGlobal(ReturnLength)
+
+        Try
+            If Not GetLogicalProcessorInformation(MyBuffer, ReturnLength) Then
+                Throw New Win32Exception()
+            End If
+
+            Dim pData As SYSTEM_LOGICAL_PROCESSOR_INFORMATION
+            Dim pDataSize As Integer = Marshal.SizeOf(GetType(SYSTEM_LOGICAL_PROCESSOR_INFORMATION))
+
+            ' Number of fixed-size records in the buffer; the records are not all cores.
+            Dim CoreCount As Integer = ReturnLength \ pDataSize
+            Dim physicalCpuCount As Integer = 0
+
+            Dim Ptr As IntPtr = MyBuffer
+            For I As Integer = 0 To CoreCount - 1
+                pData = CType(Marshal.PtrToStructure(Ptr, GetType(SYSTEM_LOGICAL_PROCESSOR_INFORMATION)), SYSTEM_LOGICAL_PROCESSOR_INFORMATION)
+                ' Relationship 0 is RelationProcessorCore, so this counts physical cores, not
+                ' logical processors.
+                If pData.Relationship = 0 Then
+                    physicalCpuCount += 1
+                End If
+                Ptr = IntPtr.Add(Ptr, pDataSize)
+            Next
+            Return physicalCpuCount
+        Finally
+            ' The buffer is freed even when the second call fails and throws.
+            Marshal.FreeHGlobal(MyBuffer)
+        End Try
+    End Function
+#Enable Warning CA1416 ' Validate platform compatibility
+    Private Function SaveCpuInfo() As Integer
+        Dim iCPUcores As Integer = 1
+        Try
+            ' On success the count is returned without writing the INI. Only the fallback path
+            ' below saves the core count and CPU name.
+            Return CountCpuCores()
+        Catch
+            Try
+                ' If the WMI result does not parse, the count stays at 1.
+                iCPUcores = Integer.Parse(GetWMI("cpu get NumberOfCores"))
+
+            Catch
+
+            End Try
+
+
+            IniReader.Set_Value_Number("internal", "cpucores", iCPUcores)
+            IniReader.Set_Value("internal", "cpuname", GetProcessorName())
+
+            IniReader.Save()
+            Return iCPUcores
+        End Try
+    End Function
+    Private Function GetProcessorCount() As Integer
+        Try
+            ' Logical processor count, which includes hyperthreads, unlike CountCpuCores.
+            Return Environment.ProcessorCount
+        Catch
+            'If we cannot use environ properties.. we default to 1 core
+            Return 1
+        End Try
+
+    End Function
+
+    'END - FOR FUNCTIONS THE GET THE CPU INFORMATION
+#Disable Warning CA1416 ' Validate platform compatibility
+    Public Sub SyncPinballSettings()
+        ' The player keys are deleted before they are rewritten below.
+        RegistryAccess.DeleteKey(GlobalData.RegistryContext.CurrentUser, "Software\Visual Pinball")
+        RegistryAccess.DeleteKey(GlobalData.RegistryContext.CurrentUser, "Software\Visual Pinball\DX9")
+        RegistryAccess.DeleteKey(GlobalData.RegistryContext.CurrentUser, "Software\Visual Pinball\Player")
+        RegistryAccess.DeleteKey(GlobalData.RegistryContext.CurrentUser, "Software\Visual Pinball\VP10")
+        RegistryAccess.DeleteKey(GlobalData.RegistryContext.CurrentUser, "Software\Visual Pinball\DX9\Player")
+        RegistryAccess.DeleteKey(GlobalData.RegistryContext.CurrentUser, "Software\Visual Pinball\VP10\Player")
+
+        Dim arrVPVersion As ArrayList = New ArrayList
+        Dim objVPIni_New As IniFile2 = Nothing
+        Dim objVPIni_Old As IniFile2 = Nothing
+        ' Settings go to the per-user INI and to the INI in the configured working path, whichever
+        ' of them exist.
+        If IsValidFilePath(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\VPinballX\VPinballX.ini") Then
+            objVPIni_New = New IniFile2(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\VPinballX\VPinballX.ini")
+        End If
+        If IsValidFilePath(IniReader.Get_Value("visualpinball", "WorkingPath") & "\VPinballX.ini") Then
+            objVPIni_Old = New IniFile2(IniReader.Get_Value("visualpinball", "WorkingPath") & "\VPinballX.ini")
+        End If
+        arrVPVersion.Add("Software\Visual Pinball\DX9\Player")
+        arrVPVersion.Add("Software\Visual Pinball\VP10\Player")
+        arrVPVersion.Add("Software\Visual Pinball\Player")
+        If Not objVPIni_New Is Nothing Then
+            ' Full screen is turned off when the front-end runs in dual-monitor full-screen mode.
+            If DisplaySettings.DualMonitorFullScreen Then
+                objVPIni_New.Write_Value_String("Player", "FullScreen", "0")
+            Else
+                objVPIni_New.Write_Value_String("Player", "FullScreen", "1")
+            End If
+            ' When the exit key is Escape, the player is told to ignore Escape so one keypress
+            ' does not act in both programs.
+            If InputState.KeyConfig.ExitGameKey = Keys.Escape Then
+                objVPIni_New.Write_Value_Number("Player", "DisableESC", 1)
+            Else
+                objVPIni_New.Write_Value_Number("Player", "DisableESC", 0)
+            End If
+            ' If the player's exit key has the same scan code as the front-end's, it is moved up
+            ' by one so the two never share a key.
+            If KeyMap.GetScanCode(InputState.KeyConfig.ExitGameKey) = objVPIni_New.Get_Value_Number("player", "ExitGameKey", -20) Then
+                objVPIni_New.Write_Value_Number("Player", "ExitGameKey", objVPIni_New.Get_Value_Number("player", "ExitGameKey", -20) + 1)
+            End If
+            objVPIni_New.Write_Value_Number("Player", "Width", DisplaySettings.FullScreenWidth)
+            objVPIni_New.Write_Value_Number("Player", "Height", DisplaySettings.FullScreenHeight)
+
+        End If
+        If Not objVPIni_Old Is Nothing Then
+            If DisplaySettings.DualMonitorFullScreen Then
+                objVPIni_Old.Write_Value_String("Player", "FullScreen", "0")
+            Else
+                objVPIni_Old.Write_Value_String("Player", "FullScreen", "1")
+            End If
+            If InputState.KeyConfig.ExitGameKey = Keys.Escape Then
+                objVPIni_Old.Write_Value_Number("Player", "DisableESC", 1)
+            Else
+                objVPIni_Old.Write_Value_Number("Player", "DisableESC", 0)
+            End If
+
+            If KeyMap.GetScanCode(InputState.KeyConfig.ExitGameKey) = objVPIni_Old.Get_Value_Number("player", "ExitGameKey", -20) Then
+                objVPIni_Old.Write_Value_Number("Player", "ExitGameKey", objVPIni_Old.Get_Value_Number("player", "ExitGameKey", -20) + 1)
+            End If
+            objVPIni_Old.Write_Value_Number("Player", "Width", DisplaySettings.FullScreenWidth)
+            objVPIni_Old.Write_Value_Number("Player", "Height", DisplaySettings.FullScreenHeight)
+
+        End If
+
+        ' The same values are written under all three registry paths.
+        For Each strVersion As String In arrVPVersion
+            RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, strVersion, "Width", DisplaySettings.FullScreenWidth, True)
+            RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, strVersion, "Height", DisplaySettings.FullScreenHeight, True)
+            If InputState.KeyConfig.ExitGameKey = Keys.Escape Then
+                RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, strVersion, "DisableESC", 1, True)
+            Else
+                RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, strVersion, "DisableESC", 0, True)
+            End If
+            If KeyMap.GetScanCode(InputState.KeyConfig.ExitGameKey) = RegistryAccess.GetValue(GlobalData.RegistryContext.CurrentUser, strVersion, "ExitGameKey", -20) Then
+                RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, strVersion, "ExitGameKey", RegistryAccess.GetValue(GlobalData.RegistryContext.CurrentUser, strVersion, "ExitGameKey", -20) + 1, True)
+            End If
+
+            SaveKeyBinding(strVersion, "AddCreditKey", InputState.KeyConfig.AddCreditKey, Session.JoystickKeys.AddCreditVPKey)
+            SaveKeyBinding(strVersion, "LFlipKey", InputState.KeyConfig.LeftFlipperKey, Session.JoystickKeys.LeftFlipVPKey)
+            SaveKeyBinding(strVersion, "RFlipKey", InputState.KeyConfig.RightFlipperKey, Session.JoystickKeys.RightFlipVPKey)
+            SaveKeyBinding(strVersion, "LMagnaSave", InputState.KeyConfig.LeftMagnaSaveKey, Session.JoystickKeys.MagnaSaveLeftVPKey)
+            SaveKeyBinding(strVersion, "RMagnaSave", InputState.KeyConfig.RightMagnaSaveKey, Session.JoystickKeys.MagnaSaveRightVPKey)
+            SaveKeyBinding(strVersion, "PlungerKey", InputState.KeyConfig.PlungerKey, Session.JoystickKeys.PlungerVPKey)
+            SaveKeyBinding(strVersion, "StartGameKey", InputState.KeyConfig.StartGameKey, Session.JoystickKeys.StartVPKey)
+            ' A player key of -1 skips the joystick entry, so volume keys get only a keyboard
+            ' binding.
+            SaveKeyBinding(strVersion, "VolumeUp", InputState.KeyConfig.VolumeUpKey, -1)
+            SaveKeyBinding(strVersion, "VolumeDown", InputState.KeyConfig.VolumeDownKey, -1)
+        Next
+    End Sub
+    Public Sub SaveKeyBinding(ByVal strVersion As String, ByVal strSect As String, ByVal vKey As Keys, ByVal intPlayerKey As Integer)
+        SaveKeyBindingCode(strVersion, strSect, CInt(vKey), intPlayerKey)
+    End Sub
+    ''' <summary>
+    ''' Both INI files are reopened on every call. A full sync therefore opens them once per binding
+    ''' per registry path.
+    ''' </summary>
+    Public Sub SaveKeyBindingCode(ByVal strVersion As String, ByVal strSect As String, ByVal intKey As Integer, ByVal intPlayerKey As Integer)
+
+        Dim objVPIni_New As IniFile2 = Nothing
+        Dim objVPIni_Old As IniFile2 = Nothing
+        If IsValidFilePath(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\VPinballX\VPinballX.ini") Then
+            objVPIni_New = New IniFile2(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\VPinballX\VPinballX.ini")
+        End If
+        If IsValidFilePath(IniReader.Get_Value("visualpinball", "WorkingPath") & "\VPinballX.ini") Then
+            objVPIni_Old = New IniFile2(IniReader.Get_Value("visualpinball", "WorkingPath") & "\VPinballX.ini")
+        End If
+        ' Registry write errors are swallowed; INI writes are not guarded.
+        Try
+            RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, strVersion, strSect, KeyMap.GetScanCodeFromValue(intKey), True)
+        Catch
+        End Try
+        If Not objVPIni_New Is Nothing Then
+            objVPIni_New.Write_Value_Number("Player", strSect, KeyMap.GetScanCodeFromValue(intKey))
+        End If
+        If Not objVPIni_Old Is Nothing Then
+            objVPIni_Old.Write_Value_Number("Player", strSect, KeyMap.GetScanCodeFromValue(intKey))
+        End If
+
+        If intPlayerKey >= 0 Then
+            Try
+                ' The joystick value is stored plus one, e.g. 0 is written as 1.
+                RegistryAccess.SetValue(GlobalData.RegistryContext.CurrentUser, strVersion, "Joy" & strSect, intPlayerKey + 1, True)
+            Catch
+
+            End Try
+            If Not objVPIni_New Is Nothing Then
+                objVPIni_New.Write_Value_Number("Player", "Joy" & strSect, intPlayerKey + 1)
+            End If
+            If Not objVPIni_Old Is Nothing Then
+                objVPIni_Old.Write_Value_Number("Player", "Joy" & strSect, intPlayerKey + 1)
+            End If
+        End If
+    End Sub
+#Enable Warning CA1416 ' Validate platform compatibility
+End Class
