@@ -1,0 +1,4 @@
+// Stand-in for the flash player: plays nothing.
+namespace Headsoft
+{
+}
