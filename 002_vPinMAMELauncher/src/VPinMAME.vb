@@ -170,6 +170,29 @@ Public Class VPinMAME
     Public AppExiting As Boolean
 
     ''' <summary>
+    ''' Runs the ROM in a new controller, presets its startup switches and, once it is running,
+    ''' keeps the coin door closed on ThreadCoinDoor.
+    ''' </summary>
+    Public Sub StartRom(ByVal Rom As String)
+        AppExiting = False
+        LastRom = Rom
+        controller = New Controller
+        controller.GameName = Rom
+        controller.Run()
+        fixRomstartup()
+        While Not AppExiting And Not IsControllerRunning()
+            Threading.Thread.Sleep(10)
+        End While
+        ThreadCoinDoor = New Thread(AddressOf KeepCoindoorClosed)
+        ThreadCoinDoor.Start()
+    End Sub
+
+    Public Sub StopRom()
+        AppExiting = True
+        controller.Stop()
+    End Sub
+
+    ''' <summary>
     ''' Returns False rather than failing when no controller has been created yet.
     ''' </summary>
     Public Function IsControllerRunning() As Boolean
