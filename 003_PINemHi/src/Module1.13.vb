@@ -2,7 +2,7 @@
 ''' Each method prints one game's high-score tables from the memory image open as file number 1. It
 ''' reads one byte at a time from fixed offsets.
 ''' </summary>
-Module Module1
+Partial Module Module1
     '''<summary>
     ''' Hi Scores for Monopoly
     ''' </summary>

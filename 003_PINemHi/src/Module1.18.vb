@@ -1,4 +1,4 @@
-Module Module1
+Partial Module Module1
 
     ''' <summary>
     ''' Prints six high-score rows from the memory file open as file number 1. Each row is preceded

@@ -1,4 +1,4 @@
-Module Module1
+Partial Module Module1
     ''' <summary>
     ''' Prints this layout's tables: grand champion, four honor-roll entries, four highest scores
     ''' and the final match goal champion. Each entry is three initials bytes followed by six score

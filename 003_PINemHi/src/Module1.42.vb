@@ -2,7 +2,7 @@
 ''' Each routine reads fixed byte positions in one game's memory image. It writes a grand champion
 ''' line and then four numbered entries to the console.
 ''' </summary>
-Module Module1
+Partial Module Module1
 
     ''' <summary>
     ''' Entries are 8 bytes apart: five score bytes followed by three initials bytes, starting at

@@ -1,4 +1,4 @@
-Module Module1
+Partial Module Module1
 
     ''' <summary>
     ''' Prints eight rows: grand champion, four high scores and three special champions, each read

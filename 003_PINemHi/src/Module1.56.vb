@@ -5,7 +5,7 @@ Imports System.Console
 ''' called. Every Sub decodes its entries the same way and differs only in positions and the last
 ''' heading.
 ''' </summary>
-Module Module1
+Partial Module Module1
 
     ''' <summary>
     ''' Prints six rows from the table at &amp;H2AB1 to &amp;H2B6C: grand champion, four ranked

@@ -1,4 +1,4 @@
-Module Module1
+Partial Module Module1
 
     ''' <summary>
     ''' Prints five rows from the file opened as number 1: the grand champion, then the four best

@@ -1,4 +1,4 @@
-Module Module1
+Partial Module Module1
 
     ''' <summary>
     ''' Prints every stored high-score table to the console. File number 1 must already be open in

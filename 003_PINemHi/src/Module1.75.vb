@@ -1,4 +1,4 @@
-Module Module1
+Partial Module Module1
 
 
     ''' <summary>

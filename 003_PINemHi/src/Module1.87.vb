@@ -1,4 +1,4 @@
-Module Module1
+Partial Module Module1
 
     ''' <summary>
     ''' Prints twenty leaderboard entries read from file number 1. That file must already be open,

@@ -1,4 +1,4 @@
-Module Module1
+Partial Module Module1
 
     ''' <summary>
     ''' Prints the high-score area of the first table layout. File number 1 must already be open by
