@@ -16,7 +16,7 @@ Partial Public Class BackGlassForm
     Private backdrop As FrameRenderer = Nothing
     Private activeRenderer As FrameRenderer = Nothing
     Private overlay As FrameRenderer = Nothing
-    Private renderSurface As DrawingSurface = Nothing
+    Private renderSurface As RenderContext = Nothing
     Private canvasSurface As RenderState = New RenderState()
 
     Private canvasWidth As Integer
@@ -225,11 +225,11 @@ doMP4:
             End If
 
             If stopRequested Then GoTo skipVid
-            If Not mediaPlayer.LoadVideo(Me, renderSurface, 0, mediaPath, False, mediaRoot) Then GoTo skipVid
+            If Not mediaPlayer.Open(Me, renderSurface, 0, mediaPath, False, mediaRoot) Then GoTo skipVid
             Threading.Thread.Sleep(1)
             If stopRequested Then GoTo skipVid
             ' A clip whose width or height is 1 pixel or less is not played.
-            If mediaPlayer.GetHeight() > 1 And mediaPlayer.GetWidth() > 1 Then
+            If mediaPlayer.VideoHeight() > 1 And mediaPlayer.VideoWidth() > 1 Then
                 If Not mediaPlayer.Play() Then GoTo skipVid
             Else
                 GoTo skipVid
@@ -247,8 +247,8 @@ doMP4:
             canvasSurface.ResetState()
             ' The video's frame size goes into the shared RenderState before the renderer below is
             ' built from it.
-            canvasSurface.SetPrimaryIndex(mediaPlayer.GetWidth())
-            canvasSurface.SetSecondaryIndex(mediaPlayer.GetHeight())
+            canvasSurface.SetPrimaryIndex(mediaPlayer.VideoWidth())
+            canvasSurface.SetSecondaryIndex(mediaPlayer.VideoHeight())
             Try
 
                 ReleaseRenderer(activeRenderer)
@@ -267,11 +267,11 @@ doMP4:
                             tickCount = 15
                             ' Within two frames of the end, the clip rewinds to frame 0 so it
                             ' loops. If cancelRequested is set, the clip ends instead.
-                            If mediaPlayer.GetCurrentFrame() >= mediaPlayer.TotalFrames - 2 Then
+                            If mediaPlayer.CurrentPosition() >= mediaPlayer.Duration - 2 Then
                                 If cancelRequested Then
                                     Exit While
                                 End If
-                                mediaPlayer.SetCurrentFrame(0)
+                                mediaPlayer.SeekTo(0)
 
                             End If
 
@@ -279,7 +279,7 @@ doMP4:
                         Dim tStart As Integer = Environment.TickCount
                         renderSurface.Clear(Color.Black)
                         If DisplayOptions.MiniDmdRunning Then activeRenderer.State.IsHighlighted = True
-                        mediaPlayer.RenderFrame(activeRenderer, False)
+                        mediaPlayer.PresentedVideoSize(activeRenderer, False)
                         activeRenderer.DrawOnScreen(New Rectangle(windowX, windowY, windowWidth, windowHeight), StringHelper.GetFadeAlpha(255))
                         If overlay IsNot Nothing Then overlay.DrawOnScreen(New Rectangle(0, 0, Me.Width, Me.Height), 255)
                         Dim proTime As Integer

@@ -14,7 +14,7 @@ Public Class DmdForm
     Dim DisplayImage As FrameRenderer = Nothing
     Dim FileThread As Threading.Thread = Nothing
     Dim Renderer As FrameRenderer = Nothing
-    Public DisplayFX As FX = Nothing
+    Public DisplayFX As RenderContext = Nothing
     Dim DisplayState As New RenderState
 
     Public DoSlowDown As Boolean
@@ -230,7 +230,7 @@ Public Class DmdForm
                         'wait
                         If ThreadStop Then GoTo StopNow
 
-                        If VideoPlayer.LoadVideo(Me, DisplayFX, 0, DMDImage, False, Rotation) Then
+                        If VideoPlayer.Open(Me, DisplayFX, 0, DMDImage, False, Rotation) Then
 
                             Thread.Sleep(1)
 
@@ -239,9 +239,9 @@ Public Class DmdForm
 
                             ' A decoder that reports a width or height of 1 or less draws nothing.
                             ' The method falls through to the cleanup at StopNow.
-                            If VideoPlayer.GetWidth > 1 And VideoPlayer.GetHeight > 1 Then
+                            If VideoPlayer.VideoWidth > 1 And VideoPlayer.VideoHeight > 1 Then
 
-                                If VideoPlayer.PlayVideo = True Then
+                                If VideoPlayer.Play = True Then
 
                                     'wait
                                     If ThreadStop Then GoTo StopNow
@@ -262,8 +262,8 @@ Public Class DmdForm
 
                                     DisplayState.ResetState()
 
-                                    DisplayState.SetPrimaryIndex(VideoPlayer.GetHeight)
-                                    DisplayState.SetSecondaryIndex(VideoPlayer.GetWidth)
+                                    DisplayState.SetPrimaryIndex(VideoPlayer.VideoHeight)
+                                    DisplayState.SetSecondaryIndex(VideoPlayer.VideoWidth)
 
                                     'fade
                                     Try
@@ -303,7 +303,7 @@ Public Class DmdForm
 
                                                     'restart
 
-                                                    If VideoPlayer.NextCount >= VideoPlayer.FrameCount - 2 Then
+                                                    If VideoPlayer.CurrentPosition >= VideoPlayer.Duration - 2 Then
                                                         ' With DoSlowDown set, the clip plays once and the
                                                         ' loop exits instead of restarting. PlayFile clears
                                                         ' this flag for each new file.
@@ -322,13 +322,13 @@ Public Class DmdForm
 
                                                                 'start video
 
-                                                                VideoPlayer.SetNextCount(0)
+                                                                VideoPlayer.SeekTo(0)
 
-                                                                VideoPlayer.PlayVideo()
+                                                                VideoPlayer.Play()
 
                                                             Else
 
-                                                                VideoPlayer.SetNextCount(0)
+                                                                VideoPlayer.SeekTo(0)
 
                                                             End If
 
@@ -348,7 +348,7 @@ Public Class DmdForm
                                                     Renderer.ImageRenderSettings.IsHighlighted = True
                                                 End If
 
-                                                VideoPlayer.GetNext(Renderer, False)
+                                                VideoPlayer.PresentedVideoSize(Renderer, False)
 
                                                 If ZoomIn Then
 

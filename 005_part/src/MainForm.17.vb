@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Threading
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class MainForm
     Inherits Form
 

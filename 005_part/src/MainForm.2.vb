@@ -1,4 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Public Class MainForm
     Inherits Form
 

@@ -11,13 +11,13 @@ Public Class TopperForm
     Dim m_workqueued As Boolean
     Dim m_workfilename As String
     Dim m_vid As MediaDecoder = Nothing 'movies
-    Dim m_small_img As ScreenImage = Nothing 'small screen
+    Dim m_small_img As FrameRenderer = Nothing 'small screen
     Dim m_movieB As FrameRenderer = Nothing
-    Public m_game As RenderDevice = Nothing
+    Public m_game As RenderContext = Nothing
     Dim m_myspr As New RenderState
     Dim m_scrx As Integer = 0
     Dim m_scry As Integer = 0
-    Public m_frame_speed As DisplayOptions.AppSettings.playback_speed
+    Public m_frame_speed As MainForm.playback_speed
     Dim m_paint_handler As New PaintEventHandler(AddressOf HandlePaintArea)
     Dim BeforeAnimation As Boolean
     Dim AfterAnimation As Boolean
@@ -126,7 +126,7 @@ Public Class TopperForm
                                 If m_workqueued = True Then Exit Select
                                 ' Clips of 1 pixel or less in either size, or without a video
                                 ' stream, are skipped.
-                                If (m_vid.GetHeight() > 1 And m_vid.GetWidth() > 1) Then
+                                If (m_vid.VideoHeight() > 1 And m_vid.VideoWidth() > 1) Then
                                     If m_vid.HasVideo() Then
                                         If m_workqueued = True Then Exit Select
                                         'success
@@ -134,8 +134,8 @@ Public Class TopperForm
                                         ReleaseRenderer(m_movieB)
                                         If Display.Visible Then Display.Visible = False
                                         m_myspr.ResetState()
-                                        m_myspr.SetPrimaryIndex(m_vid.GetWidth())
-                                        m_myspr.SetSecondaryIndex(m_vid.GetHeight())
+                                        m_myspr.SetPrimaryIndex(m_vid.VideoWidth())
+                                        m_myspr.SetSecondaryIndex(m_vid.VideoHeight())
                                         Try
                                             ReleaseRenderer(m_movieB)
                                             m_movieB = New FrameRenderer(m_myspr, m_game, False, True)
@@ -162,16 +162,16 @@ Public Class TopperForm
                                                         ' Within 2 of Duration, in the decoder's own units,
                                                         ' the clip restarts from 0 unless AfterAnimation
                                                         ' asks it to stop.
-                                                        If m_vid.GetPosition() >= m_vid.Duration - 2 Then
+                                                        If m_vid.CurrentPosition() >= m_vid.Duration - 2 Then
                                                             'restart from the start
                                                             If AfterAnimation = True Then Exit Do
-                                                            m_vid.Seek(0)
+                                                            m_vid.SeekTo(0)
                                                         End If
                                                     End If
                                                     swStart_v = Environment.TickCount
                                                     m_game.Clear(Color.Black)
                                                     If DisplayOptions.HasBackground Then m_movieB.Options.DrawBackground = True
-                                                    m_vid.RenderFrame(m_movieB, False)
+                                                    m_vid.PresentedVideoSize(m_movieB, False)
                                                     m_movieB.Draw(New Rectangle(0, 0, Me.Width, Me.Height), StringHelper.AlphaValue(&HFF))
                                                     swStop_v = Environment.TickCount - swStart_v
 

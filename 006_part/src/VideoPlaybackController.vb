@@ -9,7 +9,7 @@ Imports System.Threading
 ''' with a renderless VMR9 drawing through VideoPresenter. Most members check the backends in that
 ''' same order: CapturePlayer first, then Media Foundation, then the graph.
 ''' </summary>
-Public Class VideoPlaybackController
+Public Class MediaDecoder
     Implements IDisposable
 
     ''' <summary>
@@ -29,8 +29,8 @@ Public Class VideoPlaybackController
     Dim durationUnknown As Boolean = False
 
     Public CapturePlayer As NetVideoPlayer.CaptureVideoPlayer = Nothing
-    Public MediaFoundationPlayer As MediaPlayer = Nothing
-    Public FrameGrabber As DisplaySurface = Nothing
+    Public MediaFoundationPlayer As VideoPlayer = Nothing
+    Public FrameGrabber As FrameRenderer = Nothing
     Public PlaybackThread As Thread = Nothing
     Public RetryCount As Integer
     Public IsPlaying As Boolean = False
@@ -207,7 +207,7 @@ Public Class VideoPlaybackController
             If AppState.Verbose Then
                 If MediaFoundationPlayer Is Nothing Then
                     Try
-                        MediaFoundationPlayer = New MediaPlayer(context)
+                        MediaFoundationPlayer = New VideoPlayer(context)
 
                     Catch
 
@@ -234,7 +234,7 @@ Public Class VideoPlaybackController
                         ' Sleep(0), and after 20 s disposes everything and returns False.
                         Dim startTick = Environment.TickCount
 
-                        Do While MediaFoundationPlayer.IsOpened() = False
+                        Do While MediaFoundationPlayer.IsLoaded() = False
                             Thread.Sleep(0)
 
                             If Environment.TickCount - startTick > 20000 Then
@@ -432,7 +432,7 @@ Public Class VideoPlaybackController
     ''' returns True. On Media Foundation, False means no frame was copied. The VMR9 path also
     ''' returns True while throttled.
     ''' </summary>
-    Public Function PresentedVideoSize(ByRef surface As DisplaySurface, forceRender As Boolean) As Boolean
+    Public Function PresentedVideoSize(ByRef surface As FrameRenderer, forceRender As Boolean) As Boolean
 
 
         If CapturePlayer IsNot Nothing Then
@@ -527,7 +527,7 @@ Public Class VideoPlaybackController
                 If VideoWidth() < 6 Then Return False
                 ' While Media Foundation isn't ready or playing, the tick is kept current, so the
                 ' 15 ms throttle counts from when frames start.
-                If MediaFoundationPlayer.IsReadyToPlay() = False Or MediaFoundationPlayer.IsPlaying() = False Then
+                If MediaFoundationPlayer.CanPlay() = False Or MediaFoundationPlayer.IsPlaying() = False Then
                     lastFrameTick = Environment.TickCount
                     Return (False)
 
@@ -538,7 +538,7 @@ Public Class VideoPlaybackController
                     If Environment.TickCount - lastFrameTick < 15 Then
                         Return False
                     End If
-                    If MediaFoundationPlayer.IsReadyToPlay() = False Or MediaFoundationPlayer.IsPlaying() = False Then
+                    If MediaFoundationPlayer.CanPlay() = False Or MediaFoundationPlayer.IsPlaying() = False Then
                         Return False
 
                     End If
@@ -1150,7 +1150,7 @@ Public Class VideoPlaybackController
         If AppState.Verbose Then
             If IsPlaying Then Return (False)
             Try
-                If MediaFoundationPlayer.Play2() = False Then
+                If MediaFoundationPlayer.TryPlay() = False Then
                     Try
                         Me.Dispose()
                     Catch
@@ -1159,7 +1159,7 @@ Public Class VideoPlaybackController
                     Return (False)
                 End If
                 Dim startTick = Environment.TickCount
-                Do While MediaFoundationPlayer.IsPlaying() = False Or MediaFoundationPlayer.IsReadyToPlay() = False Or MediaFoundationPlayer.FrameSize().Width <= 0 Or MediaFoundationPlayer.HasEnded() = False
+                Do While MediaFoundationPlayer.IsPlaying() = False Or MediaFoundationPlayer.CanPlay() = False Or MediaFoundationPlayer.RawVideoSize().Width <= 0 Or MediaFoundationPlayer.IsEnded() = False
                     Thread.Sleep(0)
                     ' Media Foundation start is waited on for at most 6 s.
                     If Environment.TickCount - startTick > 6000 Then
@@ -2218,7 +2218,7 @@ Public Class VideoPlaybackController
                     Return (0)
 
                 Else
-                    Return (MediaFoundationPlayer.FrameSize().Width)
+                    Return (MediaFoundationPlayer.RawVideoSize().Width)
                 End If
 
             End If
@@ -2270,7 +2270,7 @@ Public Class VideoPlaybackController
                     Return (0)
 
                 Else
-                    Return (MediaFoundationPlayer.FrameSize().Height)
+                    Return (MediaFoundationPlayer.RawVideoSize().Height)
                 End If
 
             End If

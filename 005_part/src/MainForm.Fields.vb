@@ -1,0 +1,7 @@
+Partial Public Class MainForm
+
+    Public Enum playback_speed
+        Normal = 0
+    End Enum
+
+End Class
