@@ -1,0 +1,176 @@
+Imports System.Runtime.InteropServices
+
+''' <summary>
+''' Process-wide state of the front end: the application folder, the command-line switches that
+''' Main parses, the monitor numbers of the sub-screens and a few window helpers.
+''' </summary>
+Public NotInheritable Class AppState
+
+    ' The application folder. The other path names read and write the same value.
+    Public Shared AppPath As String = Application.StartupPath
+
+    Public Shared ReadOnly Property AppFolder As String
+        Get
+            Return AppPath
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property RootPath As String
+        Get
+            Return AppPath
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property aqf As String
+        Get
+            Return AppPath
+        End Get
+    End Property
+
+    Public Shared Property strWorkingPath As String
+        Get
+            Return AppPath
+        End Get
+        Set(ByVal value As String)
+            AppPath = value
+        End Set
+    End Property
+
+    ' Switches from Main: -launch and -createvideos / -createvideosall.
+    Public Shared LaunchRequested As Boolean
+    Public Shared CommandSystem As String = ""
+    Public Shared CommandArgument As String = ""
+    Public Shared CommandGame As String = ""
+    Public Shared CommandOption As Boolean
+    Public Shared CreateVideos As Boolean
+    Public Shared CreateVideosAll As Boolean
+    Public Shared VideoFilter As String = ""
+    Public Shared SkipPlayfield As Boolean
+    Public Shared SkipBackglass As Boolean
+    Public Shared SkipDmd As Boolean
+    Public Shared SkipTopper As Boolean
+
+    ' Run state.
+    Public Shared ExitRequested As Boolean
+    Public Shared QuitRequested As Boolean
+    Public Shared ShutdownRequested As Boolean
+    Public Shared ShuttingDown As Boolean
+    Public Shared ShowSplash As Boolean
+    Public Shared LoadingScreenShown As Boolean
+    Public Shared HideBackglass As Boolean
+    Public Shared CloseAfterGameStarted As Boolean
+    Public Shared DmdMirror As Boolean
+    Public Shared GameWindowTitle As String = ""
+    Public Shared WaitForprocess As String = ""
+    Public Shared LastInputTick As Integer
+    Public Shared RealDMDStartTickCount As Integer
+    Public Shared bPARTNERLAUNCH As Boolean
+    Public Shared bPARTNEREXIT As Boolean
+    Public Shared bExitFadePoint As Boolean
+
+    ' [Input] flags.
+    Public Shared bEnableGun As Boolean
+    Public Shared bDrawArrows As Boolean
+    Public Shared bDrawQuit As Boolean
+    Public Shared blnCursorMode As Boolean
+
+    ' Monitors: playfield, and the BackGlass, DMD, Topper and Apron "Monitor" settings.
+    Public Shared PlayfieldMonitor As Integer
+    Public Shared BackglassMonitorIndex As Integer
+    Public Shared ars As Integer
+    Public Shared art As Integer
+    Public Shared aru As Integer
+    Public Shared arv As Integer
+
+    ' Real DMD area, and whether it was set to the 128 x 32 default.
+    Public Shared arx As Rectangle
+    Public Shared ary As Boolean
+
+    ' ROM folder of the emulator, logical and physical processor counts, windowed full screen,
+    ' highest refresh rate, and the handle of a found window.
+    Public Shared aqg As String = ""
+    Public Shared aqn As Integer
+    Public Shared aqo As Integer
+    Public Shared aqr As Boolean
+    Public Shared arg As Integer
+    Public Shared by As IntPtr
+
+    ''' <summary>The time the machine booted.</summary>
+    Public Shared Function af() As DateTime
+        Return Now.AddMilliseconds(-CDbl(Environment.TickCount And Integer.MaxValue))
+    End Function
+
+    ''' <summary>The names of the running processes.</summary>
+    Public Shared Function ag() As ArrayList
+        Dim names As New ArrayList
+        For Each running As Process In Process.GetProcesses()
+            Try
+                names.Add(running.ProcessName)
+            Catch ex As Exception
+            End Try
+        Next
+        Return names
+    End Function
+
+    ''' <summary>The main-window titles of the running processes.</summary>
+    Public Shared Function GetWindowTitles() As ArrayList
+        Dim titles As New ArrayList
+        For Each running As Process In Process.GetProcesses()
+            Try
+                If running.MainWindowTitle <> "" Then titles.Add(running.MainWindowTitle)
+            Catch ex As Exception
+            End Try
+        Next
+        Return titles
+    End Function
+
+    ''' <summary>Removes the characters that a file name cannot hold.</summary>
+    Public Shared Function SanitizeFileName(ByVal name As String) As String
+        Dim invalidChars As String = New String(Path.GetInvalidFileNameChars()) & "\/:*?<>|" & Chr(34) & Chr(8) & Chr(0)
+        For i As Integer = 1 To Len(invalidChars)
+            name = Replace(name, Mid(invalidChars, i, 1), "")
+        Next
+        Return name
+    End Function
+
+    Public Shared Function be(ByVal name As String) As String
+        Return SanitizeFileName(name)
+    End Function
+
+    Public Shared Function PlatformIsArm() As Boolean
+        Return RuntimeInformation.OSArchitecture = Architecture.Arm OrElse RuntimeInformation.OSArchitecture = Architecture.Arm64
+    End Function
+
+    Public Shared Function IsTouchScreen() As Boolean
+        Return False
+    End Function
+
+    ''' <summary>Brings the window of the handle to the front.</summary>
+    Public Shared Sub ao(ByVal handle As IntPtr)
+        Dim window As Control = Control.FromHandle(handle)
+        If window IsNot Nothing Then window.BringToFront()
+    End Sub
+
+    ''' <summary>Activates the window of the handle.</summary>
+    Public Shared Sub ActivateWindow(ByVal handle As IntPtr)
+        Dim window As Form = TryCast(Control.FromHandle(handle), Form)
+        If window IsNot Nothing Then window.Activate()
+    End Sub
+
+    Public Shared Sub at(ByVal handle As IntPtr)
+        ao(handle)
+    End Sub
+
+    Public Shared Sub aq(ByVal handle As IntPtr)
+        ActivateWindow(handle)
+    End Sub
+
+    ''' <summary>Shows or hides the desktop taskbar; there is none to change outside Windows.</summary>
+    Public Shared Sub ShowTaskbar(ByVal show As Boolean)
+    End Sub
+
+    Public Shared Sub j(ByVal show As Boolean)
+        ShowTaskbar(show)
+    End Sub
+
+End Class
