@@ -323,14 +323,14 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Function DecodeXML(S As String) As String
+    Friend Function DecodeXML(S As String) As String
 
         ' Apostrophes stored as &apos; are converted back here.
         Return CalviroVB.Replace(CalviroVB.HtmlDecode(S), "&apos;", "'")
 
     End Function
 
-    Private Function EncodeXML(S As String) As String
+    Friend Function EncodeXML(S As String) As String
 
         ' Both raw apostrophes and the numeric &#39; form are written as &apos;.
         Return CalviroVB.Replace(CalviroVB.Replace(CalviroVB.HtmlEncode(S), "&#39;", "&apos;"), "'", "&apos;")

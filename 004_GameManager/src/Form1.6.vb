@@ -219,7 +219,7 @@ Partial Public Class Form1
             Else
                 'Check to see if the user has enabled online mode
                 Dim Crypto As New SYC
-                Crypto.Symmetric(SYC.SymmProvEnum.DES)
+                Crypto.SetServiceProvider(SYC.SymmProvEnum.DES)
                 Try
                     Crypto.Decrypt(CalviroVB.Split(Reg.GetValueString(CRegistry.RootKey.HKEY_CURRENT_USER, "Software\PinballX", "pass", "").ToString, "|||EE")(0), "<ENCRYPTION_KEY>")
                     If IsON(INI.ReadString("Login", "Enabled", "True")) Then

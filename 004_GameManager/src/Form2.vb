@@ -66,7 +66,7 @@ SearchAgain:
         If ForOnline Then
             Dim User As String = Reg.GetValueString(CRegistry.RootKey.HKEY_CURRENT_USER, "Software\PinballX", "U", "").ToString
             Dim Crypto As New SYC
-            Crypto.SelectProvider(SYC.SymmProvEnum.DES)
+            Crypto.SetServiceProvider(SYC.SymmProvEnum.DES)
             Dim Password As String = ""
             Try
                 Password = Crypto.Decrypt(Split(Reg.GetValueString(CRegistry.RootKey.HKEY_CURRENT_USER, "Software\PinballX", "pass", "").ToString, "|||EE")(0), "ENCRYPTION_KEY_PLACEHOLDER")

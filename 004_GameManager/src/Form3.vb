@@ -543,11 +543,11 @@ Public Class Form3
     End Sub
 
     Private Function DecodeXML(ByVal S As String) As String
-        Return XMLDecode(S)
+        Return Form1Ref.DecodeXML(S)
     End Function
 
     Private Function EncodeXML(ByVal S As String) As String
-        Return XMLEncode(S)
+        Return Form1Ref.EncodeXML(S)
     End Function
 
     ''' <summary>

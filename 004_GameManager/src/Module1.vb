@@ -381,7 +381,7 @@ Module Module1
 
         Dim UserName As String = Reg.GetValueString(CRegistry.RootKey.HKEY_CURRENT_USER, "Software\PinballX", "U", "").ToString
         Dim Crypt As New SYC
-        Crypt.Init(SYC.SymmProvEnum.DES)
+        Crypt.SetServiceProvider(SYC.SymmProvEnum.DES)
         Dim TmpPass As String = ""
         Try
             TmpPass = Crypt.Decrypt(Split(Reg.GetValueString(CRegistry.RootKey.HKEY_CURRENT_USER, "Software\PinballX", "pass", "").ToString, "|||EE")(0), "ENCRYPTION_KEY")
@@ -1463,7 +1463,7 @@ Module Module1
                 EnableOnlineMode = False
             Else
                 Dim Crypt As New SYC
-                Crypt.Init(SYC.SymmProvEnum.DES)
+                Crypt.SetServiceProvider(SYC.SymmProvEnum.DES)
                 Try
                     Dim DecryptedPass As String = Crypt.Decrypt(Split(Reg.GetValueString(CRegistry.RootKey.HKEY_CURRENT_USER, "Software\PinballX", "pass", "").ToString, "|||EE")(0), "ENCRYPTION_KEY")
                     If IsON(INI.ReadString("Login", "Enabled", "True")) Then
