@@ -483,18 +483,18 @@ Partial Public Class MainForm
                 Catch ex As Exception
                 End Try
                 Try
-                    AudioEngine.ChannelStop(channel)
+                    AudioEngine.BASS_ChannelStop(channel)
                 Catch ex As Exception
                 End Try
                 channel = 0
             End If
             If sample <> 0 Then
                 Try
-                    AudioEngine.SampleStop(sample)
+                    AudioEngine.BASS_SampleStop(sample)
                 Catch ex As Exception
                 End Try
                 Try
-                    AudioEngine.SampleFree(sample)
+                    AudioEngine.BASS_SampleFree(sample)
                 Catch ex As Exception
                 End Try
                 sample = 0
@@ -527,8 +527,8 @@ Partial Public Class MainForm
             End If
         End If
         Try
-            sample = AudioEngine.SampleLoad(False, fileName, 0UL, 0, 10, 0)
-            channel = AudioEngine.SampleGetChannel(sample, 0)
+            sample = AudioEngine.BASS_SampleLoad(False, fileName, 0UL, 0, 10, 0)
+            channel = AudioEngine.BASS_SampleGetChannel(sample, 0)
         Catch ex As Exception
             Return False
         End Try

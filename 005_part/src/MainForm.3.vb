@@ -43,18 +43,18 @@ Partial Public Class MainForm
         ' match-all defaults.
         If filterFile <> "" Then
             If dr(filterFile) Then
-                Dim filterIni As New IniFile2(filterFile)
-                systemMask = StringHelper.removeENDLiterals(filterIni.GetValue("Filter", "System", ""))
-                yearFrom = filterIni.GetValue("Filter", "Year_From", 0)
-                yearTo = filterIni.GetValue("Filter", "Year_To", 5000)
-                fileMask = StringHelper.removeENDLiterals(filterIni.GetValue("Filter", "File", "*"))
-                descriptionMask = StringHelper.removeENDLiterals(filterIni.GetValue("Filter", "Description", "*"))
-                manufacturerMask = StringHelper.removeENDLiterals(filterIni.GetValue("Filter", "Manufacturer", "*"))
-                categoryMask = StringHelper.removeENDLiterals(filterIni.GetValue("Filter", "category", "*"))
-                commentMask = StringHelper.removeENDLiterals(filterIni.GetValue("Filter", "comment", "*"))
-                authorMask = StringHelper.removeENDLiterals(filterIni.GetValue("Filter", "author", "*"))
-                themeMask = StringHelper.removeENDLiterals(filterIni.GetValue("Filter", "theme", "*"))
-                filterIni.Dispose()
+                Dim filterIni As New IniFile3(filterFile)
+                systemMask = StringHelper.removeENDLiterals(filterIni.GetString("Filter", "System", ""))
+                yearFrom = filterIni.GetString("Filter", "Year_From", 0)
+                yearTo = filterIni.GetString("Filter", "Year_To", 5000)
+                fileMask = StringHelper.removeENDLiterals(filterIni.GetString("Filter", "File", "*"))
+                descriptionMask = StringHelper.removeENDLiterals(filterIni.GetString("Filter", "Description", "*"))
+                manufacturerMask = StringHelper.removeENDLiterals(filterIni.GetString("Filter", "Manufacturer", "*"))
+                categoryMask = StringHelper.removeENDLiterals(filterIni.GetString("Filter", "category", "*"))
+                commentMask = StringHelper.removeENDLiterals(filterIni.GetString("Filter", "comment", "*"))
+                authorMask = StringHelper.removeENDLiterals(filterIni.GetString("Filter", "author", "*"))
+                themeMask = StringHelper.removeENDLiterals(filterIni.GetString("Filter", "theme", "*"))
+                filterIni.Release()
             End If
         End If
         mk = ""
@@ -372,14 +372,14 @@ Partial Public Class MainForm
                 For Each iniPath As String In Directory.GetFiles(AppState.aqf & "\Databases\All Systems", "*.ini")
                     Dim iniName As String = Path.GetFileNameWithoutExtension(iniPath)
                     If customCount < maxCustom Then
-                        Dim customIni As New IniFile2(iniPath)
-                        If customIni.GetValue("Filter", "System", "") <> "" Then
+                        Dim customIni As New IniFile3(iniPath)
+                        If customIni.GetString("Filter", "System", "") <> "" Then
                             customCount += 1
                             ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
                             Call da("Loading Custom Filter Database: " & iniName)
                             aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                         End If
-                        customIni.Dispose()
+                        customIni.Release()
                     End If
                 Next
             End If
@@ -407,14 +407,14 @@ Partial Public Class MainForm
                     For Each iniPath As String In iniFiles
                         Dim iniName As String = Path.GetFileNameWithoutExtension(iniPath)
                         If customCount < maxCustom Then
-                            Dim customIni As New IniFile2(iniPath)
-                            If customIni.GetValue("Filter", "System", "") <> "" Then
+                            Dim customIni As New IniFile3(iniPath)
+                            If customIni.GetString("Filter", "System", "") <> "" Then
                                 customCount += 1
                                 ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
                                 Call da("Loading Custom Filter Database: " & iniName)
                                 aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                             End If
-                            customIni.Dispose()
+                            customIni.Release()
                         End If
                     Next
                 End If
@@ -437,14 +437,14 @@ Partial Public Class MainForm
                     For Each iniPath As String In iniFiles
                         Dim iniName As String = Path.GetFileNameWithoutExtension(iniPath)
                         If customCount < maxCustom Then
-                            Dim customIni As New IniFile2(iniPath)
-                            If customIni.GetValue("Filter", "System", "") <> "" Then
+                            Dim customIni As New IniFile3(iniPath)
+                            If customIni.GetString("Filter", "System", "") <> "" Then
                                 customCount += 1
                                 ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
                                 Call da("Loading Custom Filter Database: " & iniName)
                                 aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                             End If
-                            customIni.Dispose()
+                            customIni.Release()
                         End If
                     Next
                 End If
@@ -467,14 +467,14 @@ Partial Public Class MainForm
                     For Each iniPath As String In iniFiles
                         Dim iniName As String = Path.GetFileNameWithoutExtension(iniPath)
                         If customCount < maxCustom Then
-                            Dim customIni As New IniFile2(iniPath)
-                            If customIni.GetValue("Filter", "System", "") <> "" Then
+                            Dim customIni As New IniFile3(iniPath)
+                            If customIni.GetString("Filter", "System", "") <> "" Then
                                 customCount += 1
                                 ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
                                 Call da("Loading Custom Filter Database: " & iniName)
                                 aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                             End If
-                            customIni.Dispose()
+                            customIni.Release()
                         End If
                     Next
                 End If
@@ -497,14 +497,14 @@ Partial Public Class MainForm
                     For Each iniPath As String In iniFiles
                         Dim iniName As String = Path.GetFileNameWithoutExtension(iniPath)
                         If customCount < maxCustom Then
-                            Dim customIni As New IniFile2(iniPath)
-                            If customIni.GetValue("Filter", "System", "") <> "" Then
+                            Dim customIni As New IniFile3(iniPath)
+                            If customIni.GetString("Filter", "System", "") <> "" Then
                                 customCount += 1
                                 ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
                                 Call da("Loading Custom Filter Database: " & iniName)
                                 aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                             End If
-                            customIni.Dispose()
+                            customIni.Release()
                         End If
                     Next
                 End If
@@ -527,14 +527,14 @@ Partial Public Class MainForm
                     For Each iniPath As String In iniFiles
                         Dim iniName As String = Path.GetFileNameWithoutExtension(iniPath)
                         If customCount < maxCustom Then
-                            Dim customIni As New IniFile2(iniPath)
-                            If customIni.GetValue("Filter", "System", "") <> "" Then
+                            Dim customIni As New IniFile3(iniPath)
+                            If customIni.GetString("Filter", "System", "") <> "" Then
                                 customCount += 1
                                 ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
                                 Call da("Loading Custom Filter Database: " & iniName)
                                 aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                             End If
-                            customIni.Dispose()
+                            customIni.Release()
                         End If
                     Next
                 End If
@@ -556,14 +556,14 @@ Partial Public Class MainForm
                 For Each iniPath As String In iniFiles
                     Dim iniName As String = Path.GetFileNameWithoutExtension(iniPath)
                     If customCount < maxCustom Then
-                        Dim customIni As New IniFile2(iniPath)
-                        If customIni.GetValue("Filter", "System", "") <> "" Then
+                        Dim customIni As New IniFile3(iniPath)
+                        If customIni.GetString("Filter", "System", "") <> "" Then
                             customCount += 1
                             ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
                             Call da("Loading Custom Filter Database: " & iniName)
                             aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                         End If
-                        customIni.Dispose()
+                        customIni.Release()
                     End If
                 Next
             End If
@@ -584,14 +584,14 @@ Partial Public Class MainForm
                 For Each iniPath As String In iniFiles
                     Dim iniName As String = Path.GetFileNameWithoutExtension(iniPath)
                     If customCount < maxCustom Then
-                        Dim customIni As New IniFile2(iniPath)
-                        If customIni.GetValue("Filter", "System", "") <> "" Then
+                        Dim customIni As New IniFile3(iniPath)
+                        If customIni.GetString("Filter", "System", "") <> "" Then
                             customCount += 1
                             ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
                             Call da("Loading Custom Filter Database: " & iniName)
                             aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                         End If
-                        customIni.Dispose()
+                        customIni.Release()
                     End If
                 Next
             End If
@@ -617,14 +617,14 @@ Partial Public Class MainForm
                             For Each iniPath As String In iniFiles
                                 Dim iniName As String = Path.GetFileNameWithoutExtension(iniPath)
                                 If customCount < maxCustom Then
-                                    Dim customIni As New IniFile2(iniPath)
-                                    If customIni.GetValue("Filter", "System", "") <> "" Then
+                                    Dim customIni As New IniFile3(iniPath)
+                                    If customIni.GetString("Filter", "System", "") <> "" Then
                                         customCount += 1
                                         ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
                                         Call da("Loading Custom Filter Database: " & iniName)
                                         aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                                     End If
-                                    customIni.Dispose()
+                                    customIni.Release()
                                 End If
                             Next
                         End If

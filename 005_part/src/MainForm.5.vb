@@ -102,23 +102,23 @@ Partial Public Class MainForm
 
             ' Everything below reads from this file. The same instance is written back once by
             ' Save during shutdown.
-            iniFile = New IniFile2(AppState.strWorkingPath & "\config\PinballX.ini")
+            iniFile = New IniFile3(AppState.strWorkingPath & "\config\PinballX.ini")
 
             WriteToLog(PrintStartupSettings(True))
             WriteToLog("Loading Settings")
 
-            strPartner = iniFile.GetIni("Partner", "Code", "")
+            strPartner = iniFile.GetString("Partner", "Code", "")
 
-            DisplayOptions.bUseMediaFoundation = strToBool(iniFile.GetIni("Display", "UseMediaFoundation", "False"))
+            DisplayOptions.bUseMediaFoundation = strToBool(iniFile.GetString("Display", "UseMediaFoundation", "False"))
             ' The order of these checks matters. On ARM the MediaFoundation setting is moved into
             ' bUseMcis and MediaFoundation is forced off. The exact value "2" is checked
             ' afterwards on every platform and wins: MediaFoundation on, Mcis off, Mpc on.
             If AppState.PlatformIsArm() Then
-                DisplayOptions.bUseMcis = strToBool(iniFile.GetIni("Display", "UseMediaFoundation", "False"))
+                DisplayOptions.bUseMcis = strToBool(iniFile.GetString("Display", "UseMediaFoundation", "False"))
                 DisplayOptions.bUseMediaFoundation = False
             End If
 
-            If iniFile.GetIni("Display", "UseMediaFoundation", "False") = "2" Then
+            If iniFile.GetString("Display", "UseMediaFoundation", "False") = "2" Then
                 DisplayOptions.bUseMediaFoundation = True
                 DisplayOptions.bUseMcis = False
                 DisplayOptions.bUseMpc = True
@@ -131,7 +131,7 @@ Partial Public Class MainForm
             ThreadFilterINIs.Priority = ThreadPriority.Lowest
             ThreadFilterINIs.Start()
 
-            iniStatistics = New IniFile2(AppState.strWorkingPath & "\Databases\Statistics.ini")
+            iniStatistics = New IniFile3(AppState.strWorkingPath & "\Databases\Statistics.ini")
 
             Try
                 'ADDED WORKAROUND FOR MULTIPLE HW VIDEO RENDERS
@@ -141,35 +141,35 @@ Partial Public Class MainForm
             Catch
             End Try
 
-            booSystemsListEnable = strToBool(iniFile.GetIni("Interface", "EnableSystemsList", "True"))
+            booSystemsListEnable = strToBool(iniFile.GetString("Interface", "EnableSystemsList", "True"))
 
-            UseIntroThemeAsVideoLoadingMedia = strToBool(iniFile.GetIni("Interface", "UseTableLoadingMedia", "False"))
+            UseIntroThemeAsVideoLoadingMedia = strToBool(iniFile.GetString("Interface", "UseTableLoadingMedia", "False"))
 
-            gifBackgroundColor = StrToCol(iniFile.GetIni("Interface", "GIFbackgroundcolor", ""), Color.Black)
+            gifBackgroundColor = StrToCol(iniFile.GetString("Interface", "GIFbackgroundcolor", ""), Color.Black)
 
             DisplayExitScreen = False
             ' The exit screen is shown only if the section is enabled and at least one of Exit,
             ' Shutdown or Restart is enabled. All of these default to true when the key is
             ' missing.
-            If strToBool(iniFile.GetIni("ExitScreen", "Enabled", "True")) Then
-                If strToBool(iniFile.GetIni("ExitScreen", "EnableExit", "True")) _
-                OrElse strToBool(iniFile.GetIni("ExitScreen", "EnableShutdown", "True")) _
-                OrElse strToBool(iniFile.GetIni("ExitScreen", "EnableRestart", "True")) Then
+            If strToBool(iniFile.GetString("ExitScreen", "Enabled", "True")) Then
+                If strToBool(iniFile.GetString("ExitScreen", "EnableExit", "True")) _
+                OrElse strToBool(iniFile.GetString("ExitScreen", "EnableShutdown", "True")) _
+                OrElse strToBool(iniFile.GetString("ExitScreen", "EnableRestart", "True")) Then
                     DisplayExitScreen = True
                 End If
             End If
 
-            If strToBool(iniFile.GetIni("StartupProgram", "Enabled", "false")) Then
-                WriteToLog("Launching Startup Program: " & iniFile.GetIni("StartupProgram", "Executable", ""))
+            If strToBool(iniFile.GetString("StartupProgram", "Enabled", "false")) Then
+                WriteToLog("Launching Startup Program: " & iniFile.GetString("StartupProgram", "Executable", ""))
                 ' WaitForExit defaults to true when the key is missing.
-                LaunchProcess(iniFile.GetIni("StartupProgram", "WorkingPath", ""), _
-                              iniFile.GetIni("StartupProgram", "Executable", ""), _
-                              strToBool(iniFile.GetIni("StartupProgram", "HideWindow", "False")), _
-                              iniFile.GetIni("StartupProgram", "Parameters", ""), _
-                              strToBool(iniFile.GetIni("StartupProgram", "WaitForExit", "true")))
+                LaunchProcess(iniFile.GetString("StartupProgram", "WorkingPath", ""), _
+                              iniFile.GetString("StartupProgram", "Executable", ""), _
+                              strToBool(iniFile.GetString("StartupProgram", "HideWindow", "False")), _
+                              iniFile.GetString("StartupProgram", "Parameters", ""), _
+                              strToBool(iniFile.GetString("StartupProgram", "WaitForExit", "true")))
             End If
 
-            bBasicMenuMode = strToBool(iniFile.GetIni("Interface", "EnableBasicMenuMode", "False"))
+            bBasicMenuMode = strToBool(iniFile.GetString("Interface", "EnableBasicMenuMode", "False"))
 
             WriteToLog("Initialize Component")
 
@@ -194,7 +194,7 @@ Partial Public Class MainForm
                 WriteToLog("Running as Administrator")
             End If
 
-            bEnableFileMatching = strToBool(iniFile.GetIni("FileSystem", "EnableFileMatching", "True"))
+            bEnableFileMatching = strToBool(iniFile.GetString("FileSystem", "EnableFileMatching", "True"))
 
             WriteToLog("Initialize Display")
 
@@ -214,29 +214,29 @@ Partial Public Class MainForm
             Call JoystickInput.joyShowList()
             Call JoystickInput.InitJoy()
 
-            AppState.blnCursorMode = strToBool(iniFile.GetIni("Input", "EnableSteeringMode", "False"))
+            AppState.blnCursorMode = strToBool(iniFile.GetString("Input", "EnableSteeringMode", "False"))
 
-            AppState.bDrawArrows = strToBool(iniFile.GetIni("Input", "EnableDrawArrows", "True"))
-            AppState.bDrawQuit = strToBool(iniFile.GetIni("Input", "EnableDrawQuit", "True"))
-            AppState.bEnableGun = strToBool(iniFile.GetIni("Input", "EnableGun", "True"))
+            AppState.bDrawArrows = strToBool(iniFile.GetString("Input", "EnableDrawArrows", "True"))
+            AppState.bDrawQuit = strToBool(iniFile.GetString("Input", "EnableDrawQuit", "True"))
+            AppState.bEnableGun = strToBool(iniFile.GetString("Input", "EnableGun", "True"))
 
             If AppState.IsTouchScreen() Then
                 WriteToLog("Touch screen detected")
             End If
 
             ' The CRF is clamped to 0..48. For example, 60 becomes 48 and -5 becomes 0.
-            VideoCaptureCRF = iniFile.GetIni("VideoCapture", "crf", 20)
+            VideoCaptureCRF = iniFile.GetString("VideoCapture", "crf", 20)
 
             If VideoCaptureCRF > 48 Then VideoCaptureCRF = 48
             If VideoCaptureCRF < 0 Then VideoCaptureCRF = 0
 
             ' The software encoder case below sets RECORDINGQUALITY to 20 afterwards. It therefore
             ' overrides this value even when GDI grab is enabled.
-            If strToBool(iniFile.GetIni("videocapture", "usegdigrabe", "false")) Then
+            If strToBool(iniFile.GetString("videocapture", "usegdigrabe", "false")) Then
                 RECORDINGQUALITY = 200
             End If
 
-            RecorderEncoder = iniFile.GetIni("VideoCapture", "Encoder", "Nvidia")
+            RecorderEncoder = iniFile.GetString("VideoCapture", "Encoder", "Nvidia")
 
             ' Matching is case-insensitive. "Nvidia" and any unrecognised name fall to Case Else,
             ' which leaves the codec settings unchanged.
@@ -259,7 +259,7 @@ Partial Public Class MainForm
             End Select
 
             ' hevc_nvenc is the default, and only the named encoders replace it.
-            If strToBool(iniFile.GetIni("VideoCapture", "UseH265", "False")) Then
+            If strToBool(iniFile.GetString("VideoCapture", "UseH265", "False")) Then
 
                 VideoCaptureCodec = "hevc_nvenc"
 
@@ -311,7 +311,7 @@ Partial Public Class MainForm
             ' At most one startup sound is queued: the list is shuffled and the first file with an
             ' audio extension is taken. A missing folder makes GetFiles throw, which sends startup
             ' to the error path.
-            If iniFile.GetIni("Startup", "PlaySound", True) And Not AppState.bPARTNERLAUNCH And Not AppState.bPARTNEREXIT Then
+            If iniFile.GetString("Startup", "PlaySound", True) And Not AppState.bPARTNERLAUNCH And Not AppState.bPARTNEREXIT Then
                 Dim arrFiles() As String
                 arrFiles = System.IO.Directory.GetFiles(AppState.strWorkingPath & "\Media\Startup Sounds")
 
@@ -336,7 +336,7 @@ Partial Public Class MainForm
             ' sound skips it.
             If aryAmbiance.Count < 1 Then
 
-                If strToBool(iniFile.GetIni("Login", "Enabled", "True")) Then
+                If strToBool(iniFile.GetString("Login", "Enabled", "True")) Then
 
                     Dim loginPass As String = RegistryTool.GetRegValue(RegistryAccess2.RegistryRoots.LocalMachine, "Software\PinballX", "pass", "").ToString
 
@@ -390,7 +390,7 @@ Partial Public Class MainForm
             ' Are there any videos in the startup Videos directory?
             ' ********************************************************
 
-            If iniFile.GetIni("Startup", "PlayVideo", True) And Not AppState.bPARTNERLAUNCH And Not AppState.bPARTNEREXIT Then
+            If iniFile.GetString("Startup", "PlayVideo", True) And Not AppState.bPARTNERLAUNCH And Not AppState.bPARTNEREXIT Then
 
                 Dim arrFilesS() As String, FileName As String
                 ' The main screen takes the first shuffled video that BindVideo accepts. Files
@@ -518,37 +518,37 @@ Partial Public Class MainForm
 
             ' Reload filters from last session.
 
-            strVPx_Filter_Year = iniFile.GetIni("Internal", "Filter_Year", "")
-            strVPx_Filter_FilterINI = iniFile.GetIni("Internal", "Filter_FilterINI", "")
-            strVPx_Filter_Company = iniFile.GetIni("Internal", "Filter_Company", "")
-            strVPx_Filter_Custom = iniFile.GetIni("Internal", "Filter_Custom", "")
-            blnVPx_Filter_Favorites = strToBool(iniFile.GetIni("Internal", "Filter_Favorites", ""))
-            blnVPx_Filter_MostPlayed = strToBool(iniFile.GetIni("Internal", "Filter_MostPlayed", ""))
-            blnVPx_Filter_LastPlayed = strToBool(iniFile.GetIni("Internal", "Filter_LastPlayed", ""))
-            blnVPx_Filter_RecentlyAdded = strToBool(iniFile.GetIni("Internal", "Filter_RecentlyAdded", ""))
-            strVPx_Filter_System = iniFile.GetIni("Internal", "Filter_System", "")
-            intVPx_Filter_Rating = iniFile.GetIni("Internal", "Filter_Rating", 0)
+            strVPx_Filter_Year = iniFile.GetString("Internal", "Filter_Year", "")
+            strVPx_Filter_FilterINI = iniFile.GetString("Internal", "Filter_FilterINI", "")
+            strVPx_Filter_Company = iniFile.GetString("Internal", "Filter_Company", "")
+            strVPx_Filter_Custom = iniFile.GetString("Internal", "Filter_Custom", "")
+            blnVPx_Filter_Favorites = strToBool(iniFile.GetString("Internal", "Filter_Favorites", ""))
+            blnVPx_Filter_MostPlayed = strToBool(iniFile.GetString("Internal", "Filter_MostPlayed", ""))
+            blnVPx_Filter_LastPlayed = strToBool(iniFile.GetString("Internal", "Filter_LastPlayed", ""))
+            blnVPx_Filter_RecentlyAdded = strToBool(iniFile.GetString("Internal", "Filter_RecentlyAdded", ""))
+            strVPx_Filter_System = iniFile.GetString("Internal", "Filter_System", "")
+            intVPx_Filter_Rating = iniFile.GetString("Internal", "Filter_Rating", 0)
 
             ' The saved name replaces strVPx_Filter_Name only when it is non-empty. Otherwise the
             ' existing value stays.
-            If iniFile.GetIni("Internal", "FilterName", "") <> "" Then
-                strVPx_Filter_Name = iniFile.GetIni("Internal", "FilterName", "")
+            If iniFile.GetString("Internal", "FilterName", "") <> "" Then
+                strVPx_Filter_Name = iniFile.GetString("Internal", "FilterName", "")
             End If
 
             FilterCollectionWithParameters()
 
-            PinballArcadeInterfaceX = iniFile.GetIni("PinballArcade", "InterfaceVersion", 4)
+            PinballArcadeInterfaceX = iniFile.GetString("PinballArcade", "InterfaceVersion", 4)
 
             bWaitForPinballFX2 = False
 
             ' Either a WaitFor value of -1 or a "[TABLE" token in the parameters (matched
             ' case-insensitively) turns on waiting. bTABLEPinballFX2 is only set here, never
             ' cleared.
-            If iniFile.GetIni("PinballFX2", "WaitFor", 20) = -1 Then
+            If iniFile.GetString("PinballFX2", "WaitFor", 20) = -1 Then
                 bWaitForPinballFX2 = True
             End If
 
-            If InStr(LCase(iniFile.GetIniValue("PinballFX2", "Parameters")), LCase("[TABLE")) > 0 Then
+            If InStr(LCase(iniFile.GetValueOrEmpty("PinballFX2", "Parameters")), LCase("[TABLE")) > 0 Then
                 bWaitForPinballFX2 = True
             Else
                 If bWaitForPinballFX2 = False Then
@@ -559,11 +559,11 @@ Partial Public Class MainForm
             bWaitForPinballFX3 = False
 
             ' The same rule applies for PinballFX3.
-            If iniFile.GetIni("PinballFX3", "WaitFor", 20) = -1 Then
+            If iniFile.GetString("PinballFX3", "WaitFor", 20) = -1 Then
                 bWaitForPinballFX3 = True
             End If
 
-            If InStr(LCase(iniFile.GetIniValue("PinballFX3", "Parameters")), LCase("[TABLE")) > 0 Then
+            If InStr(LCase(iniFile.GetValueOrEmpty("PinballFX3", "Parameters")), LCase("[TABLE")) > 0 Then
                 bWaitForPinballFX3 = True
             Else
                 If bWaitForPinballFX3 = False Then
@@ -574,9 +574,9 @@ Partial Public Class MainForm
             ' The Steam launcher flag needs three conditions: no "[table" token in the parameters,
             ' an executable that is not TPAFreeCamMod, and an executable name containing "steam"
             ' or "pinballarcade".
-            If InStr(LCase(iniFile.GetIni("PinballArcade", "Parameters", "")), LCase("[table")) <= 0 Then
-                If InStr(LCase(iniFile.GetIni("PinballArcade", "Executable", "")), LCase("TPAFreeCamMod")) <= 0 Then
-                    If InStr(LCase(iniFile.GetIni("PinballArcade", "Executable", "")), LCase("steam")) > 0 OrElse InStr(LCase(iniFile.GetIni("PinballArcade", "Executable", "")), LCase("pinballarcade")) > 0 Then
+            If InStr(LCase(iniFile.GetString("PinballArcade", "Parameters", "")), LCase("[table")) <= 0 Then
+                If InStr(LCase(iniFile.GetString("PinballArcade", "Executable", "")), LCase("TPAFreeCamMod")) <= 0 Then
+                    If InStr(LCase(iniFile.GetString("PinballArcade", "Executable", "")), LCase("steam")) > 0 OrElse InStr(LCase(iniFile.GetString("PinballArcade", "Executable", "")), LCase("pinballarcade")) > 0 Then
                         bSteamLauncher = True
                     End If
                 End If
@@ -584,7 +584,7 @@ Partial Public Class MainForm
 
             ' The first list is chosen in this order: the systems list first, then a saved filter
             ' INI, then the saved field filters, then the unfiltered list.
-            If strToBool(iniFile.GetIniValue("Interface", "SystemsListShowFirst")) And booSystemsListEnable Then
+            If strToBool(iniFile.GetValueOrEmpty("Interface", "SystemsListShowFirst")) And booSystemsListEnable Then
                 strVPx_Filter_Name = Labels.AllSystems
                 AddNamedEntry("", "", "", False, False, False, 0, "||ALLSYS||")
 
@@ -636,7 +636,7 @@ Partial Public Class MainForm
             ' together. For example, a match on the third entry scanned (SaveCount 2) with a
             ' MenuBarHeight of 40 gives an offset of 80. If nothing matches, MenuBarSavedTableID
             ' is left as it was.
-            Dim selectedTable As String = LCase(iniFile.GetIni("Internal", "LastSelected", ""))
+            Dim selectedTable As String = LCase(iniFile.GetString("Internal", "LastSelected", ""))
             If selectedTable <> "" Then
                 Dim SaveCount As Integer = -1
                 For x As Integer = lngGoto + 5 To UBound(ArrayMenuUI)
@@ -809,21 +809,21 @@ Partial Public Class MainForm
             ' Partner launches and exits do not overwrite the saved filters or the last selected
             ' table.
             If Not AppState.bPARTNERLAUNCH And Not AppState.bPARTNEREXIT Then
-                iniFile.WriteString("Internal", "LastSelected", strLg)
-                iniFile.WriteString("Internal", "Filter_Year", strVPx_Filter_Year)
-                iniFile.WriteString("Internal", "Filter_FilterINI", strVPx_Filter_FilterINI)
+                iniFile.SetValue("Internal", "LastSelected", strLg)
+                iniFile.SetValue("Internal", "Filter_Year", strVPx_Filter_Year)
+                iniFile.SetValue("Internal", "Filter_FilterINI", strVPx_Filter_FilterINI)
 
-                iniFile.WriteString("Internal", "Filter_Company", strVPx_Filter_Company)
-                iniFile.WriteString("Internal", "Filter_custom", strVPx_Filter_Custom)
+                iniFile.SetValue("Internal", "Filter_Company", strVPx_Filter_Company)
+                iniFile.SetValue("Internal", "Filter_custom", strVPx_Filter_Custom)
 
-                iniFile.WriteString("Internal", "Filter_Favorites", blnVPx_Filter_Favorites.ToString)
-                iniFile.WriteString("Internal", "Filter_LastPlayed", blnVPx_Filter_LastPlayed.ToString)
-                iniFile.WriteString("Internal", "Filter_RecentlyAdded", blnVPx_Filter_RecentlyAdded.ToString)
-                iniFile.WriteString("Internal", "Filter_MostPlayed", blnVPx_Filter_MostPlayed.ToString)
-                iniFile.WriteString("Internal", "Filter_Rating", intVPx_Filter_Rating.ToString)
-                iniFile.WriteString("Internal", "Filter_System", strVPx_Filter_System)
+                iniFile.SetValue("Internal", "Filter_Favorites", blnVPx_Filter_Favorites.ToString)
+                iniFile.SetValue("Internal", "Filter_LastPlayed", blnVPx_Filter_LastPlayed.ToString)
+                iniFile.SetValue("Internal", "Filter_RecentlyAdded", blnVPx_Filter_RecentlyAdded.ToString)
+                iniFile.SetValue("Internal", "Filter_MostPlayed", blnVPx_Filter_MostPlayed.ToString)
+                iniFile.SetValue("Internal", "Filter_Rating", intVPx_Filter_Rating.ToString)
+                iniFile.SetValue("Internal", "Filter_System", strVPx_Filter_System)
 
-                iniFile.WriteString("Internal", "FilterName", strVPx_Filter_Name)
+                iniFile.SetValue("Internal", "FilterName", strVPx_Filter_Name)
 
             End If
             If strSelfRestart <> "" Then
@@ -953,18 +953,18 @@ Partial Public Class MainForm
             Call DelayForm1(50)
             Call PumpMessages()
 
-            If strToBool(iniFile.GetIni("ExitProgram", "Enabled", "false")) Then
-                WriteToLog("Launching Exit Program: " & iniFile.GetIni("ExitProgram", "Executable", ""))
+            If strToBool(iniFile.GetString("ExitProgram", "Enabled", "false")) Then
+                WriteToLog("Launching Exit Program: " & iniFile.GetString("ExitProgram", "Executable", ""))
 
                 ' The configured exit program runs only before a shutdown or restart. A plain exit
                 ' instead starts pinballx.exe hidden with -launchonexit and does not wait for it.
                 If bShutdownPC Or bRestartPC Then
 
-                    LaunchProcess(iniFile.GetIni("ExitProgram", "WorkingPath", ""), _
-                     iniFile.GetIni("ExitProgram", "Executable", ""), _
-                     ParseBool(iniFile.GetIni("ExitProgram", "HideWindow", "False")), _
-                     iniFile.GetIni("ExitProgram", "Parameters", ""), _
-                     ParseBool(iniFile.GetIni("ExitProgram", "WaitForExit", "true")))
+                    LaunchProcess(iniFile.GetString("ExitProgram", "WorkingPath", ""), _
+                     iniFile.GetString("ExitProgram", "Executable", ""), _
+                     ParseBool(iniFile.GetString("ExitProgram", "HideWindow", "False")), _
+                     iniFile.GetString("ExitProgram", "Parameters", ""), _
+                     ParseBool(iniFile.GetString("ExitProgram", "WaitForExit", "true")))
 
                 Else
 

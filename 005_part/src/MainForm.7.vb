@@ -740,7 +740,7 @@ Partial Public Class MainForm
                     WaitFrames(1)
                 Loop
                 If games(selectedIndex).LaunchAudio <> "" Then
-                    launchSoundStream = AudioEngine.CreateStream(AudioEngine.FlagState.Off, games(selectedIndex).LaunchAudio, 0, 0, AudioEngine.EncodeFlags.Encrypted)
+                    launchSoundStream = AudioEngine.BASS_StreamCreateFile(AudioEngine.FlagState.Off, games(selectedIndex).LaunchAudio, 0, 0, AudioEngine.EncodeFlags.Encrypted)
                     PlayStream(launchSoundStream)
                 Else
                     AudioEngine.FreeStream(launchSoundStream)
@@ -1014,7 +1014,7 @@ CursorChecked:
                         If screensaverStream <> Nothing Then AudioEngine.FreeStream(screensaverStream)
                         If menuStream <> Nothing Then AudioEngine.FreeStream(menuStream)
                         If musicTracks.Count >= 1 Then PauseStream(musicStream)
-                        screensaverStream = AudioEngine.CreateStream(AudioEngine.FlagState.Off, screensaverTracks(trackIndex).ToString(), 0, 0, AudioEngine.EncodeFlags.Encrypted)
+                        screensaverStream = AudioEngine.BASS_StreamCreateFile(AudioEngine.FlagState.Off, screensaverTracks(trackIndex).ToString(), 0, 0, AudioEngine.EncodeFlags.Encrypted)
                         PlayStream(screensaverStream)
                     End If
                     screensaverActive = True

@@ -13,7 +13,7 @@ Partial Public Class MainForm
                     DMDT_STOP(1)
                 Loop
 
-                AudioEngine.ResetSound(DMDT_MenuBackground)
+                AudioEngine.BASS_ChannelStop(DMDT_MenuBackground)
             End If
         End If
 
@@ -33,7 +33,7 @@ Partial Public Class MainForm
                         DMDT_STOP(1)
                     Loop
 
-                    AudioEngine.ResetSound(DMDT_MenuBackground)
+                    AudioEngine.BASS_ChannelStop(DMDT_MenuBackground)
 
                     ' The title sound resumes only when at least one table exists and only from
                     ' the Paused state.
@@ -66,7 +66,7 @@ Partial Public Class MainForm
                     DMDT_STOP(1)
                 Loop
 
-                AudioEngine.ResetSound(DMDT_MenuBackground)
+                AudioEngine.BASS_ChannelStop(DMDT_MenuBackground)
             End If
             Return True
         End If

@@ -122,8 +122,8 @@ Partial Public Class MainForm
                 ' creating the window. HideWindow defaults to False and WaitForExit to true.
                 Thread.Sleep(1000)
                 Try
-                    Dim ini As New IniFile2(AppState.AppPath & "\config\PinballX.ini")
-                    LaunchProcessQuiet(ini.ReadValue("ExitProgram", "WorkingPath", ""), ini.ReadValue("ExitProgram", "Executable", ""), ParseBoolean(ini.ReadValue("ExitProgram", "HideWindow", "False")), ini.ReadValue("ExitProgram", "Parameters", ""), ParseBoolean(ini.ReadValue("ExitProgram", "WaitForExit", "true")))
+                    Dim ini As New IniFile3(AppState.AppPath & "\config\PinballX.ini")
+                    LaunchProcessQuiet(ini.GetString("ExitProgram", "WorkingPath", ""), ini.GetString("ExitProgram", "Executable", ""), ParseBoolean(ini.GetString("ExitProgram", "HideWindow", "False")), ini.GetString("ExitProgram", "Parameters", ""), ParseBoolean(ini.GetString("ExitProgram", "WaitForExit", "true")))
                 Catch ex As Exception
                 End Try
                 Return
@@ -186,7 +186,7 @@ Partial Public Class MainForm
         Try
             ' This rewinds to the start so a sound that is still playing restarts instead of
             ' continuing.
-            AudioEngine.ChannelSetPosition(channel, 0L, 0)
+            AudioEngine.BASS_ChannelSetPosition(channel, 0L, 0)
             StartChannel(channel)
             lastSoundChannel = channel
             lastSoundTick = Environment.TickCount
@@ -199,11 +199,11 @@ Partial Public Class MainForm
         ' True, so a later call returns False without trying again.
         If reinitialize And audioReady Then
             Try
-                AudioEngine.Stop()
+                AudioEngine.BASS_Stop()
             Catch ex As Exception
             End Try
             Try
-                AudioEngine.Free()
+                AudioEngine.BASS_Free()
             Catch ex As Exception
             End Try
             audioReady = False
@@ -215,7 +215,7 @@ Partial Public Class MainForm
         Else
             Try
                 ' This uses device -1 at 44100 Hz. Only a positive return counts as success.
-                If AudioEngine.Init(-1, 44100, AudioEngine.InitFlags.None, Me.Handle.ToInt32(), 0) > 0 Then
+                If AudioEngine.BASS_Init(-1, 44100, AudioEngine.InitFlags.None, Me.Handle.ToInt32(), 0) > 0 Then
                     audioReady = True
                 End If
             Catch ex As Exception
@@ -227,11 +227,11 @@ Partial Public Class MainForm
                 streamVolumeSetting = settings.GetValue("Audio", "StreamVolume", 90) * 100
                 If streamVolumeSetting >= 0 AndAlso streamVolumeSetting < 10001 Then
                     streamVolume = streamVolumeSetting
-                    AudioEngine.SetConfig(AudioEngine.ConfigOption.Prebuffer, streamVolumeSetting)
+                    AudioEngine.BASS_SetConfig(AudioEngine.ConfigOption.Prebuffer, streamVolumeSetting)
                 End If
                 sampleVolume = settings.GetValue("Audio", "SampleVolume", 90) * 100
                 If sampleVolume >= 0 AndAlso sampleVolume < 10001 Then
-                    AudioEngine.SetConfig(AudioEngine.ConfigOption.Latency, sampleVolume)
+                    AudioEngine.BASS_SetConfig(AudioEngine.ConfigOption.Latency, sampleVolume)
                 End If
                 ' Each pair is released before it is loaded again, so a second initialisation
                 ' replaces the sounds instead of stacking them.

@@ -7,7 +7,7 @@
 ''' "ZZZZZZZZZ" entry that can never match a bracketed name. Reads come only from _valueCache, and
 ''' nothing reaches disk until Save.
 ''' </summary>
-Public Class IniFile3
+Partial Public Class IniFile3
 
 #Region "Variables"
 

@@ -4,7 +4,7 @@ Imports System.Text
 ''' Static helpers with VB-style semantics: positions in IndexOfOrdinal and Mid are 1-based, and 0
 ''' from IndexOfOrdinal means not found.
 ''' </summary>
-Friend NotInheritable Class TextUtility
+Friend NotInheritable Class TextUtil
     Public Sub New()
         MyBase.New()
     End Sub
@@ -39,7 +39,7 @@ Friend NotInheritable Class TextUtility
     ''' Returns the UTF-16 code of the first character, or 0 when it is 256 or above, e.g. "A" gives
     ''' 65. Throws on an empty string.
     ''' </summary>
-    Public Shared Function CharCodeOf(ByVal text As String) As Integer
+    Public Shared Function CharCode(ByVal text As String) As Integer
         Dim code As Integer = Convert.ToInt32(text(0))
         If code < 256 Then
             Return code
@@ -98,7 +98,7 @@ Friend NotInheritable Class TextUtility
             Return 0
         End If
         ' IndexOf returns -1 when not found, so adding 1 yields 0. "abc" with "b" gives 2.
-        Return TextUtility.InvariantComparer.IndexOf(source, value, 0, System.Globalization.CompareOptions.Ordinal) + 1
+        Return TextUtil.InvariantComparer.IndexOf(source, value, 0, System.Globalization.CompareOptions.Ordinal) + 1
     End Function
 
     ''' <summary>
@@ -108,7 +108,7 @@ Friend NotInheritable Class TextUtility
         Return Convert.ToInt32(Math.Floor(value))
     End Function
 
-    Public Shared Function ToLowerSafe(ByVal text As String) As String
+    Public Shared Function ToLowerOrEmpty(ByVal text As String) As String
         If text Is Nothing Then
             Return ""
         End If
@@ -138,14 +138,14 @@ Friend NotInheritable Class TextUtility
     ''' Nothing yields one empty element, never an empty array. Empty entries are kept, e.g. "a  b"
     ''' gives {"a", "", "b"}.
     ''' </summary>
-    Public Shared Function SplitBy(ByVal text As String, Optional ByVal separator As String = " ") As String()
+    Public Shared Function Split(ByVal text As String, Optional ByVal separator As String = " ") As String()
         If text Is Nothing Then
             Return {""}
         End If
         Return text.Split({separator}, StringSplitOptions.None)
     End Function
 
-    Public Shared Function TrimSafe(ByVal text As String) As String
+    Public Shared Function Trim(ByVal text As String) As String
         If text Is Nothing Then
             Return ""
         End If
@@ -155,7 +155,7 @@ Friend NotInheritable Class TextUtility
         Return text.Trim()
     End Function
 
-    Public Shared Function GetLastIndex(ByVal values As Array) As Integer
+    Public Shared Function UpperBound(ByVal values As Array) As Integer
         ' An empty array gives -1.
         Return values.GetUpperBound(0)
     End Function
