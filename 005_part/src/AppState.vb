@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Runtime.InteropServices
 
 ''' <summary>
