@@ -32,9 +32,9 @@ Partial Public Class MainForm
 
             ' Extensions are compared lowercased and without the dot, so ".MP4" matches "mp4". An
             ' empty path or an unlisted extension falls through to the random media.
-            If ShowGameLoadingMedia AndAlso Games(CurrentGameIndex).LoadingMedia <> String.Empty Then
+            If ShowGameLoadingMedia AndAlso gameList(CurrentGameIndex).LoadingMedia <> String.Empty Then
 
-                Select Case LCase(Replace(Path.GetExtension(Games(CurrentGameIndex).LoadingMedia), ".", ""))
+                Select Case LCase(Replace(Path.GetExtension(gameList(CurrentGameIndex).LoadingMedia), ".", ""))
 
                     Case "apng", "png", "jpg", "jpeg", "bmp"
 

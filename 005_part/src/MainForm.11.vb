@@ -685,8 +685,8 @@ Partial Public Class MainForm
         DisposeQuietly(slideRenderers(1))
         DisposeQuietly(slideRenderers(2))
 
-        For i As Integer = 0 To StringHelper.UpperBound(gameEntries)
-            DisposeQuietly(gameEntries(i).WheelRenderer)
+        For i As Integer = 0 To StringHelper.UpperBound(gameList)
+            DisposeQuietly(gameList(i).WheelRenderer)
         Next
 
         If (logoFrames IsNot Nothing) Then
@@ -755,11 +755,11 @@ Partial Public Class MainForm
             Return False
         End If
 
-        If (selectedIndex >= 0 And selectedIndex <= StringHelper.UpperBound(gameEntries)) Then
+        If (selectedIndex >= 0 And selectedIndex <= StringHelper.UpperBound(gameList)) Then
         Else
             Return False
         End If
-        Dim curSystemName As String = StringHelper.ToText(gameEntries(selectedIndex).SystemName)
+        Dim curSystemName As String = StringHelper.ToText(gameList(selectedIndex).SystemName)
 
         ' Same system as last time: keep the current artwork.
         If (StringCompare.Compare(curSystemName, lastSystemName, False) = 0) Then

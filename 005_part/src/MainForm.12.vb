@@ -6,7 +6,7 @@ Partial Public Class MainForm
     Private Sub BuildMenuItems()
         MenuItems = New MenuEntry(4000) {}
         Dim itemIndex As Integer = 0
-        If UBound(Games) < 0 Then
+        If UBound(gameList) < 0 Then
             ' With no games there is no current table, so no table items are added. Starting at -1
             ' makes the first later increment land on slot 0.
             itemIndex = -1
@@ -15,12 +15,12 @@ Partial Public Class MainForm
             MenuItems(0).Command = "PLAY"
             ' The alternate play entry needs all of these: the visualpinball system, the
             ' EnableAltExe flag, and both an alternate executable and its parameters set.
-            If LCase(Games(SelectedIndex).SystemName) = "visualpinball" AndAlso ParseBool(IniSettings.ReadValue("visualpinball", "EnableAltExe", "")) AndAlso IniSettings.ReadValue("visualpinball", "AltExecutable", "") <> "" AndAlso IniSettings.ReadValue("visualpinball", "AltParameters", "") <> "" Then
+            If LCase(gameList(SelectedIndex).SystemName) = "visualpinball" AndAlso ParseBool(SettingStore.ReadValue("visualpinball", "EnableAltExe", "")) AndAlso SettingStore.ReadValue("visualpinball", "AltExecutable", "") <> "" AndAlso SettingStore.ReadValue("visualpinball", "AltParameters", "") <> "" Then
                 itemIndex += 1
                 MenuItems(itemIndex).Caption = Labels.PlayAlternate
                 MenuItems(itemIndex).Command = "PLAYALT"
             End If
-            If Games(SelectedIndex).InstructionsFile <> "" AndAlso InstructionsLoader IsNot Nothing Then
+            If gameList(SelectedIndex).InstructionsFile <> "" AndAlso InstructionsLoader IsNot Nothing Then
                 itemIndex += 1
                 MenuItems(itemIndex).Caption = Labels.Instructions
                 MenuItems(itemIndex).Command = "INSTRUCTIONS"
@@ -30,22 +30,22 @@ Partial Public Class MainForm
                 MenuItems(itemIndex).Caption = Labels.Information
                 MenuItems(itemIndex).Command = "INFORMATION"
             End If
-            If UBound(Games(SelectedIndex).FlyerFiles) >= 0 Then
+            If UBound(gameList(SelectedIndex).FlyerFiles) >= 0 Then
                 itemIndex += 1
                 MenuItems(itemIndex).Caption = Labels.Flyer
                 MenuItems(itemIndex).Command = "FLYER"
             End If
-            If Games(SelectedIndex).GameplayVideo <> "" Then
+            If gameList(SelectedIndex).GameplayVideo <> "" Then
                 itemIndex += 1
                 MenuItems(itemIndex).Caption = Labels.Gameplay
                 MenuItems(itemIndex).Command = "GAMEPLAY"
             End If
-            If Games(SelectedIndex).TutorialVideo <> "" Then
+            If gameList(SelectedIndex).TutorialVideo <> "" Then
                 itemIndex += 1
                 MenuItems(itemIndex).Caption = Labels.Tutorial
                 MenuItems(itemIndex).Command = "TUTORIAL"
             End If
-            If Games(SelectedIndex).PromoVideo <> "" Then
+            If gameList(SelectedIndex).PromoVideo <> "" Then
                 itemIndex += 1
                 MenuItems(itemIndex).Caption = Labels.Promo
                 MenuItems(itemIndex).Command = "PROMO"
@@ -53,7 +53,7 @@ Partial Public Class MainForm
             ' The favourite toggle is left out while a list filter is active, and in restricted
             ' mode.
             If Not RestrictedMode AndAlso ListFilter = "" Then
-                If Games(SelectedIndex).IsFavourite Then
+                If gameList(SelectedIndex).IsFavourite Then
                     itemIndex += 1
                     MenuItems(itemIndex).Caption = Labels.RemoveFavourite
                     MenuItems(itemIndex).Command = "FAVREMOVE"
@@ -192,7 +192,7 @@ Partial Public Class MainForm
                     Return
                 End If
                 If InputState.IsPressed(KeyAction.Launch) OrElse AbortMonitor.IsTriggered(InputAction.Launch) Then
-                    If Games(SelectedIndex).IsCategory Then
+                    If gameList(SelectedIndex).IsCategory Then
                         If UpdateIdleState(False) Then
                             ' A category entry opens its table list in mode 10. Scrolling and any
                             ' active search are reset so the new list starts at the top.
@@ -204,8 +204,8 @@ Partial Public Class MainForm
                                 SearchIndex = -1
                                 SearchText = ""
                             End If
-                            ListTitle = Games(SelectedIndex).Description & " " & Labels.Tables
-                            AddNamedEntry("", "", "", False, False, False, 0, Games(SelectedIndex).Description)
+                            ListTitle = gameList(SelectedIndex).Description & " " & Labels.Tables
+                            AddNamedEntry("", "", "", False, False, False, 0, gameList(SelectedIndex).Description)
                             Return
                         End If
                     ElseIf UpdateIdleState(True) Then
@@ -215,7 +215,7 @@ Partial Public Class MainForm
                         Return
                     End If
                 ElseIf InputState.IsPressed(KeyAction.SelectItem) OrElse IsSelectGestureActivated() OrElse AbortMonitor.IsTriggered(InputAction.SelectItem) Then
-                    If Games(SelectedIndex).IsCategory Then
+                    If gameList(SelectedIndex).IsCategory Then
                         If UpdateIdleState(False) Then
                             ScreenMode = 10
                             ScrollOffset = 0
@@ -225,8 +225,8 @@ Partial Public Class MainForm
                                 SearchIndex = -1
                                 SearchText = ""
                             End If
-                            ListTitle = Games(SelectedIndex).Description & " " & Labels.Tables
-                            AddNamedEntry("", "", "", False, False, False, 0, Games(SelectedIndex).Description)
+                            ListTitle = gameList(SelectedIndex).Description & " " & Labels.Tables
+                            AddNamedEntry("", "", "", False, False, False, 0, gameList(SelectedIndex).Description)
                             Return
                         End If
                     ElseIf UpdateIdleState(False) Then
@@ -255,11 +255,11 @@ Partial Public Class MainForm
                     End If
                 Else
                     If InputState.IsPressed(KeyAction.ExitMenu) OrElse IsExitGestureActivated() OrElse AbortMonitor.IsTriggered(InputAction.ExitMenu) Then
-                        If UpdateIdleState(False) AndAlso ParseBool(IniSettings.ReadValue("ExitScreen", "Enabled", "True")) Then
+                        If UpdateIdleState(False) AndAlso ParseBool(SettingStore.ReadValue("ExitScreen", "Enabled", "True")) Then
                             ' The exit screen opens only if at least one of exit, shutdown or
                             ' restart is enabled. Each setting is treated as enabled when it is
                             ' missing from the ini file.
-                            If ParseBool(IniSettings.ReadValue("ExitScreen", "EnableExit", "True")) OrElse ParseBool(IniSettings.ReadValue("ExitScreen", "EnableShutdown", "True")) OrElse ParseBool(IniSettings.ReadValue("ExitScreen", "EnableRestart", "True")) Then
+                            If ParseBool(SettingStore.ReadValue("ExitScreen", "EnableExit", "True")) OrElse ParseBool(SettingStore.ReadValue("ExitScreen", "EnableShutdown", "True")) OrElse ParseBool(SettingStore.ReadValue("ExitScreen", "EnableRestart", "True")) Then
                                 ' If an overlay is showing for the selected table, the exit key
                                 ' closes it instead of opening the exit menu.
                                 If OverlayRenderer IsNot Nothing And PreviewIndex = SelectedIndex Then
@@ -276,17 +276,17 @@ Partial Public Class MainForm
                                 MenuIndex = 0
                                 MenuItems(0).Caption = Labels.Back
                                 MenuItems(0).Command = "RETURN"
-                                If ParseBool(IniSettings.ReadValue("ExitScreen", "EnableExit", "True")) Then
+                                If ParseBool(SettingStore.ReadValue("ExitScreen", "EnableExit", "True")) Then
                                     ReDim Preserve MenuItems(UBound(MenuItems) + 1)
                                     MenuItems(UBound(MenuItems)).Caption = Labels.ExitApplication
                                     MenuItems(UBound(MenuItems)).Command = "EXIT"
                                 End If
-                                If ParseBool(IniSettings.ReadValue("ExitScreen", "EnableShutdown", "True")) Then
+                                If ParseBool(SettingStore.ReadValue("ExitScreen", "EnableShutdown", "True")) Then
                                     ReDim Preserve MenuItems(UBound(MenuItems) + 1)
                                     MenuItems(UBound(MenuItems)).Caption = Labels.Shutdown
                                     MenuItems(UBound(MenuItems)).Command = "SHUTDOWN"
                                 End If
-                                If ParseBool(IniSettings.ReadValue("ExitScreen", "EnableRestart", "True")) Then
+                                If ParseBool(SettingStore.ReadValue("ExitScreen", "EnableRestart", "True")) Then
                                     ReDim Preserve MenuItems(UBound(MenuItems) + 1)
                                     MenuItems(UBound(MenuItems)).Caption = Labels.Restart
                                     MenuItems(UBound(MenuItems)).Command = "RESTART"
@@ -339,15 +339,15 @@ Partial Public Class MainForm
                                 ' Jumping only happens when SortMode is above 1. The loop bound is
                                 ' UBound(Games) - 8, so a list of fewer than nine entries never
                                 ' runs the loop and never jumps.
-                                For offset As Integer = 0 To UBound(Games) - 8
+                                For offset As Integer = 0 To UBound(gameList) - 8
                                     forwardIndex = SelectedIndex + offset
                                     forwardNextIndex = forwardIndex + 1
                                     ' These checks wrap past the end of the list so the search can
                                     ' continue from the start.
-                                    If forwardIndex > UBound(Games) Then
+                                    If forwardIndex > UBound(gameList) Then
                                         forwardIndex = 0
                                     End If
-                                    If forwardNextIndex > UBound(Games) Then
+                                    If forwardNextIndex > UBound(gameList) Then
                                         forwardNextIndex = 1
                                     End If
                                     ' This counts entries from the selection to the first change
@@ -356,8 +356,8 @@ Partial Public Class MainForm
                                     ' pair differs, so the count is 2. The scroll then lands on
                                     ' Baby.
                                     forwardSteps += 1
-                                    forwardLetter = Asc(LCase(Mid(Games(forwardIndex).Description, 1, 1)))
-                                    forwardNextLetter = Asc(LCase(Mid(Games(forwardNextIndex).Description, 1, 1)))
+                                    forwardLetter = Asc(LCase(Mid(gameList(forwardIndex).Description, 1, 1)))
+                                    forwardNextLetter = Asc(LCase(Mid(gameList(forwardNextIndex).Description, 1, 1)))
                                     ' All initial digits count as the same letter, so a run of
                                     ' tables starting with 0 to 9 is skipped as one group. Letters
                                     ' are lowercased first, so case never splits a group.
@@ -388,20 +388,20 @@ Partial Public Class MainForm
                             CloseOverlay()
                             PreviewIndex = -1
                             If SortMode > 1 Then
-                                For offset As Integer = 0 To UBound(Games) - 8
+                                For offset As Integer = 0 To UBound(gameList) - 8
                                     backwardIndex = SelectedIndex - offset
                                     backwardNextIndex = backwardIndex - 1
                                     If backwardIndex < 0 Then
-                                        backwardIndex = UBound(Games) - offset
+                                        backwardIndex = UBound(gameList) - offset
                                     End If
                                     If backwardNextIndex < 0 Then
                                         ' When stepping back past index 0, both indices are taken
                                         ' from the end of the list, shifted by the offset.
-                                        backwardNextIndex = UBound(Games) - (1 + offset)
+                                        backwardNextIndex = UBound(gameList) - (1 + offset)
                                     End If
                                     backwardSteps += 1
-                                    backwardLetter = Asc(LCase(Mid(Games(backwardIndex).Description, 1, 1)))
-                                    backwardNextLetter = Asc(LCase(Mid(Games(backwardNextIndex).Description, 1, 1)))
+                                    backwardLetter = Asc(LCase(Mid(gameList(backwardIndex).Description, 1, 1)))
+                                    backwardNextLetter = Asc(LCase(Mid(gameList(backwardNextIndex).Description, 1, 1)))
                                     If backwardLetter >= Asc("0") And backwardLetter <= Asc("9") Then
                                         backwardLetter = Asc("0")
                                     End If
@@ -430,11 +430,11 @@ Partial Public Class MainForm
                         ' left unchanged, and the display is reloaded from it as is.
                         Select Case DisplaySettings.Rotation
                             Case 0
-                                IniSettings.WriteInteger("Display", "Rotate", 90)
+                                SettingStore.WriteInteger("Display", "Rotate", 90)
                             Case 90
-                                IniSettings.WriteInteger("Display", "Rotate", 270)
+                                SettingStore.WriteInteger("Display", "Rotate", 270)
                             Case 270
-                                IniSettings.WriteInteger("Display", "Rotate", 0)
+                                SettingStore.WriteInteger("Display", "Rotate", 0)
                         End Select
                         ' The display is reloaded so the new ini value takes effect. The selection
                         ' is then matched again because the scroll position was reset.
@@ -447,9 +447,9 @@ Partial Public Class MainForm
                     If InputState.IsPressed(Keys.LControlKey) And InputState.IsPressed(Keys.Return) Then
                         UpdateIdleState(True)
                         If DisplaySettings.Windowed Then
-                            IniSettings.WriteBoolean("Display", "Windowed", False)
+                            SettingStore.WriteBoolean("Display", "Windowed", False)
                         Else
-                            IniSettings.WriteBoolean("Display", "Windowed", True)
+                            SettingStore.WriteBoolean("Display", "Windowed", True)
                         End If
                         ReloadDisplay()
                     End If

@@ -58,20 +58,20 @@ Partial Public Class MainForm
             Next
             ' In the full pass, each li entry gets its maker logo, every media field and its
             ' flyers. The system defaults follow in the second loop.
-            For i As Integer = 0 To UBound(li)
+            For i As Integer = 0 To UBound(gameList)
                 ' Example keys: "Data East" gives "dataeast" and "D. Gottlieb" gives "dgottlieb".
-                Dim logoFound As Boolean = False, manufacturerKey As String = Replace(Replace(Replace(LCase(li(i).aa), "-", ""), " ", ""), ".", "")
+                Dim logoFound As Boolean = False, manufacturerKey As String = Replace(Replace(Replace(LCase(gameList(i).aa), "-", ""), " ", ""), ".", "")
 
                 ' The year match runs only when amw is set and z is four characters that pass
                 ' IsNumeric. It needs both the inclusive year range c..d and an exact match of b
                 ' against the trimmed, lowercased aa, which keeps its inner spaces.
-                If amw AndAlso Len(li(i).z) = 4 AndAlso IsNumeric(li(i).z) Then
-                    Dim manufacturer As String = Trim(LCase(li(i).aa)), tableYear As Integer = Integer.Parse(li(i).z)
+                If amw AndAlso Len(gameList(i).z) = 4 AndAlso IsNumeric(gameList(i).z) Then
+                    Dim manufacturer As String = Trim(LCase(gameList(i).aa)), tableYear As Integer = Integer.Parse(gameList(i).z)
                     For j As Integer = 0 To UBound(amv)
                         ' Entries with the range 0..9999999 are left to the name match below.
                         If amv(j).c = 0 And amv(j).d = 9999999 Then Continue For
                         If tableYear >= amv(j).c AndAlso tableYear <= amv(j).d AndAlso amv(j).b = manufacturer Then
-                            logoFound = True : li(i).ba = amv(j).e : Exit For
+                            logoFound = True : gameList(i).ba = amv(j).e : Exit For
                         End If
                     Next
                 End If
@@ -82,44 +82,44 @@ Partial Public Class MainForm
                         ' so amv order decides overlaps. An entry that strips to an empty string
                         ' makes InStr return 1 and so matches any non-empty key.
                         If InStr(manufacturerKey, Replace(Replace(Replace(amv(j).a, "-", ""), " ", ""), ".", "")) > 0 Then
-                            logoFound = True : li(i).ba = amv(j).e : Exit For
+                            logoFound = True : gameList(i).ba = amv(j).e : Exit For
                         End If
                     Next
-                    If logoFound = False Then li(i).ba = defaultLogo
+                    If logoFound = False Then gameList(i).ba = defaultLogo
                 End If
-                If anz Then searchPath = mediaRoot & li(i).u & "\table videos desktop\" Else searchPath = mediaRoot & li(i).u & "\table videos\"
+                If anz Then searchPath = mediaRoot & gameList(i).u & "\table videos desktop\" Else searchPath = mediaRoot & gameList(i).u & "\table videos\"
                 ' Four searches run in order: videos then images with True, then videos then
                 ' images with False. So an image found in a True pass wins over a video found in a
                 ' False pass. Each search tries w,h first and v,g second, and anz switches to the
                 ' Desktop folders.
-                li(i).e = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".mp4;.f4v", True)
-                If li(i).e = "" Then li(i).e = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".mp4;.f4v", True)
-                If li(i).e = "" Then
-                    If anz Then searchPath = mediaRoot & li(i).u & "\Table Images Desktop\" Else searchPath = mediaRoot & li(i).u & "\Table Images\"
-                    If li(i).e = "" Then li(i).e = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg", True)
-                    If li(i).e = "" Then li(i).e = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg", True)
+                gameList(i).e = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".mp4;.f4v", True)
+                If gameList(i).e = "" Then gameList(i).e = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".mp4;.f4v", True)
+                If gameList(i).e = "" Then
+                    If anz Then searchPath = mediaRoot & gameList(i).u & "\Table Images Desktop\" Else searchPath = mediaRoot & gameList(i).u & "\Table Images\"
+                    If gameList(i).e = "" Then gameList(i).e = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg", True)
+                    If gameList(i).e = "" Then gameList(i).e = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg", True)
                 End If
-                If li(i).e = "" Then
-                    If anz Then searchPath = mediaRoot & li(i).u & "\table videos desktop\" Else searchPath = mediaRoot & li(i).u & "\table videos\"
-                    li(i).e = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".mp4;.f4v", False)
-                    If li(i).e = "" Then li(i).e = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".mp4;.f4v", False)
+                If gameList(i).e = "" Then
+                    If anz Then searchPath = mediaRoot & gameList(i).u & "\table videos desktop\" Else searchPath = mediaRoot & gameList(i).u & "\table videos\"
+                    gameList(i).e = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".mp4;.f4v", False)
+                    If gameList(i).e = "" Then gameList(i).e = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".mp4;.f4v", False)
                 End If
-                If li(i).e = "" Then
-                    If anz Then searchPath = mediaRoot & li(i).u & "\Table Images Desktop\" Else searchPath = mediaRoot & li(i).u & "\Table Images\"
-                    If li(i).e = "" Then li(i).e = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg", False)
-                    If li(i).e = "" Then li(i).e = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg", False)
+                If gameList(i).e = "" Then
+                    If anz Then searchPath = mediaRoot & gameList(i).u & "\Table Images Desktop\" Else searchPath = mediaRoot & gameList(i).u & "\Table Images\"
+                    If gameList(i).e = "" Then gameList(i).e = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg", False)
+                    If gameList(i).e = "" Then gameList(i).e = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg", False)
                 End If
-                searchPath = mediaRoot & li(i).u & "\launch audio\"
-                li(i).az = ResolveMediaPath(searchPath, li(i).w, li(i).h, ".mp3;.ogg;.wav")
-                If li(i).az = "" Then li(i).az = ResolveMediaPath(searchPath, li(i).v, li(i).g, ".mp3;.ogg;.wav")
+                searchPath = mediaRoot & gameList(i).u & "\launch audio\"
+                gameList(i).az = ResolveMediaPath(searchPath, gameList(i).w, gameList(i).h, ".mp3;.ogg;.wav")
+                If gameList(i).az = "" Then gameList(i).az = ResolveMediaPath(searchPath, gameList(i).v, gameList(i).g, ".mp3;.ogg;.wav")
 
-                searchPath = mediaRoot & li(i).u & "\wheel images\"
-                li(i).i = ResolveMediaPath(searchPath, li(i).w, li(i).h, ".gif;.apng;.png")
-                If li(i).i = "" Then li(i).i = ResolveMediaPath(searchPath, li(i).v, li(i).g, ".gif;.apng;.png")
-                If li(i).i <> "" Then
+                searchPath = mediaRoot & gameList(i).u & "\wheel images\"
+                gameList(i).i = ResolveMediaPath(searchPath, gameList(i).w, gameList(i).h, ".gif;.apng;.png")
+                If gameList(i).i = "" Then gameList(i).i = ResolveMediaPath(searchPath, gameList(i).v, gameList(i).g, ".gif;.apng;.png")
+                If gameList(i).i <> "" Then
                     ' Animated .gif and .apng wheels are never cached or overlaid, so li(i).i
                     ' stays the matched source path.
-                    If LCase(Path.GetExtension(li(i).i)) <> ".gif" And LCase(Path.GetExtension(li(i).i)) <> ".apng" Then
+                    If LCase(Path.GetExtension(gameList(i).i)) <> ".gif" And LCase(Path.GetExtension(gameList(i).i)) <> ".apng" Then
                         ' Nothing is cached unless anb is set or ana is above zero.
                         If anb OrElse ana > 0 Then
                             Dim rebuildCache As Boolean = False
@@ -127,15 +127,15 @@ Partial Public Class MainForm
                             ' wheel's base name and the ana value, so each ana mode keeps its own
                             ' cache file. Example: wheel "Medieval.png" with ana 2 is cached as
                             ' "Medieval2.png".
-                            If File.Exists(akt & AppState.be(li(i).t & li(i).aa) & Path.GetFileNameWithoutExtension(li(i).i) & ana.ToString() & ".png") Then
-                                Dim cachedFile As New FileInfo(akt & AppState.be(li(i).t & li(i).aa) & Path.GetFileNameWithoutExtension(li(i).i) & ana.ToString() & ".png")
-                                Dim sourceFile As New FileInfo(li(i).i)
+                            If File.Exists(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png") Then
+                                Dim cachedFile As New FileInfo(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png")
+                                Dim sourceFile As New FileInfo(gameList(i).i)
                                 ' The cache counts as current only when its write time equals the
                                 ' source's exactly. This holds because every write below copies
                                 ' the source's time onto the cache file. Replacing the source with
                                 ' either an older or a newer file triggers a rebuild.
                                 If cachedFile.LastWriteTime = sourceFile.LastWriteTime Then
-                                    li(i).i = akt & AppState.be(li(i).t & li(i).aa) & Path.GetFileNameWithoutExtension(li(i).i) & ana.ToString() & ".png"
+                                    gameList(i).i = akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png"
                                 Else
                                     rebuildCache = True
                                 End If
@@ -150,19 +150,19 @@ Partial Public Class MainForm
                                 Try
                                     If ana = 0 Then
                                         If cachingAnnounced = False Then da("Also Creating and Caching Wheels for Overlays") : cachingAnnounced = True
-                                        Dim wheel As Bitmap = fc(li(i).i)
-                                        wheel.Save(akt & AppState.be(li(i).t & li(i).aa) & Path.GetFileNameWithoutExtension(li(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
+                                        Dim wheel As Bitmap = fc(gameList(i).i)
+                                        wheel.Save(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
                                         wheel.Dispose() : wheel = Nothing
                                         ' The source FileInfo is built from li(i).i before the
                                         ' next line points li(i).i at the cache. If these were
                                         ' swapped, the cache's own time would be copied onto
                                         ' itself and it would never match the source.
-                                        Dim cachedInfo As New FileInfo(akt & AppState.be(li(i).t & li(i).aa) & Path.GetFileNameWithoutExtension(li(i).i) & ana.ToString() & ".png")
-                                        Dim sourceInfo As New FileInfo(li(i).i)
+                                        Dim cachedInfo As New FileInfo(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png")
+                                        Dim sourceInfo As New FileInfo(gameList(i).i)
                                         cachedInfo.LastWriteTime = sourceInfo.LastWriteTime
-                                        li(i).i = akt & AppState.be(li(i).t & li(i).aa) & Path.GetFileNameWithoutExtension(li(i).i) & ana.ToString() & ".png"
+                                        gameList(i).i = akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png"
                                     Else
-                                        Dim systemName As String = LCase(li(i).u)
+                                        Dim systemName As String = LCase(gameList(i).u)
                                         Dim logo As Bitmap = Nothing, secondLogo As Bitmap = Nothing
                                         ' ana picks the overlay. With 1 it uses the system logo,
                                         ' and with 2 the maker logo from ba. With 3 it uses the
@@ -177,20 +177,20 @@ Partial Public Class MainForm
                                             ' ba holds Nothing when amv has no "no image" entry.
                                             ' In VB, Nothing <> "" is False, so no maker logo is
                                             ' tried then.
-                                            If li(i).ba <> "" Then
+                                            If gameList(i).ba <> "" Then
                                                 If Not IsNothing(logo) Then logo.Dispose() : logo = Nothing
                                                 ' For an animated maker logo, a .png with the same
                                                 ' base name in COMPANY LOGOS is used when cl returns
                                                 ' True for it. Otherwise the ba file itself is
                                                 ' loaded.
-                                                If LCase(Path.GetExtension(li(i).ba)) = ".gif" Or LCase(Path.GetExtension(li(i).ba)) = ".apng" Then
-                                                    If cl(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & Path.GetFileNameWithoutExtension(li(i).ba) & ".png") Then
-                                                        logo = fd(New Bitmap(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & Path.GetFileNameWithoutExtension(li(i).ba) & ".png"))
+                                                If LCase(Path.GetExtension(gameList(i).ba)) = ".gif" Or LCase(Path.GetExtension(gameList(i).ba)) = ".apng" Then
+                                                    If cl(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & Path.GetFileNameWithoutExtension(gameList(i).ba) & ".png") Then
+                                                        logo = fd(New Bitmap(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & Path.GetFileNameWithoutExtension(gameList(i).ba) & ".png"))
                                                     Else
-                                                        logo = fd(New Bitmap(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & li(i).ba))
+                                                        logo = fd(New Bitmap(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & gameList(i).ba))
                                                     End If
                                                 Else
-                                                    logo = fd(New Bitmap(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & li(i).ba))
+                                                    logo = fd(New Bitmap(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & gameList(i).ba))
                                                 End If
                                             End If
                                             If ana = 3 Then
@@ -212,18 +212,18 @@ Partial Public Class MainForm
                                         If IsNothing(logo) Then
                                             If anb = True Then
                                                 If cachingAnnounced = False Then da("Also Creating and Caching Wheels for Overlays") : cachingAnnounced = True
-                                                Dim plainWheel As Bitmap = fc(li(i).i)
-                                                plainWheel.Save(akt & AppState.be(li(i).t & li(i).aa) & Path.GetFileNameWithoutExtension(li(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
+                                                Dim plainWheel As Bitmap = fc(gameList(i).i)
+                                                plainWheel.Save(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
                                                 plainWheel.Dispose() : plainWheel = Nothing
-                                                Dim cachedInfo As New FileInfo(akt & AppState.be(li(i).t & li(i).aa) & Path.GetFileNameWithoutExtension(li(i).i) & ana.ToString() & ".png")
-                                                Dim sourceInfo As New FileInfo(li(i).i)
+                                                Dim cachedInfo As New FileInfo(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png")
+                                                Dim sourceInfo As New FileInfo(gameList(i).i)
                                                 cachedInfo.LastWriteTime = sourceInfo.LastWriteTime
-                                                li(i).i = akt & AppState.be(li(i).t & li(i).aa) & Path.GetFileNameWithoutExtension(li(i).i) & ana.ToString() & ".png"
+                                                gameList(i).i = akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png"
                                             End If
                                         Else
                                             If cachingAnnounced = False Then da("Also Creating and Caching Wheels for Overlays") : cachingAnnounced = True
                                             Dim sourceWheel As Bitmap
-                                            If anb = True Then sourceWheel = fc(li(i).i) Else sourceWheel = New Bitmap(li(i).i)
+                                            If anb = True Then sourceWheel = fc(gameList(i).i) Else sourceWheel = New Bitmap(gameList(i).i)
                                             ' The main logo starts at a quarter of the wheel
                                             ' width. Example: an 800-wide wheel and a 400-wide
                                             ' logo give a scale of 0.5, so the logo is drawn 200
@@ -290,11 +290,11 @@ Partial Public Class MainForm
                                                 Dim secondLogoScale As Double = logoDrawnHeight / secondLogo.Height
                                                 canvasGraphics.DrawImage(secondLogo, 0, 0, Convert.ToInt32(secondLogo.Width * secondLogoScale), Convert.ToInt32(secondLogo.Height * secondLogoScale))
                                             End If
-                                            canvas.Save(akt & AppState.be(li(i).t & li(i).aa) & Path.GetFileNameWithoutExtension(li(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
-                                            Dim cachedInfo As New FileInfo(akt & AppState.be(li(i).t & li(i).aa) & Path.GetFileNameWithoutExtension(li(i).i) & ana.ToString() & ".png")
-                                            Dim sourceInfo As New FileInfo(li(i).i)
+                                            canvas.Save(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
+                                            Dim cachedInfo As New FileInfo(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png")
+                                            Dim sourceInfo As New FileInfo(gameList(i).i)
                                             cachedInfo.LastWriteTime = sourceInfo.LastWriteTime
-                                            li(i).i = akt & AppState.be(li(i).t & li(i).aa) & Path.GetFileNameWithoutExtension(li(i).i) & ana.ToString() & ".png"
+                                            gameList(i).i = akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png"
                                             canvasGraphics.Dispose() : canvas.Dispose() : sourceWheel.Dispose()
                                             canvasGraphics = Nothing : canvas = Nothing : sourceWheel = Nothing
                                         End If
@@ -306,158 +306,158 @@ Partial Public Class MainForm
                     End If
                 End If
 
-                searchPath = mediaRoot & li(i).u & "\Table Audio"
+                searchPath = mediaRoot & gameList(i).u & "\Table Audio"
                 ' f is searched only when empty, so a value set before this pass is kept.
-                If li(i).f = "" Then li(i).f = ResolveMediaPath(searchPath, li(i).w, li(i).h, ".mp3;.ogg;.wav")
-                If li(i).f = "" Then li(i).f = ResolveMediaPath(searchPath, li(i).v, li(i).g, ".mp3;.ogg;.wav")
+                If gameList(i).f = "" Then gameList(i).f = ResolveMediaPath(searchPath, gameList(i).w, gameList(i).h, ".mp3;.ogg;.wav")
+                If gameList(i).f = "" Then gameList(i).f = ResolveMediaPath(searchPath, gameList(i).v, gameList(i).g, ".mp3;.ogg;.wav")
                 searchPath = AppState.aqf & "\media\Instruction Cards\"
-                li(i).y = ResolveMediaPath(searchPath, li(i).w, li(i).h, ".swf;.png")
-                If li(i).y = "" Then li(i).y = ResolveMediaPath(searchPath, li(i).v, li(i).g, ".swf;.png")
+                gameList(i).y = ResolveMediaPath(searchPath, gameList(i).w, gameList(i).h, ".swf;.png")
+                If gameList(i).y = "" Then gameList(i).y = ResolveMediaPath(searchPath, gameList(i).v, gameList(i).g, ".swf;.png")
                 ' q is a copy of y.
-                li(i).q = li(i).y
+                gameList(i).q = gameList(i).y
                 searchPath = AppState.aqf & "\media\GamePlay Videos\"
-                li(i).ac = ResolveMediaPath(searchPath, li(i).w, li(i).h, ".mp4;.m4v;.url")
-                If li(i).ac = "" Then li(i).ac = ResolveMediaPath(searchPath, li(i).v, li(i).g, ".mp4;.m4v;.url")
+                gameList(i).ac = ResolveMediaPath(searchPath, gameList(i).w, gameList(i).h, ".mp4;.m4v;.url")
+                If gameList(i).ac = "" Then gameList(i).ac = ResolveMediaPath(searchPath, gameList(i).v, gameList(i).g, ".mp4;.m4v;.url")
                 searchPath = AppState.aqf & "\media\tutorial Videos\"
-                li(i).ad = ResolveMediaPath(searchPath, li(i).w, li(i).h, ".mp4;.m4v;.url")
-                If li(i).ad = "" Then li(i).ad = ResolveMediaPath(searchPath, li(i).v, li(i).g, ".mp4;.m4v;.url")
+                gameList(i).ad = ResolveMediaPath(searchPath, gameList(i).w, gameList(i).h, ".mp4;.m4v;.url")
+                If gameList(i).ad = "" Then gameList(i).ad = ResolveMediaPath(searchPath, gameList(i).v, gameList(i).g, ".mp4;.m4v;.url")
                 searchPath = AppState.aqf & "\media\Promo Videos\"
-                li(i).ae = ResolveMediaPath(searchPath, li(i).w, li(i).h, ".mp4;.m4v;.url")
-                If li(i).ae = "" Then li(i).ae = ResolveMediaPath(searchPath, li(i).v, li(i).g, ".mp4;.m4v;.url")
+                gameList(i).ae = ResolveMediaPath(searchPath, gameList(i).w, gameList(i).h, ".mp4;.m4v;.url")
+                If gameList(i).ae = "" Then gameList(i).ae = ResolveMediaPath(searchPath, gameList(i).v, gameList(i).g, ".mp4;.m4v;.url")
                 If ajo = True Then
                     ' The ini is read only when u differs from the previous table's, so
                     ' consecutive tables of one system share a single read. The read is keyed by
                     ' t, while the change test uses u.
-                    If li(i).u <> lastSystem Then tablePath = IniSettings.a(li(i).t, "tablepath", "") : lastSystem = li(i).u
+                    If gameList(i).u <> lastSystem Then tablePath = SettingStore.a(gameList(i).t, "tablepath", "") : lastSystem = gameList(i).u
                     searchPath = tablePath
-                    li(i).k = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".directb2s", False)
-                    If li(i).k = "" Then li(i).k = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".directb2s", False)
+                    gameList(i).k = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".directb2s", False)
+                    If gameList(i).k = "" Then gameList(i).k = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".directb2s", False)
                     ' k is stored as tablePath, then the literal "---FF---", then the file name,
                     ' rather than as one path.
-                    If li(i).k <> "" Then li(i).k = tablePath & "---FF---" & Path.GetFileNameWithoutExtension(li(i).k) & ".directb2s"
+                    If gameList(i).k <> "" Then gameList(i).k = tablePath & "---FF---" & Path.GetFileNameWithoutExtension(gameList(i).k) & ".directb2s"
                 End If
                 ' Media backglass is searched only if no .directb2s was found or ajo is off. It
                 ' uses the same True-then-False, video-then-image order.
-                If li(i).k = "" Then
-                    searchPath = mediaRoot & li(i).u & "\Backglass Videos\"
-                    li(i).k = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".mp4;.m4v;.f4v;.flv", True)
-                    If li(i).k = "" Then li(i).k = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".mp4;.m4v;.f4v;.flv", True)
+                If gameList(i).k = "" Then
+                    searchPath = mediaRoot & gameList(i).u & "\Backglass Videos\"
+                    gameList(i).k = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".mp4;.m4v;.f4v;.flv", True)
+                    If gameList(i).k = "" Then gameList(i).k = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".mp4;.m4v;.f4v;.flv", True)
                 End If
-                If li(i).k = "" Then
-                    searchPath = mediaRoot & li(i).u & "\Backglass Images\"
-                    li(i).k = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg", True)
-                    If li(i).k = "" Then li(i).k = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg", True)
+                If gameList(i).k = "" Then
+                    searchPath = mediaRoot & gameList(i).u & "\Backglass Images\"
+                    gameList(i).k = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg", True)
+                    If gameList(i).k = "" Then gameList(i).k = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg", True)
                 End If
-                If li(i).k = "" Then
-                    searchPath = mediaRoot & li(i).u & "\Backglass Videos\"
-                    li(i).k = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".mp4;.m4v;.f4v;.flv", False)
-                    If li(i).k = "" Then li(i).k = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".mp4;.m4v;.f4v;.flv", False)
+                If gameList(i).k = "" Then
+                    searchPath = mediaRoot & gameList(i).u & "\Backglass Videos\"
+                    gameList(i).k = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".mp4;.m4v;.f4v;.flv", False)
+                    If gameList(i).k = "" Then gameList(i).k = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".mp4;.m4v;.f4v;.flv", False)
                 End If
-                If li(i).k = "" Then
-                    searchPath = mediaRoot & li(i).u & "\Backglass Images\"
-                    li(i).k = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg", False)
-                    If li(i).k = "" Then li(i).k = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg", False)
+                If gameList(i).k = "" Then
+                    searchPath = mediaRoot & gameList(i).u & "\Backglass Images\"
+                    gameList(i).k = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg", False)
+                    If gameList(i).k = "" Then gameList(i).k = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg", False)
                 End If
                 ' l, n and p always get still images from their folders, whatever k, m and o
                 ' resolved to.
-                searchPath = mediaRoot & li(i).u & "\Backglass Images\"
-                li(i).l = ResolveMediaPath(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg")
-                If li(i).l = "" Then li(i).l = ResolveMediaPath(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg")
-                searchPath = mediaRoot & li(i).u & "\DMD Videos\"
-                li(i).m = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".mp4;.m4v;.f4v;.flv", True)
-                If li(i).m = "" Then li(i).m = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".mp4;.m4v;.f4v;.flv", True)
-                If li(i).m = "" Then
-                    searchPath = mediaRoot & li(i).u & "\DMD Images\"
-                    li(i).m = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg", True)
-                    If li(i).m = "" Then li(i).m = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg", True)
+                searchPath = mediaRoot & gameList(i).u & "\Backglass Images\"
+                gameList(i).l = ResolveMediaPath(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg")
+                If gameList(i).l = "" Then gameList(i).l = ResolveMediaPath(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg")
+                searchPath = mediaRoot & gameList(i).u & "\DMD Videos\"
+                gameList(i).m = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".mp4;.m4v;.f4v;.flv", True)
+                If gameList(i).m = "" Then gameList(i).m = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".mp4;.m4v;.f4v;.flv", True)
+                If gameList(i).m = "" Then
+                    searchPath = mediaRoot & gameList(i).u & "\DMD Images\"
+                    gameList(i).m = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg", True)
+                    If gameList(i).m = "" Then gameList(i).m = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg", True)
                 End If
-                If li(i).m = "" Then
-                    searchPath = mediaRoot & li(i).u & "\DMD Videos\"
-                    li(i).m = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".mp4;.m4v;.f4v;.flv", False)
-                    If li(i).m = "" Then li(i).m = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".mp4;.m4v;.f4v;.flv", False)
+                If gameList(i).m = "" Then
+                    searchPath = mediaRoot & gameList(i).u & "\DMD Videos\"
+                    gameList(i).m = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".mp4;.m4v;.f4v;.flv", False)
+                    If gameList(i).m = "" Then gameList(i).m = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".mp4;.m4v;.f4v;.flv", False)
                 End If
-                If li(i).m = "" Then
-                    searchPath = mediaRoot & li(i).u & "\DMD Images\"
-                    li(i).m = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg", False)
-                    If li(i).m = "" Then li(i).m = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg", False)
+                If gameList(i).m = "" Then
+                    searchPath = mediaRoot & gameList(i).u & "\DMD Images\"
+                    gameList(i).m = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg", False)
+                    If gameList(i).m = "" Then gameList(i).m = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg", False)
                 End If
-                searchPath = mediaRoot & li(i).u & "\DMD Images\"
-                li(i).n = ResolveMediaPath(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg")
-                If li(i).n = "" Then li(i).n = ResolveMediaPath(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg")
-                searchPath = mediaRoot & li(i).u & "\FullDMD Videos\"
-                li(i).s = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".mp4;.m4v;.f4v;.flv", True)
-                If li(i).s = "" Then li(i).s = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".mp4;.m4v;.f4v;.flv", True)
-                If li(i).s = "" Then
-                    searchPath = mediaRoot & li(i).u & "\FullDMD Images\"
-                    li(i).s = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg", True)
-                    If li(i).s = "" Then li(i).s = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg", True)
+                searchPath = mediaRoot & gameList(i).u & "\DMD Images\"
+                gameList(i).n = ResolveMediaPath(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg")
+                If gameList(i).n = "" Then gameList(i).n = ResolveMediaPath(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg")
+                searchPath = mediaRoot & gameList(i).u & "\FullDMD Videos\"
+                gameList(i).s = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".mp4;.m4v;.f4v;.flv", True)
+                If gameList(i).s = "" Then gameList(i).s = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".mp4;.m4v;.f4v;.flv", True)
+                If gameList(i).s = "" Then
+                    searchPath = mediaRoot & gameList(i).u & "\FullDMD Images\"
+                    gameList(i).s = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg", True)
+                    If gameList(i).s = "" Then gameList(i).s = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg", True)
                 End If
-                If li(i).s = "" Then
-                    searchPath = mediaRoot & li(i).u & "\FullDMD Videos\"
-                    li(i).s = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".mp4;.m4v;.f4v;.flv", False)
-                    If li(i).s = "" Then li(i).s = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".mp4;.m4v;.f4v;.flv", False)
+                If gameList(i).s = "" Then
+                    searchPath = mediaRoot & gameList(i).u & "\FullDMD Videos\"
+                    gameList(i).s = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".mp4;.m4v;.f4v;.flv", False)
+                    If gameList(i).s = "" Then gameList(i).s = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".mp4;.m4v;.f4v;.flv", False)
                 End If
-                If li(i).s = "" Then
-                    searchPath = mediaRoot & li(i).u & "\FullDMD Images\"
-                    li(i).s = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg", False)
-                    If li(i).s = "" Then li(i).s = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg", False)
+                If gameList(i).s = "" Then
+                    searchPath = mediaRoot & gameList(i).u & "\FullDMD Images\"
+                    gameList(i).s = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg", False)
+                    If gameList(i).s = "" Then gameList(i).s = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg", False)
                 End If
-                searchPath = mediaRoot & li(i).u & "\topper Videos\"
-                li(i).o = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".mp4;.m4v;.f4v;.flv", True)
-                If li(i).o = "" Then li(i).o = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".mp4;.m4v;.f4v;.flv", True)
-                If li(i).o = "" Then
-                    searchPath = mediaRoot & li(i).u & "\topper Images\"
-                    li(i).o = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg", True)
-                    If li(i).o = "" Then li(i).o = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg", True)
+                searchPath = mediaRoot & gameList(i).u & "\topper Videos\"
+                gameList(i).o = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".mp4;.m4v;.f4v;.flv", True)
+                If gameList(i).o = "" Then gameList(i).o = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".mp4;.m4v;.f4v;.flv", True)
+                If gameList(i).o = "" Then
+                    searchPath = mediaRoot & gameList(i).u & "\topper Images\"
+                    gameList(i).o = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg", True)
+                    If gameList(i).o = "" Then gameList(i).o = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg", True)
                 End If
-                If li(i).o = "" Then
-                    searchPath = mediaRoot & li(i).u & "\topper Videos\"
-                    li(i).o = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".mp4;.m4v;.f4v;.flv", False)
-                    If li(i).o = "" Then li(i).o = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".mp4;.m4v;.f4v;.flv", False)
+                If gameList(i).o = "" Then
+                    searchPath = mediaRoot & gameList(i).u & "\topper Videos\"
+                    gameList(i).o = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".mp4;.m4v;.f4v;.flv", False)
+                    If gameList(i).o = "" Then gameList(i).o = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".mp4;.m4v;.f4v;.flv", False)
                 End If
-                If li(i).o = "" Then
-                    searchPath = mediaRoot & li(i).u & "\topper Images\"
-                    li(i).o = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg", False)
-                    If li(i).o = "" Then li(i).o = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg", False)
+                If gameList(i).o = "" Then
+                    searchPath = mediaRoot & gameList(i).u & "\topper Images\"
+                    gameList(i).o = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg", False)
+                    If gameList(i).o = "" Then gameList(i).o = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg", False)
                 End If
-                searchPath = mediaRoot & li(i).u & "\Topper Images\"
-                li(i).p = ResolveMediaPath(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg")
-                If li(i).p = "" Then li(i).p = ResolveMediaPath(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg")
+                searchPath = mediaRoot & gameList(i).u & "\Topper Images\"
+                gameList(i).p = ResolveMediaPath(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg")
+                If gameList(i).p = "" Then gameList(i).p = ResolveMediaPath(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg")
                 ' ala picks the Color folders here, and in the defaults loop it picks ajq(j).h
                 ' over ajq(j).g.
                 If ala = True Then
-                    searchPath = mediaRoot & li(i).u & "\Real DMD Color Videos\"
+                    searchPath = mediaRoot & gameList(i).u & "\Real DMD Color Videos\"
                 Else
-                    searchPath = mediaRoot & li(i).u & "\Real DMD Videos\"
+                    searchPath = mediaRoot & gameList(i).u & "\Real DMD Videos\"
                 End If
-                li(i).r = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".mp4;.m4v;.f4v;.flv;.avi", True)
-                If li(i).r = "" Then li(i).r = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".mp4;.m4v;.f4v;.flv;.avi", True)
-                If li(i).r = "" Then
+                gameList(i).r = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".mp4;.m4v;.f4v;.flv;.avi", True)
+                If gameList(i).r = "" Then gameList(i).r = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".mp4;.m4v;.f4v;.flv;.avi", True)
+                If gameList(i).r = "" Then
                     If ala = True Then
-                        searchPath = mediaRoot & li(i).u & "\Real DMD Color Images\"
+                        searchPath = mediaRoot & gameList(i).u & "\Real DMD Color Images\"
                     Else
-                        searchPath = mediaRoot & li(i).u & "\Real DMD Images\"
+                        searchPath = mediaRoot & gameList(i).u & "\Real DMD Images\"
                     End If
-                    li(i).r = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg", True)
-                    If li(i).r = "" Then li(i).r = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg", True)
+                    gameList(i).r = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg", True)
+                    If gameList(i).r = "" Then gameList(i).r = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg", True)
                 End If
-                If li(i).r = "" Then
+                If gameList(i).r = "" Then
                     If ala = True Then
-                        searchPath = mediaRoot & li(i).u & "\Real DMD Color Videos\"
+                        searchPath = mediaRoot & gameList(i).u & "\Real DMD Color Videos\"
                     Else
-                        searchPath = mediaRoot & li(i).u & "\Real DMD Videos\"
+                        searchPath = mediaRoot & gameList(i).u & "\Real DMD Videos\"
                     End If
-                    li(i).r = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".mp4;.m4v;.f4v;.flv;.avi", False)
-                    If li(i).r = "" Then li(i).r = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".mp4;.m4v;.f4v;.flv;.avi", False)
+                    gameList(i).r = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".mp4;.m4v;.f4v;.flv;.avi", False)
+                    If gameList(i).r = "" Then gameList(i).r = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".mp4;.m4v;.f4v;.flv;.avi", False)
                 End If
-                If li(i).r = "" Then
+                If gameList(i).r = "" Then
                     If ala = True Then
-                        searchPath = mediaRoot & li(i).u & "\Real DMD Color Images\"
+                        searchPath = mediaRoot & gameList(i).u & "\Real DMD Color Images\"
                     Else
-                        searchPath = mediaRoot & li(i).u & "\Real DMD Images\"
+                        searchPath = mediaRoot & gameList(i).u & "\Real DMD Images\"
                     End If
-                    li(i).r = ResolveMediaPathWithFallback(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg", False)
-                    If li(i).r = "" Then li(i).r = ResolveMediaPathWithFallback(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg", False)
+                    gameList(i).r = ResolveMediaPathWithFallback(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg", False)
+                    If gameList(i).r = "" Then gameList(i).r = ResolveMediaPathWithFallback(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg", False)
                 End If
                 ' searchPath doubles as the loop variable over flyerFolders. Found flyers are
                 ' appended to x in folder order: Front, Inside1 to 6, then Back. Folders with no
@@ -465,35 +465,35 @@ Partial Public Class MainForm
                 ' be an array, possibly empty, since UBound of Nothing throws. x is not cleared
                 ' here, so earlier entries stay.
                 For Each searchPath In flyerFolders
-                    flyerFile = ResolveMediaPath(searchPath, li(i).w, li(i).h, ".apng;.png;.jpg")
-                    If flyerFile = "" Then flyerFile = ResolveMediaPath(searchPath, li(i).v, li(i).g, ".apng;.png;.jpg")
+                    flyerFile = ResolveMediaPath(searchPath, gameList(i).w, gameList(i).h, ".apng;.png;.jpg")
+                    If flyerFile = "" Then flyerFile = ResolveMediaPath(searchPath, gameList(i).v, gameList(i).g, ".apng;.png;.jpg")
                     If flyerFile <> "" Then
-                        ReDim Preserve li(i).x(UBound(li(i).x) + 1)
-                        li(i).x(UBound(li(i).x)) = flyerFile
+                        ReDim Preserve gameList(i).x(UBound(gameList(i).x) + 1)
+                        gameList(i).x(UBound(gameList(i).x)) = flyerFile
                     End If
                 Next
             Next
             ' System defaults fill only the empty e, k, o, m and r fields. They come from the
             ' first ajq entry whose a matches u case-insensitively, and that entry always ends the
             ' search. s and the other fields get no default.
-            For i As Integer = 0 To UBound(li)
+            For i As Integer = 0 To UBound(gameList)
                 For j As Integer = 0 To UBound(ajq)
-                    If LCase(ajq(j).a) = LCase(li(i).u) Then
-                        If li(i).e = "" Then li(i).e = ajq(j).i
-                        If li(i).k = "" Then li(i).k = ajq(j).l
-                        If li(i).o = "" Then li(i).o = ajq(j).j
-                        If li(i).m = "" Then li(i).m = ajq(j).e
-                        If li(i).r <> "" Then Exit For
+                    If LCase(ajq(j).a) = LCase(gameList(i).u) Then
+                        If gameList(i).e = "" Then gameList(i).e = ajq(j).i
+                        If gameList(i).k = "" Then gameList(i).k = ajq(j).l
+                        If gameList(i).o = "" Then gameList(i).o = ajq(j).j
+                        If gameList(i).m = "" Then gameList(i).m = ajq(j).e
+                        If gameList(i).r <> "" Then Exit For
                         If ala Then
-                            li(i).r = ajq(j).h : Exit For
+                            gameList(i).r = ajq(j).h : Exit For
                         Else
-                            li(i).r = ajq(j).g : Exit For
+                            gameList(i).r = ajq(j).g : Exit For
                         End If
                     End If
                 Next
             Next
 
-            If quickRefresh = True Then Array.Copy(li, hp, UBound(li) + 1)
+            If quickRefresh = True Then Array.Copy(gameList, hp, UBound(gameList) + 1)
             da("Took: " & (Environment.TickCount - startTick).ToString() & "ms")
         End If
     End Sub

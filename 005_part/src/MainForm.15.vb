@@ -64,10 +64,10 @@ Partial Public Class MainForm
         Catch
         End Try
 
-        IniSettings.bcc("internal", "cpucores", cores)
-        IniSettings.bch("internal", "cpuname", ff())
+        SettingStore.bcc("internal", "cpucores", cores)
+        SettingStore.bch("internal", "cpuname", ff())
 
-        IniSettings.bcj()
+        SettingStore.bcj()
 
         Return cores
     End Function
@@ -99,8 +99,8 @@ Partial Public Class MainForm
             appDataIni = New IniFile(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\VPinballX\VPinballX.ini")
         End If
 
-        If (dr(IniSettings.c("visualpinball", "WorkingPath") + "\VPinballX.ini")) Then
-            workingIni = New IniFile(IniSettings.c("visualpinball", "WorkingPath") + "\VPinballX.ini")
+        If (dr(SettingStore.c("visualpinball", "WorkingPath") + "\VPinballX.ini")) Then
+            workingIni = New IniFile(SettingStore.c("visualpinball", "WorkingPath") + "\VPinballX.ini")
         End If
 
         keyPaths.Add("Software\Visual Pinball\DX9\Player")
@@ -199,8 +199,8 @@ Partial Public Class MainForm
             appDataIni = New IniFile(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\VPinballX\VPinballX.ini")
         End If
 
-        If (dr(IniSettings.c("visualpinball", "WorkingPath") + "\VPinballX.ini")) Then
-            workingIni = New IniFile(IniSettings.c("visualpinball", "WorkingPath") + "\VPinballX.ini")
+        If (dr(SettingStore.c("visualpinball", "WorkingPath") + "\VPinballX.ini")) Then
+            workingIni = New IniFile(SettingStore.c("visualpinball", "WorkingPath") + "\VPinballX.ini")
         End If
 
         ' Registry failures are swallowed so the ini copies are still written.

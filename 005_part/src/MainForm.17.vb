@@ -24,7 +24,7 @@ Partial Public Class MainForm
 
         ' The passed duration is replaced by the VideoCapture/Seconds setting, which defaults to
         ' 45.
-        second = IniSettings.ReadInt("VideoCapture", "Seconds", 45)
+        second = SettingStore.ReadInt("VideoCapture", "Seconds", 45)
 
         Dim monitorStr As String = DisplaySettings.MonitorIndex.ToString
         Dim embI As Boolean = False
@@ -63,7 +63,7 @@ Partial Public Class MainForm
             If File.Exists(videoPath) Then File.Delete(videoPath)
             ' A remainder left at zero by an earlier pass, for example from 60 seconds, is read
             ' again from settings before being split again.
-            If second <= 0 Then second = IniSettings.ReadInt("VideoCapture", "Seconds", 45)
+            If second <= 0 Then second = SettingStore.ReadInt("VideoCapture", "Seconds", 45)
 
             ' Builds a new .mp4 name from a temp file name, for example "...\tmpA1B2.tmp" becomes
             ' "...\tmpA1B2" + "4821" + "2222.mp4".

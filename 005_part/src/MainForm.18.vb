@@ -55,7 +55,7 @@ retryCapture:
                 File.Delete(filePath)
             End If
             ' A zero or negative length falls back to the INI value, with a default of 45 seconds.
-            If seconds <= 0 Then seconds = IniSettings.Read("VideoCapture", "Seconds", 45)
+            If seconds <= 0 Then seconds = SettingStore.Read("VideoCapture", "Seconds", 45)
             Dim tempFile As String = String_Add(make_stln(Path.GetTempFileName()), ".tmp", "") & System.Convert.ToInt32(RandomSingle() * 1000000000).ToString & "11.mp4"
             ' If a leftover temp file cannot be removed, the recording fails rather than mixing
             ' old and new data.
@@ -194,7 +194,7 @@ retryCapture:
                 ' The split above left seconds as the remainder below 60. It is reloaded from the
                 ' INI value (default 45), not the caller's value, so the timeouts below scale with
                 ' a full clip length.
-                seconds = IniSettings.Read("VideoCapture", "Seconds", 45)
+                seconds = SettingStore.Read("VideoCapture", "Seconds", 45)
                 Try
                     Dim loopStart As Integer = Environment.TickCount
                     ' This polls every 40 ms until ffmpeg exits, the timeout passes, or the cancel
@@ -587,7 +587,7 @@ retryCapture:
         Dim isFuturePinball As Boolean = False
         ' SystemType 1 or 2 in the INI marks a system as Visual Pinball or Future Pinball even
         ' when its name differs.
-        Select Case IniSettings.Read(GameList(SelectedGameIndex).SystemName, "SystemType", 0)
+        Select Case SettingStore.Read(GameList(SelectedGameIndex).SystemName, "SystemType", 0)
             Case 1
                 isVisualPinball = True
             Case 2

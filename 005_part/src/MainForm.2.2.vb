@@ -69,7 +69,7 @@ Partial Public Class MainForm : Inherits Form
         ' zero times.
         KeyList = New String() {}
         ExitEvent = False
-        Settings = New SettingsStore()
+        SettingStore = New SettingsStore()
 
         ' File Change Monitor
         MonitorFile = New System.IO.FileSystemWatcher() {}
@@ -165,7 +165,7 @@ Partial Public Class MainForm : Inherits Form
         OptionFlag48 = False
         OptionFlag49 = False
         OptionFlag50 = False
-        GameEntries = New GameEntry() {}
+        gameList = New GameEntry() {}
         OptionFlag51 = False
         GrabberExe = "hardgrab.exe"
         ItemList3 = New ArrayList

@@ -62,10 +62,10 @@ Partial Public Class MainForm
         Dim overlayPath As String
         ' ab is called on each entry's j before li is cleared. Clearing li first would drop those
         ' references without ab ever seeing them.
-        For entryIndex = 0 To StringHelper.detectVarOccurranceFromString(li) Step 1
-            Call ab(li(entryIndex).j)
+        For entryIndex = 0 To StringHelper.detectVarOccurranceFromString(gameList) Step 1
+            Call ab(gameList(entryIndex).j)
         Next
-        ReDim li(-1)
+        ReDim gameList(-1)
         ' Both folders are searched by system display name, trying .gif, then .apng, then .png.
         ' The first file found wins, and a system with none of them keeps an empty path.
         underlayPath = AppState.aqf & "\Media\System Underlays\"
@@ -638,20 +638,20 @@ Partial Public Class MainForm
             Array.Sort(aoc)
             Call ds()
         Else
-            ReDim li(StringHelper.detectVarOccurranceFromString(hp))
-            Array.Copy(hp, li, StringHelper.detectVarOccurranceFromString(hp) + 1)
+            ReDim gameList(StringHelper.detectVarOccurranceFromString(hp))
+            Array.Copy(hp, gameList, StringHelper.detectVarOccurranceFromString(hp) + 1)
         End If
         ' Every filter pass uses the same pattern. li is copied to source, re-dimensioned to the
         ' same size, kept entries are packed from index 0, and li is shrunk to kept, or emptied
         ' when nothing matched. The pass only runs when li's last index is above 0.
         If systemMask <> "" Then
-            If StringHelper.detectVarOccurranceFromString(li) > 0 Then
-                Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(li)
+            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+                Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(gameList)
                 Dim source() As GameEntry
                 ReDim source(lastIndex)
-                Array.Copy(li, source, StringHelper.detectVarOccurranceFromString(li) + 1)
+                Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
                 Dim kept As Integer = -1
-                ReDim li(StringHelper.detectVarOccurranceFromString(li))
+                ReDim gameList(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim top As Integer = StringHelper.detectVarOccurranceFromString(source)
                 For k = 0 To top Step 1
                     ' A year that is missing or does not parse stays 0. With the filter-file
@@ -680,7 +680,7 @@ Partial Public Class MainForm
                                                 If MatchesFilter(StringHelper.removeENDLiterals(source(k).bg), authorMask) = True OrElse authorMask = "*" OrElse authorMask = "" Then
                                                     If MatchesFilter(StringHelper.removeENDLiterals(source(k).bi), themeMask) = True OrElse themeMask = "*" OrElse themeMask = "" Then
                                                         kept += 1
-                                                        li(kept) = source(k)
+                                                        gameList(kept) = source(k)
                                                     End If
                                                 End If
                                             End If
@@ -692,33 +692,33 @@ Partial Public Class MainForm
                     End If
                 Next
                 If kept >= 0 Then
-                    ReDim Preserve li(kept)
+                    ReDim Preserve gameList(kept)
                 Else
-                    ReDim li(-1)
+                    ReDim gameList(-1)
                 End If
             End If
         End If
         If yearFilter <> "" Then
-            If StringHelper.detectVarOccurranceFromString(li) > 0 Then
-                Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(li)
+            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+                Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(gameList)
                 Dim source() As GameEntry
                 ReDim source(lastIndex)
-                Array.Copy(li, source, StringHelper.detectVarOccurranceFromString(li) + 1)
+                Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
                 Dim kept As Integer = -1
-                ReDim li(StringHelper.detectVarOccurranceFromString(li))
+                ReDim gameList(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim top As Integer = StringHelper.detectVarOccurranceFromString(source)
                 For k = 0 To top Step 1
                     ' The year filter is a text search on the year field, not a numeric
                     ' comparison.
                     If StringHelper.fullTextSearch(source(k).z, yearFilter) = True Then
                         kept += 1
-                        li(kept) = source(k)
+                        gameList(kept) = source(k)
                     End If
                 Next
                 If kept >= 0 Then
-                    ReDim Preserve li(kept)
+                    ReDim Preserve gameList(kept)
                 Else
-                    ReDim li(-1)
+                    ReDim gameList(-1)
                 End If
             End If
         End If
@@ -726,226 +726,226 @@ Partial Public Class MainForm
         ' bd marks these entries as system entries. Their media comes from each system's "- system
         ' -" files instead of table files.
         If systemFilter = "||ALLSYS||" Then
-            If StringHelper.detectVarOccurranceFromString(li) > 0 Then
-                ReDim li(StringHelper.detectVarOccurranceFromString(ajq))
+            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+                ReDim gameList(StringHelper.detectVarOccurranceFromString(ajq))
                 Dim systemCount As Integer = -1
                 For sysIdx = 0 To StringHelper.detectVarOccurranceFromString(ajq) Step 1
                     If ajq(sysIdx).a <> "" Then
                         systemCount += 1
-                        li(systemCount).v = ajq(sysIdx).a
-                        li(systemCount).t = ajq(sysIdx).b
-                        li(systemCount).u = ajq(sysIdx).a
-                        li(systemCount).bd = True
-                        li(systemCount).j = Nothing
+                        gameList(systemCount).v = ajq(sysIdx).a
+                        gameList(systemCount).t = ajq(sysIdx).b
+                        gameList(systemCount).u = ajq(sysIdx).a
+                        gameList(systemCount).bd = True
+                        gameList(systemCount).j = Nothing
                         ' The display text drops a trailing bracketed part. For example, "Name
                         ' (Extra)" has "(" at position 6, so positions 1 to 5 are kept and trimmed
                         ' to "Name". The test is > 2, so text starting with "(" or "[" is left
                         ' whole.
-                        li(systemCount).g = li(systemCount).v
-                        If StringHelper.detectCHARACTER(li(systemCount).g, "(") > 2 Then
-                            li(systemCount).g = StringHelper.trimString(StringHelper.subString(li(systemCount).g, 1, StringHelper.detectCHARACTER(li(systemCount).g, "(") - 1))
+                        gameList(systemCount).g = gameList(systemCount).v
+                        If StringHelper.detectCHARACTER(gameList(systemCount).g, "(") > 2 Then
+                            gameList(systemCount).g = StringHelper.trimString(StringHelper.subString(gameList(systemCount).g, 1, StringHelper.detectCHARACTER(gameList(systemCount).g, "(") - 1))
                         End If
-                        If StringHelper.detectCHARACTER(li(systemCount).g, "[") > 2 Then
-                            li(systemCount).g = StringHelper.trimString(StringHelper.subString(li(systemCount).g, 1, StringHelper.detectCHARACTER(li(systemCount).g, "[") - 1))
+                        If StringHelper.detectCHARACTER(gameList(systemCount).g, "[") > 2 Then
+                            gameList(systemCount).g = StringHelper.trimString(StringHelper.subString(gameList(systemCount).g, 1, StringHelper.detectCHARACTER(gameList(systemCount).g, "[") - 1))
                         End If
-                        If cl(AppState.aqf & "\media\system logos\" & AppState.be(li(sysIdx).v) & ".gif") Then
-                            li(systemCount).i = AppState.aqf & "\media\system logos\" & AppState.be(li(sysIdx).v) & ".gif"
-                        ElseIf cl(AppState.aqf & "\media\system logos\" & AppState.be(li(sysIdx).v) & ".apng") Then
-                            li(systemCount).i = AppState.aqf & "\media\system logos\" & AppState.be(li(sysIdx).v) & ".apng"
-                        ElseIf cl(AppState.aqf & "\media\system logos\" & AppState.be(li(sysIdx).v) & ".png") Then
-                            li(systemCount).i = AppState.aqf & "\media\system logos\" & AppState.be(li(sysIdx).v) & ".png"
+                        If cl(AppState.aqf & "\media\system logos\" & AppState.be(gameList(sysIdx).v) & ".gif") Then
+                            gameList(systemCount).i = AppState.aqf & "\media\system logos\" & AppState.be(gameList(sysIdx).v) & ".gif"
+                        ElseIf cl(AppState.aqf & "\media\system logos\" & AppState.be(gameList(sysIdx).v) & ".apng") Then
+                            gameList(systemCount).i = AppState.aqf & "\media\system logos\" & AppState.be(gameList(sysIdx).v) & ".apng"
+                        ElseIf cl(AppState.aqf & "\media\system logos\" & AppState.be(gameList(sysIdx).v) & ".png") Then
+                            gameList(systemCount).i = AppState.aqf & "\media\system logos\" & AppState.be(gameList(sysIdx).v) & ".png"
                         End If
                         ' Each screen tries videos in the order .mp4, .f4v, .avi, .apng, then a
                         ' .png from the matching images folder. The first existing file wins.
-                        If cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\backglass videos\- system -.mp4") Then
-                            li(systemCount).k = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\backglass videos\- system -.mp4"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\backglass videos\- system -.f4v") Then
-                            li(systemCount).k = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\backglass videos\- system -.f4v"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\backglass videos\- system -.avi") Then
-                            li(systemCount).k = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\backglass videos\- system -.avi"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\backglass videos\- system -.apng") Then
-                            li(systemCount).k = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\backglass videos\- system -.apng"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\backglass images\- system -.png") Then
-                            li(systemCount).k = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\backglass images\- system -.png"
+                        If cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\backglass videos\- system -.mp4") Then
+                            gameList(systemCount).k = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\backglass videos\- system -.mp4"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\backglass videos\- system -.f4v") Then
+                            gameList(systemCount).k = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\backglass videos\- system -.f4v"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\backglass videos\- system -.avi") Then
+                            gameList(systemCount).k = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\backglass videos\- system -.avi"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\backglass videos\- system -.apng") Then
+                            gameList(systemCount).k = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\backglass videos\- system -.apng"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\backglass images\- system -.png") Then
+                            gameList(systemCount).k = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\backglass images\- system -.png"
                         End If
-                        If cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\dmd videos\- system -.mp4") Then
-                            li(systemCount).m = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\dmd videos\- system -.mp4"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\dmd videos\- system -.f4v") Then
-                            li(systemCount).m = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\dmd videos\- system -.f4v"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\dmd videos\- system -.avi") Then
-                            li(systemCount).m = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\dmd videos\- system -.avi"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\dmd videos\- system -.apng") Then
-                            li(systemCount).m = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\dmd videos\- system -.apng"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\dmd images\- system -.png") Then
-                            li(systemCount).m = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\dmd images\- system -.png"
+                        If cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\dmd videos\- system -.mp4") Then
+                            gameList(systemCount).m = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\dmd videos\- system -.mp4"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\dmd videos\- system -.f4v") Then
+                            gameList(systemCount).m = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\dmd videos\- system -.f4v"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\dmd videos\- system -.avi") Then
+                            gameList(systemCount).m = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\dmd videos\- system -.avi"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\dmd videos\- system -.apng") Then
+                            gameList(systemCount).m = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\dmd videos\- system -.apng"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\dmd images\- system -.png") Then
+                            gameList(systemCount).m = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\dmd images\- system -.png"
                         End If
-                        If cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\topper videos\- system -.mp4") Then
-                            li(systemCount).o = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\topper videos\- system -.mp4"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\topper videos\- system -.f4v") Then
-                            li(systemCount).o = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\topper videos\- system -.f4v"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\topper videos\- system -.avi") Then
-                            li(systemCount).o = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\topper videos\- system -.avi"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\topper videos\- system -.apng") Then
-                            li(systemCount).o = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\topper videos\- system -.apng"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\topper images\- system -.png") Then
-                            li(systemCount).o = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\topper images\- system -.png"
+                        If cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\topper videos\- system -.mp4") Then
+                            gameList(systemCount).o = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\topper videos\- system -.mp4"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\topper videos\- system -.f4v") Then
+                            gameList(systemCount).o = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\topper videos\- system -.f4v"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\topper videos\- system -.avi") Then
+                            gameList(systemCount).o = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\topper videos\- system -.avi"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\topper videos\- system -.apng") Then
+                            gameList(systemCount).o = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\topper videos\- system -.apng"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\topper images\- system -.png") Then
+                            gameList(systemCount).o = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\topper images\- system -.png"
                         End If
                         ' ala selects the colour real-DMD folders; otherwise the monochrome
                         ' folders are used.
                         If ala Then
-                            If cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd color videos\- system -.mp4") Then
-                                li(systemCount).r = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd color videos\- system -.mp4"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd color videos\- system -.f4v") Then
-                                li(systemCount).r = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd color videos\- system -.f4v"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd color videos\- system -.avi") Then
-                                li(systemCount).r = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd color videos\- system -.avi"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd color videos\- system -.apng") Then
-                                li(systemCount).r = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd color videos\- system -.apng"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd color images\- system -.png") Then
-                                li(systemCount).r = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd color images\- system -.png"
+                            If cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd color videos\- system -.mp4") Then
+                                gameList(systemCount).r = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd color videos\- system -.mp4"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd color videos\- system -.f4v") Then
+                                gameList(systemCount).r = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd color videos\- system -.f4v"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd color videos\- system -.avi") Then
+                                gameList(systemCount).r = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd color videos\- system -.avi"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd color videos\- system -.apng") Then
+                                gameList(systemCount).r = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd color videos\- system -.apng"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd color images\- system -.png") Then
+                                gameList(systemCount).r = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd color images\- system -.png"
                             End If
                         Else
-                            If cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd videos\- system -.mp4") Then
-                                li(systemCount).r = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd videos\- system -.mp4"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd videos\- system -.f4v") Then
-                                li(systemCount).r = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd videos\- system -.f4v"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd videos\- system -.avi") Then
-                                li(systemCount).r = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd videos\- system -.avi"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd videos\- system -.apng") Then
-                                li(systemCount).r = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd videos\- system -.apng"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd images\- system -.png") Then
-                                li(systemCount).r = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\real dmd images\- system -.png"
+                            If cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd videos\- system -.mp4") Then
+                                gameList(systemCount).r = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd videos\- system -.mp4"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd videos\- system -.f4v") Then
+                                gameList(systemCount).r = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd videos\- system -.f4v"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd videos\- system -.avi") Then
+                                gameList(systemCount).r = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd videos\- system -.avi"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd videos\- system -.apng") Then
+                                gameList(systemCount).r = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd videos\- system -.apng"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd images\- system -.png") Then
+                                gameList(systemCount).r = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\real dmd images\- system -.png"
                             End If
                         End If
-                        If cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table audio\- system -.mp3") Then
-                            li(systemCount).f = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table audio\- system -.mp3"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table audio\- system -.ogg") Then
-                            li(systemCount).f = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table audio\- system -.ogg"
-                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table audio\- system -.wav") Then
-                            li(systemCount).f = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table audio\- system -.wav"
+                        If cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table audio\- system -.mp3") Then
+                            gameList(systemCount).f = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table audio\- system -.mp3"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table audio\- system -.ogg") Then
+                            gameList(systemCount).f = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table audio\- system -.ogg"
+                        ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table audio\- system -.wav") Then
+                            gameList(systemCount).f = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table audio\- system -.wav"
                         End If
                         ' anz picks the desktop table folders over the normal table folders.
                         If anz = False Then
-                            If cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos\- system -.mp4") Then
-                                li(systemCount).e = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos\- system -.mp4"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos\- system -.f4v") Then
-                                li(systemCount).e = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos\- system -.f4v"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos\- system -.avi") Then
-                                li(systemCount).e = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos\- system -.avi"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos\- system -.apng") Then
-                                li(systemCount).e = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos\- system -.apng"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table images\- system -.png") Then
-                                li(systemCount).e = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table images\- system -.png"
+                            If cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos\- system -.mp4") Then
+                                gameList(systemCount).e = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos\- system -.mp4"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos\- system -.f4v") Then
+                                gameList(systemCount).e = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos\- system -.f4v"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos\- system -.avi") Then
+                                gameList(systemCount).e = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos\- system -.avi"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos\- system -.apng") Then
+                                gameList(systemCount).e = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos\- system -.apng"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table images\- system -.png") Then
+                                gameList(systemCount).e = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table images\- system -.png"
                             End If
                         Else
-                            If cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos desktop\- system -.mp4") Then
-                                li(systemCount).e = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos desktop\- system -.mp4"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos desktop\- system -.f4v") Then
-                                li(systemCount).e = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos desktop\- system -.f4v"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos desktop\- system -.avi") Then
-                                li(systemCount).e = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos desktop\- system -.avi"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos desktop\- system -.apng") Then
-                                li(systemCount).e = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table videos desktop\- system -.apng"
-                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table images desktop\- system -.png") Then
-                                li(systemCount).e = AppState.aqf & "\media\" & AppState.be(li(systemCount).v) & "\table images desktop\- system -.png"
+                            If cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos desktop\- system -.mp4") Then
+                                gameList(systemCount).e = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos desktop\- system -.mp4"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos desktop\- system -.f4v") Then
+                                gameList(systemCount).e = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos desktop\- system -.f4v"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos desktop\- system -.avi") Then
+                                gameList(systemCount).e = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos desktop\- system -.avi"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos desktop\- system -.apng") Then
+                                gameList(systemCount).e = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table videos desktop\- system -.apng"
+                            ElseIf cl(AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table images desktop\- system -.png") Then
+                                gameList(systemCount).e = AppState.aqf & "\media\" & AppState.be(gameList(systemCount).v) & "\table images desktop\- system -.png"
                             End If
                         End If
                     End If
-                    li(systemCount).e = StringHelper.removeENDLiterals(li(systemCount).e)
-                    li(systemCount).k = StringHelper.removeENDLiterals(li(systemCount).k)
-                    li(systemCount).m = StringHelper.removeENDLiterals(li(systemCount).m)
-                    li(systemCount).o = StringHelper.removeENDLiterals(li(systemCount).o)
-                    li(systemCount).f = StringHelper.removeENDLiterals(li(systemCount).f)
-                    li(systemCount).r = StringHelper.removeENDLiterals(li(systemCount).r)
+                    gameList(systemCount).e = StringHelper.removeENDLiterals(gameList(systemCount).e)
+                    gameList(systemCount).k = StringHelper.removeENDLiterals(gameList(systemCount).k)
+                    gameList(systemCount).m = StringHelper.removeENDLiterals(gameList(systemCount).m)
+                    gameList(systemCount).o = StringHelper.removeENDLiterals(gameList(systemCount).o)
+                    gameList(systemCount).f = StringHelper.removeENDLiterals(gameList(systemCount).f)
+                    gameList(systemCount).r = StringHelper.removeENDLiterals(gameList(systemCount).r)
                 Next
-                ReDim Preserve li(systemCount)
+                ReDim Preserve gameList(systemCount)
             End If
         Else
             If systemFilter <> "" Then
-                If StringHelper.detectVarOccurranceFromString(li) > 0 Then
-                    Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(li)
+                If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+                    Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(gameList)
                     Dim source() As GameEntry
                     ReDim source(lastIndex)
-                    Array.Copy(li, source, StringHelper.detectVarOccurranceFromString(li) + 1)
+                    Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
                     Dim kept As Integer = -1
-                    ReDim li(StringHelper.detectVarOccurranceFromString(li))
+                    ReDim gameList(StringHelper.detectVarOccurranceFromString(gameList))
                     Dim top As Integer = StringHelper.detectVarOccurranceFromString(source)
                     For k = 0 To top Step 1
                         ' A named system filter keeps entries whose u equals it exactly, with no
                         ' removeENDLiterals applied to either side.
                         If source(k).u = systemFilter Then
                             kept += 1
-                            li(kept) = source(k)
+                            gameList(kept) = source(k)
                         End If
                     Next
                     If kept >= 0 Then
-                        ReDim Preserve li(kept)
+                        ReDim Preserve gameList(kept)
                     Else
-                        ReDim li(-1)
+                        ReDim gameList(-1)
                     End If
                 End If
             End If
         End If
         If favoritesOnly = True Then
-            If StringHelper.detectVarOccurranceFromString(li) > 0 Then
-                Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(li)
+            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+                Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(gameList)
                 Dim source() As GameEntry
                 ReDim source(lastIndex)
-                Array.Copy(li, source, StringHelper.detectVarOccurranceFromString(li) + 1)
+                Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
                 Dim kept As Integer = -1
-                ReDim li(StringHelper.detectVarOccurranceFromString(li))
+                ReDim gameList(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim top As Integer = StringHelper.detectVarOccurranceFromString(source)
                 For k = 0 To top Step 1
                     If source(k).aj = True Then
                         kept += 1
-                        li(kept) = source(k)
+                        gameList(kept) = source(k)
                     End If
                 Next
                 If kept >= 0 Then
-                    ReDim Preserve li(kept)
+                    ReDim Preserve gameList(kept)
                 Else
-                    ReDim li(-1)
+                    ReDim gameList(-1)
                 End If
             End If
         End If
         ' A rating filter of -2 keeps unrated entries, those with ar = 0. Any other non-zero value
         ' keeps entries whose ar equals it exactly.
         If ratingFilter <> 0 Then
-            If StringHelper.detectVarOccurranceFromString(li) > 0 Then
-                Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(li)
+            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+                Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(gameList)
                 Dim source() As GameEntry
                 ReDim source(lastIndex)
-                Array.Copy(li, source, StringHelper.detectVarOccurranceFromString(li) + 1)
+                Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
                 Dim kept As Integer = -1
-                ReDim li(StringHelper.detectVarOccurranceFromString(li))
+                ReDim gameList(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim top As Integer = StringHelper.detectVarOccurranceFromString(source)
                 For k = 0 To top Step 1
                     If source(k).ar = ratingFilter Then
                         kept += 1
-                        li(kept) = source(k)
+                        gameList(kept) = source(k)
                     ElseIf ratingFilter = -2 AndAlso source(k).ar = 0 Then
                         kept += 1
-                        li(kept) = source(k)
+                        gameList(kept) = source(k)
                     End If
                 Next
                 If kept >= 0 Then
-                    ReDim Preserve li(kept)
+                    ReDim Preserve gameList(kept)
                 Else
-                    ReDim li(-1)
+                    ReDim gameList(-1)
                 End If
             End If
         End If
         ' Most played keeps only entries with a play count above 0. They are ordered by count,
         ' highest first, and cut to the top 20.
         If mostPlayed = True Then
-            If StringHelper.detectVarOccurranceFromString(li) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
                 Dim source() As GameEntry
-                ReDim source(StringHelper.detectVarOccurranceFromString(li))
+                ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim sortKeys() As String
-                ReDim sortKeys(StringHelper.detectVarOccurranceFromString(li))
-                Array.Copy(li, source, StringHelper.detectVarOccurranceFromString(li) + 1)
+                ReDim sortKeys(StringHelper.detectVarOccurranceFromString(gameList))
+                Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
                 Dim kept As Integer = -1
-                ReDim li(StringHelper.detectVarOccurranceFromString(li))
+                ReDim gameList(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim top As Integer = StringHelper.detectVarOccurranceFromString(source)
                 For k = 0 To top Step 1
                     If source(k).am > 0 Then
@@ -966,29 +966,29 @@ Partial Public Class MainForm
                     ' Capping kept at 19 keeps indexes 0 to 19, which is 20 entries. Recently
                     ' played uses the same cap, and recently added uses 24, which is 25 entries.
                     If kept > 19 Then kept = 19
-                    ReDim li(kept)
+                    ReDim gameList(kept)
                     Dim lastKept As Integer = kept
                     Dim position As Integer
                     For position = 0 To lastKept Step 1
                         ' parts(1) is the index in source that was stored in the key, so the entry
                         ' copied is the original, not the key text.
                         Dim parts() As String = StringHelper.strxParse(sortKeys(position), "   ")
-                        Array.Copy(source, Integer.Parse(parts(1)), li, position, 1)
+                        Array.Copy(source, Integer.Parse(parts(1)), gameList, position, 1)
                     Next
                 Else
-                    ReDim li(-1)
+                    ReDim gameList(-1)
                 End If
             End If
         End If
         If recentlyPlayed = True Then
-            If StringHelper.detectVarOccurranceFromString(li) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
                 Dim source() As GameEntry
-                ReDim source(StringHelper.detectVarOccurranceFromString(li))
+                ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim sortKeys() As String
-                ReDim sortKeys(StringHelper.detectVarOccurranceFromString(li))
-                Array.Copy(li, source, StringHelper.detectVarOccurranceFromString(li) + 1)
+                ReDim sortKeys(StringHelper.detectVarOccurranceFromString(gameList))
+                Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
                 Dim kept As Integer = -1
-                ReDim li(StringHelper.detectVarOccurranceFromString(li))
+                ReDim gameList(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim top As Integer = StringHelper.detectVarOccurranceFromString(source)
                 For k = 0 To top Step 1
                     ' An entry whose al is still the default DateTime has never been played and is
@@ -1008,27 +1008,27 @@ Partial Public Class MainForm
                     Array.Sort(sortKeys)
                     Array.Reverse(sortKeys)
                     If kept > 19 Then kept = 19
-                    ReDim li(kept)
+                    ReDim gameList(kept)
                     Dim lastKept As Integer = kept
                     Dim position As Integer
                     For position = 0 To lastKept Step 1
                         Dim parts() As String = StringHelper.strxParse(sortKeys(position), "   ")
-                        Array.Copy(source, Integer.Parse(parts(1)), li, position, 1)
+                        Array.Copy(source, Integer.Parse(parts(1)), gameList, position, 1)
                     Next
                 Else
-                    ReDim li(-1)
+                    ReDim gameList(-1)
                 End If
             End If
         End If
         If recentlyAdded = True Then
-            If StringHelper.detectVarOccurranceFromString(li) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
                 Dim source() As GameEntry
-                ReDim source(StringHelper.detectVarOccurranceFromString(li))
+                ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim sortKeys() As String
-                ReDim sortKeys(StringHelper.detectVarOccurranceFromString(li))
-                Array.Copy(li, source, StringHelper.detectVarOccurranceFromString(li) + 1)
+                ReDim sortKeys(StringHelper.detectVarOccurranceFromString(gameList))
+                Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
                 Dim kept As Integer = -1
-                ReDim li(StringHelper.detectVarOccurranceFromString(li))
+                ReDim gameList(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim top As Integer = StringHelper.detectVarOccurranceFromString(source)
                 For k = 0 To top Step 1
                     ' Recently added takes only entries with a set added date and an empty af. The
@@ -1048,25 +1048,25 @@ Partial Public Class MainForm
                     Array.Sort(sortKeys)
                     Array.Reverse(sortKeys)
                     If kept > 24 Then kept = 24
-                    ReDim li(kept)
+                    ReDim gameList(kept)
                     Dim lastKept As Integer = kept
                     Dim position As Integer
                     For position = 0 To lastKept Step 1
                         Dim parts() As String = StringHelper.strxParse(sortKeys(position), "   ")
-                        Array.Copy(source, Integer.Parse(parts(1)), li, position, 1)
+                        Array.Copy(source, Integer.Parse(parts(1)), gameList, position, 1)
                     Next
                 Else
-                    ReDim li(-1)
+                    ReDim gameList(-1)
                 End If
             End If
         End If
         If manufacturerFilter <> "" Then
-            If StringHelper.detectVarOccurranceFromString(li) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
                 Dim source() As GameEntry
-                ReDim source(StringHelper.detectVarOccurranceFromString(li))
-                Array.Copy(li, source, StringHelper.detectVarOccurranceFromString(li) + 1)
+                ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
+                Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
                 Dim kept As Integer = -1
-                ReDim li(StringHelper.detectVarOccurranceFromString(li))
+                ReDim gameList(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim manufacturerText As String = StringHelper.removeENDLiterals(manufacturerFilter)
                 Dim top As Integer = StringHelper.detectVarOccurranceFromString(source)
                 For k = 0 To top Step 1
@@ -1074,23 +1074,23 @@ Partial Public Class MainForm
                     ' manufacturer filter matches the same form whichever way the entry is stored.
                     If StringHelper.fullTextSearch(StringHelper.removeENDLiterals(source(k).aa), manufacturerText) = True Then
                         kept += 1
-                        li(kept) = source(k)
+                        gameList(kept) = source(k)
                     End If
                 Next
                 If kept >= 0 Then
-                    ReDim Preserve li(kept)
+                    ReDim Preserve gameList(kept)
                 Else
-                    ReDim li(-1)
+                    ReDim gameList(-1)
                 End If
             End If
         End If
         If listFilter <> "" Then
-            If StringHelper.detectVarOccurranceFromString(li) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
                 Dim source() As GameEntry
-                ReDim source(StringHelper.detectVarOccurranceFromString(li))
-                Array.Copy(li, source, StringHelper.detectVarOccurranceFromString(li) + 1)
+                ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
+                Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
                 Dim kept As Integer = -1
-                ReDim li(StringHelper.detectVarOccurranceFromString(li))
+                ReDim gameList(StringHelper.detectVarOccurranceFromString(gameList))
                 listFilter = StringHelper.removeENDLiterals(listFilter)
                 Dim listNames As String = ""
                 Dim listIndex As Integer
@@ -1113,13 +1113,13 @@ Partial Public Class MainForm
                     ' appears in the list's items.
                     If StringHelper.removeENDLiterals(source(itemIndex).af) = listFilter OrElse StringHelper.detectCHARACTER(listNames, StringHelper.removeENDLiterals("||" & source(itemIndex).a) & "||") > 0 Then
                         kept += 1
-                        li(kept) = source(itemIndex)
+                        gameList(kept) = source(itemIndex)
                     End If
                 Next
                 If kept >= 0 Then
-                    ReDim Preserve li(kept)
+                    ReDim Preserve gameList(kept)
                 Else
-                    ReDim li(-1)
+                    ReDim gameList(-1)
                 End If
             End If
         End If
@@ -1132,33 +1132,33 @@ Partial Public Class MainForm
             ib = False
             ' Each manufacturer flag is set if at least one entry without bc has that name in its
             ' manufacturer text. The scan stops at the first hit.
-            For k = 0 To StringHelper.detectVarOccurranceFromString(li) Step 1
-                If StringHelper.detectCHARACTER(StringHelper.removeENDLiterals(li(k).aa), "bally") > 0 Then
-                    If li(k).bc = False Then
+            For k = 0 To StringHelper.detectVarOccurranceFromString(gameList) Step 1
+                If StringHelper.detectCHARACTER(StringHelper.removeENDLiterals(gameList(k).aa), "bally") > 0 Then
+                    If gameList(k).bc = False Then
                         hz = True
                         Exit For
                     End If
                 End If
             Next
-            For k = 0 To StringHelper.detectVarOccurranceFromString(li) Step 1
-                If StringHelper.detectCHARACTER(StringHelper.removeENDLiterals(li(k).aa), "gottlieb") > 0 Then
-                    If li(k).bc = False Then
+            For k = 0 To StringHelper.detectVarOccurranceFromString(gameList) Step 1
+                If StringHelper.detectCHARACTER(StringHelper.removeENDLiterals(gameList(k).aa), "gottlieb") > 0 Then
+                    If gameList(k).bc = False Then
                         ic = True
                         Exit For
                     End If
                 End If
             Next
-            For k = 0 To StringHelper.detectVarOccurranceFromString(li) Step 1
-                If StringHelper.detectCHARACTER(StringHelper.removeENDLiterals(li(k).aa), "william") > 0 Then
-                    If li(k).bc = False Then
+            For k = 0 To StringHelper.detectVarOccurranceFromString(gameList) Step 1
+                If StringHelper.detectCHARACTER(StringHelper.removeENDLiterals(gameList(k).aa), "william") > 0 Then
+                    If gameList(k).bc = False Then
                         ia = True
                         Exit For
                     End If
                 End If
             Next
-            For k = 0 To StringHelper.detectVarOccurranceFromString(li) Step 1
-                If StringHelper.detectCHARACTER(StringHelper.removeENDLiterals(li(k).aa), "stern") > 0 Then
-                    If li(k).bc = False Then
+            For k = 0 To StringHelper.detectVarOccurranceFromString(gameList) Step 1
+                If StringHelper.detectCHARACTER(StringHelper.removeENDLiterals(gameList(k).aa), "stern") > 0 Then
+                    If gameList(k).bc = False Then
                         ib = True
                         Exit For
                     End If
@@ -1170,33 +1170,33 @@ Partial Public Class MainForm
             hy = False
             ' The decade flags look at four-character years only. The third character picks the
             ' decade, so 1978 sets hv. A year beginning "20" sets hy.
-            For k = 0 To StringHelper.detectVarOccurranceFromString(li) Step 1
-                If StringHelper.detectStringLength(li(k).z) = 4 Then
-                    If StringHelper.subString(li(k).z, 3, 1) = "7" Then
+            For k = 0 To StringHelper.detectVarOccurranceFromString(gameList) Step 1
+                If StringHelper.detectStringLength(gameList(k).z) = 4 Then
+                    If StringHelper.subString(gameList(k).z, 3, 1) = "7" Then
                         hv = True
                         Exit For
                     End If
                 End If
             Next
-            For k = 0 To StringHelper.detectVarOccurranceFromString(li) Step 1
-                If StringHelper.detectStringLength(li(k).z) = 4 Then
-                    If StringHelper.subString(li(k).z, 3, 1) = "8" Then
+            For k = 0 To StringHelper.detectVarOccurranceFromString(gameList) Step 1
+                If StringHelper.detectStringLength(gameList(k).z) = 4 Then
+                    If StringHelper.subString(gameList(k).z, 3, 1) = "8" Then
                         hw = True
                         Exit For
                     End If
                 End If
             Next
-            For k = 0 To StringHelper.detectVarOccurranceFromString(li) Step 1
-                If StringHelper.detectStringLength(li(k).z) = 4 Then
-                    If StringHelper.subString(li(k).z, 3, 1) = "9" Then
+            For k = 0 To StringHelper.detectVarOccurranceFromString(gameList) Step 1
+                If StringHelper.detectStringLength(gameList(k).z) = 4 Then
+                    If StringHelper.subString(gameList(k).z, 3, 1) = "9" Then
                         hx = True
                         Exit For
                     End If
                 End If
             Next
-            For k = 0 To StringHelper.detectVarOccurranceFromString(li) Step 1
-                If StringHelper.detectStringLength(li(k).z) = 4 Then
-                    If StringHelper.subString(li(k).z, 1, 2) = "20" Then
+            For k = 0 To StringHelper.detectVarOccurranceFromString(gameList) Step 1
+                If StringHelper.detectStringLength(gameList(k).z) = 4 Then
+                    If StringHelper.subString(gameList(k).z, 1, 2) = "20" Then
                         hy = True
                         Exit For
                     End If
@@ -1256,8 +1256,8 @@ Partial Public Class MainForm
                 Next
             End If
             ReDim jl(-1)
-            If StringHelper.detectVarOccurranceFromString(li) >= 0 Then
-                ReDim hp(StringHelper.detectVarOccurranceFromString(li))
+            If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
+                ReDim hp(StringHelper.detectVarOccurranceFromString(gameList))
                 Call da("Loading Game Statistics and Scores")
                 ku = kt.GetValue("General", "Version", 1)
                 ' kv defaults to two units of dateADD interval code 0 before now. It is replaced
@@ -1271,7 +1271,7 @@ Partial Public Class MainForm
                 End If
                 ' dv runs for every entry before the version check, so statistics are loaded under
                 ' the old version number before any upgrade is written.
-                For k = 0 To StringHelper.detectVarOccurranceFromString(li) Step 1
+                For k = 0 To StringHelper.detectVarOccurranceFromString(gameList) Step 1
                     Call dv(k, False, True)
                 Next
                 ' When the stored version is below 2, version 2 is written, flushed and re-read,
@@ -1289,8 +1289,8 @@ Partial Public Class MainForm
                 End If
                 ' hp takes li as it stands after all the argument filters above, so later calls
                 ' start from that filtered set. bd is cleared on the hp entries.
-                Array.Copy(li, hp, StringHelper.detectVarOccurranceFromString(li) + 1)
-                For k = 0 To StringHelper.detectVarOccurranceFromString(li) Step 1
+                Array.Copy(gameList, hp, StringHelper.detectVarOccurranceFromString(gameList) + 1)
+                For k = 0 To StringHelper.detectVarOccurranceFromString(gameList) Step 1
                     hp(k).bd = False
                 Next
             End If
@@ -1298,80 +1298,80 @@ Partial Public Class MainForm
         ' Without a list filter, entries carrying an af value are dropped. This runs after the hp
         ' snapshot, so hp keeps them for later list filters.
         If listFilter = "" Then
-            If StringHelper.detectVarOccurranceFromString(li) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
                 Dim source() As GameEntry
-                ReDim source(StringHelper.detectVarOccurranceFromString(li))
-                Array.Copy(li, source, StringHelper.detectVarOccurranceFromString(li) + 1)
+                ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
+                Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
                 Dim kept As Integer = -1
-                ReDim li(StringHelper.detectVarOccurranceFromString(li))
+                ReDim gameList(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim top As Integer = StringHelper.detectVarOccurranceFromString(source)
                 For k = 0 To top Step 1
                     If source(k).af = "" Then
                         kept += 1
-                        li(kept) = source(k)
+                        gameList(kept) = source(k)
                     End If
                 Next
                 If kept >= 0 Then
-                    ReDim Preserve li(kept)
+                    ReDim Preserve gameList(kept)
                 Else
-                    ReDim li(-1)
+                    ReDim gameList(-1)
                 End If
             End If
         End If
         If anx = True Then
-            If StringHelper.detectVarOccurranceFromString(li) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
                 Dim source() As GameEntry
-                ReDim source(StringHelper.detectVarOccurranceFromString(li))
-                Array.Copy(li, source, StringHelper.detectVarOccurranceFromString(li) + 1)
+                ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
+                Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
                 Dim kept As Integer = -1
-                ReDim li(StringHelper.detectVarOccurranceFromString(li))
+                ReDim gameList(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim top As Integer = StringHelper.detectVarOccurranceFromString(source)
                 For k = 0 To top Step 1
                     If source(k).e <> "" Then
                         kept += 1
-                        li(kept) = source(k)
+                        gameList(kept) = source(k)
                     End If
                 Next
-                ReDim Preserve li(kept)
+                ReDim Preserve gameList(kept)
             End If
         End If
         ' aom counts the real entries before any padding, so padding does not inflate it.
-        aom = StringHelper.detectVarOccurranceFromString(li) + 1
+        aom = StringHelper.detectVarOccurranceFromString(gameList) + 1
         If aom = 1 Then
             lp += lk
         End If
-        If StringHelper.detectVarOccurranceFromString(li) >= 0 Then
+        If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
             Dim lastIndex As Integer
-            lastIndex = StringHelper.detectVarOccurranceFromString(li)
+            lastIndex = StringHelper.detectVarOccurranceFromString(gameList)
             ' Sorting happens before padding, so every repeated block keeps the sorted order.
             Call SortGameList()
             ' The list is doubled until its last index reaches 180, then doubled once more so the
             ' wheel always has enough entries. For example, 7 entries have last index 6, which
             ' grows to 13, 27, 55, 111 and 223, and the extra pass makes 447, or 448 entries.
-            Do While StringHelper.detectVarOccurranceFromString(li) < 180
-                lastIndex = StringHelper.detectVarOccurranceFromString(li)
-                ReDim Preserve li(StringHelper.detectVarOccurranceFromString(li) + 1 + StringHelper.detectVarOccurranceFromString(li))
+            Do While StringHelper.detectVarOccurranceFromString(gameList) < 180
+                lastIndex = StringHelper.detectVarOccurranceFromString(gameList)
+                ReDim Preserve gameList(StringHelper.detectVarOccurranceFromString(gameList) + 1 + StringHelper.detectVarOccurranceFromString(gameList))
                 Dim copyIndex As Integer
                 For copyIndex = 0 To lastIndex Step 1
-                    li(lastIndex + copyIndex + 1) = li(copyIndex)
+                    gameList(lastIndex + copyIndex + 1) = gameList(copyIndex)
                 Next
             Loop
             For pass = 1 To 1 Step 1
-                lastIndex = StringHelper.detectVarOccurranceFromString(li)
-                ReDim Preserve li(StringHelper.detectVarOccurranceFromString(li) + 1 + StringHelper.detectVarOccurranceFromString(li))
+                lastIndex = StringHelper.detectVarOccurranceFromString(gameList)
+                ReDim Preserve gameList(StringHelper.detectVarOccurranceFromString(gameList) + 1 + StringHelper.detectVarOccurranceFromString(gameList))
                 Dim copyIndex As Integer
                 For copyIndex = 0 To lastIndex Step 1
-                    li(lastIndex + copyIndex + 1) = li(copyIndex)
+                    gameList(lastIndex + copyIndex + 1) = gameList(copyIndex)
                 Next
             Next
             Dim clearIndex As Integer
             ' Padding repeats entries, so each j is set to Nothing on every slot, including the
             ' copies.
-            For clearIndex = 0 To StringHelper.detectVarOccurranceFromString(li) Step 1
-                li(clearIndex).j = Nothing
+            For clearIndex = 0 To StringHelper.detectVarOccurranceFromString(gameList) Step 1
+                gameList(clearIndex).j = Nothing
             Next
         End If
         ' lj is sized to the padded list, one slot per wheel position.
-        ReDim lj(StringHelper.detectVarOccurranceFromString(li))
+        ReDim lj(StringHelper.detectVarOccurranceFromString(gameList))
     End Sub
 End Class

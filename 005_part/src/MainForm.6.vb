@@ -23,9 +23,9 @@ Partial Public Class MainForm
             ' Starts at -1 so the first checked entry, lm + 5, gives offset 0; a match at lm + 7
             ' gives lp = lk * 2.
             Dim offset As Integer = -1
-            For index As Integer = lm + 5 To StringHelper.au(li)
+            For index As Integer = lm + 5 To StringHelper.au(gameList)
                 offset += 1
-                If StringCompare.a(StringHelper.ae(li(index).v & li(index).w & li(index).t), target, False) = 0 Then
+                If StringCompare.a(StringHelper.ae(gameList(index).v & gameList(index).w & gameList(index).t), target, False) = 0 Then
                     ' Only the first match counts; with no match or an empty target, lp stays
                     ' unchanged.
                     lp = lk * offset : Exit Sub

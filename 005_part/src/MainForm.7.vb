@@ -82,7 +82,7 @@ Partial Public Class MainForm
             savedPath = currentListPath
             savedFilter = currentListFilter
             savedName = currentListName
-            gameEntries = New GameEntry() {}
+            gameList = New GameEntry() {}
             playlistEntries = New PlaylistEntry() {}
             listFilters = New String(100) {}
             AddSimpleEntry("", "", "")
@@ -112,7 +112,7 @@ Partial Public Class MainForm
                         renderer.ResetDevice()
                         ' The windowed flag is read from the stored settings here, with a default
                         ' of True. Desktop and taskbar are hidden only when that flag is False.
-                        If IniSettings.ReadBoolean("Display", "Windowed", True) = False Then
+                        If SettingStore.ReadBoolean("Display", "Windowed", True) = False Then
                             ShowDesktop(False)
                             AppState.ShowTaskbar(False)
                         End If
@@ -382,13 +382,13 @@ Partial Public Class MainForm
                     AddSimpleEntry("", "", entry.Description)
                     pendingCommand.Action = "launchgame"
                     Dim matchIndex As Integer = -1
-                    For i As Integer = listTop + 5 To UBound(games)
+                    For i As Integer = listTop + 5 To UBound(gameList)
                         matchIndex += 1
                         ' The match is made case-insensitively on system name, launch path and
                         ' file name joined together. The scan starts at listTop+5, and matchIndex
                         ' starts at -1, so the first entry scanned gives offset 0. For example, a
                         ' match at listTop+7 gives scrollTarget = 2 * itemHeight.
-                        If LCase(games(i).SystemName + games(i).LaunchPath + games(i).FileName) = LCase(entry.SystemName + entry.LaunchPath + entry.FileName) Then
+                        If LCase(gameList(i).SystemName + gameList(i).LaunchPath + gameList(i).FileName) = LCase(entry.SystemName + entry.LaunchPath + entry.FileName) Then
                             scrollTarget = itemHeight * matchIndex
                             ' On a match the rest of this frame is skipped, including Present.
                             ' "launchgame" then waits until the scroll reaches 0.
@@ -1042,9 +1042,9 @@ CursorChecked:
                     DisposeQuietly(overlay)
                     gameState = 10
                     Dim jump As Integer
-                    jump = CInt(Rnd() * (UBound(games) / 2))
+                    jump = CInt(Rnd() * (UBound(gameList) / 2))
                     If jump = 0 Then jump = 1
-                    If jump > UBound(games) / 4 Then
+                    If jump > UBound(gameList) / 4 Then
                         jump += 18
                         scrollTarget -= itemHeight * CInt(Math.Abs(jump / 2))
                     Else

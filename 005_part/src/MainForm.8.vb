@@ -214,9 +214,9 @@ Partial Public Class MainForm
             ' Rotation cycles through 0, 90 and 270; 180 or any other value leaves the setting
             ' unchanged.
             Select Case DisplaySettings.Rotate
-                Case 0 : IniSettings.Write("Display", "Rotate", 90)
-                Case 90 : IniSettings.Write("Display", "Rotate", 270)
-                Case 270 : IniSettings.Write("Display", "Rotate", 0)
+                Case 0 : SettingStore.Write("Display", "Rotate", 90)
+                Case 90 : SettingStore.Write("Display", "Rotate", 270)
+                Case 270 : SettingStore.Write("Display", "Rotate", 0)
             End Select
 
             SetSize()

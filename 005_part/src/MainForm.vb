@@ -11,8 +11,8 @@ Partial Public Class MainForm
 
         ' Ungrouped entries are counted first. The second loop goes on with the same counter
         ' through the grouped entries, so index runs over ungrouped entries, then grouped ones.
-        For i As Integer = 0 To UBound(displayedGames)
-            entry = displayedGames(i)
+        For i As Integer = 0 To UBound(gameList)
+            entry = gameList(i)
             If entry.GroupName = "" Then
                 counter += 1
                 If counter = index Then
@@ -23,8 +23,8 @@ Partial Public Class MainForm
         Next
 
         If systemName = "" Then
-            For i As Integer = 0 To UBound(displayedGames)
-                entry = displayedGames(i)
+            For i As Integer = 0 To UBound(gameList)
+                entry = gameList(i)
                 If entry.GroupName <> "" Then
                     counter += 1
                     If counter = index Then
@@ -52,8 +52,8 @@ Partial Public Class MainForm
         ' than the 200 used for sounds and clears. Mode 4 drops every command.
         If pendingCommands.Count <= 100 AndAlso currentMode <> 4 Then
             gameIndex = -1
-            For i As Integer = 0 To UBound(displayedGames)
-                Dim entry As GameEntry = displayedGames(i)
+            For i As Integer = 0 To UBound(gameList)
+                Dim entry As GameEntry = gameList(i)
                 If entry.GroupName = "" AndAlso (entry.Description = description And entry.GameName = gameName And entry.SystemName = systemName) Then
                     gameIndex = i
                     Exit For
@@ -62,8 +62,8 @@ Partial Public Class MainForm
 
             ' Ungrouped entries take priority. If no entry matches, GameIndex stays at -1.
             If gameIndex = -1 Then
-                For i As Integer = 0 To UBound(displayedGames)
-                    Dim entry As GameEntry = displayedGames(i)
+                For i As Integer = 0 To UBound(gameList)
+                    Dim entry As GameEntry = gameList(i)
                     If entry.GroupName <> "" AndAlso (entry.Description = description And entry.GameName = gameName And entry.SystemName = systemName) Then
                         gameIndex = i
                         Exit For
@@ -224,12 +224,12 @@ Partial Public Class MainForm
             If audioReady Then
                 ' Settings are percentages scaled by 100, so 90 becomes 9000. Values outside 0 to
                 ' 10000 are not applied, and the engine keeps its own value.
-                streamVolumeSetting = settings.GetValue("Audio", "StreamVolume", 90) * 100
+                streamVolumeSetting = SettingStore.GetValue("Audio", "StreamVolume", 90) * 100
                 If streamVolumeSetting >= 0 AndAlso streamVolumeSetting < 10001 Then
                     streamVolume = streamVolumeSetting
                     AudioEngine.BASS_SetConfig(AudioEngine.ConfigOption.Prebuffer, streamVolumeSetting)
                 End If
-                sampleVolume = settings.GetValue("Audio", "SampleVolume", 90) * 100
+                sampleVolume = SettingStore.GetValue("Audio", "SampleVolume", 90) * 100
                 If sampleVolume >= 0 AndAlso sampleVolume < 10001 Then
                     AudioEngine.BASS_SetConfig(AudioEngine.ConfigOption.Latency, sampleVolume)
                 End If
@@ -589,12 +589,12 @@ Partial Public Class MainForm
 
         ' Auto-add needs the setting to be on and the caller to allow it. LoadGameFile always
         ' allows it.
-        If IsTrue(settings.GetValue("GameManager", "AutoAddTablesFrontEnd", "false")) And Not skipAutoAdd Then
-            If FolderExists(settings.GetSystemValue(systemName, "tablepath")) Then
+        If IsTrue(SettingStore.GetValue("GameManager", "AutoAddTablesFrontEnd", "false")) And Not skipAutoAdd Then
+            If FolderExists(SettingStore.GetSystemValue(systemName, "tablepath")) Then
                 Dim existingName As String
                 Dim dotPos As Integer
                 Dim baseName As String
-                For Each tableFile As String In Directory.GetFiles(settings.GetSystemValue(systemName, "tablepath"))
+                For Each tableFile As String In Directory.GetFiles(SettingStore.GetSystemValue(systemName, "tablepath"))
                     Dim extension As String = Trim(LCase(Replace(Path.GetExtension(tableFile), ".", "")))
                     Dim lowerName As String = Trim(LCase(Path.GetFileNameWithoutExtension(tableFile)))
                     Dim tableName As String = Trim(Path.GetFileNameWithoutExtension(tableFile))
