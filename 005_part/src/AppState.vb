@@ -69,6 +69,25 @@ Public NotInheritable Class AppState
     Public Shared bPARTNEREXIT As Boolean
     Public Shared bExitFadePoint As Boolean
 
+    ' Video playback backend: Verbose chooses Media Foundation, Active the sample grabber, Changed
+    ' forces the sample grabber; Closing is set once the choice has been logged.
+    Public Shared Verbose As Boolean
+    Public Shared Active As Boolean
+    Public Shared Changed As Boolean
+    Public Shared Closing As Boolean
+
+    ''' <summary>The main window.</summary>
+    Public Shared ReadOnly Property AppState2 As MainForm
+        Get
+            Return DisplayOptions.frmMain
+        End Get
+    End Property
+
+    ''' <summary>Media Foundation ships with Windows 8 (NT 6.2) and later.</summary>
+    Public Shared Function MediaFoundationAvailable() As Boolean
+        Return Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Environment.OSVersion.Version >= New Version(6, 2)
+    End Function
+
     ' [Input] flags.
     Public Shared bEnableGun As Boolean
     Public Shared bDrawArrows As Boolean

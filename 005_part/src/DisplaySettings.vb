@@ -33,6 +33,7 @@ Public NotInheritable Class DisplaySettings
     Public Shared Flipped As Boolean
     Public Shared FlipHorizontal As Boolean
     Public Shared FlipVertical As Boolean
+    Public Shared Stretched As Boolean
     Public Shared CaptureFrameRate As String = "10"
 
     Public Shared ReadOnly Property ScreenWidth As Integer
