@@ -140,7 +140,7 @@ namespace SharpDX.MediaFoundation
         private void ThrowIfShutdown()
         {
             if (State.IsShutdown)
-                throw new SharpDXException(Result.Fail, "The media engine was shut down.");
+                throw new ObjectDisposedException("MediaEngine", "The media engine was shut down.");
         }
     }
 

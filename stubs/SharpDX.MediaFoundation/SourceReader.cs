@@ -26,7 +26,7 @@ namespace SharpDX.MediaFoundation
         // No stream was decoded, so no attribute is known.
         public object Get(Guid guidKey)
         {
-            throw new SharpDXException(Result.Fail, "The attribute was not found.");
+            throw new System.Collections.Generic.KeyNotFoundException("The attribute was not found.");
         }
     }
 
