@@ -107,7 +107,7 @@ Public Class ApronForm
         Catch ex As Exception
             ' Cleared on failure so the next call does not wait on a thread that never started.
             Me.handle_created = False
-            DisplayOptions.AppSettings.LogError(ex.Message & vbCrLf & ex.StackTrace)
+            DisplayOptions.AppSettings.WriteLog(ex.Message & vbCrLf & ex.StackTrace)
             Me.loading = False
         End Try
     End Sub

@@ -108,7 +108,7 @@ Partial Public Class BackGlassForm
 
         Catch ex As Exception
             threadBusy = False
-            DisplayOptions.AppSettings.Log(ex.Message & StringHelper.NewLine & ex.StackTrace)
+            DisplayOptions.AppSettings.WriteLog(ex.Message & StringHelper.NewLine & ex.StackTrace)
             loading = False
 
         End Try

@@ -537,14 +537,14 @@ Partial Public Class MainForm
 
                         ' Measuring pass: the title is drawn at twice the screen height, below the
                         ' visible area, only to learn its width for centring in the next call.
-                        Dim usernameWidth As Integer = textRenderer.DrawText(menuItems(rc).Title, Convert.ToSingle(display.ScreenWidth / 2), display.ScreenHeight * 2, Convert.ToInt32(menuFade * (infoBarRenderer.Frame.GetHeight() * 0.85)), False, Color.FromArgb(itemAlpha, 255, 255, 255))
+                        Dim usernameWidth As Integer = textFont.DrawText(menuItems(rc).Title, Convert.ToSingle(display.ScreenWidth / 2), display.ScreenHeight * 2, Convert.ToInt32(menuFade * (infoBarRenderer.Frame.GetHeight() * 0.85)), False, Color.FromArgb(itemAlpha, 255, 255, 255))
 
-                        textRenderer.DrawText(menuItems(rc).Title, Convert.ToSingle(display.ScreenWidth / 2 - usernameWidth / 2), Convert.ToInt32(display.ScreenHeight * 0.04) + vsindex * menuHighlight.Frame.GetHeight() + 3, Convert.ToInt32(menuFade * (infoBarRenderer.Frame.GetHeight() * 0.85)), False, Color.FromArgb(itemAlpha, 255, 255, 255))
+                        textFont.DrawText(menuItems(rc).Title, Convert.ToSingle(display.ScreenWidth / 2 - usernameWidth / 2), Convert.ToInt32(display.ScreenHeight * 0.04) + vsindex * menuHighlight.Frame.GetHeight() + 3, Convert.ToInt32(menuFade * (infoBarRenderer.Frame.GetHeight() * 0.85)), False, Color.FromArgb(itemAlpha, 255, 255, 255))
 
                         ' The value is drawn left-aligned from 17% of the width, and an empty
                         ' value is skipped.
                         If (StringCompare.Compare(menuItems(rc).Value, "", False) <> 0) Then
-                            textRenderer.DrawText(menuItems(rc).Value, Convert.ToSingle(menuFade * (display.ScreenWidth * 0.17 + 3)), Convert.ToInt32(display.ScreenHeight * 0.04) + vsindex * menuHighlight.Frame.GetHeight() + 3, Convert.ToInt32(menuFade * (infoBarRenderer.Frame.GetHeight() * 0.85)), False, Color.FromArgb(itemAlpha, 255, 255, 255))
+                            textFont.DrawText(menuItems(rc).Value, Convert.ToSingle(menuFade * (display.ScreenWidth * 0.17 + 3)), Convert.ToInt32(display.ScreenHeight * 0.04) + vsindex * menuHighlight.Frame.GetHeight() + 3, Convert.ToInt32(menuFade * (infoBarRenderer.Frame.GetHeight() * 0.85)), False, Color.FromArgb(itemAlpha, 255, 255, 255))
                         End If
                     End If
                 Next
@@ -561,9 +561,9 @@ Partial Public Class MainForm
             titleTextRenderer.Release()
             titleTextRenderer = Nothing
         End If
-        If (textRenderer IsNot Nothing) Then
-            textRenderer.Release()
-            textRenderer = Nothing
+        If (textFont IsNot Nothing) Then
+            textFont.Release()
+            textFont = Nothing
         End If
         If (infoTextRenderer IsNot Nothing) Then
             infoTextRenderer.Release()

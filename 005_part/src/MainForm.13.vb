@@ -37,7 +37,7 @@ Partial Public Class MainForm
             ll = 0 : lp = 0 : FindMatchingEntry()
         Else
             Dim flyerFile As String = "", cachingAnnounced As Boolean = False
-            If quickRefresh = False Then da("Finding and matching artwork and videos")
+            If quickRefresh = False Then WriteLog("Finding and matching artwork and videos")
             Dim startTick As Integer = Environment.TickCount
             Dim flyerFolders As New ArrayList()
             flyerFolders.Add(AppState.aqf & "\media\Flyer Images\Front\")
@@ -149,7 +149,7 @@ Partial Public Class MainForm
                                 ' cache, which the next run rebuilds.
                                 Try
                                     If ana = 0 Then
-                                        If cachingAnnounced = False Then da("Also Creating and Caching Wheels for Overlays") : cachingAnnounced = True
+                                        If cachingAnnounced = False Then WriteLog("Also Creating and Caching Wheels for Overlays") : cachingAnnounced = True
                                         Dim wheel As Bitmap = fc(gameList(i).i)
                                         wheel.Save(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
                                         wheel.Dispose() : wheel = Nothing
@@ -211,7 +211,7 @@ Partial Public Class MainForm
                                         ' ana-suffixed name.
                                         If IsNothing(logo) Then
                                             If anb = True Then
-                                                If cachingAnnounced = False Then da("Also Creating and Caching Wheels for Overlays") : cachingAnnounced = True
+                                                If cachingAnnounced = False Then WriteLog("Also Creating and Caching Wheels for Overlays") : cachingAnnounced = True
                                                 Dim plainWheel As Bitmap = fc(gameList(i).i)
                                                 plainWheel.Save(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
                                                 plainWheel.Dispose() : plainWheel = Nothing
@@ -221,7 +221,7 @@ Partial Public Class MainForm
                                                 gameList(i).i = akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png"
                                             End If
                                         Else
-                                            If cachingAnnounced = False Then da("Also Creating and Caching Wheels for Overlays") : cachingAnnounced = True
+                                            If cachingAnnounced = False Then WriteLog("Also Creating and Caching Wheels for Overlays") : cachingAnnounced = True
                                             Dim sourceWheel As Bitmap
                                             If anb = True Then sourceWheel = fc(gameList(i).i) Else sourceWheel = New Bitmap(gameList(i).i)
                                             ' The main logo starts at a quarter of the wheel
@@ -494,7 +494,7 @@ Partial Public Class MainForm
             Next
 
             If quickRefresh = True Then Array.Copy(gameList, hp, UBound(gameList) + 1)
-            da("Took: " & (Environment.TickCount - startTick).ToString() & "ms")
+            WriteLog("Took: " & (Environment.TickCount - startTick).ToString() & "ms")
         End If
     End Sub
 End Class

@@ -156,7 +156,7 @@ Partial Public Class MainForm
 
             End If
 
-            LogMessage("FFMPEG.exe " + parameters)
+            WriteLog("FFMPEG.exe " + parameters)
 
             Dim myprocess As New Process()
             myprocess.StartInfo.Arguments = embK + parameters
@@ -181,7 +181,7 @@ Partial Public Class MainForm
                     ' 90000 ms. Inside the 7000 ms window it can only fire when second is 3 or
                     ' less.
                     If Environment.TickCount - dticks > second * 2000 Then
-                        LogMessage("ffmpeg timeout")
+                        WriteLog("ffmpeg timeout")
                         Try
                             myprocess.Kill()
                             Exit While
@@ -248,7 +248,7 @@ Partial Public Class MainForm
 
 
                         ticks = Environment.TickCount
-                        LogMessage("FFMPEG.exe " + parameters)
+                        WriteLog("FFMPEG.exe " + parameters)
 
                         myprocess = New Process()
                         myprocess.StartInfo.Arguments = embK + parameters
@@ -273,7 +273,7 @@ Partial Public Class MainForm
                     While myprocess.HasExited = False
 
                         If Environment.TickCount - embF > second * 2000 Then
-                            LogMessage("ffmpeg timeout")
+                            WriteLog("ffmpeg timeout")
                             Try
                                 myprocess.Kill()
                                 Exit While
@@ -323,7 +323,7 @@ Partial Public Class MainForm
 
             Catch ex As Exception
 
-                LogMessage(ex.Message)
+                WriteLog(ex.Message)
 
                 Return False
 
@@ -439,7 +439,7 @@ Partial Public Class MainForm
 
         End If
 
-        LogMessage("FFMPEG.exe " + parameters1)
+        WriteLog("FFMPEG.exe " + parameters1)
 
         Dim myprocess1 As New Process()
         myprocess1.StartInfo.Arguments = parameters1
@@ -457,7 +457,7 @@ Partial Public Class MainForm
             Dim embC As Integer = Environment.TickCount
             While Environment.TickCount - ticks < 2900
                 If Environment.TickCount - embC > second * 2000 Then
-                    LogMessage("ffmpeg timeout")
+                    WriteLog("ffmpeg timeout")
                     Try
                         myprocess1.Kill()
                         Exit While
@@ -506,7 +506,7 @@ Partial Public Class MainForm
                     parameters1 = parameters1 + " -c:v " + SoftwareVideoCodec + " -an -crf " + CrfValue.ToString + " -f mp4"
                     parameters1 = parameters1 + " """ + videoPath + """"
 
-                    LogMessage("FFMPEG.exe " + parameters1)
+                    WriteLog("FFMPEG.exe " + parameters1)
 
                     myprocess1 = New Process()
                     myprocess1.StartInfo.Arguments = parameters1
@@ -527,7 +527,7 @@ Partial Public Class MainForm
                 Dim embB As Integer = Environment.TickCount
                 While myprocess1.HasExited = False
                     If Environment.TickCount - embB > second * 2000 Then
-                        LogMessage("ffmpeg timeout")
+                        WriteLog("ffmpeg timeout")
                         Try
                             myprocess1.Kill()
                             Exit While
@@ -580,7 +580,7 @@ Partial Public Class MainForm
             Catch
             End Try
 
-            LogMessage(ex.Message)
+            WriteLog(ex.Message)
             Return False
         End Try
 

@@ -114,7 +114,7 @@ retryCapture:
                 arguments = String_Add(arguments, " -video_size " & captureWidth.ToString & "x" & captureHeight.ToString, "")
                 arguments = String_Add(arguments, " -i desktop", "")
             End If
-            LogFile(ffmpegExe & " " & arguments)
+            WriteLog(ffmpegExe & " " & arguments)
             Dim captureProcess As Process = New Process
             captureProcess.StartInfo.Arguments = monitorArg & arguments
             captureProcess.StartInfo.WorkingDirectory = ProgramEXEFolder
@@ -133,7 +133,7 @@ retryCapture:
                     ' The limit is twice the clip length in milliseconds, so 45 seconds gives
                     ' 90000 ms.
                     If Environment.TickCount - waitStart > (seconds * 2000) Then
-                        LogFile("ffmpeg timeout")
+                        WriteLog("ffmpeg timeout")
                         Try
                             captureProcess.Kill()
                             Exit While
@@ -178,7 +178,7 @@ retryCapture:
                             arguments = String_Add(arguments, " -i desktop", "")
                         End If
                         startTick = Environment.TickCount
-                        LogFile(ffmpegExe & " " & arguments)
+                        WriteLog(ffmpegExe & " " & arguments)
                         captureProcess = New Process
                         captureProcess.StartInfo.Arguments = monitorArg & arguments
                         captureProcess.StartInfo.WorkingDirectory = ProgramEXEFolder
@@ -201,7 +201,7 @@ retryCapture:
                     ' key or a shutdown request arrives.
                     Do While captureProcess.HasExited = False
                         If Environment.TickCount - loopStart > (seconds * 2000) Then
-                            LogFile("ffmpeg timeout")
+                            WriteLog("ffmpeg timeout")
                             Try
                                 captureProcess.Kill()
                                 Exit Do
@@ -234,7 +234,7 @@ retryCapture:
 
                 End Try
             Catch ex As Exception
-                LogFile(ex.Message)
+                WriteLog(ex.Message)
                 RecordingSucceeded = False
                 Exit Sub
             End Try
@@ -338,7 +338,7 @@ retryCapture:
                 arguments = arguments & " """ & filePath & """"
             End If
 
-            LogFile("FFMPEG.exe " & arguments)
+            WriteLog("FFMPEG.exe " & arguments)
             Dim encodeProcess As Process = New Process
             encodeProcess.StartInfo.Arguments = arguments
             encodeProcess.StartInfo.WorkingDirectory = ProgramEXEFolder
@@ -355,7 +355,7 @@ retryCapture:
                 ' codec.
                 While Environment.TickCount - encodeStart < 250
                     If Environment.TickCount - encodeWait > (seconds * 2000) Then
-                        LogFile("ffmpeg timeout")
+                        WriteLog("ffmpeg timeout")
                         Try
                             encodeProcess.Kill()
                             Exit While
@@ -399,7 +399,7 @@ retryCapture:
                             arguments = arguments & " -c:v " & FFMPEG_Codec_Fallback & " -an -crf " & FFMPEG_CRF_Fallback.ToString & " -f mp4 -movflags +faststart"
                         End If
                         arguments = arguments & " """ & filePath & """"
-                        LogFile("FFMPEG.exe " & arguments)
+                        WriteLog("FFMPEG.exe " & arguments)
                         encodeProcess = New Process
                         encodeProcess.StartInfo.Arguments = arguments
                         encodeProcess.StartInfo.WorkingDirectory = ProgramEXEFolder
@@ -415,7 +415,7 @@ retryCapture:
                     Dim encodeLoopStart As Integer = Environment.TickCount
                     Do While encodeProcess.HasExited = False
                         If Environment.TickCount - encodeLoopStart > (seconds * 2000) Then
-                            LogFile("ffmpeg timeout")
+                            WriteLog("ffmpeg timeout")
                             Try
                                 encodeProcess.Kill()
                                 Exit Do
@@ -450,7 +450,7 @@ retryCapture:
                     File.Delete(tempFile)
                 Catch
                 End Try
-                LogFile(ex.Message)
+                WriteLog(ex.Message)
                 RecordingSucceeded = False
                 Exit Sub
             End Try
@@ -472,7 +472,7 @@ retryCapture:
                 RecordingSucceeded = True
             End If
         Catch ex As Exception
-            LogFile(ex.Message)
+            WriteLog(ex.Message)
             RecordingSucceeded = False
         End Try
     End Sub

@@ -23,7 +23,7 @@ Partial Public Class MainForm
         il = recentlyPlayed
         im = recentlyAdded
         [in] = ratingFilter
-        io = systemFilter
+        _lastSystemFilter = systemFilter
         ip = filterFile
         ahv = True
         ' The masks start as match-all, "*" or an empty system mask, so the system-mask pass
@@ -80,9 +80,9 @@ Partial Public Class MainForm
             ' Zaccaria, Pinball FX2, Pinball FX3 and Pinball Arcade default to disabled when the
             ' setting is missing. Future Pinball, Visual Pinball and MFME default to enabled. A
             ' system only gets a slot if its main XML exists.
-            If cw(ks.a("Zaccaria", "Enabled", "false")) Then
+            If IsSettingOff(ks.a("Zaccaria", "Enabled", "false")) Then
                 If File.Exists(AppState.aqf & "\Databases\Zaccaria\Zaccaria.xml") Then
-                    Call da("Loading Database: Zaccaria")
+                    Call WriteLog("Loading Database: Zaccaria")
                     ' The ajq slot is added only after its database has loaded, so ajq order
                     ' matches load order: the built-in systems first, then System_1 to System_60.
                     Call LoadGameList(AppState.aqf & "\Databases\Zaccaria\Zaccaria.xml", "Zaccaria", "Zaccaria", False, "", "Zaccaria\Zaccaria", True, False)
@@ -106,9 +106,9 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If cw(ks.a("PinballFX2", "Enabled", "false")) Then
+            If IsSettingOff(ks.a("PinballFX2", "Enabled", "false")) Then
                 If File.Exists(AppState.aqf & "\Databases\Pinball FX2\Pinball FX2.xml") Then
-                    Call da("Loading Database: Pinball FX2")
+                    Call WriteLog("Loading Database: Pinball FX2")
                     Call LoadGameList(AppState.aqf & "\Databases\Pinball FX2\Pinball FX2.xml", "Pinball FX2", "Pinball FX2", False, "", "Pinball FX2\Pinball FX2", True, False)
                     ReDim Preserve ajq(StringHelper.detectVarOccurranceFromString(ajq) + 1)
                     Dim slot As Integer = StringHelper.detectVarOccurranceFromString(ajq)
@@ -130,9 +130,9 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If cw(ks.a("PinballFX3", "Enabled", "false")) Then
+            If IsSettingOff(ks.a("PinballFX3", "Enabled", "false")) Then
                 If File.Exists(AppState.aqf & "\Databases\Pinball FX3\Pinball FX3.xml") Then
-                    Call da("Loading Database: Pinball FX3")
+                    Call WriteLog("Loading Database: Pinball FX3")
                     Call LoadGameList(AppState.aqf & "\Databases\Pinball FX3\Pinball FX3.xml", "Pinball FX3", "Pinball FX3", False, "", "Pinball FX3\Pinball FX3", True, False)
                     ReDim Preserve ajq(StringHelper.detectVarOccurranceFromString(ajq) + 1)
                     Dim slot As Integer = StringHelper.detectVarOccurranceFromString(ajq)
@@ -154,9 +154,9 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If cw(ks.a("PinballArcade", "Enabled", "false")) Then
+            If IsSettingOff(ks.a("PinballArcade", "Enabled", "false")) Then
                 If File.Exists(AppState.aqf & "\Databases\Pinball Arcade\Pinball Arcade.xml") Then
-                    Call da("Loading Database: Pinball Arcade")
+                    Call WriteLog("Loading Database: Pinball Arcade")
                     Call LoadGameList(AppState.aqf & "\Databases\Pinball Arcade\Pinball Arcade.xml", "Pinball Arcade", "Pinball Arcade", False, "", "Pinball Arcade\Pinball Arcade", True, False)
                     ReDim Preserve ajq(StringHelper.detectVarOccurranceFromString(ajq) + 1)
                     Dim slot As Integer = StringHelper.detectVarOccurranceFromString(ajq)
@@ -178,9 +178,9 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If cw(ks.a("FuturePinball", "Enabled", "true")) Then
+            If IsSettingOff(ks.a("FuturePinball", "Enabled", "true")) Then
                 If File.Exists(AppState.aqf & "\Databases\Future Pinball\Future Pinball.xml") Then
-                    Call da("Loading Database: Future Pinball")
+                    Call WriteLog("Loading Database: Future Pinball")
                     Call LoadGameFile(AppState.aqf & "\Databases\Future Pinball\Future Pinball.xml", "FuturePinball", "Future Pinball", False, "", "Future Pinball\Future Pinball")
                     ReDim Preserve ajq(StringHelper.detectVarOccurranceFromString(ajq) + 1)
                     Dim slot As Integer = StringHelper.detectVarOccurranceFromString(ajq)
@@ -202,9 +202,9 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If cw(ks.a("VisualPinball", "Enabled", "true")) Then
+            If IsSettingOff(ks.a("VisualPinball", "Enabled", "true")) Then
                 If File.Exists(AppState.aqf & "\Databases\Visual Pinball\Visual Pinball.xml") Then
-                    Call da("Loading Database: Visual Pinball")
+                    Call WriteLog("Loading Database: Visual Pinball")
                     Call LoadGameFile(AppState.aqf & "\Databases\Visual Pinball\Visual Pinball.xml", "VisualPinball", "Visual Pinball", False, "", "Visual Pinball\Visual Pinball")
                     ReDim Preserve ajq(StringHelper.detectVarOccurranceFromString(ajq) + 1)
                     Dim slot As Integer = StringHelper.detectVarOccurranceFromString(ajq)
@@ -226,9 +226,9 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If cw(ks.a("MFME", "Enabled", "true")) Then
+            If IsSettingOff(ks.a("MFME", "Enabled", "true")) Then
                 If File.Exists(AppState.aqf & "\Databases\MFME\MFME.xml") Then
-                    Call da("Loading Database: MFME")
+                    Call WriteLog("Loading Database: MFME")
                     Call LoadGameFile(AppState.aqf & "\Databases\MFME\MFME.xml", "MFME", "MFME", False, "", "MFME\MFME")
                     ReDim Preserve ajq(StringHelper.detectVarOccurranceFromString(ajq) + 1)
                     Dim slot As Integer = StringHelper.detectVarOccurranceFromString(ajq)
@@ -254,10 +254,10 @@ Partial Public Class MainForm
             ' needs Enabled, a non-empty Name, and Databases\<Name>\<Name>.xml on disk. The slot's
             ' b value is the section key, for example "System_7", not the display name.
             For systemNumber = 1 To 60 Step 1
-                If cw(ks.c("System_" & systemNumber.ToString, "Enabled")) Then
+                If IsSettingOff(ks.c("System_" & systemNumber.ToString, "Enabled")) Then
                     If ks.a("System_" & systemNumber.ToString, "Name", "") <> "" Then
                         If File.Exists(AppState.aqf & "\Databases\" & ks.a("System_" & systemNumber.ToString, "Name", "Dufff") & "\" & ks.a("System_" & systemNumber.ToString, "Name", "Dufff") & ".xml") Then
-                            Call da("Loading Database: " & ks.a("System_" & systemNumber.ToString, "Name", ""))
+                            Call WriteLog("Loading Database: " & ks.a("System_" & systemNumber.ToString, "Name", ""))
                             Call LoadGameFile(AppState.aqf & "\Databases\" & ks.a("System_" & systemNumber.ToString, "Name", "") & "\" & ks.a("System_" & systemNumber.ToString, "Name", "") & ".xml", "System_" & systemNumber.ToString, ks.c("System_" & systemNumber.ToString, "Name"), True, "", ks.a("System_" & systemNumber.ToString, "Name", "") & "\" & ks.a("System_" & systemNumber.ToString, "Name", ""))
                             ReDim Preserve ajq(StringHelper.detectVarOccurranceFromString(ajq) + 1)
                             Dim slot As Integer = StringHelper.detectVarOccurranceFromString(ajq)
@@ -376,7 +376,7 @@ Partial Public Class MainForm
                         If customIni.GetString("Filter", "System", "") <> "" Then
                             customCount += 1
                             ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
-                            Call da("Loading Custom Filter Database: " & iniName)
+                            Call WriteLog("Loading Custom Filter Database: " & iniName)
                             aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                         End If
                         customIni.Release()
@@ -387,7 +387,7 @@ Partial Public Class MainForm
             ' named after the folder is skipped because it was already loaded as the main database
             ' above.
             If Directory.Exists(AppState.aqf & "\Databases\MFME") Then
-                If cw(ks.a("MFME", "Enabled", "true")) Then
+                If IsSettingOff(ks.a("MFME", "Enabled", "true")) Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\MFME", "*.xml")
                     For Each xmlPath As String In xmlFiles
                         Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -398,7 +398,7 @@ Partial Public Class MainForm
                                 ' already be large enough for customCount. It is trimmed to
                                 ' customCount after the scans.
                                 aoc(customCount) = xmlName
-                                Call da("Loading Custom Database: " & xmlName)
+                                Call WriteLog("Loading Custom Database: " & xmlName)
                                 Call LoadGameList(xmlPath, "MFME", "MFME", False, xmlName, "MFME\" & xmlName, True, True)
                             End If
                         End If
@@ -411,7 +411,7 @@ Partial Public Class MainForm
                             If customIni.GetString("Filter", "System", "") <> "" Then
                                 customCount += 1
                                 ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
-                                Call da("Loading Custom Filter Database: " & iniName)
+                                Call WriteLog("Loading Custom Filter Database: " & iniName)
                                 aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                             End If
                             customIni.Release()
@@ -420,7 +420,7 @@ Partial Public Class MainForm
                 End If
             End If
             If Directory.Exists(AppState.aqf & "\Databases\Zaccaria") Then
-                If cw(ks.a("Zaccaria", "Enabled", "false")) Then
+                If IsSettingOff(ks.a("Zaccaria", "Enabled", "false")) Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Zaccaria", "*.xml")
                     For Each xmlPath As String In xmlFiles
                         Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -428,7 +428,7 @@ Partial Public Class MainForm
                             If customCount < maxCustom Then
                                 customCount += 1
                                 aoc(customCount) = xmlName
-                                Call da("Loading Custom Database: " & xmlName)
+                                Call WriteLog("Loading Custom Database: " & xmlName)
                                 Call LoadGameList(xmlPath, "Zaccaria", "Zaccaria", False, xmlName, "Zaccaria\" & xmlName, True, True)
                             End If
                         End If
@@ -441,7 +441,7 @@ Partial Public Class MainForm
                             If customIni.GetString("Filter", "System", "") <> "" Then
                                 customCount += 1
                                 ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
-                                Call da("Loading Custom Filter Database: " & iniName)
+                                Call WriteLog("Loading Custom Filter Database: " & iniName)
                                 aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                             End If
                             customIni.Release()
@@ -450,7 +450,7 @@ Partial Public Class MainForm
                 End If
             End If
             If Directory.Exists(AppState.aqf & "\Databases\Pinball FX2") Then
-                If cw(ks.a("PinballFX2", "Enabled", "false")) Then
+                If IsSettingOff(ks.a("PinballFX2", "Enabled", "false")) Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Pinball FX2", "*.xml")
                     For Each xmlPath As String In xmlFiles
                         Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -458,7 +458,7 @@ Partial Public Class MainForm
                             If customCount < maxCustom Then
                                 customCount += 1
                                 aoc(customCount) = xmlName
-                                Call da("Loading Custom Database: " & xmlName)
+                                Call WriteLog("Loading Custom Database: " & xmlName)
                                 Call LoadGameList(xmlPath, "Pinball FX2", "Pinball FX2", False, xmlName, "Pinball FX2\" & xmlName, True, True)
                             End If
                         End If
@@ -471,7 +471,7 @@ Partial Public Class MainForm
                             If customIni.GetString("Filter", "System", "") <> "" Then
                                 customCount += 1
                                 ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
-                                Call da("Loading Custom Filter Database: " & iniName)
+                                Call WriteLog("Loading Custom Filter Database: " & iniName)
                                 aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                             End If
                             customIni.Release()
@@ -480,7 +480,7 @@ Partial Public Class MainForm
                 End If
             End If
             If Directory.Exists(AppState.aqf & "\Databases\Pinball FX3") Then
-                If cw(ks.a("PinballFX3", "Enabled", "false")) Then
+                If IsSettingOff(ks.a("PinballFX3", "Enabled", "false")) Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Pinball FX3", "*.xml")
                     For Each xmlPath As String In xmlFiles
                         Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -488,7 +488,7 @@ Partial Public Class MainForm
                             If customCount < maxCustom Then
                                 customCount += 1
                                 aoc(customCount) = xmlName
-                                Call da("Loading Custom Database: " & xmlName)
+                                Call WriteLog("Loading Custom Database: " & xmlName)
                                 Call LoadGameList(xmlPath, "Pinball FX3", "Pinball FX3", False, xmlName, "Pinball FX3\" & xmlName, True, True)
                             End If
                         End If
@@ -501,7 +501,7 @@ Partial Public Class MainForm
                             If customIni.GetString("Filter", "System", "") <> "" Then
                                 customCount += 1
                                 ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
-                                Call da("Loading Custom Filter Database: " & iniName)
+                                Call WriteLog("Loading Custom Filter Database: " & iniName)
                                 aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                             End If
                             customIni.Release()
@@ -509,7 +509,7 @@ Partial Public Class MainForm
                     Next
                 End If
             End If
-            If cw(ks.a("PinballArcade", "Enabled", "False")) Then
+            If IsSettingOff(ks.a("PinballArcade", "Enabled", "False")) Then
                 If Directory.Exists(AppState.aqf & "\Databases\Pinball Arcade") Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Pinball Arcade", "*.xml")
                     For Each xmlPath As String In xmlFiles
@@ -518,7 +518,7 @@ Partial Public Class MainForm
                             If customCount < maxCustom Then
                                 customCount += 1
                                 aoc(customCount) = xmlName
-                                Call da("Loading Custom Database: " & xmlName)
+                                Call WriteLog("Loading Custom Database: " & xmlName)
                                 Call LoadGameList(xmlPath, "Pinball Arcade", "Pinball Arcade", False, xmlName, "Pinball Arcade\" & xmlName, True, True)
                             End If
                         End If
@@ -531,7 +531,7 @@ Partial Public Class MainForm
                             If customIni.GetString("Filter", "System", "") <> "" Then
                                 customCount += 1
                                 ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
-                                Call da("Loading Custom Filter Database: " & iniName)
+                                Call WriteLog("Loading Custom Filter Database: " & iniName)
                                 aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                             End If
                             customIni.Release()
@@ -547,7 +547,7 @@ Partial Public Class MainForm
                         If customCount < maxCustom Then
                             customCount += 1
                             aoc(customCount) = xmlName
-                            Call da("Loading Custom Database: " & xmlName)
+                            Call WriteLog("Loading Custom Database: " & xmlName)
                             Call LoadGameList(xmlPath, "FuturePinball", "Future Pinball", False, xmlName, "Future Pinball\" & xmlName, True, True)
                         End If
                     End If
@@ -560,7 +560,7 @@ Partial Public Class MainForm
                         If customIni.GetString("Filter", "System", "") <> "" Then
                             customCount += 1
                             ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
-                            Call da("Loading Custom Filter Database: " & iniName)
+                            Call WriteLog("Loading Custom Filter Database: " & iniName)
                             aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                         End If
                         customIni.Release()
@@ -575,7 +575,7 @@ Partial Public Class MainForm
                         If customCount < maxCustom Then
                             customCount += 1
                             aoc(customCount) = xmlName
-                            Call da("Loading Custom Database: " & xmlName)
+                            Call WriteLog("Loading Custom Database: " & xmlName)
                             Call LoadGameList(xmlPath, "VisualPinball", "Visual Pinball", False, xmlName, "Visual Pinball\" & xmlName, True, True)
                         End If
                     End If
@@ -588,7 +588,7 @@ Partial Public Class MainForm
                         If customIni.GetString("Filter", "System", "") <> "" Then
                             customCount += 1
                             ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
-                            Call da("Loading Custom Filter Database: " & iniName)
+                            Call WriteLog("Loading Custom Filter Database: " & iniName)
                             aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                         End If
                         customIni.Release()
@@ -598,7 +598,7 @@ Partial Public Class MainForm
             ' Custom scans for user systems run only when the main <Name>.xml exists, matching the
             ' rule used when the main databases were loaded.
             For systemNumber = 1 To 60 Step 1
-                If cw(ks.c("System_" & systemNumber.ToString, "Enabled")) Then
+                If IsSettingOff(ks.c("System_" & systemNumber.ToString, "Enabled")) Then
                     If ks.a("System_" & systemNumber.ToString, "Name", "") <> "" Then
                         If File.Exists(AppState.aqf & "\Databases\" & ks.a("System_" & systemNumber.ToString, "Name", "Dufff") & "\" & ks.a("System_" & systemNumber.ToString, "Name", "Dufff") & ".xml") Then
                             Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\" & ks.a("System_" & systemNumber.ToString, "Name", "Dufff"), "*.xml")
@@ -608,7 +608,7 @@ Partial Public Class MainForm
                                     If customCount < maxCustom Then
                                         customCount += 1
                                         aoc(customCount) = xmlName
-                                        Call da("Loading Custom Database: " & xmlName)
+                                        Call WriteLog("Loading Custom Database: " & xmlName)
                                         Call LoadGameList(xmlPath, "System_" & systemNumber.ToString, ks.a("System_" & systemNumber.ToString, "Name", "Dufff"), True, xmlName, ks.a("System_" & systemNumber.ToString, "Name", "Dufff") & "\" & xmlName, True, True)
                                     End If
                                 End If
@@ -621,7 +621,7 @@ Partial Public Class MainForm
                                     If customIni.GetString("Filter", "System", "") <> "" Then
                                         customCount += 1
                                         ReDim Preserve aji(StringHelper.detectVarOccurranceFromString(aji) + 1)
-                                        Call da("Loading Custom Filter Database: " & iniName)
+                                        Call WriteLog("Loading Custom Filter Database: " & iniName)
                                         aji(StringHelper.detectVarOccurranceFromString(aji)) = iniPath
                                     End If
                                     customIni.Release()
@@ -631,7 +631,7 @@ Partial Public Class MainForm
                     End If
                 End If
             Next
-            Call da("Initial load gamelist took: " & (Environment.TickCount - startTick).ToString & "ms")
+            Call WriteLog("Initial load gamelist took: " & (Environment.TickCount - startTick).ToString & "ms")
             ' ReDim Preserve trims aoc to the entries actually filled. When customCount is still
             ' -1 this leaves aoc empty before sorting.
             ReDim Preserve aoc(customCount)
@@ -1258,7 +1258,7 @@ Partial Public Class MainForm
             ReDim jl(-1)
             If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 ReDim hp(StringHelper.detectVarOccurranceFromString(gameList))
-                Call da("Loading Game Statistics and Scores")
+                Call WriteLog("Loading Game Statistics and Scores")
                 ku = kt.GetValue("General", "Version", 1)
                 ' kv defaults to two units of dateADD interval code 0 before now. It is replaced
                 ' by the statistics file's last write time whenever that file exists.

@@ -11,7 +11,7 @@ Partial Public Class MainForm : Inherits Form
         cmdProcess.StartInfo.Arguments = args
         cmdProcess.StartInfo.UseShellExecute = True
         ' Called before Start, so the command line is recorded even when the launch fails.
-        AddKeyMapping(path & "\" & file & " " & args)
+        WriteLog(path & "\" & file & " " & args)
         If hide Then cmdProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
 
         Try

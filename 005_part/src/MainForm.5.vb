@@ -95,30 +95,30 @@ Partial Public Class MainForm
                 versionNumberStr = " x64"
             End If
 
-            WriteToLog("PinballX Core - Version 7.23" & versionNumberStr)
+            WriteLog("PinballX Core - Version 7.23" & versionNumberStr)
 
             ' Get the temp path
             strTempPath = System.IO.Path.GetTempPath() & "\PinballX\WheelCache\"
 
             ' Everything below reads from this file. The same instance is written back once by
             ' Save during shutdown.
-            iniFile = New IniFile3(AppState.strWorkingPath & "\config\PinballX.ini")
+            configIni = New IniFile3(AppState.strWorkingPath & "\config\PinballX.ini")
 
-            WriteToLog(PrintStartupSettings(True))
-            WriteToLog("Loading Settings")
+            WriteLog(PrintStartupSettings(True))
+            WriteLog("Loading Settings")
 
-            strPartner = iniFile.GetString("Partner", "Code", "")
+            strPartner = configIni.GetString("Partner", "Code", "")
 
-            DisplayOptions.bUseMediaFoundation = strToBool(iniFile.GetString("Display", "UseMediaFoundation", "False"))
+            DisplayOptions.bUseMediaFoundation = IsSettingOff(configIni.GetString("Display", "UseMediaFoundation", "False"))
             ' The order of these checks matters. On ARM the MediaFoundation setting is moved into
             ' bUseMcis and MediaFoundation is forced off. The exact value "2" is checked
             ' afterwards on every platform and wins: MediaFoundation on, Mcis off, Mpc on.
             If AppState.PlatformIsArm() Then
-                DisplayOptions.bUseMcis = strToBool(iniFile.GetString("Display", "UseMediaFoundation", "False"))
+                DisplayOptions.bUseMcis = IsSettingOff(configIni.GetString("Display", "UseMediaFoundation", "False"))
                 DisplayOptions.bUseMediaFoundation = False
             End If
 
-            If iniFile.GetString("Display", "UseMediaFoundation", "False") = "2" Then
+            If configIni.GetString("Display", "UseMediaFoundation", "False") = "2" Then
                 DisplayOptions.bUseMediaFoundation = True
                 DisplayOptions.bUseMcis = False
                 DisplayOptions.bUseMpc = True
@@ -141,37 +141,37 @@ Partial Public Class MainForm
             Catch
             End Try
 
-            booSystemsListEnable = strToBool(iniFile.GetString("Interface", "EnableSystemsList", "True"))
+            booSystemsListEnable = IsSettingOff(configIni.GetString("Interface", "EnableSystemsList", "True"))
 
-            UseIntroThemeAsVideoLoadingMedia = strToBool(iniFile.GetString("Interface", "UseTableLoadingMedia", "False"))
+            UseIntroThemeAsVideoLoadingMedia = IsSettingOff(configIni.GetString("Interface", "UseTableLoadingMedia", "False"))
 
-            gifBackgroundColor = StrToCol(iniFile.GetString("Interface", "GIFbackgroundcolor", ""), Color.Black)
+            gifBackgroundColor = StrToCol(configIni.GetString("Interface", "GIFbackgroundcolor", ""), Color.Black)
 
             DisplayExitScreen = False
             ' The exit screen is shown only if the section is enabled and at least one of Exit,
             ' Shutdown or Restart is enabled. All of these default to true when the key is
             ' missing.
-            If strToBool(iniFile.GetString("ExitScreen", "Enabled", "True")) Then
-                If strToBool(iniFile.GetString("ExitScreen", "EnableExit", "True")) _
-                OrElse strToBool(iniFile.GetString("ExitScreen", "EnableShutdown", "True")) _
-                OrElse strToBool(iniFile.GetString("ExitScreen", "EnableRestart", "True")) Then
+            If IsSettingOff(configIni.GetString("ExitScreen", "Enabled", "True")) Then
+                If IsSettingOff(configIni.GetString("ExitScreen", "EnableExit", "True")) _
+                OrElse IsSettingOff(configIni.GetString("ExitScreen", "EnableShutdown", "True")) _
+                OrElse IsSettingOff(configIni.GetString("ExitScreen", "EnableRestart", "True")) Then
                     DisplayExitScreen = True
                 End If
             End If
 
-            If strToBool(iniFile.GetString("StartupProgram", "Enabled", "false")) Then
-                WriteToLog("Launching Startup Program: " & iniFile.GetString("StartupProgram", "Executable", ""))
+            If IsSettingOff(configIni.GetString("StartupProgram", "Enabled", "false")) Then
+                WriteLog("Launching Startup Program: " & configIni.GetString("StartupProgram", "Executable", ""))
                 ' WaitForExit defaults to true when the key is missing.
-                LaunchProcess(iniFile.GetString("StartupProgram", "WorkingPath", ""), _
-                              iniFile.GetString("StartupProgram", "Executable", ""), _
-                              strToBool(iniFile.GetString("StartupProgram", "HideWindow", "False")), _
-                              iniFile.GetString("StartupProgram", "Parameters", ""), _
-                              strToBool(iniFile.GetString("StartupProgram", "WaitForExit", "true")))
+                LaunchProcess(configIni.GetString("StartupProgram", "WorkingPath", ""), _
+                              configIni.GetString("StartupProgram", "Executable", ""), _
+                              IsSettingOff(configIni.GetString("StartupProgram", "HideWindow", "False")), _
+                              configIni.GetString("StartupProgram", "Parameters", ""), _
+                              IsSettingOff(configIni.GetString("StartupProgram", "WaitForExit", "true")))
             End If
 
-            bBasicMenuMode = strToBool(iniFile.GetString("Interface", "EnableBasicMenuMode", "False"))
+            bBasicMenuMode = IsSettingOff(configIni.GetString("Interface", "EnableBasicMenuMode", "False"))
 
-            WriteToLog("Initialize Component")
+            WriteLog("Initialize Component")
 
             Try
                 ' The Using block disposes the extracted icon, so the form gets a clone. Assigning
@@ -191,52 +191,52 @@ Partial Public Class MainForm
             Randomize()
 
             If IsAdministrator() = True Then
-                WriteToLog("Running as Administrator")
+                WriteLog("Running as Administrator")
             End If
 
-            bEnableFileMatching = strToBool(iniFile.GetString("FileSystem", "EnableFileMatching", "True"))
+            bEnableFileMatching = IsSettingOff(configIni.GetString("FileSystem", "EnableFileMatching", "True"))
 
-            WriteToLog("Initialize Display")
+            WriteLog("Initialize Display")
 
             RunInitializeDisplay(False, True, False, False)
 
-            WriteToLog("Initialize Audio")
+            WriteLog("Initialize Audio")
 
             InitializeAudio(False)
 
-            WriteToLog("Set Keyboard Controls")
+            WriteLog("Set Keyboard Controls")
 
             ' Reset keyboard control to defaults
             InputState.SetKeyboardControls()
 
-            WriteToLog("Initialize Joystick")
+            WriteLog("Initialize Joystick")
 
             Call JoystickInput.joyShowList()
             Call JoystickInput.InitJoy()
 
-            AppState.blnCursorMode = strToBool(iniFile.GetString("Input", "EnableSteeringMode", "False"))
+            AppState.blnCursorMode = IsSettingOff(configIni.GetString("Input", "EnableSteeringMode", "False"))
 
-            AppState.bDrawArrows = strToBool(iniFile.GetString("Input", "EnableDrawArrows", "True"))
-            AppState.bDrawQuit = strToBool(iniFile.GetString("Input", "EnableDrawQuit", "True"))
-            AppState.bEnableGun = strToBool(iniFile.GetString("Input", "EnableGun", "True"))
+            AppState.bDrawArrows = IsSettingOff(configIni.GetString("Input", "EnableDrawArrows", "True"))
+            AppState.bDrawQuit = IsSettingOff(configIni.GetString("Input", "EnableDrawQuit", "True"))
+            AppState.bEnableGun = IsSettingOff(configIni.GetString("Input", "EnableGun", "True"))
 
             If AppState.IsTouchScreen() Then
-                WriteToLog("Touch screen detected")
+                WriteLog("Touch screen detected")
             End If
 
             ' The CRF is clamped to 0..48. For example, 60 becomes 48 and -5 becomes 0.
-            VideoCaptureCRF = iniFile.GetString("VideoCapture", "crf", 20)
+            VideoCaptureCRF = configIni.GetString("VideoCapture", "crf", 20)
 
             If VideoCaptureCRF > 48 Then VideoCaptureCRF = 48
             If VideoCaptureCRF < 0 Then VideoCaptureCRF = 0
 
             ' The software encoder case below sets RECORDINGQUALITY to 20 afterwards. It therefore
             ' overrides this value even when GDI grab is enabled.
-            If strToBool(iniFile.GetString("videocapture", "usegdigrabe", "false")) Then
+            If IsSettingOff(configIni.GetString("videocapture", "usegdigrabe", "false")) Then
                 RECORDINGQUALITY = 200
             End If
 
-            RecorderEncoder = iniFile.GetString("VideoCapture", "Encoder", "Nvidia")
+            RecorderEncoder = configIni.GetString("VideoCapture", "Encoder", "Nvidia")
 
             ' Matching is case-insensitive. "Nvidia" and any unrecognised name fall to Case Else,
             ' which leaves the codec settings unchanged.
@@ -259,7 +259,7 @@ Partial Public Class MainForm
             End Select
 
             ' hevc_nvenc is the default, and only the named encoders replace it.
-            If strToBool(iniFile.GetString("VideoCapture", "UseH265", "False")) Then
+            If IsSettingOff(configIni.GetString("VideoCapture", "UseH265", "False")) Then
 
                 VideoCaptureCodec = "hevc_nvenc"
 
@@ -294,15 +294,15 @@ Partial Public Class MainForm
             ' UBound of an empty array is -1. The count is only computed when there are two or
             ' more devices.
             If UBound(JoystickInput.Devices) < 0 Then
-                WriteToLog("No Joysticks Attached")
+                WriteLog("No Joysticks Attached")
             ElseIf UBound(JoystickInput.Devices) = 0 Then
-                WriteToLog("1 Joystick Attached")
+                WriteLog("1 Joystick Attached")
             Else
                 joystickCount = UBound(JoystickInput.Devices) + 1
-                WriteToLog(joystickCount.ToString & " Joysticks Attached")
+                WriteLog(joystickCount.ToString & " Joysticks Attached")
             End If
 
-            WriteToLog("Setting default net connection limit to 25")
+            WriteLog("Setting default net connection limit to 25")
             Try
                 System.Net.ServicePointManager.DefaultConnectionLimit = 25
             Catch
@@ -311,7 +311,7 @@ Partial Public Class MainForm
             ' At most one startup sound is queued: the list is shuffled and the first file with an
             ' audio extension is taken. A missing folder makes GetFiles throw, which sends startup
             ' to the error path.
-            If iniFile.GetString("Startup", "PlaySound", True) And Not AppState.bPARTNERLAUNCH And Not AppState.bPARTNEREXIT Then
+            If configIni.GetString("Startup", "PlaySound", True) And Not AppState.bPARTNERLAUNCH And Not AppState.bPARTNEREXIT Then
                 Dim arrFiles() As String
                 arrFiles = System.IO.Directory.GetFiles(AppState.strWorkingPath & "\Media\Startup Sounds")
 
@@ -336,7 +336,7 @@ Partial Public Class MainForm
             ' sound skips it.
             If aryAmbiance.Count < 1 Then
 
-                If strToBool(iniFile.GetString("Login", "Enabled", "True")) Then
+                If IsSettingOff(configIni.GetString("Login", "Enabled", "True")) Then
 
                     Dim loginPass As String = RegistryTool.GetRegValue(RegistryAccess2.RegistryRoots.LocalMachine, "Software\PinballX", "pass", "").ToString
 
@@ -390,7 +390,7 @@ Partial Public Class MainForm
             ' Are there any videos in the startup Videos directory?
             ' ********************************************************
 
-            If iniFile.GetString("Startup", "PlayVideo", True) And Not AppState.bPARTNERLAUNCH And Not AppState.bPARTNEREXIT Then
+            If configIni.GetString("Startup", "PlayVideo", True) And Not AppState.bPARTNERLAUNCH And Not AppState.bPARTNEREXIT Then
 
                 Dim arrFilesS() As String, FileName As String
                 ' The main screen takes the first shuffled video that BindVideo accepts. Files
@@ -403,7 +403,7 @@ Partial Public Class MainForm
                     Select Case ext
                         Case "avi", "mpg", "mpeg", "mp4", "m4v", "f4v", "flv"
                             If Not FileName.ToLower.Contains("_backglass") And Not FileName.ToLower.Contains("_topper") And Not FileName.ToLower.Contains("_dmd") And Not FileName.ToLower.Contains("_realdmd") Then
-                                WriteToLog("Load Startup Video: " & FileName)
+                                WriteLog("Load Startup Video: " & FileName)
                                 bPlayStartupVideoTry = True
 
                                 If BindVideo(FileName) Then
@@ -428,7 +428,7 @@ Partial Public Class MainForm
                             Select Case ext
                                 Case "avi", "mpg", "mpeg", "mp4", "m4v", "f4v", "flv"
                                     If FileName.ToLower.Contains("_realdmd") Then
-                                        WriteToLog("Load Startup Video Real DMD: " & FileName)
+                                        WriteLog("Load Startup Video Real DMD: " & FileName)
 
                                         ' The Real DMD thread is created only if none exists yet.
                                         ' The movie name and start tick are set on every match.
@@ -456,7 +456,7 @@ Partial Public Class MainForm
                                 Select Case ext
                                     Case "avi", "mpg", "mpeg", "mp4", "m4v", "f4v", "flv"
                                         If InStr(FileName.ToLower, "_backglass") > 0 Then
-                                            WriteToLog("Load Startup Video Backglass: " & FileName)
+                                            WriteLog("Load Startup Video Backglass: " & FileName)
                                             My.Forms.frmBackglass.BindVideo(FileName)
                                             My.Forms.frmBackglass.IsVideoLoop = True
                                             Exit For
@@ -474,7 +474,7 @@ Partial Public Class MainForm
                                     Case "avi", "mpg", "mpeg", "mp4", "m4v", "f4v", "flv"
 
                                         If InStr(FileName.ToLower, "_topper") > 0 Then
-                                            WriteToLog("Load Startup Video Topper: " & FileName)
+                                            WriteLog("Load Startup Video Topper: " & FileName)
                                             My.Forms.frmTopper.BindVideo(FileName)
                                             My.Forms.frmTopper.IsVideoLoop = True
                                             Exit For
@@ -495,7 +495,7 @@ Partial Public Class MainForm
                                         ' "_dmd" also matches "_realdmd" names, so those are
                                         ' excluded explicitly.
                                         If InStr(FileName.ToLower, "_DMD".ToLower) > 0 And InStr(FileName.ToLower, "_realdmd".ToLower) <= 0 Then
-                                            WriteToLog("Load Startup Video DMD: " & FileName)
+                                            WriteLog("Load Startup Video DMD: " & FileName)
                                             My.Forms.frmDMD.BindVideo(FileName)
                                             My.Forms.frmDMD.IsVideoLoop = True
                                             Exit For
@@ -518,37 +518,37 @@ Partial Public Class MainForm
 
             ' Reload filters from last session.
 
-            strVPx_Filter_Year = iniFile.GetString("Internal", "Filter_Year", "")
-            strVPx_Filter_FilterINI = iniFile.GetString("Internal", "Filter_FilterINI", "")
-            strVPx_Filter_Company = iniFile.GetString("Internal", "Filter_Company", "")
-            strVPx_Filter_Custom = iniFile.GetString("Internal", "Filter_Custom", "")
-            blnVPx_Filter_Favorites = strToBool(iniFile.GetString("Internal", "Filter_Favorites", ""))
-            blnVPx_Filter_MostPlayed = strToBool(iniFile.GetString("Internal", "Filter_MostPlayed", ""))
-            blnVPx_Filter_LastPlayed = strToBool(iniFile.GetString("Internal", "Filter_LastPlayed", ""))
-            blnVPx_Filter_RecentlyAdded = strToBool(iniFile.GetString("Internal", "Filter_RecentlyAdded", ""))
-            strVPx_Filter_System = iniFile.GetString("Internal", "Filter_System", "")
-            intVPx_Filter_Rating = iniFile.GetString("Internal", "Filter_Rating", 0)
+            strVPx_Filter_Year = configIni.GetString("Internal", "Filter_Year", "")
+            strVPx_Filter_FilterINI = configIni.GetString("Internal", "Filter_FilterINI", "")
+            strVPx_Filter_Company = configIni.GetString("Internal", "Filter_Company", "")
+            strVPx_Filter_Custom = configIni.GetString("Internal", "Filter_Custom", "")
+            blnVPx_Filter_Favorites = IsSettingOff(configIni.GetString("Internal", "Filter_Favorites", ""))
+            blnVPx_Filter_MostPlayed = IsSettingOff(configIni.GetString("Internal", "Filter_MostPlayed", ""))
+            blnVPx_Filter_LastPlayed = IsSettingOff(configIni.GetString("Internal", "Filter_LastPlayed", ""))
+            blnVPx_Filter_RecentlyAdded = IsSettingOff(configIni.GetString("Internal", "Filter_RecentlyAdded", ""))
+            strVPx_Filter_System = configIni.GetString("Internal", "Filter_System", "")
+            intVPx_Filter_Rating = configIni.GetString("Internal", "Filter_Rating", 0)
 
             ' The saved name replaces strVPx_Filter_Name only when it is non-empty. Otherwise the
             ' existing value stays.
-            If iniFile.GetString("Internal", "FilterName", "") <> "" Then
-                strVPx_Filter_Name = iniFile.GetString("Internal", "FilterName", "")
+            If configIni.GetString("Internal", "FilterName", "") <> "" Then
+                strVPx_Filter_Name = configIni.GetString("Internal", "FilterName", "")
             End If
 
             FilterCollectionWithParameters()
 
-            PinballArcadeInterfaceX = iniFile.GetString("PinballArcade", "InterfaceVersion", 4)
+            PinballArcadeInterfaceX = configIni.GetString("PinballArcade", "InterfaceVersion", 4)
 
             bWaitForPinballFX2 = False
 
             ' Either a WaitFor value of -1 or a "[TABLE" token in the parameters (matched
             ' case-insensitively) turns on waiting. bTABLEPinballFX2 is only set here, never
             ' cleared.
-            If iniFile.GetString("PinballFX2", "WaitFor", 20) = -1 Then
+            If configIni.GetString("PinballFX2", "WaitFor", 20) = -1 Then
                 bWaitForPinballFX2 = True
             End If
 
-            If InStr(LCase(iniFile.GetValueOrEmpty("PinballFX2", "Parameters")), LCase("[TABLE")) > 0 Then
+            If InStr(LCase(configIni.GetValueOrEmpty("PinballFX2", "Parameters")), LCase("[TABLE")) > 0 Then
                 bWaitForPinballFX2 = True
             Else
                 If bWaitForPinballFX2 = False Then
@@ -559,11 +559,11 @@ Partial Public Class MainForm
             bWaitForPinballFX3 = False
 
             ' The same rule applies for PinballFX3.
-            If iniFile.GetString("PinballFX3", "WaitFor", 20) = -1 Then
+            If configIni.GetString("PinballFX3", "WaitFor", 20) = -1 Then
                 bWaitForPinballFX3 = True
             End If
 
-            If InStr(LCase(iniFile.GetValueOrEmpty("PinballFX3", "Parameters")), LCase("[TABLE")) > 0 Then
+            If InStr(LCase(configIni.GetValueOrEmpty("PinballFX3", "Parameters")), LCase("[TABLE")) > 0 Then
                 bWaitForPinballFX3 = True
             Else
                 If bWaitForPinballFX3 = False Then
@@ -574,9 +574,9 @@ Partial Public Class MainForm
             ' The Steam launcher flag needs three conditions: no "[table" token in the parameters,
             ' an executable that is not TPAFreeCamMod, and an executable name containing "steam"
             ' or "pinballarcade".
-            If InStr(LCase(iniFile.GetString("PinballArcade", "Parameters", "")), LCase("[table")) <= 0 Then
-                If InStr(LCase(iniFile.GetString("PinballArcade", "Executable", "")), LCase("TPAFreeCamMod")) <= 0 Then
-                    If InStr(LCase(iniFile.GetString("PinballArcade", "Executable", "")), LCase("steam")) > 0 OrElse InStr(LCase(iniFile.GetString("PinballArcade", "Executable", "")), LCase("pinballarcade")) > 0 Then
+            If InStr(LCase(configIni.GetString("PinballArcade", "Parameters", "")), LCase("[table")) <= 0 Then
+                If InStr(LCase(configIni.GetString("PinballArcade", "Executable", "")), LCase("TPAFreeCamMod")) <= 0 Then
+                    If InStr(LCase(configIni.GetString("PinballArcade", "Executable", "")), LCase("steam")) > 0 OrElse InStr(LCase(configIni.GetString("PinballArcade", "Executable", "")), LCase("pinballarcade")) > 0 Then
                         bSteamLauncher = True
                     End If
                 End If
@@ -584,7 +584,7 @@ Partial Public Class MainForm
 
             ' The first list is chosen in this order: the systems list first, then a saved filter
             ' INI, then the saved field filters, then the unfiltered list.
-            If strToBool(iniFile.GetValueOrEmpty("Interface", "SystemsListShowFirst")) And booSystemsListEnable Then
+            If IsSettingOff(configIni.GetValueOrEmpty("Interface", "SystemsListShowFirst")) And booSystemsListEnable Then
                 strVPx_Filter_Name = Labels.AllSystems
                 AddNamedEntry("", "", "", False, False, False, 0, "||ALLSYS||")
 
@@ -636,7 +636,7 @@ Partial Public Class MainForm
             ' together. For example, a match on the third entry scanned (SaveCount 2) with a
             ' MenuBarHeight of 40 gives an offset of 80. If nothing matches, MenuBarSavedTableID
             ' is left as it was.
-            Dim selectedTable As String = LCase(iniFile.GetString("Internal", "LastSelected", ""))
+            Dim selectedTable As String = LCase(configIni.GetString("Internal", "LastSelected", ""))
             If selectedTable <> "" Then
                 Dim SaveCount As Integer = -1
                 For x As Integer = lngGoto + 5 To UBound(ArrayMenuUI)
@@ -649,7 +649,7 @@ Partial Public Class MainForm
 
             End If
 
-            WriteToLog("Started")
+            WriteLog("Started")
 
             Dim startedTime As Integer = Environment.TickCount
 
@@ -751,7 +751,7 @@ Partial Public Class MainForm
 
             End If
 
-            WriteToLog("Exiting")
+            WriteLog("Exiting")
 
             ' The restart helper is started before the shutdown work below, so it runs alongside
             ' it. Both arguments are quoted so paths with spaces stay single arguments, for
@@ -792,10 +792,10 @@ Partial Public Class MainForm
 
             If Keyboard.KeepTaskbarHidden = False Then
 
-                WriteToLog("Showing Taskbar")
+                WriteLog("Showing Taskbar")
                 AppState.ShowTaskbar(True)
 
-                WriteToLog("Unhiding Mouse Cursor")
+                WriteLog("Unhiding Mouse Cursor")
                 bMouseShown(True)
 
                 System.Windows.Forms.Cursor.Position = InitCursorPosition
@@ -804,44 +804,44 @@ Partial Public Class MainForm
 
             Input.Release()
 
-            WriteToLog("Saving Settings")
+            WriteLog("Saving Settings")
 
             ' Partner launches and exits do not overwrite the saved filters or the last selected
             ' table.
             If Not AppState.bPARTNERLAUNCH And Not AppState.bPARTNEREXIT Then
-                iniFile.SetValue("Internal", "LastSelected", strLg)
-                iniFile.SetValue("Internal", "Filter_Year", strVPx_Filter_Year)
-                iniFile.SetValue("Internal", "Filter_FilterINI", strVPx_Filter_FilterINI)
+                configIni.SetValue("Internal", "LastSelected", strLg)
+                configIni.SetValue("Internal", "Filter_Year", strVPx_Filter_Year)
+                configIni.SetValue("Internal", "Filter_FilterINI", strVPx_Filter_FilterINI)
 
-                iniFile.SetValue("Internal", "Filter_Company", strVPx_Filter_Company)
-                iniFile.SetValue("Internal", "Filter_custom", strVPx_Filter_Custom)
+                configIni.SetValue("Internal", "Filter_Company", strVPx_Filter_Company)
+                configIni.SetValue("Internal", "Filter_custom", strVPx_Filter_Custom)
 
-                iniFile.SetValue("Internal", "Filter_Favorites", blnVPx_Filter_Favorites.ToString)
-                iniFile.SetValue("Internal", "Filter_LastPlayed", blnVPx_Filter_LastPlayed.ToString)
-                iniFile.SetValue("Internal", "Filter_RecentlyAdded", blnVPx_Filter_RecentlyAdded.ToString)
-                iniFile.SetValue("Internal", "Filter_MostPlayed", blnVPx_Filter_MostPlayed.ToString)
-                iniFile.SetValue("Internal", "Filter_Rating", intVPx_Filter_Rating.ToString)
-                iniFile.SetValue("Internal", "Filter_System", strVPx_Filter_System)
+                configIni.SetValue("Internal", "Filter_Favorites", blnVPx_Filter_Favorites.ToString)
+                configIni.SetValue("Internal", "Filter_LastPlayed", blnVPx_Filter_LastPlayed.ToString)
+                configIni.SetValue("Internal", "Filter_RecentlyAdded", blnVPx_Filter_RecentlyAdded.ToString)
+                configIni.SetValue("Internal", "Filter_MostPlayed", blnVPx_Filter_MostPlayed.ToString)
+                configIni.SetValue("Internal", "Filter_Rating", intVPx_Filter_Rating.ToString)
+                configIni.SetValue("Internal", "Filter_System", strVPx_Filter_System)
 
-                iniFile.SetValue("Internal", "FilterName", strVPx_Filter_Name)
+                configIni.SetValue("Internal", "FilterName", strVPx_Filter_Name)
 
             End If
             If strSelfRestart <> "" Then
 
                 ' The restart section is removed before the single Save, so it is not written
                 ' back.
-                iniFile.DeleteSection(strSelfRestart)
+                configIni.DeleteSection(strSelfRestart)
 
             End If
 
-            iniFile.Save()
+            configIni.Save()
 
             AppState.bExitFadePoint = True
 
             ' There is no timeout here: shutdown waits for as long as this thread runs.
             If ThreadAllowMultiple IsNot Nothing Then
                 If ThreadAllowMultiple.IsAlive Then
-                    WriteToLog("Waiting for Online Thread")
+                    WriteLog("Waiting for Online Thread")
 
                     While ThreadAllowMultiple.IsAlive
 
@@ -953,18 +953,18 @@ Partial Public Class MainForm
             Call DelayForm1(50)
             Call PumpMessages()
 
-            If strToBool(iniFile.GetString("ExitProgram", "Enabled", "false")) Then
-                WriteToLog("Launching Exit Program: " & iniFile.GetString("ExitProgram", "Executable", ""))
+            If IsSettingOff(configIni.GetString("ExitProgram", "Enabled", "false")) Then
+                WriteLog("Launching Exit Program: " & configIni.GetString("ExitProgram", "Executable", ""))
 
                 ' The configured exit program runs only before a shutdown or restart. A plain exit
                 ' instead starts pinballx.exe hidden with -launchonexit and does not wait for it.
                 If bShutdownPC Or bRestartPC Then
 
-                    LaunchProcess(iniFile.GetString("ExitProgram", "WorkingPath", ""), _
-                     iniFile.GetString("ExitProgram", "Executable", ""), _
-                     ParseBool(iniFile.GetString("ExitProgram", "HideWindow", "False")), _
-                     iniFile.GetString("ExitProgram", "Parameters", ""), _
-                     ParseBool(iniFile.GetString("ExitProgram", "WaitForExit", "true")))
+                    LaunchProcess(configIni.GetString("ExitProgram", "WorkingPath", ""), _
+                     configIni.GetString("ExitProgram", "Executable", ""), _
+                     IsSettingOff(configIni.GetString("ExitProgram", "HideWindow", "False")), _
+                     configIni.GetString("ExitProgram", "Parameters", ""), _
+                     IsSettingOff(configIni.GetString("ExitProgram", "WaitForExit", "true")))
 
                 Else
 
@@ -974,15 +974,15 @@ Partial Public Class MainForm
                 End If
             End If
 
-            WriteToLog("Bye")
+            WriteLog("Bye")
 
             ' Shutdown takes precedence if both flags are set.
             If bShutdownPC = True Then
-                WriteToLog("Shutting Down PC....")
+                WriteLog("Shutting Down PC....")
                 Thread.Sleep(1000)
                 PowerControl.ShutDown(Level.One, True)
             ElseIf bRestartPC = True Then
-                WriteToLog("Restarting PC....")
+                WriteLog("Restarting PC....")
                 Thread.Sleep(1000)
                 PowerControl.ShutDown(Level.Two, True)
             End If
@@ -990,10 +990,10 @@ Partial Public Class MainForm
             Exit Sub
         Catch ex As Exception
             ' The error path logs the failure and falls through to the reduced cleanup below.
-            WriteToLog("Error. Exiting")
-            WriteToLog(AppState.WaitForprocess)
-            WriteToLog(ex.Message)
-            WriteToLog(ex.StackTrace)
+            WriteLog("Error. Exiting")
+            WriteLog(AppState.WaitForprocess)
+            WriteLog(ex.Message)
+            WriteLog(ex.StackTrace)
         End Try
 
         AppState.bExitFadePoint = True
@@ -1006,7 +1006,7 @@ Partial Public Class MainForm
 
         If ThreadAllowMultiple IsNot Nothing Then
             If ThreadAllowMultiple.IsAlive Then
-                WriteToLog("Waiting for Online Thread")
+                WriteLog("Waiting for Online Thread")
 
                 While ThreadAllowMultiple.IsAlive
 
@@ -1041,10 +1041,10 @@ Partial Public Class MainForm
 
         If Keyboard.KeepTaskbarHidden = False Then
 
-            WriteToLog("Showing Taskbar")
+            WriteLog("Showing Taskbar")
             AppState.ShowTaskbar(True)
 
-            WriteToLog("Unhiding Mouse Cursor")
+            WriteLog("Unhiding Mouse Cursor")
             bMouseShown(True)
 
         End If
@@ -1054,7 +1054,7 @@ Partial Public Class MainForm
             MonitorLookup.DisplayModeChanged = False
         End If
 
-        WriteToLog("Bye")
+        WriteLog("Bye")
 
     End Sub
 

@@ -45,8 +45,8 @@ Partial Public Class MainForm
         ' or 26.
         If gameState <> 25 Then
             If gameState <> 26 Then
-                If LCase(pendingCommand.Action) = "exitgame" Then
-                    pendingCommand.Action = "ignore"
+                If LCase(activeCommand.Action) = "exitgame" Then
+                    activeCommand.Action = "ignore"
                     QueueClear()
                 End If
             End If
@@ -184,7 +184,7 @@ Partial Public Class MainForm
         If renderFrame = False Then
             lowActivity = True
             activityChecked = True
-            If LCase(pendingCommand.Action) = "playgame" Then
+            If LCase(activeCommand.Action) = "playgame" Then
                 If WindowState = FormWindowState.Minimized Then
                     WindowState = FormWindowState.Normal
                     PumpMessages()
@@ -305,8 +305,8 @@ Partial Public Class MainForm
         Input.KeyUpPending = False
 
         ' Input is not polled during either launch phase. Presses made then are never dispatched.
-        If pendingCommand.Action <> "launchgame" Then
-            If pendingCommand.Action <> "launchgame2" Then
+        If activeCommand.Action <> "launchgame" Then
+            If activeCommand.Action <> "launchgame2" Then
                 abortMonitor.Poll()
                 InputState.Poll()
             End If
@@ -353,18 +353,18 @@ Partial Public Class MainForm
 
         ' The launch moves on to state 30 only after the scroll has settled, meaning scrollTarget
         ' has reached 0.
-        If pendingCommand.Action = "launchgame" Then
+        If activeCommand.Action = "launchgame" Then
             If scrollTarget = Nothing Then
                 gameState = 30
-                pendingCommand.Action = "launchgame2"
+                activeCommand.Action = "launchgame2"
             End If
         End If
 
-        If LCase(pendingCommand.Action) = "playgame" Then
+        If LCase(activeCommand.Action) = "playgame" Then
             ' The command is dropped and the queue cleared if the index is -1 or the entry has no
             ' launch path.
-            If pendingCommand.GameIndex <> -1 Then
-                Dim entry As GameEntry = GetEntryAt(pendingCommand.GameIndex)
+            If activeCommand.GameIndex <> -1 Then
+                Dim entry As GameEntry = GetEntryAt(activeCommand.GameIndex)
                 If entry.LaunchPath <> "" Then
                     showInfo = False
                     UpdateIdleState(True)
@@ -380,7 +380,7 @@ Partial Public Class MainForm
                     ProcessManager.ButtonLatch = New Boolean() {}
                     statusMessage = Trim(entry.Description + " " + Labels.Loading)
                     AddSimpleEntry("", "", entry.Description)
-                    pendingCommand.Action = "launchgame"
+                    activeCommand.Action = "launchgame"
                     Dim matchIndex As Integer = -1
                     For i As Integer = listTop + 5 To UBound(gameList)
                         matchIndex += 1
@@ -396,11 +396,11 @@ Partial Public Class MainForm
                         End If
                     Next
                 Else
-                    pendingCommand.Action = "ignore"
+                    activeCommand.Action = "ignore"
                     QueueClear()
                 End If
             Else
-                pendingCommand.Action = "ignore"
+                activeCommand.Action = "ignore"
                 QueueClear()
             End If
         End If
@@ -516,12 +516,12 @@ Partial Public Class MainForm
                 End If
                 ' The width is taken from the first draw call and reused after that.
                 If tickerWidth = 0 Then
-                    tickerWidth = textRenderer.DrawText(tickerText, CSng(tickerPosition) + 1, DisplaySettings.ScreenHeight - CInt(theme.MenuFont.GetHeight() * 0.95) + 1, CInt(theme.MenuFont.GetHeight() * 0.85), False, Color.Black, 1, True)
+                    tickerWidth = textFont.DrawText(tickerText, CSng(tickerPosition) + 1, DisplaySettings.ScreenHeight - CInt(theme.MenuFont.GetHeight() * 0.95) + 1, CInt(theme.MenuFont.GetHeight() * 0.85), False, Color.Black, 1, True)
                 End If
                 ' The same text is drawn 1 px down-right in black, then in white, to give a
                 ' shadow.
-                textRenderer.DrawText(tickerText, CSng(tickerPosition) + 1, DisplaySettings.ScreenHeight - CInt(theme.MenuFont.GetHeight() * 0.95) + 1, CInt(theme.MenuFont.GetHeight() * 0.85), False, Color.Black)
-                textRenderer.DrawText(tickerText, CSng(tickerPosition), DisplaySettings.ScreenHeight - CInt(theme.MenuFont.GetHeight() * 0.95), CInt(theme.MenuFont.GetHeight() * 0.85), False, Color.White)
+                textFont.DrawText(tickerText, CSng(tickerPosition) + 1, DisplaySettings.ScreenHeight - CInt(theme.MenuFont.GetHeight() * 0.95) + 1, CInt(theme.MenuFont.GetHeight() * 0.85), False, Color.Black)
+                textFont.DrawText(tickerText, CSng(tickerPosition), DisplaySettings.ScreenHeight - CInt(theme.MenuFont.GetHeight() * 0.95), CInt(theme.MenuFont.GetHeight() * 0.85), False, Color.White)
                 ' The width > 0 guard keeps an unmeasured ticker from counting as scrolled off.
                 ' When the ticker has fully left the screen, it restarts at the right edge and the
                 ' menu moves to state 10.
@@ -705,14 +705,14 @@ Partial Public Class MainForm
                 AdvanceSlideshow(True, False, False, False)
                 DrawBackground()
                 Dim exitText As String = "Keep held to exit"
-                Dim textWidth As Double = textRenderer.MeasureText(exitText, CInt(tickerPosition), DisplaySettings.ScreenHeight * 2, CInt(theme.MenuFont.GetHeight() * 1.5), False, Color.White)
-                DrawShadowedText(textRenderer, exitText, CSng(DisplaySettings.ScreenWidth / 2 - textWidth / 2), CInt(DisplaySettings.ScreenHeight / 2) - theme.MenuFont.GetHeight() * 2, CInt(theme.MenuFont.GetHeight() * 1.5), False, Color.FromArgb(exitFade, textColor.R, textColor.G, textColor.B), Color.FromArgb(CInt(exitFade / 1.75), shadowColor.R, shadowColor.G, shadowColor.B))
+                Dim textWidth As Double = textFont.MeasureText(exitText, CInt(tickerPosition), DisplaySettings.ScreenHeight * 2, CInt(theme.MenuFont.GetHeight() * 1.5), False, Color.White)
+                DrawShadowedText(textFont, exitText, CSng(DisplaySettings.ScreenWidth / 2 - textWidth / 2), CInt(DisplaySettings.ScreenHeight / 2) - theme.MenuFont.GetHeight() * 2, CInt(theme.MenuFont.GetHeight() * 1.5), False, Color.FromArgb(exitFade, textColor.R, textColor.G, textColor.B), Color.FromArgb(CInt(exitFade / 1.75), shadowColor.R, shadowColor.G, shadowColor.B))
                 Dim countdown As String
                 ' DateDiff counts whole-second boundaries crossed, so the countdown shows 6, 5 …
                 ' down to 0 as the hold goes on.
                 countdown = (6 - CInt(Math.Abs(DateDiff(DateInterval.Second, exitHoldStart, Now)))).ToString()
-                textWidth = textRenderer.MeasureText(countdown, CInt(tickerPosition), DisplaySettings.ScreenHeight * 2, CInt(theme.MenuFont.GetHeight() * 1.8), False, Color.White)
-                DrawShadowedText(textRenderer, countdown, CSng(DisplaySettings.ScreenWidth / 2 - textWidth / 2), CInt(DisplaySettings.ScreenHeight / 2) + theme.MenuFont.GetHeight() * 1, CInt(theme.MenuFont.GetHeight() * 1.8), False, Color.FromArgb(exitFade, textColor.R, textColor.G, textColor.B), Color.FromArgb(CInt(exitFade / 1.75), shadowColor.R, shadowColor.G, shadowColor.B))
+                textWidth = textFont.MeasureText(countdown, CInt(tickerPosition), DisplaySettings.ScreenHeight * 2, CInt(theme.MenuFont.GetHeight() * 1.8), False, Color.White)
+                DrawShadowedText(textFont, countdown, CSng(DisplaySettings.ScreenWidth / 2 - textWidth / 2), CInt(DisplaySettings.ScreenHeight / 2) + theme.MenuFont.GetHeight() * 1, CInt(theme.MenuFont.GetHeight() * 1.8), False, Color.FromArgb(exitFade, textColor.R, textColor.G, textColor.B), Color.FromArgb(CInt(exitFade / 1.75), shadowColor.R, shadowColor.G, shadowColor.B))
                 ' The exit hold is resolved here. After more than 3 s, the exit is cancelled
                 ' (state -1) if the exit input is not held, or if it was never held in whole
                 ' seconds 1 to 3 (exitArmed). If the state is still not -1 after more than 5 s,

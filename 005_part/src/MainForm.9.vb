@@ -26,7 +26,7 @@ Partial Public Class MainForm
         ' Later calls and later starts skip the wait.
         If System.Math.Abs(DateDiff(DateInterval.Minute, Now, AppState.af())) < 3 And firstRun = True Then
             If Not silent Then
-                da("Machine just booted so waiting 10 seconds for screens and startup programs. Boot Time = " & AppState.af().ToString)
+                WriteLog("Machine just booted so waiting 10 seconds for screens and startup programs. Boot Time = " & AppState.af().ToString)
             End If
             Dim bootWaitStart As Integer = Environment.TickCount
             While Environment.TickCount < bootWaitStart + 10000
@@ -35,7 +35,7 @@ Partial Public Class MainForm
         End If
         If firstRun Then
             DisplayOptions.AppSettings = Me
-            ahc = cw(SettingStore.a("Display", "HideMouse", "True"))
+            ahc = IsSettingOff(SettingStore.a("Display", "HideMouse", "True"))
             'If initial start up, Then start flash engine
             If IsNothing(amh) Then
                 ' amh is kept only when flash.ocx exists and Initialize returns 0. Any other
@@ -43,7 +43,7 @@ Partial Public Class MainForm
                 ' messages below. The test runs only while amh is Nothing, so an engine that works
                 ' is reused on later calls.
                 Try
-                    da("Testing Flash engine.")
+                    WriteLog("Testing Flash engine.")
                     If System.IO.File.Exists(Application.StartupPath & "\flash.ocx") Then
                         amh = New Headsoft.SWF
                         If amh.Initialize() <> 0 Then
@@ -74,16 +74,16 @@ Partial Public Class MainForm
                 End Try
             End If
             If IsNothing(amh) Then
-                da("Error initializing flash engine.")
-                da("Please try deleting flash.ocx in the installation folder and then reininstall PinballX.")
-                da("You may need to change security properties on the file.")
-                da("If PinballX does not initialize you should address this issue.")
+                WriteLog("Error initializing flash engine.")
+                WriteLog("Please try deleting flash.ocx in the installation folder and then reininstall PinballX.")
+                WriteLog("You may need to change security properties on the file.")
+                WriteLog("If PinballX does not initialize you should address this issue.")
             End If
         End If
 
         'Set these to random numbers to make sure wheel picks up on startup
         mx = "dsdsjoweiweaDFSdsdk"
-        my = "ffdsdsjoweiweaDFSdsdk"
+        GameStatus = "ffdsdsjoweiweaDFSdsdk"
         mz = "ffdsdsjoweiweaDFSdsdk"
 
         mj = -1
@@ -94,14 +94,14 @@ Partial Public Class MainForm
         ame = True
         aks = False
         hm = False
-        anz = cw(SettingStore.a("Interface", "DesktopModeEnabled", "False"))
+        anz = IsSettingOff(SettingStore.a("Interface", "DesktopModeEnabled", "False"))
         mp = " "
         mq = " "
         mw = " "
         mr = " "
         If ahe = False Then mv = " "
         lr = " "
-        ms = " "
+        msText = " "
         mt = " "
         ne = " "
 
@@ -111,7 +111,7 @@ Partial Public Class MainForm
         ami = 0
 
         If firstRun Then
-            aho = cw(SettingStore.a("Display", "StretchUnderlay", "False"))
+            aho = IsSettingOff(SettingStore.a("Display", "StretchUnderlay", "False"))
 
             ' The temp and akt folders are created if they are missing.
             Dim tempFolder As String = System.IO.Path.GetTempPath & "\PinballX"
@@ -168,7 +168,7 @@ Partial Public Class MainForm
                 akp = 0
             End If
 
-            ms = " "
+            msText = " "
 
             If IsNothing(alc) = False Then
                 mv = " "
@@ -449,15 +449,15 @@ Partial Public Class MainForm
         AppState.aru = SettingStore.a("Topper", "Monitor", 2)
         AppState.arv = SettingStore.a("Apron", "Monitor", 8)
 
-        aln = cw(SettingStore.a("DMD", "AutoPositionPinMAME", "false"))
-        alo = cw(SettingStore.a("Backglass", "AutoPositionB2s", "true"))
+        aln = IsSettingOff(SettingStore.a("DMD", "AutoPositionPinMAME", "false"))
+        alo = IsSettingOff(SettingStore.a("Backglass", "AutoPositionB2s", "true"))
 
-        alp = cw(SettingStore.a("DMD", "HidePinMAME", "false"))
+        alp = IsSettingOff(SettingStore.a("DMD", "HidePinMAME", "false"))
 
         agy = False
-        agy = cw(SettingStore.a("DMD", "Enabled", "false"))
-        Dim topperEnabled As Boolean = cw(SettingStore.a("Topper", "Enabled", "false"))
-        Dim apronEnabled As Boolean = cw(SettingStore.a("Apron", "Enabled", "false"))
+        agy = IsSettingOff(SettingStore.a("DMD", "Enabled", "false"))
+        Dim topperEnabled As Boolean = IsSettingOff(SettingStore.a("Topper", "Enabled", "false"))
+        Dim apronEnabled As Boolean = IsSettingOff(SettingStore.a("Apron", "Enabled", "false"))
 
         If firstRun Then
             dg()
@@ -509,7 +509,7 @@ Partial Public Class MainForm
                 AppState.aqg = ""
             End Try
 
-            If cw(SettingStore.a("DMD", "UsePinMAME", "False")) = False Then
+            If IsSettingOff(SettingStore.a("DMD", "UsePinMAME", "False")) = False Then
                 AppState.aqg = ""
             End If
 
@@ -535,7 +535,7 @@ Partial Public Class MainForm
                         DisposeQuietly(My.Forms.BackGlassForm.y)
                     End Try
                 End If
-                If silent = False Then da("Created DirectX BackGlass Window")
+                If silent = False Then WriteLog("Created DirectX BackGlass Window")
             End If
 
 
@@ -547,7 +547,7 @@ Partial Public Class MainForm
                 My.Forms.DmdForm.Left = DisplayInfo.a.a.Width - 320
                 My.Forms.DmdForm.Top = 0
                 My.Forms.DmdForm.s = New RenderContext(My.Forms.DmdForm, My.Forms.DmdForm.Width, My.Forms.DmdForm.Height, True, Not flipmode, False, 0, 0)
-                If silent = False Then da("Created DirectX DMD Window")
+                If silent = False Then WriteLog("Created DirectX DMD Window")
             End If
 
 
@@ -559,7 +559,7 @@ Partial Public Class MainForm
                 My.Forms.TopperForm.Left = DisplayInfo.a.a.Width - 700
                 My.Forms.TopperForm.Top = 0
                 My.Forms.TopperForm.q = New RenderContext(My.Forms.TopperForm, My.Forms.TopperForm.Width, My.Forms.TopperForm.Height, True, Not flipmode, False, 0, 0)
-                If silent = False Then da("Created DirectX Topper Window")
+                If silent = False Then WriteLog("Created DirectX Topper Window")
             End If
 
             If apronEnabled Then
@@ -570,7 +570,7 @@ Partial Public Class MainForm
                 My.Forms.ApronForm.Left = DisplayInfo.a.a.Width - 1020
                 My.Forms.ApronForm.Top = 0
                 My.Forms.ApronForm.ac = New RenderContext(My.Forms.ApronForm, My.Forms.ApronForm.Width, My.Forms.ApronForm.Height, True, Not flipmode, False, 0, 0)
-                If silent = False Then da("Created DirectX Apron Window")
+                If silent = False Then WriteLog("Created DirectX Apron Window")
             End If
 
         Else
@@ -620,7 +620,7 @@ Partial Public Class MainForm
                         End If
 
 
-                        If silent = False Then da("Created DirectX BackGlass Window")
+                        If silent = False Then WriteLog("Created DirectX BackGlass Window")
                         ' l is set only when the backglass context was created, so it stays -1
                         ' when the backglass is off or failed. The stored geometry below is read
                         ' only in that case.
@@ -659,7 +659,7 @@ Partial Public Class MainForm
                                     End Try
                                 End If
 
-                                If silent = False Then da("Created DirectX BackGlass Window")
+                                If silent = False Then WriteLog("Created DirectX BackGlass Window")
                                 DisplaySettings.l = AppState.ars
                             Else
 
@@ -746,7 +746,7 @@ Partial Public Class MainForm
                     My.Forms.DmdForm.Top = DisplayInfo.a(AppState.art).a.Top + SettingStore.a("DMD", "Y", 0)
                     My.Forms.DmdForm.Width = SettingStore.a("DMD", "WIDTH", 900)
                     My.Forms.DmdForm.Height = SettingStore.a("DMD", "HEIGHT", 300)
-                    My.Forms.DmdForm.k = cw(SettingStore.a("DMD", "DontStretch", "False"))
+                    My.Forms.DmdForm.k = IsSettingOff(SettingStore.a("DMD", "DontStretch", "False"))
                     gx()
                     ' When the DMD shares the backglass monitor, its handle is passed to
                     ' AppState.ao after it is placed and before its context is made. The topper
@@ -756,7 +756,7 @@ Partial Public Class MainForm
                     End If
                     Try
                         My.Forms.DmdForm.s = New RenderContext(My.Forms.DmdForm, My.Forms.DmdForm.Width, My.Forms.DmdForm.Height, True, Not flipmode, False, 0, 0)
-                        If silent = False Then da("Created DirectX DMD Window")
+                        If silent = False Then WriteLog("Created DirectX DMD Window")
                     Catch
                         Try
                             My.Forms.DmdForm.s.u()
@@ -805,7 +805,7 @@ Partial Public Class MainForm
                     End If
                     Try
                         My.Forms.TopperForm.q = New RenderContext(My.Forms.TopperForm, My.Forms.TopperForm.Width, My.Forms.TopperForm.Height, True, Not flipmode, False, 0, 0)
-                        If silent = False Then da("Created DirectX Topper Window")
+                        If silent = False Then WriteLog("Created DirectX Topper Window")
                     Catch
                         Try
                             My.Forms.TopperForm.q.u()
@@ -857,7 +857,7 @@ Partial Public Class MainForm
 
                     Try
                         My.Forms.ApronForm.ac = New RenderContext(My.Forms.ApronForm, My.Forms.ApronForm.Width, My.Forms.ApronForm.Height, True, Not flipmode, False, 0, 0)
-                        If silent = False Then da("Created DirectX Apron Window")
+                        If silent = False Then WriteLog("Created DirectX Apron Window")
                     Catch
                         Try
                             My.Forms.ApronForm.ac.u()
@@ -887,7 +887,7 @@ Partial Public Class MainForm
 
         If firstRun Then
 
-            da("Looking for startup images")
+            WriteLog("Looking for startup images")
             ' The Startup Images folder must exist, because GetFiles throws here and nothing
             ' catches it. Files are shuffled, so a different image can be chosen on each start.
             files = Directory.GetFiles(AppState.aqf & "\Media\Startup Images")
@@ -1134,7 +1134,7 @@ Partial Public Class MainForm
 
             ' ie becomes True if any of App_1 to App_8 is enabled and has a non-empty name.
             For appIndex As Integer = 1 To 8
-                If cw(SettingStore.a("App_" & appIndex.ToString, "Enabled", "False")) AndAlso SettingStore.a("App_" & appIndex.ToString, "Name", "") <> "" Then
+                If IsSettingOff(SettingStore.a("App_" & appIndex.ToString, "Enabled", "False")) AndAlso SettingStore.a("App_" & appIndex.ToString, "Name", "") <> "" Then
                     ie = True
                     Exit For
                 End If
@@ -1145,7 +1145,7 @@ Partial Public Class MainForm
             If SettingStore.a("Text", "WelcomeText", "") <> "" Then
                 kz = SettingStore.a("Text", "WelcomeText", "")
             End If
-            hq = cw(SettingStore.a("Partner", "DontDisplayUpdateMessage", "False"))
+            hq = IsSettingOff(SettingStore.a("Partner", "DontDisplayUpdateMessage", "False"))
 
             anm = ResolveMediaPath(AppState.aqf & "\MEDIA\VIDEOS\", "no dmd", "no dmd", ".mp4;.m4v;.avi;.mpeg;.mpg;.f4v;.flv")
             If anm = "" Then
@@ -1181,7 +1181,7 @@ Partial Public Class MainForm
 
             ' alz is 4 when login is disabled or the user or pass value is empty. Otherwise it
             ' becomes 1 unless it is already 2.
-            If cw(SettingStore.a("Login", "Enabled", "True")) Then
+            If IsSettingOff(SettingStore.a("Login", "Enabled", "True")) Then
                 If RegistryAccess.a(RegistryAccess2.RegistryRoots.a, "Software\PinballX", "U", "").ToString <> "" And encr <> "" Then
                     alu = CType(My.WebServices, MediaPlayer).a
                     If alz <> 2 Then alz = 1
@@ -1200,9 +1200,9 @@ Partial Public Class MainForm
             ' and taskbar follow the stored value.
             If SettingStore.a("Display", "Windowed", True) = False Then
 
-                If silent = False Then da("Hiding Cursor")
+                If silent = False Then WriteLog("Hiding Cursor")
                 dj(False)
-                If silent = False Then da("Hiding Taskbar")
+                If silent = False Then WriteLog("Hiding Taskbar")
                 AppState.j(False)
 
             End If
@@ -1259,7 +1259,7 @@ Partial Public Class MainForm
         End If
 
         If firstRun Then
-            ahp = cw(SettingStore.a("Display", "ShowDateAndTime", "False"))
+            ahp = IsSettingOff(SettingStore.a("Display", "ShowDateAndTime", "False"))
 
             aiv = SettingStore.a("Login", "StreamQuality", 0)
 
@@ -1281,7 +1281,7 @@ Partial Public Class MainForm
             Dim gpuIndex As Integer = -1
 
             Try
-                da("Getting GPU and CPU Information")
+                WriteLog("Getting GPU and CPU Information")
                 Dim dx As New Direct3D
                 Dim adapterIds As String = ""
                 If IsNothing(dx.Adapters) = False Then
@@ -1309,7 +1309,7 @@ Partial Public Class MainForm
 
             alr.b = ff()
             If alr.b <> "" Then
-                If silent = False Then da("CPU: " & alr.b)
+                If silent = False Then WriteLog("CPU: " & alr.b)
 
                 ' A count of 1 uses the singular word, for example "1 core, 4 threads".
                 Dim coresText As String = AppState.aqo.ToString & " cores"
@@ -1317,16 +1317,16 @@ Partial Public Class MainForm
                 If AppState.aqo = 1 Then coresText = "1 core"
                 Dim threadsText As String = AppState.aqn.ToString & " threads"
                 If AppState.aqn = 1 Then threadsText = "1 thread"
-                If silent = False Then da(coresText & ", " & threadsText)
+                If silent = False Then WriteLog(coresText & ", " & threadsText)
             End If
 
 
             For gpuNumber As Integer = 0 To UBound(alr.d)
-                If silent = False Then da("GPU " & (gpuNumber + 1).ToString & ": " & alr.d(gpuNumber))
+                If silent = False Then WriteLog("GPU " & (gpuNumber + 1).ToString & ": " & alr.d(gpuNumber))
             Next
 
             If alr.c > 0 Then
-                If silent = False Then da("Displays: " & alr.c.ToString)
+                If silent = False Then WriteLog("Displays: " & alr.c.ToString)
             End If
 
             ' The value is divided by 1024 twice. For example, 8589934592 gives 8192.
@@ -1338,20 +1338,20 @@ Partial Public Class MainForm
                 kj(i) = Nothing
             Next
 
-            amk = cw(SettingStore.a("AutoExit", "Enabled", "False"))
+            amk = IsSettingOff(SettingStore.a("AutoExit", "Enabled", "False"))
             aml = SettingStore.a("AutoExit", "Minutes", 10)
 
-            akr = cw(SettingStore.a("Interface", "OneClickLaunch", "False"))
-            ajy = cw(SettingStore.a("ExitScreen", "ConfirmExitGameTimer ", "False"))
-            akl = cw(SettingStore.a("Interface", "EnableDefaultFilters", "True"))
-            amn = cw(SettingStore.a("Audio", "PlaySoundInVideos", "True"))
-            amr = cw(SettingStore.a("Interface", "EnableAdditionalDetail", "True"))
-            amp = cw(SettingStore.a("Interface", "ShowSystem", "True"))
-            amq = cw(SettingStore.a("Interface", "ShowRatings", "True"))
+            akr = IsSettingOff(SettingStore.a("Interface", "OneClickLaunch", "False"))
+            ajy = IsSettingOff(SettingStore.a("ExitScreen", "ConfirmExitGameTimer ", "False"))
+            akl = IsSettingOff(SettingStore.a("Interface", "EnableDefaultFilters", "True"))
+            amn = IsSettingOff(SettingStore.a("Audio", "PlaySoundInVideos", "True"))
+            amr = IsSettingOff(SettingStore.a("Interface", "EnableAdditionalDetail", "True"))
+            amp = IsSettingOff(SettingStore.a("Interface", "ShowSystem", "True"))
+            amq = IsSettingOff(SettingStore.a("Interface", "ShowRatings", "True"))
 
-            aof = cw(SettingStore.a("AttractMode", "Enabled", "True"))
-            aih = cw(SettingStore.a("AttractMode", "EnableAttractModeHighScores", "True"))
-            aod = cw(SettingStore.a("AttractMode", "MuteAudio", "False"))
+            aof = IsSettingOff(SettingStore.a("AttractMode", "Enabled", "True"))
+            aih = IsSettingOff(SettingStore.a("AttractMode", "EnableAttractModeHighScores", "True"))
+            aod = IsSettingOff(SettingStore.a("AttractMode", "MuteAudio", "False"))
             aoe = SettingStore.a("AttractMode", "Timer", 1.0)
             aog = SettingStore.a("AttractMode", "ShowFor", 15.0)
             aoo = de(SettingStore.a("Display", "MenuColor", ""), Color.Orange)
@@ -1380,7 +1380,7 @@ Partial Public Class MainForm
             For Each fontFile As String In fontFiles
 
                 If IsNothing(iq) Then
-                    If silent = False Then da("Loading Font")
+                    If silent = False Then WriteLog("Loading Font")
                     iq = New System.Drawing.Text.PrivateFontCollection()
                 End If
 
@@ -1648,7 +1648,7 @@ Partial Public Class MainForm
 
             la(UBound(la)).a = "PinballX"
 
-            anb = cw(SettingStore.a("Display", "WheelAutoCrop", "True"))
+            anb = IsSettingOff(SettingStore.a("Display", "WheelAutoCrop", "True"))
 
             ReDim amz(UBound(ajq))
             ReDim jl(UBound(ajq))
@@ -1693,7 +1693,7 @@ Partial Public Class MainForm
             End If
             gx()
 
-            If silent = False Then da("Load Game List")
+            If silent = False Then WriteLog("Load Game List")
             AddSimpleEntry("", "", "")
 
             ' The first run waits until at least 1 s has passed since startTick. The loop also
@@ -1726,7 +1726,7 @@ Partial Public Class MainForm
                 If Environment.TickCount - xdmdStartTick > 3000 Then
                     'XDMD not loaded, try again when an X table is loaded
                     alg = True
-                    da("XDMD timeout - disabling")
+                    WriteLog("XDMD timeout - disabling")
                     Try
                         xdmdThread.Interrupt()
                     Catch
@@ -1759,8 +1759,8 @@ Partial Public Class MainForm
         End If
 
         If es() And (Not silent OrElse realDmdReady) Then
-            da("Real DMD Initialized")
-            da("Device: " & alc.RealDMDDeviceInUse)
+            WriteLog("Real DMD Initialized")
+            WriteLog("Device: " & alc.RealDMDDeviceInUse)
         End If
 
         ' The placeholder uses the colour variant when colour is enabled. Videos are tried before
@@ -1798,8 +1798,8 @@ Partial Public Class MainForm
         ' The AutoConfigure result is stored in agx on the first run. Later rebuilds write the
         ' default settings again only if it was on.
         If firstRun Then
-            If cw(SettingStore.a("VisualPinball", "AutoConfigure", "False")) Then
-                da("Auto configure Visual Pinball")
+            If IsSettingOff(SettingStore.a("VisualPinball", "AutoConfigure", "False")) Then
+                WriteLog("Auto configure Visual Pinball")
                 agx = True
                 WriteDefaultSettings()
             Else
@@ -1819,7 +1819,7 @@ Partial Public Class MainForm
             ' setting, ako, AppState.aqr or gt() is true. akm and aks record the choice and akn
             ' records when it was made.
             windowedFullScreen = forceWindowed
-            If cw(SettingStore.a("Display", "FullScreenWindowedNew", "False")) Then windowedFullScreen = True
+            If IsSettingOff(SettingStore.a("Display", "FullScreenWindowedNew", "False")) Then windowedFullScreen = True
             If ako Then windowedFullScreen = True
             If AppState.aqr Then windowedFullScreen = True
             If gt() Then windowedFullScreen = True
@@ -1830,7 +1830,7 @@ Partial Public Class MainForm
             Try
                 Try
                     If windowedFullScreen Then
-                        If silent = False And firstRun Then da("Main display running full screen windowed.")
+                        If silent = False And firstRun Then WriteLog("Main display running full screen windowed.")
                     End If
                     Try
                         If windowedFullScreen Then
@@ -1854,7 +1854,7 @@ Partial Public Class MainForm
                         End If
                     End Try
                 Catch ex As Exception
-                    If silent = False Then da(ex.Message)
+                    If silent = False Then WriteLog(ex.Message)
                     If firstRun = False And windowedFullScreen = False Then Throw ex
 
                     ' Monitor fallback order after a failure: 1 becomes 0, 0 becomes 1, any other
@@ -1898,7 +1898,7 @@ Partial Public Class MainForm
                     akm = windowedFullScreen
                     aks = windowedFullScreen
                     If silent = False Then
-                        da("Exeption intializing display. Trying full screen windowed.")
+                        WriteLog("Exeption intializing display. Trying full screen windowed.")
                         ako = True
                     End If
                     akn = Environment.TickCount
@@ -1998,13 +1998,13 @@ Partial Public Class MainForm
 
         If firstRun Then
             If Not silent Then
-                da("Loading Surfaces")
+                WriteLog("Loading Surfaces")
             End If
         End If
         bl()
         If firstRun Then
             If Not silent Then
-                da("Finished Loading Surfaces")
+                WriteLog("Finished Loading Surfaces")
             End If
         End If
 

@@ -4,9 +4,13 @@ Partial Public Class MainForm
         Normal = 0
     End Enum
 
+    Private _lastSystemFilter As Object
     Private ab As Object
+    Private activeCommand As PendingCommand
     Private ActiveGameID As Integer
+    Private activeVideo As Object
     Private activityChecked As Boolean
+    Private AddKeyMapping As Object
     Private agu As Boolean
     Private agx As Boolean
     Private agy As Boolean
@@ -68,7 +72,7 @@ Partial Public Class MainForm
     Private amz As Object()
     Private ana As Integer
     Private anb As Boolean
-    Public AnimationBackColor As Object
+    Public AnimationBackColor As Color
     Private anl As Object
     Private anm As Object
     Private ann As Object
@@ -102,7 +106,7 @@ Partial Public Class MainForm
     Private arrowDownRenderer As Object
     Private arrowUpRenderer As Object
     Private aryAmbiance As Object
-    Private attractPlayer As Boolean
+    Private attractPlayer As Object
     Private attractPlayerId As Object
     Private attractRenderer As Object
     Private audioInitialized As Boolean
@@ -112,7 +116,7 @@ Partial Public Class MainForm
     Private BackColour As Color
     Private BackglassLayout As Boolean
     Private backgroundAlpha As Integer
-    Public BackgroundColor As Object
+    Public BackgroundColor As Color
     Private backgroundDisabled As Boolean
     Private backgroundIndex As Object
     Public BackgroundMediaDC As IntPtr
@@ -148,7 +152,8 @@ Partial Public Class MainForm
     Private CECArr As String()
     Private CecCodes As Integer
     Private CecRunning As Boolean
-    Public components As System.ComponentModel.Container
+    Public components As System.ComponentModel.IContainer
+    Private configIni As IniFile3
     Private Counter10 As Integer
     Private Counter11 As Integer
     Private Counter12 As Integer
@@ -162,16 +167,22 @@ Partial Public Class MainForm
     Private Counter8 As Integer
     Private Counter9 As Integer
     Private CqValue As Object
+    Private CRFExtension As String
     Private CrfValue As Object
     Private CurrentGameIndex As Object
     Private CurrentListFile As Object
     Private currentListFilter As Object
     Private currentListName As Object
     Private currentListPath As Object
+    Private CurrentlyPlayingThread As Object
     Private currentMode As Object
+    Private CurrentPlayingCount As Integer
     Private currentSlide As Object
     Private CurrentTable As Object()
+    Private currentVideoPath As String
     Private CustomScreen As Boolean
+    Private cw As Object
+    Private da As Object
     Private DarkTime As Integer
     Private DdaGrabFailed As Boolean
     Private DdagrabUnavailable As Boolean
@@ -188,15 +199,18 @@ Partial Public Class MainForm
     Private DisplayDevice As Object
     Private DisplayExitScreen As Boolean
     Public dmd_orientation As Object
-    Public dmd_theme_image_x As Object
-    Public DMD_Theme_Load As Object
-    Public dmd_theme_use_type_x As Object
+    Public dmd_theme_image_x As Integer
+    Public DMD_Theme_Load As Boolean
+    Public dmd_theme_use_type_x As Boolean
+    Private dmdFinished As Boolean
     Private DMDLayout As Boolean
     Private DMDT_Drawing As Object
     Private DMDT_MenuBackground As Object
     Private DMDT_Title As Object
     Public DmdThemeImages As Object()
+    Private DMDTInformationFileO As Integer
     Private DMDTLogin As Integer
+    Private dmdVideoEnabled As Boolean
     Private DownSound As Object
     Private dScaleRatio As Double
     Private EasterEggFadeTime As Double
@@ -207,10 +221,15 @@ Partial Public Class MainForm
     Private EncoderPath As Object
     Private EncoderPreset As String
     Private EncoderRateControl As String
+    Private exitArmed As Boolean
     Private ExitBackColor As Object
     Private ExitCecArr As String()
     Private ExitCecCount As Integer
+    Private exitConfirmed As Boolean
     Private ExitEvent As Boolean
+    Private exitFade As Integer
+    Private ExitG1 As Boolean
+    Private exitHoldStart As Object
     Private ExitRequested As Boolean
     Private ExtraEncoderArgs As Object
     Private ExtraQualityArgs As Object
@@ -220,6 +239,7 @@ Partial Public Class MainForm
     Private FadeOutTime As Double
     Private FallbackMediaSearch As Boolean
     Private FastEncoderSpeed As Integer
+    Private fatalError As Object
     Private FavouritesOnly As Boolean
     Private FFMPEG_Codec_Fallback As String
     Private FFMPEG_Codec_Video As String
@@ -234,9 +254,11 @@ Partial Public Class MainForm
     Private FixedFrameRate As Boolean
     Private flyerRenderer As Object
     Private FormatVideo As String
+    Private FrameGrabber As NetVideoPlayer.CaptureVideoPlayer
+    Private FrameGrabberReady As Boolean
     Private frameOverlay As Object
     Private FramePerSecond As Object
-    Public FramePlaybackSpeed As Object
+    Public FramePlaybackSpeed As playback_speed
     Private frameRate As String
     Private frmLogin As Object
     Private frmMusic As Object
@@ -244,20 +266,25 @@ Partial Public Class MainForm
     Private fullScreenUnderlay As Object
     Private GameDisplay_FPS As Object
     Private GameList As GameEntry()
+    Private Games As Object()
     Private GameSlots1 As GameEntry()
     Private GameSlots2 As GameEntry()
-    Public GameStarted As Object
+    Public GameStarted As Boolean
     Private gameState As Integer
-    Public GameWindowReady As Object
+    Private GameStatus As String
+    Public GameWindowReady As Boolean
     Private gifBackgroundColor As Object
     Private gj As Object
+    Private GoingInGame As Boolean
     Private GrabberExe As String
     Private graphicsDevice As Object
     Private HardwareVideoCodec As Object
     Private hasRatings As Boolean
     Private hb As Object()
     Private HelpLayout As Boolean
+    Private hideUpdateNotice As Boolean
     Private hm As Boolean
+    Private hooksEnabled As Object
     Private hp As Object()
     Private hq As Object
     Private hv As Boolean
@@ -293,11 +320,14 @@ Partial Public Class MainForm
     Private InstanceId As Object
     Private InstructionCard As Object
     Private instructionCardRenderer As Object
+    Private InstructionDelay As Integer
+    Private InstructionDelayStart As Integer
     Private InstructionLine As Integer
     Private InstructionsLeft As Integer
     Private InstructionsLoader As Object
     Private InstructionsPage As Integer
     Private InstructionsTop As Integer
+    Private InstructionTable As Integer
     Private intStartupState As Integer
     Private intVirtualArcadeMultiplier As Integer
     Private intVPx_Filter_Rating As Integer
@@ -305,7 +335,8 @@ Partial Public Class MainForm
     Private iq As System.Drawing.Text.PrivateFontCollection
     Private isClosing As Boolean
     Private IsRefreshing As Boolean
-    Public IsRenderActive As Object
+    Public IsRenderActive As Boolean
+    Private IsTrue As Object
     Private ItemHeight As Object
     Private ItemList1 As ArrayList
     Private ItemList2 As ArrayList
@@ -355,7 +386,7 @@ Partial Public Class MainForm
     Private ItemSlot7 As Object
     Private ItemSlot8 As Object
     Private ItemSlot9 As Object
-    Private jD3D As Boolean
+    Private jD3D As Object
     Private jk As RenderContext
     Private jl As Object()
     Private jumpInterval As Object
@@ -381,9 +412,12 @@ Partial Public Class MainForm
     Private lastSoundChannel As Object
     Private lastSoundTick As Integer
     Private lastSystemName As String
+    Private latestVersion As String
     Private launchChannel As Object
     Public LaunchFlags As Object
     Private launchSample As Object
+    Private launchSoundId As Object
+    Private launchSoundStream As Object
     Private LaunchWithoutMenu As Boolean
     Private LeftEdgeLatched As Boolean
     Private leftFlipperChannel As Object
@@ -400,15 +434,14 @@ Partial Public Class MainForm
     Private lm As Object
     Private lngGoto As Object
     Private lngMenuTimeout As Integer
-    Public Load_Video As Object
+    Public Load_Video As Boolean
     Private loadedListFiles As Object
     Private loadedMediaCount As Integer
-    Private loadingThread As Boolean
+    Private loadingThread As Threading.Thread
     Private LoadIni As Boolean
     Private LoadVideosNoAudio As Boolean
     Private LockObject As Object
-    Public Log As Object
-    Public LogError As Object
+    Private LogFile As Object
     Private Login_LoggedIn As Boolean
     Private Login_Vote As Integer
     Private Login_VoteN As String
@@ -420,9 +453,12 @@ Partial Public Class MainForm
     Private LoginSound As Object
     Private LoginState As Integer
     Private LoginTextList As Object()
+    Private logLock As New Object()
+    Private LogMessage As Object
     Private logoFrames As Object()
     Private LogoPlayerAvailable As Boolean
     Private logoRenderer As Object
+    Private logWriter As StreamWriter
     Private Lookup1 As Dictionary(Of String, Integer)
     Private Lookup2 As Dictionary(Of String, Integer)
     Private Lookup3 As Dictionary(Of String, Integer)
@@ -469,6 +505,7 @@ Partial Public Class MainForm
     Private mq As String
     Private mr As String
     Private MSaver As Boolean
+    Private msText As String
     Private mt As String
     Private MusicLayout As Boolean
     Private musicStream As Object
@@ -485,6 +522,7 @@ Partial Public Class MainForm
     Private NextSound As Object
     Private nh As Integer
     Private ni As Integer
+    Private NoAudiox As String
     Private NumberValue1 As Double
     Private NumberValue2 As Double
     Private nx As Object
@@ -564,6 +602,8 @@ Partial Public Class MainForm
     Private overlayExists As Boolean
     Private overlayPath As String
     Private OverlayRenderer As FrameRenderer
+    Private ParseBool As Object
+    Private ParseBoolean As Object
     Private PauseDuration As Object()
     Private PendingCommands As Object
     Private PhotoListInformation As Object()
@@ -576,7 +616,7 @@ Partial Public Class MainForm
     Private PlaylistEntries As PlaylistEntry()
     Private PlayMovieInRealDMDThread As Object
     Private PlayMovieRealDMD As Threading.Thread
-    Public PopError As Object
+    Private playStartupVideo As Object
     Private PopularOnly As Boolean
     Private PreloadFadeFiles As Boolean
     Private PreloadMedia As Boolean
@@ -585,8 +625,10 @@ Partial Public Class MainForm
     Private previewBackgroundAlpha As Integer
     Private PreviewIndex As Integer
     Private previewRenderer As Object
+    Private previewVideo As Object
     Private PreviousSound As Object
     Private Processes As ProcessManager
+    Public ProcessEvents As Object
     Private ProgramEXEFolder As String
     Private RatingFilter As Object
     Private ratingRenderer As Object
@@ -598,7 +640,10 @@ Partial Public Class MainForm
     Private RECORDINGQUALITY As Integer
     Private RecordingSucceeded As Boolean
     Private refreshMedia As Boolean
+    Private refreshRate As Object
     Private RegistryStore As RegistryAccess2
+    Private reloadVideo As Boolean
+    Private reloadWithOptions As Object
     Private RemoteActionPending As Boolean
     Private RemoteCommand As Object
     Private RemoteSettingsData As Object
@@ -609,6 +654,7 @@ Partial Public Class MainForm
     Private RenderSizes As Size()
     Private RenderStateInfo As RenderState
     Private RepeatActive As Boolean
+    Private RestartOnExit As Boolean
     Private RestrictedMode As Boolean
     Private RightEdgeLatched As Boolean
     Private rightFlipperChannel As Object
@@ -643,9 +689,11 @@ Partial Public Class MainForm
     Private SessionKey As String
     Private settingsChanged As Boolean
     Public SettingStore As SettingsStore
+    Private shadowColor As Object
     Private showFrameOverlay As Object
     Private ShowGameLoadingMedia As Boolean
     Private showInfo As Boolean
+    Private ShutdownOnExit As Boolean
     Private ShutdownRequested As Boolean
     Private skipFrames3 As Boolean
     Private skipFrames4 As Boolean
@@ -657,11 +705,14 @@ Partial Public Class MainForm
     Private slideFrameReady As Boolean
     Private slideRenderers As Object()
     Private slideshowAction As Integer
+    Private slideSizes As Size()
     Private SoftwareVideoCodec As Object
     Private SortMode As Object
     Private soundBusy As Object
     Private StartTick As Integer
     Private statusMessage As Object
+    Private statusState As Integer
+    Private statusThread As Threading.Thread
     Private StopStreaming As Boolean
     Private StreamAborted As Boolean
     Private StreamQuality As Object
@@ -676,6 +727,7 @@ Partial Public Class MainForm
     Private strPLAYSPECIFICMUSICTHEME As String
     Private strSelfRestart As Object
     Private strTempPath As Object
+    Private strToBool As Object
     Private strVPx_Filter_Company As String
     Private strVPx_Filter_Custom As String
     Private strVPx_Filter_FilterINI As String
@@ -691,13 +743,15 @@ Partial Public Class MainForm
     Private SystemsMenuEnabled As Boolean
     Private TableItems As TableItem()
     Private TableList As Object
-    Public TableMode As Object
+    Public TableMode As Boolean
     Private TextAreaWidth As Object
     Private TextArray1 As String()
     Private TextArray2 As String()
     Private TextArray3 As String()
     Private TextBuffer As String()
+    Private textColor As Object
     Private TextColourFavouriteMode As Color
+    Private textFont As Object
     Private TextLines As TextLine()
     Private TextShadowColourFavouriteMode As Color
     Private TextValue1 As String
@@ -718,10 +772,14 @@ Partial Public Class MainForm
     Private TextValue7 As String
     Private TextValue8 As String
     Private TextValue9 As String
-    Public ThemeSoundTick As Object
+    Private theme As Object
+    Public ThemeSoundTick As Integer
     Private ThreadAllowMultiple As Object
     Private ThreadFilterINIs As Threading.Thread
-    Private ThreadRemoteDisk As Boolean
+    Private ThreadRemoteDisk As Threading.Thread
+    Private tickerPosition As Integer
+    Private tickerText As Object
+    Private tickerWidth As Object
     Private TickValue As Long
     Private TimeOffsetHours As Object
     Private TinyFont As Double
@@ -735,6 +793,7 @@ Partial Public Class MainForm
     Private underlayExists As Boolean
     Private underlayPath As String
     Private underlayRenderer As FrameRenderer
+    Private updateAvailable As Boolean
     Private UploadMediaName As Object
     Private UploadMediaPath As Object
     Private UploadSessionKey As Object
@@ -748,6 +807,8 @@ Partial Public Class MainForm
     Private VideoCaptureCRF As Integer
     Private VideoCaptureCRFLow As Integer
     Private VideoCodec As String
+    Private videoFrames As FrameRenderer()
+    Private videoLayout As Object
     Private videoLoading As Object
     Public VideoPlayer As NetVideoPlayer.CaptureVideoPlayer
     Private VideosLayout As Boolean
@@ -756,7 +817,8 @@ Partial Public Class MainForm
     Private WheelLayout As Boolean
     Private wheelRenderer As Object
     Private WindowHandle As Object
-    Public WindowIsFullscreen As Object
+    Public WindowIsFullscreen As Boolean
+    Private WriteToLog As Object
     Private yearRenderer As Object
 
 End Class

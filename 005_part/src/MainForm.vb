@@ -123,7 +123,7 @@ Partial Public Class MainForm
                 Thread.Sleep(1000)
                 Try
                     Dim ini As New IniFile3(AppState.AppPath & "\config\PinballX.ini")
-                    LaunchProcessQuiet(ini.GetString("ExitProgram", "WorkingPath", ""), ini.GetString("ExitProgram", "Executable", ""), ParseBoolean(ini.GetString("ExitProgram", "HideWindow", "False")), ini.GetString("ExitProgram", "Parameters", ""), ParseBoolean(ini.GetString("ExitProgram", "WaitForExit", "true")))
+                    LaunchProcessQuiet(ini.GetString("ExitProgram", "WorkingPath", ""), ini.GetString("ExitProgram", "Executable", ""), IsSettingOffStatic(ini.GetString("ExitProgram", "HideWindow", "False")), ini.GetString("ExitProgram", "Parameters", ""), IsSettingOffStatic(ini.GetString("ExitProgram", "WaitForExit", "true")))
                 Catch ex As Exception
                 End Try
                 Return
@@ -497,7 +497,7 @@ Partial Public Class MainForm
                         If endPos = pos Then
                             gameList(lastIndex).HideDmd = True
                         Else
-                            gameList(lastIndex).HideDmd = IsTrue(Me.DecodeXmlApostrophes(Mid(line, pos, endPos - pos)))
+                            gameList(lastIndex).HideDmd = IsSettingOff(Me.DecodeXmlApostrophes(Mid(line, pos, endPos - pos)))
                         End If
                     End If
 
@@ -508,7 +508,7 @@ Partial Public Class MainForm
                         If endPos = pos Then
                             gameList(lastIndex).HideTopper = True
                         Else
-                            gameList(lastIndex).HideTopper = IsTrue(Me.DecodeXmlApostrophes(Mid(line, pos, endPos - pos)))
+                            gameList(lastIndex).HideTopper = IsSettingOff(Me.DecodeXmlApostrophes(Mid(line, pos, endPos - pos)))
                         End If
                     End If
 
@@ -519,7 +519,7 @@ Partial Public Class MainForm
                         If endPos = pos Then
                             gameList(lastIndex).HideBackglass = True
                         Else
-                            gameList(lastIndex).HideBackglass = IsTrue(Me.DecodeXmlApostrophes(Mid(line, pos, endPos - pos)))
+                            gameList(lastIndex).HideBackglass = IsSettingOff(Me.DecodeXmlApostrophes(Mid(line, pos, endPos - pos)))
                         End If
                     End If
 
@@ -577,7 +577,7 @@ Partial Public Class MainForm
                     If pos > 0 Then
                         pos = InStr(pos, line, ">") + 1
                         endPos = InStr(pos, line, "<")
-                        If Not IsTrue(Mid(line, pos, endPos - pos)) Then
+                        If Not IsSettingOff(Mid(line, pos, endPos - pos)) Then
                             ' Indexes are wrapped in ";" on both sides so that ";1;" cannot match
                             ' inside ";11;".
                             disabledEntries.Append(";" & lastIndex.ToString() & ";")
@@ -589,7 +589,7 @@ Partial Public Class MainForm
 
         ' Auto-add needs the setting to be on and the caller to allow it. LoadGameFile always
         ' allows it.
-        If IsTrue(SettingStore.GetValue("GameManager", "AutoAddTablesFrontEnd", "false")) And Not skipAutoAdd Then
+        If IsSettingOff(SettingStore.GetValue("GameManager", "AutoAddTablesFrontEnd", "false")) And Not skipAutoAdd Then
             If FolderExists(SettingStore.GetSystemValue(systemName, "tablepath")) Then
                 Dim existingName As String
                 Dim dotPos As Integer

@@ -75,7 +75,7 @@ Public Class TopperForm
             m_workthread.Start()
         Catch ex As Exception
             m_workbusy = False
-            DisplayOptions.AppSettings.LogError(ex.Message & StringHelper.CrLf & ex.StackTrace)
+            DisplayOptions.AppSettings.WriteLog(ex.Message & StringHelper.CrLf & ex.StackTrace)
             BeforeAnimation = False
         End Try
     End Sub
@@ -187,7 +187,7 @@ Public Class TopperForm
                                                 End If
                                             Loop
                                         Catch ex As Exception
-                                            DisplayOptions.AppSettings.LogError(ex.Message & StringHelper.CrLf & ex.StackTrace)
+                                            DisplayOptions.AppSettings.WriteLog(ex.Message & StringHelper.CrLf & ex.StackTrace)
                                         End Try
                                         Try
                                             If Not (m_vid Is Nothing) Then

@@ -43,11 +43,6 @@ Partial Public Class MainForm
 
     End Function
 
-    ''' <summary>Temp Path with Trailing Slash</summary>
-    Private Function GetTempDirectory() As String
-        Return Path.GetTempPath()
-    End Function
-
     ''' <summary>
     ''' sDirectoryName is the folder search pattern and sFileTypes a ";"-separated list of file
     ''' patterns. Empty strings become "*.*". A Nothing sFileTypes lists no files from this folder.
@@ -181,10 +176,6 @@ Partial Public Class MainForm
         Next
         Return sSB
     End Function
-
-    Private Sub Pause(ByVal Milliseconds As Integer)
-        System.Threading.Thread.Sleep(Milliseconds)
-    End Sub
 
 
     Public Sub OnUnhandledException(ByVal sender As Object, ByVal a As UnhandledExceptionEventArgs)
