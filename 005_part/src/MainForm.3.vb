@@ -80,7 +80,7 @@ Partial Public Class MainForm
             ' Zaccaria, Pinball FX2, Pinball FX3 and Pinball Arcade default to disabled when the
             ' setting is missing. Future Pinball, Visual Pinball and MFME default to enabled. A
             ' system only gets a slot if its main XML exists.
-            If IsSettingOff(ks.a("Zaccaria", "Enabled", "false")) Then
+            If IsSettingOff(SettingStore.a("Zaccaria", "Enabled", "false")) Then
                 If File.Exists(AppState.aqf & "\Databases\Zaccaria\Zaccaria.xml") Then
                     Call WriteLog("Loading Database: Zaccaria")
                     ' The ajq slot is added only after its database has loaded, so ajq order
@@ -106,7 +106,7 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If IsSettingOff(ks.a("PinballFX2", "Enabled", "false")) Then
+            If IsSettingOff(SettingStore.a("PinballFX2", "Enabled", "false")) Then
                 If File.Exists(AppState.aqf & "\Databases\Pinball FX2\Pinball FX2.xml") Then
                     Call WriteLog("Loading Database: Pinball FX2")
                     Call LoadGameList(AppState.aqf & "\Databases\Pinball FX2\Pinball FX2.xml", "Pinball FX2", "Pinball FX2", False, "", "Pinball FX2\Pinball FX2", True, False)
@@ -130,7 +130,7 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If IsSettingOff(ks.a("PinballFX3", "Enabled", "false")) Then
+            If IsSettingOff(SettingStore.a("PinballFX3", "Enabled", "false")) Then
                 If File.Exists(AppState.aqf & "\Databases\Pinball FX3\Pinball FX3.xml") Then
                     Call WriteLog("Loading Database: Pinball FX3")
                     Call LoadGameList(AppState.aqf & "\Databases\Pinball FX3\Pinball FX3.xml", "Pinball FX3", "Pinball FX3", False, "", "Pinball FX3\Pinball FX3", True, False)
@@ -154,7 +154,7 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If IsSettingOff(ks.a("PinballArcade", "Enabled", "false")) Then
+            If IsSettingOff(SettingStore.a("PinballArcade", "Enabled", "false")) Then
                 If File.Exists(AppState.aqf & "\Databases\Pinball Arcade\Pinball Arcade.xml") Then
                     Call WriteLog("Loading Database: Pinball Arcade")
                     Call LoadGameList(AppState.aqf & "\Databases\Pinball Arcade\Pinball Arcade.xml", "Pinball Arcade", "Pinball Arcade", False, "", "Pinball Arcade\Pinball Arcade", True, False)
@@ -178,7 +178,7 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If IsSettingOff(ks.a("FuturePinball", "Enabled", "true")) Then
+            If IsSettingOff(SettingStore.a("FuturePinball", "Enabled", "true")) Then
                 If File.Exists(AppState.aqf & "\Databases\Future Pinball\Future Pinball.xml") Then
                     Call WriteLog("Loading Database: Future Pinball")
                     Call LoadGameFile(AppState.aqf & "\Databases\Future Pinball\Future Pinball.xml", "FuturePinball", "Future Pinball", False, "", "Future Pinball\Future Pinball")
@@ -202,7 +202,7 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If IsSettingOff(ks.a("VisualPinball", "Enabled", "true")) Then
+            If IsSettingOff(SettingStore.a("VisualPinball", "Enabled", "true")) Then
                 If File.Exists(AppState.aqf & "\Databases\Visual Pinball\Visual Pinball.xml") Then
                     Call WriteLog("Loading Database: Visual Pinball")
                     Call LoadGameFile(AppState.aqf & "\Databases\Visual Pinball\Visual Pinball.xml", "VisualPinball", "Visual Pinball", False, "", "Visual Pinball\Visual Pinball")
@@ -226,7 +226,7 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If IsSettingOff(ks.a("MFME", "Enabled", "true")) Then
+            If IsSettingOff(SettingStore.a("MFME", "Enabled", "true")) Then
                 If File.Exists(AppState.aqf & "\Databases\MFME\MFME.xml") Then
                     Call WriteLog("Loading Database: MFME")
                     Call LoadGameFile(AppState.aqf & "\Databases\MFME\MFME.xml", "MFME", "MFME", False, "", "MFME\MFME")
@@ -254,14 +254,14 @@ Partial Public Class MainForm
             ' needs Enabled, a non-empty Name, and Databases\<Name>\<Name>.xml on disk. The slot's
             ' b value is the section key, for example "System_7", not the display name.
             For systemNumber = 1 To 60 Step 1
-                If IsSettingOff(ks.c("System_" & systemNumber.ToString, "Enabled")) Then
-                    If ks.a("System_" & systemNumber.ToString, "Name", "") <> "" Then
-                        If File.Exists(AppState.aqf & "\Databases\" & ks.a("System_" & systemNumber.ToString, "Name", "Dufff") & "\" & ks.a("System_" & systemNumber.ToString, "Name", "Dufff") & ".xml") Then
-                            Call WriteLog("Loading Database: " & ks.a("System_" & systemNumber.ToString, "Name", ""))
-                            Call LoadGameFile(AppState.aqf & "\Databases\" & ks.a("System_" & systemNumber.ToString, "Name", "") & "\" & ks.a("System_" & systemNumber.ToString, "Name", "") & ".xml", "System_" & systemNumber.ToString, ks.c("System_" & systemNumber.ToString, "Name"), True, "", ks.a("System_" & systemNumber.ToString, "Name", "") & "\" & ks.a("System_" & systemNumber.ToString, "Name", ""))
+                If IsSettingOff(SettingStore.c("System_" & systemNumber.ToString, "Enabled")) Then
+                    If SettingStore.a("System_" & systemNumber.ToString, "Name", "") <> "" Then
+                        If File.Exists(AppState.aqf & "\Databases\" & SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff") & "\" & SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff") & ".xml") Then
+                            Call WriteLog("Loading Database: " & SettingStore.a("System_" & systemNumber.ToString, "Name", ""))
+                            Call LoadGameFile(AppState.aqf & "\Databases\" & SettingStore.a("System_" & systemNumber.ToString, "Name", "") & "\" & SettingStore.a("System_" & systemNumber.ToString, "Name", "") & ".xml", "System_" & systemNumber.ToString, SettingStore.c("System_" & systemNumber.ToString, "Name"), True, "", SettingStore.a("System_" & systemNumber.ToString, "Name", "") & "\" & SettingStore.a("System_" & systemNumber.ToString, "Name", ""))
                             ReDim Preserve ajq(StringHelper.detectVarOccurranceFromString(ajq) + 1)
                             Dim slot As Integer = StringHelper.detectVarOccurranceFromString(ajq)
-                            ajq(slot).a = ks.a("System_" & systemNumber.ToString, "Name", "")
+                            ajq(slot).a = SettingStore.a("System_" & systemNumber.ToString, "Name", "")
                             ajq(slot).b = StringHelper.removeENDLiterals("System_" & systemNumber.ToString)
                             If File.Exists(underlayPath & ajq(slot).a & ".gif") Then
                                 ajq(slot).d = underlayPath & ajq(slot).a & ".gif"
@@ -387,7 +387,7 @@ Partial Public Class MainForm
             ' named after the folder is skipped because it was already loaded as the main database
             ' above.
             If Directory.Exists(AppState.aqf & "\Databases\MFME") Then
-                If IsSettingOff(ks.a("MFME", "Enabled", "true")) Then
+                If IsSettingOff(SettingStore.a("MFME", "Enabled", "true")) Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\MFME", "*.xml")
                     For Each xmlPath As String In xmlFiles
                         Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -420,7 +420,7 @@ Partial Public Class MainForm
                 End If
             End If
             If Directory.Exists(AppState.aqf & "\Databases\Zaccaria") Then
-                If IsSettingOff(ks.a("Zaccaria", "Enabled", "false")) Then
+                If IsSettingOff(SettingStore.a("Zaccaria", "Enabled", "false")) Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Zaccaria", "*.xml")
                     For Each xmlPath As String In xmlFiles
                         Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -450,7 +450,7 @@ Partial Public Class MainForm
                 End If
             End If
             If Directory.Exists(AppState.aqf & "\Databases\Pinball FX2") Then
-                If IsSettingOff(ks.a("PinballFX2", "Enabled", "false")) Then
+                If IsSettingOff(SettingStore.a("PinballFX2", "Enabled", "false")) Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Pinball FX2", "*.xml")
                     For Each xmlPath As String In xmlFiles
                         Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -480,7 +480,7 @@ Partial Public Class MainForm
                 End If
             End If
             If Directory.Exists(AppState.aqf & "\Databases\Pinball FX3") Then
-                If IsSettingOff(ks.a("PinballFX3", "Enabled", "false")) Then
+                If IsSettingOff(SettingStore.a("PinballFX3", "Enabled", "false")) Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Pinball FX3", "*.xml")
                     For Each xmlPath As String In xmlFiles
                         Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -509,7 +509,7 @@ Partial Public Class MainForm
                     Next
                 End If
             End If
-            If IsSettingOff(ks.a("PinballArcade", "Enabled", "False")) Then
+            If IsSettingOff(SettingStore.a("PinballArcade", "Enabled", "False")) Then
                 If Directory.Exists(AppState.aqf & "\Databases\Pinball Arcade") Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Pinball Arcade", "*.xml")
                     For Each xmlPath As String In xmlFiles
@@ -598,22 +598,22 @@ Partial Public Class MainForm
             ' Custom scans for user systems run only when the main <Name>.xml exists, matching the
             ' rule used when the main databases were loaded.
             For systemNumber = 1 To 60 Step 1
-                If IsSettingOff(ks.c("System_" & systemNumber.ToString, "Enabled")) Then
-                    If ks.a("System_" & systemNumber.ToString, "Name", "") <> "" Then
-                        If File.Exists(AppState.aqf & "\Databases\" & ks.a("System_" & systemNumber.ToString, "Name", "Dufff") & "\" & ks.a("System_" & systemNumber.ToString, "Name", "Dufff") & ".xml") Then
-                            Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\" & ks.a("System_" & systemNumber.ToString, "Name", "Dufff"), "*.xml")
+                If IsSettingOff(SettingStore.c("System_" & systemNumber.ToString, "Enabled")) Then
+                    If SettingStore.a("System_" & systemNumber.ToString, "Name", "") <> "" Then
+                        If File.Exists(AppState.aqf & "\Databases\" & SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff") & "\" & SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff") & ".xml") Then
+                            Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\" & SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff"), "*.xml")
                             For Each xmlPath As String In xmlFiles
                                 Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
-                                If StringHelper.removeENDLiterals(xmlName) <> StringHelper.removeENDLiterals(ks.a("System_" & systemNumber.ToString, "Name", "Dufff")) Then
+                                If StringHelper.removeENDLiterals(xmlName) <> StringHelper.removeENDLiterals(SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff")) Then
                                     If customCount < maxCustom Then
                                         customCount += 1
                                         aoc(customCount) = xmlName
                                         Call WriteLog("Loading Custom Database: " & xmlName)
-                                        Call LoadGameList(xmlPath, "System_" & systemNumber.ToString, ks.a("System_" & systemNumber.ToString, "Name", "Dufff"), True, xmlName, ks.a("System_" & systemNumber.ToString, "Name", "Dufff") & "\" & xmlName, True, True)
+                                        Call LoadGameList(xmlPath, "System_" & systemNumber.ToString, SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff"), True, xmlName, SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff") & "\" & xmlName, True, True)
                                     End If
                                 End If
                             Next
-                            Dim iniFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\" & ks.a("System_" & systemNumber.ToString, "Name", "Dufff"), "*.ini")
+                            Dim iniFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\" & SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff"), "*.ini")
                             For Each iniPath As String In iniFiles
                                 Dim iniName As String = Path.GetFileNameWithoutExtension(iniPath)
                                 If customCount < maxCustom Then
@@ -1232,14 +1232,14 @@ Partial Public Class MainForm
             ' If the logo byte total differs from the stored value, every file in akt is deleted
             ' and the new total is saved. Files that cannot be deleted are skipped without error.
             ' When ana is neither 1 nor 3, the total is 0.
-            If logoBytes <> ks.a("Internal", "LastWheelCacheMatchSize2", 0L) Then
+            If logoBytes <> SettingStore.a("Internal", "LastWheelCacheMatchSize2", 0L) Then
                 For Each cacheFile As String In Directory.GetFiles(akt)
                     Try
                         File.Delete(cacheFile)
                     Catch
                     End Try
                 Next
-                ks.bci("Internal", "LastWheelCacheMatchSize2", logoBytes)
+                SettingStore.bci("Internal", "LastWheelCacheMatchSize2", logoBytes)
             End If
             If matchMedia = True Then
                 Call MatchMediaFiles(False)

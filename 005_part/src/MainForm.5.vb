@@ -449,16 +449,16 @@ Partial Public Class MainForm
                         Next FileName
                     End If
 
-                    If My.Forms.frmBackglass IsNot Nothing Then
-                        If My.Forms.frmBackglass.Visible = True Then
+                    If My.Forms.BackGlassForm IsNot Nothing Then
+                        If My.Forms.BackGlassForm.Visible = True Then
                             For Each FileName In arrFilesS
                                 Dim ext As String = LCase(Replace(System.IO.Path.GetExtension(FileName), ".", ""))
                                 Select Case ext
                                     Case "avi", "mpg", "mpeg", "mp4", "m4v", "f4v", "flv"
                                         If InStr(FileName.ToLower, "_backglass") > 0 Then
                                             WriteLog("Load Startup Video Backglass: " & FileName)
-                                            My.Forms.frmBackglass.BindVideo(FileName)
-                                            My.Forms.frmBackglass.IsVideoLoop = True
+                                            My.Forms.BackGlassForm.BindVideo(FileName)
+                                            My.Forms.BackGlassForm.IsVideoLoop = True
                                             Exit For
                                         End If
                                 End Select
@@ -466,8 +466,8 @@ Partial Public Class MainForm
                         End If
                     End If
 
-                    If My.Forms.frmTopper IsNot Nothing Then
-                        If My.Forms.frmTopper.Visible = True Then
+                    If My.Forms.TopperForm IsNot Nothing Then
+                        If My.Forms.TopperForm.Visible = True Then
                             For Each FileName In arrFilesS
                                 Dim ext As String = LCase(Replace(System.IO.Path.GetExtension(FileName), ".", ""))
                                 Select Case ext
@@ -475,8 +475,8 @@ Partial Public Class MainForm
 
                                         If InStr(FileName.ToLower, "_topper") > 0 Then
                                             WriteLog("Load Startup Video Topper: " & FileName)
-                                            My.Forms.frmTopper.BindVideo(FileName)
-                                            My.Forms.frmTopper.IsVideoLoop = True
+                                            My.Forms.TopperForm.BindVideo(FileName)
+                                            My.Forms.TopperForm.IsVideoLoop = True
                                             Exit For
                                         End If
                                 End Select
@@ -484,9 +484,9 @@ Partial Public Class MainForm
                         End If
                     End If
 
-                    If My.Forms.frmDMD IsNot Nothing Then
+                    If My.Forms.DmdForm IsNot Nothing Then
 
-                        If My.Forms.frmDMD.Visible = True Then
+                        If My.Forms.DmdForm.Visible = True Then
                             For Each FileName In arrFilesS
                                 Dim ext As String = LCase(Replace(System.IO.Path.GetExtension(FileName), ".", ""))
                                 Select Case ext
@@ -496,8 +496,8 @@ Partial Public Class MainForm
                                         ' excluded explicitly.
                                         If InStr(FileName.ToLower, "_DMD".ToLower) > 0 And InStr(FileName.ToLower, "_realdmd".ToLower) <= 0 Then
                                             WriteLog("Load Startup Video DMD: " & FileName)
-                                            My.Forms.frmDMD.BindVideo(FileName)
-                                            My.Forms.frmDMD.IsVideoLoop = True
+                                            My.Forms.DmdForm.BindVideo(FileName)
+                                            My.Forms.DmdForm.IsVideoLoop = True
                                             Exit For
                                         End If
 
@@ -679,16 +679,16 @@ Partial Public Class MainForm
             ' These flags tell each screen to start its exit fade before the devices are released.
             AppState.bExitFadePoint = True
 
-            If My.Forms.frmBackglass IsNot Nothing Then
-                My.Forms.frmBackglass.bExitFadePoint = True
+            If My.Forms.BackGlassForm IsNot Nothing Then
+                My.Forms.BackGlassForm.bExitFadePoint = True
             End If
 
-            If My.Forms.frmDMD IsNot Nothing Then
-                My.Forms.frmDMD.bExitFadePoint = True
+            If My.Forms.DmdForm IsNot Nothing Then
+                My.Forms.DmdForm.bExitFadePoint = True
             End If
 
-            If My.Forms.frmTopper IsNot Nothing Then
-                My.Forms.frmTopper.bExitFadePoint = True
+            If My.Forms.TopperForm IsNot Nothing Then
+                My.Forms.TopperForm.bExitFadePoint = True
             End If
 
             If My.Forms.frmPlayer2 IsNot Nothing Then
@@ -697,12 +697,12 @@ Partial Public Class MainForm
 
             Thread.Sleep(150)
 
-            If My.Forms.frmBackglass IsNot Nothing Then
-                My.Forms.frmBackglass.bExitFadePoint = True
+            If My.Forms.BackGlassForm IsNot Nothing Then
+                My.Forms.BackGlassForm.bExitFadePoint = True
             End If
 
-            If My.Forms.frmDMD IsNot Nothing Then
-                My.Forms.frmDMD.bExitFadePoint = True
+            If My.Forms.DmdForm IsNot Nothing Then
+                My.Forms.DmdForm.bExitFadePoint = True
             End If
 
             If frmMusic IsNot Nothing Then
@@ -891,29 +891,29 @@ Partial Public Class MainForm
 
             ' Each screen is released in its own Try, so a failure on one still lets the others be
             ' cleaned up.
-            If My.Forms.frmDMD IsNot Nothing Then
+            If My.Forms.DmdForm IsNot Nothing Then
 
-                If Not My.Forms.frmDMD.IpDxDisplay2 Is Nothing Then
+                If Not My.Forms.DmdForm.IpDxDisplay2 Is Nothing Then
                     Try
-                        My.Forms.frmDMD.IpDxDisplay2.Cleanup()
-                        My.Forms.frmDMD.IpDxDisplay2 = Nothing
+                        My.Forms.DmdForm.IpDxDisplay2.Cleanup()
+                        My.Forms.DmdForm.IpDxDisplay2 = Nothing
                     Catch
                     End Try
                 End If
 
             End If
 
-            If My.Forms.frmBackglass IsNot Nothing Then
+            If My.Forms.BackGlassForm IsNot Nothing Then
 
-                If Not My.Forms.frmBackglass.ipDxDisplay2 Is Nothing Then
+                If Not My.Forms.BackGlassForm.ipDxDisplay2 Is Nothing Then
                     Try
                         ' The backglass video renderer is disposed before its display device.
-                        DisposeQuietly(My.Forms.frmBackglass.VideoRenderer)
+                        DisposeQuietly(My.Forms.BackGlassForm.VideoRenderer)
                     Catch
                     End Try
                     Try
-                        My.Forms.frmBackglass.ipDxDisplay2.Cleanup()
-                        My.Forms.frmBackglass.ipDxDisplay2 = Nothing
+                        My.Forms.BackGlassForm.ipDxDisplay2.Cleanup()
+                        My.Forms.BackGlassForm.ipDxDisplay2 = Nothing
                     Catch
                     End Try
 
@@ -921,12 +921,12 @@ Partial Public Class MainForm
 
             End If
 
-            If My.Forms.frmTopper IsNot Nothing Then
+            If My.Forms.TopperForm IsNot Nothing Then
 
-                If Not My.Forms.frmTopper.IpDxDisplay1 Is Nothing Then
+                If Not My.Forms.TopperForm.IpDxDisplay1 Is Nothing Then
                     Try
-                        My.Forms.frmTopper.IpDxDisplay1.Cleanup()
-                        My.Forms.frmTopper.IpDxDisplay1 = Nothing
+                        My.Forms.TopperForm.IpDxDisplay1.Cleanup()
+                        My.Forms.TopperForm.IpDxDisplay1 = Nothing
                     Catch
                     End Try
 
@@ -1021,20 +1021,20 @@ Partial Public Class MainForm
             intVirtualArcadeMultiplier = 0
         End If
 
-        If My.Forms.frmBackglass IsNot Nothing Then
-            My.Forms.frmBackglass.bExitFadePoint = True
+        If My.Forms.BackGlassForm IsNot Nothing Then
+            My.Forms.BackGlassForm.bExitFadePoint = True
         End If
 
-        If My.Forms.frmDMD IsNot Nothing Then
-            My.Forms.frmDMD.bExitFadePoint = True
+        If My.Forms.DmdForm IsNot Nothing Then
+            My.Forms.DmdForm.bExitFadePoint = True
         End If
 
         If My.Forms.frmPlayer2 IsNot Nothing Then
             My.Forms.frmPlayer2.bExitFadePoint = True
         End If
 
-        If My.Forms.frmTopper IsNot Nothing Then
-            My.Forms.frmTopper.bExitFadePoint = True
+        If My.Forms.TopperForm IsNot Nothing Then
+            My.Forms.TopperForm.bExitFadePoint = True
         End If
 
         Input.Release()

@@ -125,38 +125,38 @@ Partial Public Class MainForm
                     ' Resources are released once per loss. The side windows must stop playing and
                     ' the attract player must stop before ReleaseDeviceResources is called.
                     If lostDeviceHandled = False Then
-                        If Not My.Forms.DmdWindow Is Nothing Then
-                            My.Forms.DmdWindow.StopRequested = True
-                            If Not My.Forms.DmdWindow.PlaybackThread Is Nothing Then
+                        If Not My.Forms.DmdForm Is Nothing Then
+                            My.Forms.DmdForm.StopRequested = True
+                            If Not My.Forms.DmdForm.PlaybackThread Is Nothing Then
                                 ' This loop blocks the frame until the playback thread has exited
                                 ' and the window reports it is no longer playing. StopRequested is
                                 ' set again on every pass.
-                                While My.Forms.DmdWindow.PlaybackThread.IsAlive = True Or My.Forms.DmdWindow.IsPlaying = True
-                                    My.Forms.DmdWindow.StopRequested = True
+                                While My.Forms.DmdForm.PlaybackThread.IsAlive = True Or My.Forms.DmdForm.IsPlaying = True
+                                    My.Forms.DmdForm.StopRequested = True
                                     Thread.Sleep(5)
                                 End While
                             End If
-                            My.Forms.DmdWindow.Visible = False
+                            My.Forms.DmdForm.Visible = False
                         End If
-                        If Not My.Forms.BackglassWindow Is Nothing Then
-                            My.Forms.BackglassWindow.StopRequested = True
-                            If Not My.Forms.BackglassWindow.PlaybackThread Is Nothing Then
-                                While My.Forms.BackglassWindow.PlaybackThread.IsAlive = True Or My.Forms.BackglassWindow.IsPlaying = True
-                                    My.Forms.BackglassWindow.StopRequested = True
+                        If Not My.Forms.BackGlassForm Is Nothing Then
+                            My.Forms.BackGlassForm.StopRequested = True
+                            If Not My.Forms.BackGlassForm.PlaybackThread Is Nothing Then
+                                While My.Forms.BackGlassForm.PlaybackThread.IsAlive = True Or My.Forms.BackGlassForm.IsPlaying = True
+                                    My.Forms.BackGlassForm.StopRequested = True
                                     Thread.Sleep(5)
                                 End While
                             End If
-                            My.Forms.BackglassWindow.Visible = False
+                            My.Forms.BackGlassForm.Visible = False
                         End If
-                        If Not My.Forms.TopperWindow Is Nothing Then
-                            My.Forms.TopperWindow.StopRequested = True
-                            If Not My.Forms.TopperWindow.PlaybackThread Is Nothing Then
-                                While My.Forms.TopperWindow.PlaybackThread.IsAlive = True Or My.Forms.TopperWindow.IsPlaying = True
-                                    My.Forms.TopperWindow.StopRequested = True
+                        If Not My.Forms.TopperForm Is Nothing Then
+                            My.Forms.TopperForm.StopRequested = True
+                            If Not My.Forms.TopperForm.PlaybackThread Is Nothing Then
+                                While My.Forms.TopperForm.PlaybackThread.IsAlive = True Or My.Forms.TopperForm.IsPlaying = True
+                                    My.Forms.TopperForm.StopRequested = True
                                     Thread.Sleep(5)
                                 End While
                             End If
-                            My.Forms.TopperWindow.Visible = False
+                            My.Forms.TopperForm.Visible = False
                         End If
                         suppressMusic = True
                         lostDeviceHandled = True
@@ -462,23 +462,23 @@ Partial Public Class MainForm
                     If gameState = 6 Then
                         gameState = 4
                         Dim canContinue As Boolean = True
-                        If Not My.Forms.BackglassWindow Is Nothing Then
-                            If Not My.Forms.BackglassWindow.PlaybackThread Is Nothing Then
-                                If My.Forms.BackglassWindow.PlaybackThread.IsAlive = True Or My.Forms.BackglassWindow.IsPlaying = True Then
+                        If Not My.Forms.BackGlassForm Is Nothing Then
+                            If Not My.Forms.BackGlassForm.PlaybackThread Is Nothing Then
+                                If My.Forms.BackGlassForm.PlaybackThread.IsAlive = True Or My.Forms.BackGlassForm.IsPlaying = True Then
                                     canContinue = False
                                 End If
                             End If
                         End If
-                        If Not My.Forms.TopperWindow Is Nothing Then
-                            If Not My.Forms.TopperWindow.PlaybackThread Is Nothing Then
-                                If My.Forms.TopperWindow.PlaybackThread.IsAlive = True Or My.Forms.TopperWindow.IsPlaying = True Then
+                        If Not My.Forms.TopperForm Is Nothing Then
+                            If Not My.Forms.TopperForm.PlaybackThread Is Nothing Then
+                                If My.Forms.TopperForm.PlaybackThread.IsAlive = True Or My.Forms.TopperForm.IsPlaying = True Then
                                     canContinue = False
                                 End If
                             End If
                         End If
-                        If Not My.Forms.DmdWindow Is Nothing Then
-                            If Not My.Forms.DmdWindow.PlaybackThread Is Nothing Then
-                                If My.Forms.DmdWindow.PlaybackThread.IsAlive = True Or My.Forms.DmdWindow.IsPlaying = True Then
+                        If Not My.Forms.DmdForm Is Nothing Then
+                            If Not My.Forms.DmdForm.PlaybackThread Is Nothing Then
+                                If My.Forms.DmdForm.PlaybackThread.IsAlive = True Or My.Forms.DmdForm.IsPlaying = True Then
                                     canContinue = False
                                 End If
                             End If
@@ -792,18 +792,18 @@ Partial Public Class MainForm
                 End If
                 ' Per-game flags ask the side windows to stop before the table starts.
                 If games(selectedIndex).StopBackglass = True Then
-                    If Not My.Forms.BackglassWindow Is Nothing Then
-                        My.Forms.BackglassWindow.StopRequested = True
+                    If Not My.Forms.BackGlassForm Is Nothing Then
+                        My.Forms.BackGlassForm.StopRequested = True
                     End If
                 End If
                 If games(selectedIndex).StopTopper = True Then
-                    If Not My.Forms.TopperWindow Is Nothing Then
-                        My.Forms.TopperWindow.StopRequested = True
+                    If Not My.Forms.TopperForm Is Nothing Then
+                        My.Forms.TopperForm.StopRequested = True
                     End If
                 End If
                 If games(selectedIndex).StopDmd = True Then
-                    If Not My.Forms.DmdWindow Is Nothing Then
-                        My.Forms.DmdWindow.StopRequested = True
+                    If Not My.Forms.DmdForm Is Nothing Then
+                        My.Forms.DmdForm.StopRequested = True
                     End If
                 End If
             Case 32
@@ -906,18 +906,18 @@ Partial Public Class MainForm
                     gameState = 42
                 End If
                 If games(selectedIndex).StopBackglass = True Then
-                    If Not My.Forms.BackglassWindow Is Nothing Then
-                        My.Forms.BackglassWindow.StopRequested = True
+                    If Not My.Forms.BackGlassForm Is Nothing Then
+                        My.Forms.BackGlassForm.StopRequested = True
                     End If
                 End If
                 If games(selectedIndex).StopTopper = True Then
-                    If Not My.Forms.TopperWindow Is Nothing Then
-                        My.Forms.TopperWindow.StopRequested = True
+                    If Not My.Forms.TopperForm Is Nothing Then
+                        My.Forms.TopperForm.StopRequested = True
                     End If
                 End If
                 If games(selectedIndex).StopDmd = True Then
-                    If Not My.Forms.DmdWindow Is Nothing Then
-                        My.Forms.DmdWindow.StopRequested = True
+                    If Not My.Forms.DmdForm Is Nothing Then
+                        My.Forms.DmdForm.StopRequested = True
                     End If
                 End If
             Case 42

@@ -991,7 +991,7 @@ Partial Public Class MainForm
         End If
 
         If keepSplash = False Then
-            If My.Forms.SplashForm.Visible Then
+            If My.Forms.MediaSplash.Visible Then
 
                 If ahw Then
                     gx()
@@ -1026,50 +1026,50 @@ Partial Public Class MainForm
 
                 ' The splash images are disposed before the form is hidden. This block repeats
                 ' after the keepSplash check so the images are freed even when the splash stays.
-                If IsNothing(My.Forms.SplashForm.BackgroundImage) = False Then
+                If IsNothing(My.Forms.MediaSplash.BackgroundImage) = False Then
                     Try
-                        My.Forms.SplashForm.BackgroundImage.Dispose()
+                        My.Forms.MediaSplash.BackgroundImage.Dispose()
                     Catch
 
                     End Try
-                    My.Forms.SplashForm.BackgroundImage = Nothing
+                    My.Forms.MediaSplash.BackgroundImage = Nothing
                 End If
 
-                If IsNothing(My.Forms.SplashForm.c.Image) = False Then
+                If IsNothing(My.Forms.MediaSplash.c.Image) = False Then
                     Try
-                        My.Forms.SplashForm.c.Image.Dispose()
+                        My.Forms.MediaSplash.c.Image.Dispose()
                     Catch
 
                     End Try
-                    My.Forms.SplashForm.c.Image = Nothing
+                    My.Forms.MediaSplash.c.Image = Nothing
                 End If
 
-                My.Forms.SplashForm.Visible = False
+                My.Forms.MediaSplash.Visible = False
 
-                If My.Forms.SplashForm.c.Visible Then
-                    My.Forms.SplashForm.c.Visible = False
+                If My.Forms.MediaSplash.c.Visible Then
+                    My.Forms.MediaSplash.c.Visible = False
                 End If
             End If
         End If
 
 
-        If My.Forms.SplashForm.Visible Then
-            If IsNothing(My.Forms.SplashForm.BackgroundImage) = False Then
+        If My.Forms.MediaSplash.Visible Then
+            If IsNothing(My.Forms.MediaSplash.BackgroundImage) = False Then
                 Try
-                    My.Forms.SplashForm.BackgroundImage.Dispose()
+                    My.Forms.MediaSplash.BackgroundImage.Dispose()
                 Catch
 
                 End Try
-                My.Forms.SplashForm.BackgroundImage = Nothing
+                My.Forms.MediaSplash.BackgroundImage = Nothing
             End If
 
-            If IsNothing(My.Forms.SplashForm.c.Image) = False Then
+            If IsNothing(My.Forms.MediaSplash.c.Image) = False Then
                 Try
-                    My.Forms.SplashForm.c.Image.Dispose()
+                    My.Forms.MediaSplash.c.Image.Dispose()
                 Catch
 
                 End Try
-                My.Forms.SplashForm.c.Image = Nothing
+                My.Forms.MediaSplash.c.Image = Nothing
             End If
         End If
 
@@ -1953,8 +1953,8 @@ Partial Public Class MainForm
         gx()
 
         If keepSplash = False Then
-            If My.Forms.SplashForm.Visible Then
-                My.Forms.SplashForm.Visible = False
+            If My.Forms.MediaSplash.Visible Then
+                My.Forms.MediaSplash.Visible = False
                 gx()
             End If
         End If

@@ -10,7 +10,6 @@ Partial Public Class MainForm
     Private ActiveGameID As Integer
     Private activeVideo As Object
     Private activityChecked As Boolean
-    Private AddKeyMapping As Object
     Private agu As Boolean
     Private agx As Boolean
     Private agy As Boolean
@@ -181,8 +180,6 @@ Partial Public Class MainForm
     Private CurrentTable As Object()
     Private currentVideoPath As String
     Private CustomScreen As Boolean
-    Private cw As Object
-    Private da As Object
     Private DarkTime As Integer
     Private DdaGrabFailed As Boolean
     Private DdagrabUnavailable As Boolean
@@ -336,7 +333,6 @@ Partial Public Class MainForm
     Private isClosing As Boolean
     Private IsRefreshing As Boolean
     Public IsRenderActive As Boolean
-    Private IsTrue As Object
     Private ItemHeight As Object
     Private ItemList1 As ArrayList
     Private ItemList2 As ArrayList
@@ -394,7 +390,6 @@ Partial Public Class MainForm
     Private keyboardRenderer As Object
     Private KeyList As String()
     Private kj As Object()
-    Private ks As String
     Private kt As Object
     Private ku As Integer
     Private kv As Object
@@ -441,7 +436,6 @@ Partial Public Class MainForm
     Private LoadIni As Boolean
     Private LoadVideosNoAudio As Boolean
     Private LockObject As Object
-    Private LogFile As Object
     Private Login_LoggedIn As Boolean
     Private Login_Vote As Integer
     Private Login_VoteN As String
@@ -454,7 +448,6 @@ Partial Public Class MainForm
     Private LoginState As Integer
     Private LoginTextList As Object()
     Private logLock As New Object()
-    Private LogMessage As Object
     Private logoFrames As Object()
     Private LogoPlayerAvailable As Boolean
     Private logoRenderer As Object
@@ -602,8 +595,6 @@ Partial Public Class MainForm
     Private overlayExists As Boolean
     Private overlayPath As String
     Private OverlayRenderer As FrameRenderer
-    Private ParseBool As Object
-    Private ParseBoolean As Object
     Private PauseDuration As Object()
     Private PendingCommands As Object
     Private PhotoListInformation As Object()
@@ -727,7 +718,6 @@ Partial Public Class MainForm
     Private strPLAYSPECIFICMUSICTHEME As String
     Private strSelfRestart As Object
     Private strTempPath As Object
-    Private strToBool As Object
     Private strVPx_Filter_Company As String
     Private strVPx_Filter_Custom As String
     Private strVPx_Filter_FilterINI As String
@@ -818,7 +808,6 @@ Partial Public Class MainForm
     Private wheelRenderer As Object
     Private WindowHandle As Object
     Public WindowIsFullscreen As Boolean
-    Private WriteToLog As Object
     Private yearRenderer As Object
 
 End Class
