@@ -69,4 +69,2067 @@ Partial Public Class MainForm
         Return Path.GetTempPath()
     End Function
 
+    Private Function cl(ByVal iFile As String) As Boolean
+        Dim tFolder As String = Path.GetDirectoryName(iFile).ToLower
+        Dim tValue As Integer = 0
+        ' Each folder is listed once, and later calls answer from hw without touching the disk.
+        If hu.TryGetValue(tFolder & "|", tValue) Then
+            ' hw holds full lowercase trimmed paths as returned by GetFiles for the lowercased
+            ' folder, so iFile must spell the same path apart from case.
+            Return hw.TryGetValue(LCase(Trim(iFile)), tValue)
+        Else
+            iFile = AppPaths.au(Path.GetFileName(iFile))
+
+            If cm(tFolder) Then
+                agk = Directory.GetFiles(tFolder)
+                For i As Integer = 0 To UBound(agk)
+                    hw.Add(LCase(Trim(agk(i))), i)
+                Next
+                For i As Integer = 0 To UBound(agk)
+                    agk(i) = Path.GetFileName(agk(i).ToLower)
+                Next
+                Array.Sort(Of String)(agk)
+            Else
+                ReDim agk(-1)
+            End If
+
+            hq.Add(agk)
+
+            Dim tDir(UBound(agk)) As String
+
+            For i As Integer = 0 To UBound(agk)
+                tDir(i) = Replace(Path.GetExtension(agk(i)), ".", "") & "|" & Replace(ExtractAlphanumeric(Path.GetFileNameWithoutExtension(agk(i))), "the", "") & Chr(0) & agk(i)
+            Next
+
+            Array.Sort(Of String)(tDir)
+
+            hr.Add(tDir)
+
+            hs.Add(tFolder & "|")
+            hu.Add(tFolder & "|", 7)
+
+            ht = DirectCast(hs.ToArray(GetType(String)), String())
+
+            ReDim hy(UBound(ht))
+
+            For xl As Integer = 0 To UBound(ht)
+                hy(xl) = ht(xl) & Chr(0) & "00" & xl.ToString & Chr(0) & tFolder
+            Next
+
+            Array.Sort(Of String)(ht)
+            Array.Sort(Of String)(hy)
+
+            ReDim hz(UBound(ht))
+            For xl As Integer = 0 To UBound(ht)
+                hz(xl) = Integer.Parse(Split(hy(xl), Chr(0))(1))
+            Next
+
+            Return hw.TryGetValue(LCase(Trim(iFile)), tValue)
+        End If
+    End Function
+
+    Private Function cm(ByRef iPath As String) As Boolean
+        If Len(iPath) < 2 Then
+            nr = Trim(LCase(iPath))
+            ns = False
+            Return ns
+        Else
+            ' nr and ns cache the last path checked and its result, so repeated calls for the same
+            ' path skip the disk.
+            If nr = Trim(LCase(iPath)) Then
+                Return ns
+            Else
+                nr = Trim(LCase(iPath))
+                ' A path that is neither UNC nor has Chr(58) as its second character is rejected
+                ' without touching the disk.
+                If Mid(iPath, 1, 2) <> "\\" Then
+                    If Mid(iPath, 2, 1) <> Chr(58).ToString Then
+                        ns = False
+                        Return False
+                    End If
+                End If
+
+                Try
+                    If Directory.Exists(iPath) Then
+                        ns = True
+                        Return True
+                    End If
+                Catch
+                End Try
+
+                ' When the folder is missing, one attempt is made to map its drive, and then the
+                ' folder is checked again.
+                If TryMapNetworkDrive(iPath) Then
+                    Try
+                        If Directory.Exists(iPath) Then
+                            ns = True
+                            Return True
+                        End If
+                    Catch
+                    End Try
+                End If
+
+                ns = False
+                Return False
+            End If
+        End If
+    End Function
+
+    Public Function FindMediaFile(ByVal iFolder As String, ByVal iPrimary As String, ByVal iSecondary As String, ByRef WheelImage As String) As Boolean
+        Dim tFolder As String
+        ' Appending a dummy file name and taking its directory yields the folder alone,
+        ' lowercased, as the cache key.
+        tFolder = Path.GetDirectoryName(iFolder.ToLower & "\test.test")
+        Dim tDirNameIndex As Integer = Array.BinarySearch(ht, tFolder & "|")
+        iPrimary = LCase(iPrimary)
+
+        If tDirNameIndex > -1 Then
+
+            ' agj is reloaded from hr only when the folder differs from the last one looked up. hz
+            ' turns the sorted ht position into the hr index.
+            If ia <> tDirNameIndex Or ib <> tFolder Then
+                ia = tDirNameIndex
+                ib = tFolder
+                Dim tStartIndex As Integer = hz(tDirNameIndex)
+                agj = DirectCast(hr(tStartIndex), String())
+            End If
+
+            If UBound(agj) < 0 Then 'In case directory is empty
+                Return False
+            End If
+
+            iSecondary = Replace(LCase(iSecondary), ".", "") & "|"
+
+            ' Replace removes "the" anywhere in the name, not only as a leading word. The same is
+            ' done to the stored entries, so the two stay comparable.
+            iPrimary = iSecondary & Replace(ExtractAlphanumeric(iPrimary), "the", "")
+
+            Dim Index As Integer = Array.BinarySearch(agj, iPrimary)
+
+            If Index >= 0 Then
+                WheelImage = tFolder & "\" & Split(agj(Index), Chr(0))(1)
+                Return True
+            Else
+
+                Dim insertIndex As Integer = (Not Index)
+                If insertIndex <= UBound(agj) Then
+                    ' Entries carry Chr(0) and the file name after the key, so the entry at the
+                    ' insertion point is accepted when it starts with the key. A file whose name
+                    ' only begins with the title also matches, and the first in sort order wins.
+                    If agj(insertIndex).StartsWith(iPrimary) = True Then
+                        WheelImage = tFolder & "\" & Split(agj(insertIndex), Chr(0))(1)
+                        Return True
+                    End If
+                End If
+
+                Return False
+            End If
+
+        Else
+
+            If cm(tFolder) = True Then
+                agj = Directory.GetFiles(tFolder)
+                For i As Integer = 0 To UBound(agj)
+                    agj(i) = Path.GetFileName(agj(i).ToLower)
+                Next
+                If UBound(agj) > 0 Then Array.Sort(Of String)(agj)
+            Else
+                ' A folder that cannot be opened is cached as an empty listing, so later calls for
+                ' it return False without checking the disk again.
+                ReDim agj(-1)
+            End If
+
+
+            hq.Add(agj)
+
+            Dim tDir(UBound(agj)) As String
+
+            For i As Integer = 0 To UBound(agj)
+                ' Each entry is the extension without its dot, then "|", then the alphanumeric
+                ' name with every "the" removed, then Chr(0) and the lowercase file name. Lookups
+                ' build the same key, so both sides must keep this format.
+                tDir(i) = Replace(Path.GetExtension(agj(i)), ".", "") & "|" & Replace(ExtractAlphanumeric(Path.GetFileNameWithoutExtension(agj(i))), "the", "") & Chr(0) & agj(i)
+            Next
+
+            Array.Sort(Of String)(tDir)
+
+            ' hr and hs must always grow together, here and in HasCompanyLogoFile, so the same
+            ' index addresses a folder's key and its listing.
+            hr.Add(tDir)
+
+
+            hs.Add(tFolder & "|")
+
+            ht = DirectCast(hs.ToArray(GetType(String)), String())
+
+            ReDim hy(UBound(ht))
+
+            For xl As Integer = 0 To UBound(ht)
+                ' Each hy entry starts with its ht key and carries the key's position in hs, which
+                ' is also its index in hr. Sorting ht and hy the same way lets hz map a sorted ht
+                ' position back to the matching hr list.
+                hy(xl) = ht(xl) & Chr(0) & "00" & xl.ToString & Chr(0) & tFolder
+            Next
+
+            Array.Sort(Of String)(ht)
+            Array.Sort(Of String)(hy)
+
+            ReDim hz(UBound(ht))
+            For xl As Integer = 0 To UBound(ht)
+                hz(xl) = Integer.Parse(Split(hy(xl), Chr(0))(1))
+            Next
+
+            If UBound(tDir) < 0 Then 'In case directory is empty
+                Return False
+            End If
+
+            iSecondary = Replace(LCase(iSecondary), ".", "") & "|"
+
+            iPrimary = iSecondary & Replace(ExtractAlphanumeric(iPrimary), "the", "")
+
+            Dim Index As Integer = Array.BinarySearch(tDir, iPrimary)
+
+            If Index >= 0 Then
+                WheelImage = tFolder & "\" & Split(tDir(Index), Chr(0))(1)
+                Return True
+            Else
+
+                Dim insertIndex As Integer = (Not Index)
+                If insertIndex <= UBound(tDir) Then
+                    If tDir(insertIndex).StartsWith(iPrimary) = True Then
+                        WheelImage = tFolder & "\" & Split(tDir(insertIndex), Chr(0))(1)
+                        Return True
+                    End If
+                End If
+
+                Return False
+            End If
+        End If
+    End Function
+
+    Private Function TryMapNetworkDrive(ByVal iPath As String) As Boolean
+        If Len(iPath) < 2 Then
+            Return False
+        Else
+            If Mid(iPath, 2, 1) <> Chr(58) Then
+                Return False
+            Else
+                iPath = Mid(iPath, 1, 1)
+                If InStr(nt, "---0-|" & LCase(iPath) & "---0-|") > 0 Then
+                    Return False
+                Else
+                    Dim tRemotePath As String
+                    ' The letter is recorded before the checks below, so each drive letter is
+                    ' tried at most once, even when it fails or is the AppPaths.amt drive.
+                    nt &= "---0-|" & LCase(iPath) & "---0-|"
+                    ' The drive holding AppPaths.amt is never remapped.
+                    If LCase(iPath) = Mid(LCase(AppPaths.amt), 1, 1) Then
+                        Return False
+                    Else
+                        tRemotePath = GetLongPathName(iPath & ":")
+                        If tRemotePath <> "" Then
+                            ' True means a mapping was attempted, not that it succeeded, and
+                            ' TryOpenDirectory checks the folder again.
+                            MapNetworkDrive(tRemotePath, CChar(iPath), False, Nothing, Nothing)
+                            Return True
+                        Else
+                            Return False
+                        End If
+                    End If
+                End If
+            End If
+        End If
+    End Function
+
+    Private Sub DrawOverlays()
+
+        ' Adds 10 per call, capped at 255; from 0 it reaches 255 after 26 calls.
+        fadeAlpha += 10
+        Dim jj As Boolean = If(fadeAlpha > 255, True, False)
+        If jj Then
+            fadeAlpha = 255
+        End If
+        Dim foc As Boolean = If(overlayRenderer IsNot Nothing AndAlso graphicsReady, True, False)
+        If foc Then
+            overlayRenderer.FillRectangle(New Rectangle(0, 0, DisplaySettings.GraphicsWidth, DisplaySettings.GraphicsHeight), StringHelper.AlphaColor(fadeAlpha))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Draws exactly as DrawTextOutline does; change both together.
+    ''' </summary>
+    Private Sub DrawString(ByVal a As CachedTextRenderer, ByVal t As String, ByVal w As Single, ByVal h As Single, ByVal nSize As Integer, bold As Boolean, ByVal FC As Color, ByVal SC As Color)
+        If Not graphicsReady Then Return
+        If DisplaySettings.GraphicMode < 610 Then
+            Dim hx As Integer
+            Dim hy As Integer
+            For hx = -2 To 2 Step 2
+                For hy = -2 To 2 Step 2
+                    'skip center point which will be drawn later
+                    If hy <> 0 OrElse hx <> 0 Then
+                        a.DrawTextAligned(t, w + hx, h + hy, nSize, bold, SC)
+                    End If
+                Next hy
+            Next hx
+
+        Else
+
+            If Not (DisplaySettings.GraphicsStretch <> 0 OrElse DisplaySettings.NoPanView) OrElse DisplaySettings.ScreenRotated Then
+                Dim hx As Integer
+                Dim hy As Integer
+                For hx = -4 To 4 Step 4
+                    For hy = -4 To 4 Step 4
+                        If Not (hy = 0 AndAlso hx = 0 AndAlso (DisplaySettings.GraphicsStretch <> 0 OrElse DisplaySettings.NoPanView)) OrElse DisplaySettings.ScreenRotated Then
+                            a.DrawTextAligned(t, w + hx, h + hy, nSize, bold, SC)
+                        End If
+                    Next hy
+                Next hx
+
+            Else
+
+                Dim hx As Integer
+                Dim hy As Integer
+                For hx = -4 To 4 Step 4
+                    For hy = -4 To 4 Step 4
+                        If Not (hy = 0 AndAlso hx = 0 AndAlso (DisplaySettings.GraphicsStretch <> 0 OrElse DisplaySettings.NoPanView)) OrElse DisplaySettings.ScreenRotated Then
+                            a.DrawTextAligned(t, w + hx, h + hy, nSize, bold, SC)
+                        End If
+                    Next hy
+                Next hx
+
+            End If
+        End If
+        a.DrawText(t, w, h, nSize, False, FC)
+
+    End Sub
+
+    Private Function dr(ByVal a As String) As Boolean
+        If Len(a) < 3 Then
+            Return False
+        End If
+
+        If Mid(a, 1, 2) <> "\\" AndAlso Mid(a, 2, 1) <> ":" Then
+            Return False
+        End If
+
+        Try
+            If File.Exists(a) Then
+                Return True
+            End If
+        Catch
+        End Try
+
+        Return False
+
+    End Function
+
+    Private Function de(ByVal a As String, ByVal c As System.Drawing.Color) As System.Drawing.Color
+        ' Only 8-character input is parsed. The first two characters are skipped and alpha is
+        ' always 255, so "FF102030" gives RGB 16, 32, 48. Bad hex or any other length returns c.
+        If Len(a) = 8 Then
+            Dim hx As Byte = 0
+            Dim hy As Byte = 0
+            Dim lo As Byte = 0
+
+            Try
+                hx = CByte("&H" + Mid(a, 3, 2))
+                hy = CByte("&H" + Mid(a, 5, 2))
+                lo = CByte("&H" + Mid(a, 7, 2))
+            Catch
+                Return c
+            End Try
+
+
+            Return System.Drawing.Color.FromArgb(255, CInt(hx), CInt(hy), CInt(lo))
+        Else
+            Return c
+        End If
+
+    End Function
+
+    ''' <summary>
+    ''' False hides the pointer by saving the current Arrow and Hand cursor paths and pointing both
+    ''' at BlackDot.cur. True writes the saved paths back and clears the backup. Does nothing unless
+    ''' hideCursorEnabled is set, and every error is swallowed.
+    ''' </summary>
+    Private Sub dj(ByVal a As Boolean)
+
+        If Not hideCursorEnabled Then Exit Sub
+
+        Try
+
+            ' Runs once per process: any backup still left in Software\PinballX is written back to
+            ' Control Panel\Cursors and cleared before anything else. This step runs even when
+            ' KeepCursor is set.
+            If Not cursorsRestored Then
+
+                If RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "").ToString <> "" Then
+                    RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "").ToString, False)
+                    RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "", True)
+                End If
+
+
+                If RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "").ToString <> "" Then
+                    RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "").ToString, False)
+                    RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "", True)
+                End If
+
+                cursorsRestored = True
+
+            End If
+
+            If AppPaths.KeepCursor = True Then Exit Sub
+
+
+
+
+            AppPaths.ArrowCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", "").ToString
+            AppPaths.HandCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", "").ToString
+
+            If AppPaths.ArrowCursor <> "" Then
+                RegistryAccess.CreateKey(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX")
+            End If
+
+
+            If a = False Then
+
+                ' This guard keeps a second hide call from overwriting the saved cursor paths in
+                ' Software\PinballX with the BlackDot.cur path, which would lose the user's own
+                ' cursors.
+                If cursorHidden = False Then
+                    If AppPaths.ArrowCursor <> "" Then
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", AppPaths.ArrowCursor, True)
+                    End If
+
+                    If AppPaths.HandCursor <> "" Then
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", AppPaths.HandCursor, True)
+                    End If
+
+                    If AppPaths.ArrowCursor <> "" Then
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", AppPaths.AppDir + "\BlackDot.cur", False)
+                    End If
+
+                    If AppPaths.HandCursor <> "" Then
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", AppPaths.AppDir + "\BlackDot.cur", True)
+                    End If
+
+                    AppPaths.SystemParametersInfo(87, 0, Nothing, 3)
+                    ' Parks the pointer at seven main screen widths to the right of the origin.
+                    Cursor.Position = New Point(DisplayInfo.Forms2.MainScreen.Width * 7, 0)
+                    Cursor.Hide()
+
+                    cursorHidden = True
+                End If
+            Else
+                If cursorHidden = True Then
+                    cursorHidden = False
+
+                    AppPaths.ArrowCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "").ToString
+                    AppPaths.HandCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "").ToString
+
+                    If AppPaths.ArrowCursor <> "" Then
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", AppPaths.ArrowCursor, False)
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "", True)
+                    End If
+
+                    If AppPaths.HandCursor <> "" Then
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", AppPaths.HandCursor, False)
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "", True)
+                    End If
+
+                    AppPaths.SystemParametersInfo(87, 0, Nothing, 3)
+                End If
+
+                ' Show runs on every restore call, even when this method did not hide the cursor.
+                Cursor.Show()
+                PumpMessages()
+            End If
+        Catch
+        End Try
+
+    End Sub
+
+    Private Sub DrawFatalError()
+        shuttingDown = True
+        exitRequested = True
+        ReleaseResources()
+        startupHelper.Finish(AppContext.GetInstance().GetMainForm())
+        startupHelper = Nothing
+
+        ' Taskbar and cursor are restored only when the screen is not rotated.
+        If Not DisplaySettings.ScreenRotated Then
+            AppPaths.ShowTaskbar(True)
+            dj(True)
+        End If
+
+        PumpMessages()
+
+
+        Activate()
+        PumpMessages()
+        Refresh()
+
+        FormBorderStyle = FormBorderStyle.Sizable
+        MinimizeBox = True
+        PumpMessages()
+        ' The window is made sizable and minimized, with messages pumped, before the message box
+        ' is shown.
+        WindowState = FormWindowState.Minimized
+        PumpMessages()
+        PumpMessages()
+        PumpMessages()
+        Threading.Thread.Sleep(100)
+        PumpMessages()
+
+        MsgBox("Version Expired. Please Download New Version.", 0, Nothing)
+    End Sub
+
+    Private Sub CleanUp()
+
+        appSection = ""
+        appVisible = True
+        appFocused = False
+
+        appLaunched = False
+
+        Dim p As Process = Process.GetCurrentProcess()
+        savedPriorityClass = p.PriorityClass
+        savedPriorityBoost = p.PriorityBoostEnabled
+
+        appLoading = False
+
+        ' ReadXmlText errors are logged, not rethrown, so the saved priority class and boost are
+        ' always put back afterwards.
+        Try
+            ReadXmlText()
+        Catch ex As Exception
+            WriteLog(ex.Message + vbCrLf + ex.StackTrace)
+        End Try
+
+        appLoaded = False
+        appLoading = False
+
+        p.PriorityBoostEnabled = savedPriorityBoost
+        p.PriorityClass = savedPriorityClass
+
+    End Sub
+
+    Private Sub StopPreview()
+
+        Dim xx As Integer
+
+        xx = System.Environment.TickCount
+        lastTick = xx
+        lastInputTick = xx
+        ' lastDrawTick is set 10 ms behind the others, so checks against it see 10 ms more
+        ' elapsed.
+        lastDrawTick = xx - 10
+
+    End Sub
+
+    Private Sub dm()
+
+        lastTick = System.Environment.TickCount
+        lastInputTick = System.Environment.TickCount
+        lastDrawTick = System.Environment.TickCount
+
+    End Sub
+
+    Private Sub ClearFolder(ByVal flder As String)
+
+        ' Deletion is best effort. Read-only attributes are cleared before deleting, every error
+        ' is ignored, and the folder itself is removed only when no subfolders remain.
+        If Not cm(flder) Then
+            Return
+        End If
+
+        Dim filePath As String
+        Dim dir As String
+        For Each filePath In Directory.GetFiles(flder)
+            Try
+                File.SetAttributes(filePath, FileAttributes.Normal)
+            Catch
+            End Try
+            Try
+                File.Delete(filePath)
+            Catch
+            End Try
+        Next
+
+        Try
+
+            For Each dir In Directory.GetDirectories(flder)
+                ClearFolder(dir)
+                Try
+                    For Each d As String In Directory.GetDirectories(flder)
+                        ClearFolder(d)
+                    Next
+                Catch
+                End Try
+            Next
+
+        Catch
+        End Try
+
+        Try
+            If UBound(Directory.GetDirectories(flder)) < 0 Then
+                Try
+                    Directory.Delete(flder)
+                Catch
+                End Try
+            End If
+        Catch
+        End Try
+
+
+    End Sub
+
+    Private Sub dg()
+
+
+        WriteLog("Loading PlugIns")
+        Dim i As Integer
+        Dim s As String
+        Dim bool(20) As Boolean
+
+        ' Slots PlugIn_1 to PlugIn_20 are read; element 0 of bool stays unused.
+        For i = 1 To 20
+            bool(i) = IniReader.ReadValue("PlugIn_" + (i).ToString, "Enabled", False)
+        Next
+
+        For Each s In Directory.GetFiles(AppPaths.AppDir + "\PlugIns", "*.dll")
+            For i = 1 To 20
+                ' A DLL loads once for each enabled slot whose name matches its file name,
+                ' ignoring case. Two slots naming the same file load it twice.
+                If bool(i) = True AndAlso IniReader.ReadValue("PlugIn_" + (i).ToString, "name", "").ToLower = LCase(Mid(s, InStrRev(s, "\") + 1)) Then
+                    Dim instance As New Object
+                    If Config.LoadPlugin(s, instance) Then
+                        ' The plugin being set up is always the last element of Plugins, and every
+                        ' failure path below drops that last element again.
+                        ReDim Preserve Config.Plugins(UBound(Config.Plugins) + 1)
+                        Config.Plugins(UBound(Config.Plugins)) = instance
+
+                        Dim b As Boolean = False
+                        Try
+                            ' Plugin details are logged before initializing. If reading them
+                            ' throws, b is set and the same line is logged again after a
+                            ' successful initialize.
+                            Try
+                                WriteLog("Loaded Plugin:" + ChrW(34) + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Name").ToString + ChrW(34) + " Version " + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Version").ToString + " By " + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Author").ToString)
+                            Catch
+                                b = True
+                            End Try
+                            If Config.InitializePlugin(Config.Plugins(UBound(Config.Plugins)), "7.23", s) Then
+                                If b = True Then WriteLog("Loaded Plugin:" + ChrW(34) + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Name").ToString + ChrW(34) + " Version " + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Version").ToString + " By " + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Author").ToString)
+                                WriteLog("PlugIn: " + ChrW(34) + Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "Name").ToString + ChrW(34) + " Initialized OK")
+
+                                Try
+                                    ' PluginVersions gets an entry only for a plugin that
+                                    ' initialized. On failure here both arrays lose their last
+                                    ' entry.
+                                    ReDim Preserve Config.PluginVersions(UBound(Config.PluginVersions) + 1)
+                                    Config.PluginVersions(UBound(Config.PluginVersions)) = dh(Config.GetPluginProperty(Config.Plugins(UBound(Config.Plugins)), "PluginVersion"))
+                                    WriteLog("Using Plugin System Version: " + Config.PluginVersions(UBound(Config.PluginVersions)).ToString)
+                                Catch
+                                    WriteLog("Exception. PlugIn Did not initialize. Invalid plugin Version. Disabling PlugIn")
+                                    ReDim Preserve Config.Plugins(UBound(Config.Plugins) - 1)
+                                    ReDim Preserve Config.PluginVersions(UBound(Config.PluginVersions) - 1)
+                                End Try
+
+                            Else
+                                WriteLog("PlugIn Did not initialize. Disabling PlugIn")
+                                ReDim Preserve Config.Plugins(UBound(Config.Plugins) - 1)
+                            End If
+                        Catch
+                            WriteLog("Exception initializing plugin. Disabling PlugIn")
+                            ReDim Preserve Config.Plugins(UBound(Config.Plugins) - 1)
+                        End Try
+                    Else
+                        WriteLog("Could Not Load Plugin: " + i.ToString)
+                    End If
+                End If
+            Next
+        Next
+
+
+    End Sub
+
+    Public Sub dp()
+
+        If Not File.Exists(AppPaths.AppDir + "\PinEmHi.ini") Then
+            Exit Sub
+        End If
+
+        ' Holds at most 7001 mappings. When no mapping is found, this full-size empty array stays
+        ' in place. A missing ini file leaves romMappings untouched.
+        romMappings = New RomMapping(7000) {}
+
+        Dim i As Integer = -1
+        Dim f As StreamReader = File.OpenText(AppPaths.AppDir + "\PinEmHi.ini")
+        Dim b As Boolean = False
+        While Not f.EndOfStream
+            Dim s As String = f.ReadLine()
+            If Not b Then
+                If InStr(LCase(s), "[romfind]") > 0 Then
+                    b = True
+                End If
+            Else
+                ' After the [romfind] header, every later line with exactly one "=" becomes a
+                ' mapping: emulator on the left, rom on the right, both trimmed. Lines with no "="
+                ' or several are skipped.
+                Dim temp() As String = Split(s, "=")
+                If UBound(temp) = 1 Then
+                    i += 1
+                    romMappings(i).Emulator = Trim(temp(0))
+                    romMappings(i).Rom = Trim(temp(1))
+                End If
+            End If
+        End While
+        f.Close()
+
+        ' High score folders are created only when at least one mapping was read, and creation
+        ' errors are ignored.
+        If i >= 0 Then
+
+            If Not Directory.Exists(AppPaths.AppDir + "\High Scores") Then
+                Try
+                    EnsureDirectory(AppPaths.AppDir + "\High Scores")
+                Catch
+                End Try
+            End If
+
+            If Not Directory.Exists(AppPaths.AppDir + "\High Scores\Future Pinball") Then
+                Try
+                    EnsureDirectory(AppPaths.AppDir + "\High Scores\Future Pinball")
+                Catch
+                End Try
+            End If
+
+            If Not Directory.Exists(AppPaths.AppDir + "\High Scores\Visual Pinball") Then
+                Try
+                    EnsureDirectory(AppPaths.AppDir + "\High Scores\Visual Pinball")
+                Catch
+                End Try
+            End If
+
+
+            If i < 0 Then
+                ReDim romMappings(0)
+            Else
+                ReDim Preserve romMappings(i)
+            End If
+        End If
+
+    End Sub
+
+    Public Function dh(ByVal a As Object) As Double
+
+        Dim c As Double
+        Try
+            ' Comma or dot both work as the decimal mark, so "7,23" becomes 7.23. Unparseable
+            ' input returns 0, because Nothing converts to 0 for a Double.
+            c = Double.Parse(a.ToString.Replace(",", "."), Globalization.CultureInfo.InvariantCulture)
+        Catch
+            Return Nothing
+        End Try
+
+        Return c
+
+    End Function
+
+    Private Function MapNetworkDrive(ByVal uncPath As String, ByVal driveLetter As Char, ByVal persistent As Boolean, Optional ByVal userName As String = Nothing, Optional ByVal password As String = Nothing) As Boolean
+        If String.IsNullOrEmpty(uncPath) Then
+            Throw New ArgumentException("No UNC path specified", "UncPath")
+        End If
+        Dim NR As New NetResource
+        NetResource.dwType = 1UI
+        NetResource.lpLocalName = CChar(driveLetter) + ":"
+        NetResource.lpRemoteName = uncPath
+        ' Nothing makes this 0, so a non-persistent mapping passes no flags.
+        Dim numtries As UInt32 = Nothing
+        If persistent = True Then
+            numtries = 1UI
+            'Used to make sure persistent connections are created/deleted upon reboot
+        End If
+
+        Try
+            ' Returns True only when the call returns 0. A nonzero result or an exception returns
+            ' False.
+            Dim var As UInt32 = AppPaths.WNetAddConnection2(NR, password, userName, numtries)
+            If var <> 0 Then
+                Return False
+            End If
+        Catch
+            Return False
+        End Try
+        Return True
+    End Function
+
+    Public Function PostToServer(ByVal client As HttpSession, ByVal address As String, ByVal data As String) As String
+        Dim s As String = ""
+        ' These fields are shared by every call, so only one upload can be in flight at a time.
+        oe = ""
+        [of] = False
+        og = False
+        If client Is Nothing Then
+            ' Handlers are attached only to a client made here. A passed-in client needs
+            ' OnUploadStringCompleted attached already, or the loop below ends only through aio,
+            ' agt or AppPaths.ans.
+            client = New HttpSession(118500)
+            AddHandler client.UploadProgressChanged, AddressOf OnUploadProgressChanged
+            AddHandler client.UploadStringCompleted, AddressOf OnUploadStringCompleted
+        End If
+
+        client.Headers("Content-Type") = "application/x-www-form-urlencoded"
+        Dim uri As Uri = New Uri(address)
+
+        Try
+            client.UploadStringAsync(uri, data)
+            ' The loop polls every 5 ms. If it leaves early through aio, agt or AppPaths.ans, the
+            ' return value is "" unless a reply has already arrived.
+            Do Until [of]
+                If Not (aio = False AndAlso agt = False) OrElse AppPaths.ans Then
+                    Exit Do
+                End If
+                Threading.Thread.Sleep(5)
+            Loop
+
+        Catch
+        End Try
+        If og Then
+            ' Details of e.Error are not passed on; every failure surfaces as this one message.
+            Throw New Exception("Upload Exception")
+        End If
+        s = oe
+
+        Return s
+    End Function
+
+    Private Sub OnUploadProgressChanged(ByVal sender As Object, ByVal e As System.Net.UploadProgressChangedEventArgs)
+
+    End Sub
+
+    Private Sub OnUploadStringCompleted(ByVal sender As Object, ByVal e As System.Net.UploadStringCompletedEventArgs)
+        Try
+            ' e.Result throws when the upload failed or was cancelled, so a cancelled upload is
+            ' also reported as a failure.
+            oe = e.Result
+        Catch
+            og = True
+        End Try
+
+        If e.Error IsNot Nothing Then
+            og = True
+        End If
+
+        ' The done flag is set last so the wait loop sees oe and og already filled in.
+        [of] = True
+    End Sub
+
+    Public Sub ds()
+        Dim i As Integer
+        Dim n As Integer
+        Dim i2 As Integer
+        Dim x As Integer
+        Dim x2 As Integer
+        Dim sAdd As String
+        Dim s1 As String
+        Dim s2 As String
+        Dim s3 As String
+        Dim t() As String
+        Dim array_temp() As String
+
+        Dim rdr As StreamReader
+        ReDim aji(60)
+        Dim tmp_GroupList() As GroupInfo
+        ReDim tmp_GroupList(60)
+        i2 = -1 'Next array value to use
+        Dim files() As String = Directory.GetFiles(AppPaths.amt & "\Databases\Groups", "*.xml")
+        For Each FF As String In files
+            ' Each file adds at most one group, so at most 52 groups (indexes 0 to 51) are taken.
+            ' tmp_GroupList has 61 slots.
+            If i2 > 50 Then
+                Exit For
+            End If
+            rdr = File.OpenText(FF)
+            Do While rdr.EndOfStream = False
+                s1 = rdr.ReadLine
+                x = StringHelper.z(StringHelper.ab(s1), "<group")
+                If x > 0 Then
+                    'Split the name field
+                    x = StringHelper.y(x, StringHelper.ab(s1), "name")
+                    If x > 0 Then
+                        x = StringHelper.y(x, StringHelper.ab(s1), "=")
+                        If x > 0 Then
+                            x = StringHelper.y(x, StringHelper.ab(s1), """") 'Start of value
+                            If x > 0 Then
+                                x += 1
+                                x2 = StringHelper.y(x, StringHelper.ab(s1), """") 'End of value
+                                If x2 > 0 Then
+                                    i2 += 1
+                                    s2 = StringHelper.af(s1, x, x2 - x)
+                                    ' Starts empty so a group whose databases never match has no
+                                    ' entries and is skipped when the group arrays are built.
+                                    tmp_GroupList(i2).c = New DatabaseRef(-1) {}
+                                    tmp_GroupList(i2).a = FF
+                                    tmp_GroupList(i2).b = s2
+                                    ' Only the first group tag in a file counts; later group lines
+                                    ' in the same file are ignored.
+                                    Exit Do
+                                End If
+                            End If
+                        End If
+                    End If
+                End If
+            Loop
+            rdr.Close()
+        Next
+        'Build an array of database names
+        n = -1
+        t = New String(aja.Count - 1) {}
+        For i = 0 To aja.Count - 1
+            t(i) = StringHelper.ab(aja(i).ToString)
+        Next
+        Array.Sort(t) 'Need to sort for "BinarySearch"
+
+        'Each group file lists databases we need to add to the group array
+        'Step through each group file and add its databases to the group's array
+        For i = 0 To i2
+            'Read database file into string array
+            rdr = File.OpenText(tmp_GroupList(i).a)
+            array_temp = StringHelper.ai(rdr.ReadToEnd, StringHelper.aqe)
+            rdr.Close()
+
+            ' x counts the matches for this group only and restarts at -1 for each group file.
+            x = -1
+            For Each s3 In array_temp
+                x2 = StringHelper.z(StringHelper.ab(s3), "<database>")
+                If x2 > 0 Then
+                    'Split the name field
+                    x2 = StringHelper.y(x2, StringHelper.ab(s3), ">") 'Start of value
+                    n = StringHelper.y(x2, StringHelper.ab(s3), "<") 'End of value
+                    ' There must be at least one character between ">" and "<"; an empty database
+                    ' tag is ignored.
+                    If n > x2 + 1 Then
+                        x2 += 1
+                        s1 = StringHelper.af(s3, x2, n - x2)
+                        s1 = StringHelper.ag(StringHelper.ak(s1), "/", "\")
+                        'Strip a leading backslash
+                        If StringHelper.aa(s1) > 1 Then If StringHelper.af(s1, 1, 1) = "\" Then s1 = StringHelper.ae(s1, 2)
+                        'Make sure we trimmed any trailing ".xml" (just in case)
+                        If StringHelper.aa(s1) > 4 Then If StringHelper.ab(StringHelper.ah(s1, 4)) = ".xml" Then s1 = StringHelper.af(s1, 1, StringHelper.aa(s1) - 4)
+
+                        ' s2 keeps the bare name stored in the group. s1 becomes a full path used
+                        ' only for the lookup, e.g. "Full Tilt" is looked up as AppPaths.amt &
+                        ' "\Databases\Full Tilt.xml".
+                        s2 = s1
+                        'Should be just a filename like "Full Tilt"
+                        'Add databases path+filename
+                        s1 = StringHelper.ab(AppPaths.amt & "\Databases\" & s1 & ".xml")
+                        Dim bDidMatch As Boolean = False
+                        ' The key goes through StringHelper.ab just as the entries of t did, so both
+                        ' sides of the search are in the same form.
+                        If Array.BinarySearch(t, s1) >= 0 Then
+                            'A Group Name matched a Database
+                            x += 1
+                            ReDim Preserve tmp_GroupList(i).c(x)
+                            tmp_GroupList(i).c(x).a = s2
+                        End If
+                    End If
+                End If
+            Next
+
+        Next
+
+        'We now have a list of groups, each with its databases.
+
+        'Build the group arrays
+        Dim q As Integer = -1
+        Dim tmp_Group(600) As String
+        For i = 0 To i2
+            If StringHelper.ar(tmp_GroupList(i).c) >= 0 Then
+                q += 1
+                aji(q).b = tmp_GroupList(i).b
+                aji(q).a = tmp_GroupList(i).a
+                ReDim aji(q).c(StringHelper.ar(tmp_GroupList(i).c))
+                sAdd = ""
+                Array.Copy(tmp_GroupList(i).c, aji(q).c, StringHelper.ar(tmp_GroupList(i).c) + 1)
+                ' Reusing i2 here is harmless to the outer loop: a VB For loop reads its end value
+                ' (i2) once, before the first pass, so the group count it walks is fixed.
+                For i2 = 0 To StringHelper.ar(aji(q).c)
+                    sAdd = StringHelper.ab(aji(q).c(i2).a)
+                    For x = 0 To StringHelper.ar(gameList)
+                        'Find all database names and add the group
+                        If gameList(x).af <> "" Then
+                            If StringHelper.ab(gameList(x).a) = sAdd Then
+                                gameList(x).af = tmp_GroupList(i).b
+                            End If
+                        End If
+                    Next
+                Next
+            End If
+        Next
+
+        If q >= 0 Then
+            'Copy the group names to the master list and resort the array (check dupes)
+            Dim tmp As String()
+            ' Holds every af of kh followed by each group name. Example: 10 records and 2 groups
+            ' (q = 1) give 12 slots, 0 to 11.
+            ReDim tmp((StringHelper.ar(gameList)) + (q + 1))
+            For i = 0 To StringHelper.ar(gameList)
+                tmp(i) = gameList(i).af
+            Next
+            For i = 0 To q
+                tmp((StringHelper.ar(gameList)) + (i + 1)) = aji(i).b
+            Next
+            ' Sorting puts equal names next to each other, so comparing with the previous name
+            ' removes duplicates. Empty names are dropped.
+            Array.Sort(tmp)
+            Dim lstCount As Integer = -1
+            ' At most 501 distinct names fit here.
+            ReDim akv(500)
+            Dim lastName As String = ""
+            For i = 0 To StringHelper.ar(tmp)
+                If tmp(i) <> "" AndAlso tmp(i) <> lastName Then
+                    lstCount += 1
+                    akv(lstCount) = tmp(i)
+                    lastName = tmp(i)
+                End If
+            Next
+            ' With no names, lstCount stays -1 and akv becomes empty.
+            ReDim Preserve akv(lstCount)
+        End If
+        ' With no linked group, q is -1 and aji ends up empty.
+        ReDim Preserve aji(q)
+    End Sub
+
+    Private Sub dv(ByVal index As Integer, ByVal forceUpdate As Boolean, ByVal isNewGame As Boolean)
+        ' An index out of range returns without touching any record.
+        If index > StringHelper.ar(gameList) Or index < 0 Then Exit Sub
+
+        Dim sTheme As String = gameList(index).t
+
+        ' These three system names are normalized before the section key is built.
+        Select Case StringHelper.ab(sTheme)
+            Case "pinball fx2", "pinball fx3", "pinball arcade"
+                sTheme = StringHelper.ag(sTheme, " ", "")
+        End Select
+
+        'Use same file as the wheel and game info stuff!
+        Dim strFile As String = AppPaths.av(StringHelper.ag(sTheme & "_" & gameList(index).w, " ", "_"))
+
+        Dim bHasStats As Boolean = js.HasSection(strFile)
+        Dim sLastPlayed As String = ""
+
+        If bHasStats Then
+            sLastPlayed = js.GetString(strFile, "LastPlayed", "")
+        End If
+
+        Dim bIsVPX As Boolean = False
+        Dim bIsFuturePin As Boolean = False
+        If bHasStats Then
+            Dim myVar As String = StringHelper.ab(sTheme)
+            Select Case myVar
+                Case "visualpinball", "futurepinball", "pinballarcade", "pinballfx3", "pinballfx2"
+                Case Else
+                    Select Case jr.GetInt(gameList(index).t, "SystemType", 0)
+                        Case 1
+                            bIsVPX = True
+                        Case 2
+                            bIsFuturePin = True
+                    End Select
+            End Select
+        End If
+
+        'Favorite      ' True if marked as a favorite
+        If bHasStats Then
+            gameList(index).aj = IsSettingOff(js.GetString(strFile, "Favorite", "False"))
+        Else
+            gameList(index).aj = False
+        End If
+
+        Dim tmpDate As Date = Date.MinValue, tmpExists As Boolean = False
+
+        If isNewGame Then
+            If jt < 2 Then
+                Dim x5 As Date = StringHelper.at(8, 1.0, StringHelper.at(0, -2.0, New Date(StringHelper.av().Year, StringHelper.av().Month, StringHelper.av().Day)))
+                js.SetValue(strFile, "DateAdded", x5.ToString)
+                tmpDate = x5
+                gameList(index).be = tmpDate
+
+            Else
+                If StringHelper.k(gameList(index).be) = False Then
+                    Dim DateAdded As String = js.GetString(strFile, "DateAdded", "")
+                    If DateAdded <> "" Then
+                        If StringHelper.j(DateAdded) Then
+                            Try
+                                Dim t2 As Date
+                                If Date.TryParse(DateAdded, t2) Then tmpDate = t2
+                            Catch
+                            End Try
+                        End If
+                    End If
+
+                    ' When no stored date could be read, today is stored, so later loads find a
+                    ' DateAdded.
+                    If Date.Compare(tmpDate, Date.MinValue) = 0 Then
+                        tmpDate = StringHelper.av()
+                        js.SetValue(strFile, "DateAdded", tmpDate.ToString)
+                    End If
+                    gameList(index).be = tmpDate
+                End If
+            End If
+
+        End If
+        'Last Played
+        gameList(index).al = Date.MinValue
+        Dim lastPlay As Boolean = False
+
+        ' Times played, seconds played, the ROM and high scores are read only when LastPlayed is
+        ' set. Otherwise those fields keep whatever they held before.
+        If sLastPlayed <> "" Then 'If there's more than 0 chars then the played date for the game is valid, otherwise assume this game was never played
+            If StringHelper.j(sLastPlayed) Then
+                lastPlay = True
+                gameList(index).ak = sLastPlayed
+                Try
+                    Dim t2 As Date
+                    If Date.TryParse(sLastPlayed, t2) Then gameList(index).al = t2
+                Catch
+                    ' If the "LastPlayed" value is invalid, then we don't have a value
+                End Try
+
+                'SecondsPlayed ' Total seconds the player has spent in the game
+                gameList(index).an = js.GetLong(strFile, "SecondsPlayed", 0L)
+                'TimesPlayed   ' Total number of times the player launched the game. Even Partial plays are counted.
+                gameList(index).am = js.GetLong(strFile, "TimesPlayed", 0L)
+                'ROM           ' Name of the ROM file that was being played when the database was created.
+                gameList(index).at = js.GetString(strFile, "ROM", "")
+                If StringHelper.ab(gameList(index).t) = StringHelper.ab("visualpinball") Or StringHelper.ab(gameList(index).t) = StringHelper.ab("futurepinball") Or bIsFuturePin Or bIsVPX Then
+                    'High Scores
+                    gameList(index).ao = js.GetString(strFile, "HighScore_1", "")
+                    gameList(index).ap = js.GetString(strFile, "HighScore_2", "")
+                    gameList(index).aq = js.GetString(strFile, "HighScore_3", "")
+                End If
+
+                If Not isNewGame Then 'Only when not adding a new game
+                    ' Equal upper bounds are taken to mean go is the same set as kh, so the entry
+                    ' is copied by index. Otherwise matches are found by an exact t and by w and v
+                    ' compared through StringHelper.ab.
+                    If Not StringHelper.ar(gameList) = StringHelper.ar(hp) Then
+                        'Find the matching entries in the current set
+                        For i As Integer = 0 To StringHelper.ar(hp)
+                            If hp(i).t = gameList(index).t AndAlso StringHelper.ab(hp(i).w) = StringHelper.ab(gameList(index).w) AndAlso StringHelper.ab(hp(i).v) = StringHelper.ab(gameList(index).v) Then
+                                hp(i).aj = gameList(index).aj
+                                hp(i).ak = gameList(index).ak
+                                hp(i).al = gameList(index).al
+                                hp(i).an = gameList(index).an
+                                hp(i).am = gameList(index).am
+                                hp(i).ao = gameList(index).ao
+                                hp(i).ap = gameList(index).ap
+                                hp(i).aq = gameList(index).aq
+                                hp(i).at = gameList(index).at
+                            End If
+                        Next
+                    Else
+                        'This is current set/table
+                        hp(index).aj = gameList(index).aj
+                        hp(index).al = gameList(index).al
+                        hp(index).ak = gameList(index).ak
+                        hp(index).an = gameList(index).an
+                        hp(index).am = gameList(index).am
+                        hp(index).ao = gameList(index).ao
+                        hp(index).ap = gameList(index).ap
+                        hp(index).aq = gameList(index).aq
+                        hp(index).at = gameList(index).at
+                    End If
+
+                End If
+
+            End If
+        End If
+        If Not isNewGame Then
+            ' A never-played entry is still copied to go when it is a favorite or an update is
+            ' forced, so the favorite flag reaches the shown set.
+            If lastPlay = False And (gameList(index).aj = True OrElse forceUpdate) Then
+                If Not StringHelper.ar(gameList) = StringHelper.ar(hp) Then
+                    'Find the matching entries in the current set
+                    For i As Integer = 0 To StringHelper.ar(hp)
+                        If hp(i).t = gameList(index).t AndAlso StringHelper.ab(hp(i).w) = StringHelper.ab(gameList(index).w) AndAlso StringHelper.ab(hp(i).v) = StringHelper.ab(gameList(index).v) Then
+                            hp(i).aj = gameList(index).aj
+                            hp(i).ak = gameList(index).ak
+                            hp(i).al = gameList(index).al
+                            hp(i).an = gameList(index).an
+                            hp(i).am = gameList(index).am
+                            hp(i).ao = gameList(index).ao
+                            hp(i).ap = gameList(index).ap
+                            hp(i).aq = gameList(index).aq
+                            hp(i).at = gameList(index).at
+                        End If
+                    Next
+                Else
+                    'This is current set/table
+                    hp(index).aj = gameList(index).aj
+                    hp(index).al = gameList(index).al
+                    hp(index).ak = gameList(index).ak
+                    hp(index).an = gameList(index).an
+                    hp(index).am = gameList(index).am
+                    hp(index).ao = gameList(index).ao
+                    hp(index).ap = gameList(index).ap
+                    hp(index).aq = gameList(index).aq
+                    hp(index).at = gameList(index).at
+                End If
+            End If
+        End If
+    End Sub
+
+    Private Sub SortRecords(ByRef files As MediaFileEntry())
+        Dim temp(StringHelper.ar(files) + 3) As MediaFileEntry
+        Dim stepper As Integer = 1
+        Dim x As Integer = 1
+        Dim start_point As Integer = 1
+        Dim i As Integer = 1
+        Dim this_index As Integer = 1
+        Dim fValue() As String 'filename value
+        ReDim fValue(StringHelper.ar(files))
+        Dim fArray() As String 'Filename Array of components
+        ' Records start at index 1. Index 0 is never read, and records with an empty c are
+        ' dropped.
+        For i = 1 To StringHelper.ar(files)
+            If files(i).c <> "" Then
+                ' The sort key starts with r, then g, m, t and the rest in this order. Numeric
+                ' fields sort as text, so "10" comes before "9". A field containing "|--|||--|"
+                ' would shift every later column when split.
+                fValue(this_index) = files(i).r & "|--|||--|" & files(i).g & "|--|||--|" & files(i).m & "|--|||--|" & files(i).t & "|--|||--|" & files(i).i.ToString & "|--|||--|" & files(i).n & "|--|||--|" & files(i).e & "|--|||--|" & files(i).c & " |--|||--|" & files(i).j & "|--|||--|" & files(i).q & "|--|||--|" & files(i).b & "|--|||--|" & files(i).h.ToString & "|--|||--|" & files(i).k.ToString & "|--|||--|" & files(i).d & "|--|||--|" & files(i).p & "|--|||--|" & files(i).l.ToString & "|--|||--|" & files(i).s.ToString & "|--|||--|" & files(i).x & "|--|||--|" & files(i).u.ToString & "|--|||--|" & files(i).w.ToString & "|--|||--|" & files(i).f & "|--|||--|" & files(i).o & "|--|||--|" & files(i).aa.ToString
+                this_index += 1
+            End If
+        Next
+        'We need the array to all have data so there won't be any null references below in the array when we split the sort string
+        ReDim Preserve fValue(this_index)
+        Array.Sort(fValue)
+        ' ReDim without Preserve keeps the length but clears every record, including index 0.
+        ' Slots past the filled count stay default.
+        ReDim files(StringHelper.ar(files))
+        this_index = 1
+        For i = 1 To StringHelper.ar(fValue)
+            If fValue(i) <> "" Then
+                fArray = StringHelper.ai(fValue(i), "|--|||--|")
+                ' The read-back order differs from the join order: c is column 7 and r is column
+                ' 0. c was joined with an extra space before its separator and is read back
+                ' through StringHelper.ak.
+                files(this_index).c = StringHelper.ak(fArray(7))
+                files(this_index).g = fArray(1)
+                files(this_index).m = fArray(2)
+                files(this_index).t = fArray(3)
+                files(this_index).i = fArray(4)
+                files(this_index).n = fArray(5)
+                files(this_index).e = fArray(6)
+                files(this_index).r = fArray(0)
+                files(this_index).j = fArray(8)
+                files(this_index).q = fArray(9)
+                files(this_index).b = fArray(10)
+                files(this_index).h = fArray(11)
+                files(this_index).k = System.Convert.ToInt32(fArray(12))
+                files(this_index).d = fArray(13)
+                files(this_index).p = fArray(14)
+                files(this_index).l = System.Convert.ToInt32(fArray(15))
+                files(this_index).s = System.Convert.ToInt32(fArray(16))
+                files(this_index).x = fArray(17)
+                files(this_index).u = System.Convert.ToInt32(fArray(18))
+                files(this_index).w = fArray(19)
+                files(this_index).f = fArray(20)
+                files(this_index).o = fArray(21)
+                files(this_index).aa = System.Convert.ToInt32(fArray(22))
+                this_index += 1
+            End If
+        Next
+
+    End Sub
+
+    Private Sub SortRecordsDelimited(ByRef files() As MediaFileEntry)
+        Dim stepper As Integer = 0
+        Dim i As Integer
+
+        Dim splitter() As String = New String(0) {}
+        splitter(0) = " |-&-|"
+        Dim x As Integer = 1
+        'Check
+        For i = 1 To StringHelper.ar(files)
+            If files(i).c = "" Then
+                i -= 1
+                Exit For
+            End If
+        Next
+        ' Fewer than two records need no sorting.
+        If i < 2 Then Exit Sub
+        Dim fValue(i - 1) As String 'filename
+        Dim fArray() As String 'filename split
+        For x = 1 To i
+            ' The sort key starts with c. Each separator includes its leading space, and the split
+            ' uses the whole separator, so values come back without the extra space. Field a is
+            ' carried here as column 22.
+            fValue(stepper) = files(x).c & " |-&-|" & files(x).g & " |-&-|" & files(x).m & " |-&-|" & files(x).t & " |-&-|" & files(x).i.ToString & " |-&-|" & files(x).n & " |-&-|" & files(x).e & " |-&-|" & files(x).r & " |-&-|" & files(x).j & " |-&-|" & files(x).q & " |-&-|" & files(x).b & " |-&-|" & files(x).h.ToString & " |-&-|" & files(x).k.ToString & " |-&-|" & files(x).d & " |-&-|" & files(x).p & " |-&-|" & files(x).l.ToString & " |-&-|" & files(x).s.ToString & " |-&-|" & files(x).x & " |-&-|" & files(x).u.ToString & " |-&-|" & files(x).w.ToString & " |-&-|" & files(x).f & " |-&-|" & files(x).o & " |-&-|" & files(x).a.ToString & " |-&-|" & files(x).aa.ToString
+            stepper += 1
+        Next
+        Array.Sort(fValue)
+        x = 0
+        For stepper = 0 To StringHelper.ar(fValue)
+            fArray = fValue(stepper).Split(splitter, StringSplitOptions.None)
+            x += 1
+            files(x).c = fArray(0)
+            files(x).g = fArray(1)
+            files(x).m = fArray(2)
+            files(x).t = fArray(3)
+            files(x).i = fArray(4)
+            files(x).n = fArray(5)
+            files(x).e = fArray(6)
+            files(x).r = fArray(7)
+            files(x).j = fArray(8)
+            files(x).q = fArray(9)
+            files(x).b = fArray(10)
+            files(x).h = fArray(11)
+            files(x).k = System.Convert.ToInt32(fArray(12))
+            files(x).d = fArray(13)
+            files(x).p = fArray(14)
+            files(x).l = System.Convert.ToInt32(fArray(15))
+            files(x).s = System.Convert.ToInt32(fArray(16))
+            files(x).x = fArray(17)
+            files(x).u = System.Convert.ToInt32(fArray(18))
+            files(x).w = fArray(19)
+            files(x).f = fArray(20)
+            files(x).o = fArray(21)
+            files(x).a = fArray(22)
+            files(x).aa = System.Convert.ToInt32(fArray(23))
+
+        Next
+
+    End Sub
+
+    Public Function SearchPath(ByVal path As String, ByVal dirPattern As String, ByVal filePattern As String, Optional ByVal recurse As Boolean = True) As System.IO.FileSystemInfo()
+        Return SearchDirectory(New DirectoryInfo(path), dirPattern, filePattern, recurse)
+    End Function
+
+    Public Function SearchDirectory(ByVal dir As System.IO.DirectoryInfo, ByVal dirPattern As String, ByVal filePattern As String, Optional ByVal recurse As Boolean = True) As System.IO.FileSystemInfo()
+        'The use of FileSystemInfo() enables us to get back either files or folders in an array from this function
+        Dim result As System.IO.FileSystemInfo() = Nothing
+        ' A dirPattern matching "*ystem volume*" returns Nothing, not an empty array. Callers must
+        ' handle Nothing.
+        If StringHelper.ax(StringHelper.ab(dirPattern), "*ystem volume*") Then
+        Else
+            ' A folder whose path matches is still searched, but its subfolders are not.
+            If StringHelper.ax(StringHelper.ab(dir.FullName), "*ystem volume*") Then recurse = False
+            ' A Nothing pattern means that kind of item is not collected. An empty pattern means
+            ' everything ("*.*").
+            Dim hasDirPattern As Boolean = dirPattern IsNot Nothing
+            Dim hasFilePattern As Boolean = filePattern IsNot Nothing
+            If hasDirPattern AndAlso dirPattern.Length = 0 Then dirPattern = "*.*"
+            If hasFilePattern AndAlso filePattern.Length = 0 Then filePattern = "*.*"
+            Dim items As New ArrayList()
+            Dim dirNames As New ArrayList()
+            If hasFilePattern Then
+                ' Several patterns can be separated by ";", e.g. "*.vpx;*.fpt". A file matching
+                ' two patterns is added twice.
+                For Each pattern As String In filePattern.Split(";"c)
+                    Try
+                        ' Each pattern has its own Try, so an error on one pattern does not lose
+                        ' the others.
+                        items.AddRange(dir.GetFiles(pattern))
+                    Catch
+                    End Try
+                Next
+            End If
+            If hasDirPattern Then
+                Try
+                    For Each subDir As DirectoryInfo In dir.GetDirectories(dirPattern)
+                        dirNames.Add(subDir.FullName)
+                    Next
+                Catch
+                End Try
+            End If
+            Try
+                ' Every subfolder is walked for recursion, but only those matching dirPattern are
+                ' added as results.
+                For Each subDir As DirectoryInfo In dir.GetDirectories()
+                    If dirNames.Contains(subDir.FullName) Then items.Add(subDir)
+                    If recurse Then
+                        Try
+                            ' Depth is unlimited. An error anywhere in a subtree drops that whole
+                            ' subtree without notice.
+                            items.AddRange(SearchDirectoryTree(subDir, dirPattern, filePattern, True))
+                        Catch
+                        End Try
+                    End If
+                Next
+            Catch
+            End Try
+            ' Results list this folder's files first, then each subfolder (if it matched) followed
+            ' by its contents.
+            result = CType(items.ToArray(GetType(System.IO.FileSystemInfo)), System.IO.FileSystemInfo())
+        End If
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' Same rules as SearchDirectory; used for every level below the first.
+    ''' </summary>
+    Public Function SearchDirectoryTree(ByVal dir As System.IO.DirectoryInfo, ByVal dirPattern As String, ByVal filePattern As String, Optional ByVal recurse As Boolean = True) As System.IO.FileSystemInfo()
+        'The use of FileSystemInfo() enables us to get back either files or folders in an array from this function
+        Dim result As System.IO.FileSystemInfo() = Nothing
+        If StringHelper.ax(StringHelper.ab(dirPattern), "*ystem volume*") Then
+        Else
+            If StringHelper.ax(StringHelper.ab(dir.FullName), "*ystem volume*") Then recurse = False
+            Dim hasDirPattern As Boolean = dirPattern IsNot Nothing
+            Dim hasFilePattern As Boolean = filePattern IsNot Nothing
+            If hasDirPattern AndAlso dirPattern.Length = 0 Then dirPattern = "*.*"
+            If hasFilePattern AndAlso filePattern.Length = 0 Then filePattern = "*.*"
+            Dim items As New ArrayList()
+            Dim dirNames As New ArrayList()
+            If hasFilePattern Then
+                For Each pattern As String In filePattern.Split(";"c)
+                    Try
+                        items.AddRange(dir.GetFiles(pattern))
+                    Catch
+                    End Try
+                Next
+            End If
+            If hasDirPattern Then
+                Try
+                    For Each subDir As DirectoryInfo In dir.GetDirectories(dirPattern)
+                        dirNames.Add(subDir.FullName)
+                    Next
+                Catch
+                End Try
+            End If
+            Try
+                For Each subDir As DirectoryInfo In dir.GetDirectories()
+                    If dirNames.Contains(subDir.FullName) Then items.Add(subDir)
+                    If recurse Then
+                        Try
+                            items.AddRange(SearchDirectoryTree(subDir, dirPattern, filePattern, True))
+                        Catch
+                        End Try
+                    End If
+                Next
+            Catch
+            End Try
+            result = CType(items.ToArray(GetType(System.IO.FileSystemInfo)), System.IO.FileSystemInfo())
+        End If
+        Return result
+    End Function
+
+    Private Sub ScanMediaFolder(ByVal pstr As String, ByRef pErray() As MediaFileEntry)
+
+        Dim StrArray() As String
+        Dim csearch As String
+        '
+        StrArray = StringHelper.SplitText(pstr, "|&|")
+        pstr = StrArray(0)
+        csearch = "*.*"
+        If StringHelper.UpperBound(StrArray) = 1 Then csearch = StrArray(1)
+        If StringHelper.IsLike(pstr, "*\*") = False Then pstr = ""
+        Dim ival As Integer = 1
+
+        Dim FileLst_Str As String = ""
+        Dim lastpindrive As Integer = -1
+        Dim SearchArray(-1) As String
+        Dim ivideo As String = ""
+        ivideo = ""
+
+        If vLstIsDirty = False Then
+            'cache drives list
+            vLstIsDirty = True
+            Dim vDrives() As System.IO.DriveInfo
+            vDrives = IO.DriveInfo.GetDrives
+            ReDim vDriveLst(0 To StringHelper.UpperBound(vDrives))
+            For z = 0 To StringHelper.UpperBound(vDrives)
+                vDriveLst(z) = StringHelper.ToLower(StringHelper.MidText(vDrives(z).Name, 1, 1))
+            Next
+            Array.Sort(vDriveLst)
+        End If
+
+        ivideo = ""
+        For Each itmx As String In vDriveLst
+            If ivideo <> "" Then ivideo = ivideo & ";"
+            ivideo = ivideo & itmx & ":\"
+        Next
+
+        ivideo = StringHelper.ReplaceText(ivideo, ";;", ";")
+        ivideo = StringHelper.ReplaceText(ivideo, ";;", ";")
+        ivideo = StringHelper.ReplaceText(ivideo, ";;", ";")
+        ivideo = StringHelper.ReplaceText(ivideo, ";;", ";")
+
+        Dim ivideoarray() As String = StringHelper.SplitText(ivideo, ";")
+        Dim ameexy As Integer = 0
+        For ameexy = 0 To StringHelper.UpperBound(ivideoarray)
+
+            If StringHelper.ReplaceText(StringHelper.ReplaceText(ivideoarray(ameexy), " ", ""), StringHelper.ControlChar, "") <> "" Then
+                Dim iface As Boolean = False
+                For mc = 0 To StringHelper.UpperBound(SearchArray)
+                    If StringHelper.ReplaceText(StringHelper.ReplaceText(StringHelper.ToLower(SearchArray(mc)), " ", ""), StringHelper.ControlChar, "") = StringHelper.ReplaceText(StringHelper.ReplaceText(StringHelper.ToLower(ivideoarray(ameexy)), " ", ""), StringHelper.ControlChar, "") Then
+                        iface = True
+                    End If
+                Next
+                If iface = False Then
+                    ReDim Preserve SearchArray(StringHelper.UpperBound(SearchArray) + 1)
+                    SearchArray(StringHelper.UpperBound(SearchArray)) = ivideoarray(ameexy)
+                End If
+            End If
+        Next
+
+        SearchArray = StringHelper.SplitText(ivideo, ";")
+
+        Dim strReturnFolder As String = ""
+        If pstr = "" OrElse pstr = "root" Then
+            pstr = ""
+            vCurBrowseRoot = ""
+            For iteration = 0 To StringHelper.UpperBound(SearchArray)
+
+                SearchArray(iteration) = StringHelper.TrimText(SearchArray(iteration))
+
+                Try
+                    For Each fila As String In StringHelper.SplitText(SearchArray(iteration), "|")
+
+                        If StringHelper.FindText(strReturnFolder, ";" & StringHelper.TrimText(StringHelper.ToLower(fila)) & ";") <= 0 Then
+
+
+                            strReturnFolder = strReturnFolder & ";" & StringHelper.TrimText(StringHelper.ToLower(fila)) & ";"
+
+                            Dim cIsDir As Boolean = True
+
+                            Dim cisRW As Boolean = True
+                            Dim vdinfo As IO.DirectoryInfo
+                            vdinfo = New IO.DirectoryInfo(fila)
+                            pErray(ival).FilePath = StringHelper.FormatName(vdinfo.FullName)
+                            pErray(ival).MediaType = "media"
+                            pErray(ival).SortOrder = "1000"
+                            pErray(ival).SortName = StringHelper.FormatName("[\] " & vdinfo.Name)
+                            pErray(ival).Title = StringHelper.FormatName("[\] (" & vdinfo.Name & ")")
+
+                            If StringHelper.RightText("  " & vdinfo.Name, 1) = ":" Or StringHelper.RightText("  " & vdinfo.Name, 2) = ":\" Then
+
+                            Else
+                                pErray(ival).SortName = StringHelper.FormatName("[\]ZZ" & vdinfo.Name)
+
+                                pErray(ival).Title = StringHelper.FormatName("[\] " & vdinfo.Name)
+
+                            End If
+
+
+                            lastpindrive = ival
+                            ival = ival + 1
+                        End If
+                    Next
+                Catch
+                End Try
+
+            Next
+
+            SortRecords(pErray)
+        Else
+
+
+            If vCurBrowseRoot <> "" Then vCurBrowseRoot = vCurBrowseRoot & "|||||"
+            vCurBrowseRoot = vCurBrowseRoot & pstr
+
+            Try
+
+
+                If StringHelper.FindText(vCurBrowseRoot, "|||||") > 0 Then
+                    Dim supfolder As String = "root"
+                    Dim rootsplit() As String = StringHelper.SplitText(vCurBrowseRoot, "|||||")
+                    Dim itm As Integer = 0
+                    Dim bfound As Boolean = False
+                    For itm = 0 To StringHelper.UpperBound(rootsplit) - 1
+
+                        If rootsplit(itm) = pstr Then
+                            bfound = True
+                            itm = itm - 1
+
+                            vCurBrowseRoot = ""
+                            For supach = 0 To itm
+                                If vCurBrowseRoot <> "" Then vCurBrowseRoot = vCurBrowseRoot & "|||||"
+                                vCurBrowseRoot = vCurBrowseRoot & rootsplit(supach)
+                            Next
+
+                            If vCurBrowseRoot <> "" Then vCurBrowseRoot = vCurBrowseRoot & "|||||"
+                            vCurBrowseRoot = vCurBrowseRoot & pstr
+
+                            Exit For
+                        End If
+                    Next
+
+
+                    If bfound = False Then itm = itm - 1
+
+                    If itm < 0 Then
+                        supfolder = "root"
+                    Else
+                        supfolder = rootsplit(itm)
+                    End If
+                Else
+                End If
+
+
+
+
+                Dim vcount As String = "0"
+                Dim vcount2 As Integer = 0
+                Dim vcurcount As String = ""
+                Dim filterw As Boolean = False
+
+                For Each foundfile As IO.FileSystemInfo In SearchPath(pstr, "*.*", csearch, False)
+                    If TypeOf foundfile Is System.IO.DirectoryInfo Then
+                        pErray(ival).FilePath = foundfile.FullName
+                        pErray(ival).MediaType = "videos"
+
+                        pErray(ival).Title = " [\] " & foundfile.Name
+                        pErray(ival).SortOrder = "1000"
+
+                        pErray(ival).FolderName = StringHelper.FormatName(StringHelper.MidFrom(pstr, StringHelper.LastIndexOfText(pstr, "\") + 1))
+                        pErray(ival).ParentPath = foundfile.FullName
+                        lastpindrive = ival
+                        ival = ival + 1
+                    Else
+
+
+                        Dim vfinecount As Boolean = True
+
+                        If (foundfile.Attributes And FileAttributes.ReadOnly) = FileAttributes.ReadOnly Then
+                            vfinecount = False
+                        End If
+
+                        If vfinecount = True Then
+
+                            If StringHelper.FindText(FileLst_Str, ";" & StringHelper.ToLower(foundfile.FullName) & ";") <= 0 Then
+
+                                pErray(ival).FilePath = foundfile.FullName
+                                pErray(ival).MediaType = "videos"
+                                pErray(ival).Title = StringHelper.MidText(foundfile.Name, 1, StringHelper.LastIndexOfText(foundfile.Name, ".") - 1)
+                                pErray(ival).FolderName = StringHelper.FormatName(StringHelper.MidFrom(pstr, StringHelper.LastIndexOfText(pstr, "\") + 1))
+                                pErray(ival).ParentPath = StringHelper.MidText(pErray(ival).FilePath, 1, StringHelper.LastIndexOfText(pErray(ival).FilePath, "\") - 1)
+                                lastpindrive = ival
+                                ival = ival + 1
+                            End If
+                        End If
+                    End If
+                Next
+
+
+            Catch
+            End Try
+
+            SortRecordsDelimited(pErray)
+
+            For iteration = 1 To StringHelper.UpperBound(pErray)
+                pErray(iteration).Title = StringHelper.TrimText(pErray(iteration).Title)
+                If pErray(iteration).FilePath = "" Then
+                    Exit For
+                End If
+
+            Next
+
+        End If
+
+
+        If pErray(1).Title = "" Then lastpindrive = -1
+        ReDim Preserve pErray(0 To lastpindrive)
+
+
+    End Sub
+
+    ''' <summary>
+    ''' Same one-shot latch as DetectEdgeSwipe, so a held press fires once.
+    ''' </summary>
+    Public Function IsSelectGestureActivated() As Boolean
+        If Not InputState.IsMouseDown() Then
+            middleSwipeActive = False
+            Return False
+        End If
+        If middleSwipeActive Then
+            Return False
+        End If
+        middleSwipeActive = True
+        If DisplaySettings.DualMonitorFullScreen Then
+            Return False
+        End If
+        Dim intPos As Integer = System.Windows.Forms.Cursor.Position.X
+        Dim intStart As Integer = DisplayInfo.Monitors(DisplaySettings.MonitorIndex).Bounds.X
+        Dim intSize As Integer = DisplayInfo.Monitors(DisplaySettings.MonitorIndex).Bounds.Width
+        If intPos > intStart + intSize Then
+            Return False
+        ElseIf intPos < intStart Then
+            Return False
+        End If
+        If DisplaySettings.Rotation <> 0 Then
+            intPos = System.Windows.Forms.Cursor.Position.Y
+            intSize = DisplayInfo.Monitors(DisplaySettings.MonitorIndex).Bounds.Height
+            intStart = 0
+        End If
+        intPos -= intStart
+        ' The middle half of the axis, exclusive at both ends, e.g. 480 < pos < 1440 on 1920.
+        If intPos < intSize - intSize / 4 And intPos > intSize / 4 Then
+            Return True
+        End If
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' One-shot corner test. The latch means a held press reports once, and the 1/6 corner box
+    ''' matches IsCornerHeld.
+    ''' </summary>
+    Public Function IsExitGestureActivated() As Boolean
+        If Not InputState.IsMouseDown() Then
+            cornerPressActive = False
+            Return False
+        End If
+        If cornerPressActive Then
+            Return False
+        End If
+        cornerPressActive = True
+        If DisplaySettings.DualMonitorFullScreen Then
+            Return False
+        End If
+        Dim intX As Integer = System.Windows.Forms.Cursor.Position.X
+        Dim intY As Integer = System.Windows.Forms.Cursor.Position.Y
+        Dim intLeft As Integer = DisplayInfo.Monitors(DisplaySettings.MonitorIndex).Bounds.X
+        Dim intWidth As Integer = DisplayInfo.Monitors(DisplaySettings.MonitorIndex).Bounds.Width
+        Dim intHeight As Integer = DisplayInfo.Monitors(DisplaySettings.MonitorIndex).Bounds.Height
+        If intX > intLeft + intWidth Then
+            Return False
+        ElseIf intX < intLeft Then
+            Return False
+        End If
+        intX -= intLeft
+        Select Case DisplaySettings.Rotation
+            Case 0
+                If intX < intWidth / 6 And intY < intHeight / 6 Then
+                    Return True
+                End If
+            Case 90
+                If intX > intWidth - intWidth / 6 And intY < intHeight / 6 Then
+                    Return True
+                End If
+            Case 270
+                If intX < intWidth / 6 And intY > intHeight - intHeight / 6 Then
+                    Return True
+                End If
+        End Select
+        Return False
+    End Function
+
+    Private Function ff() As String
+        ' The flag is set before the lookup, so a failed or empty result is cached too and is not
+        ' retried.
+        If blnCPUNameCalled = True Then
+            Return strCPUName
+        End If
+        blnCPUNameCalled = True
+
+        Try
+            If RegistryAccess.GetValue(RegistryAccess2.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "ProcessorNameString", "").ToString() <> "" Then
+                ' Null characters and trailing spaces are removed. Runs of spaces are then
+                ' collapsed over four passes, e.g. 5 spaces become 3 and then 1.
+                strCPUName = StringHelper.Replace(StringHelper.Replace(StringHelper.Replace(StringHelper.Replace(StringHelper.RTrim(StringHelper.Replace(RegistryAccess.GetValue(RegistryAccess2.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "ProcessorNameString", "").ToString(), StringHelper.NullChar, "")), "   ", " "), "   ", " "), "  ", " "), "  ", " ")
+
+            ElseIf RegistryAccess.GetValue(RegistryAccess2.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "Identifier", "").ToString() <> "" Then
+                strCPUName = StringHelper.Replace(StringHelper.Replace(StringHelper.Replace(StringHelper.Replace(StringHelper.RTrim(StringHelper.Replace(RegistryAccess.GetValue(RegistryAccess2.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "Identifier", "").ToString(), StringHelper.NullChar, "")), "   ", " "), "   ", " "), "  ", " "), "  ", " ")
+            End If
+        Catch
+
+        End Try
+        strCPUName = StringHelper.RTrim(strCPUName)
+        Return strCPUName
+    End Function
+
+    Public Function IsAdministrator() As Boolean
+        Dim blnAdmin As Boolean
+        ' Any failure to read the identity is reported as not administrator.
+        Try
+            blnAdmin = New WindowsPrincipal(WindowsIdentity.GetCurrent()).IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
+        Catch
+            blnAdmin = False
+        End Try
+        Return blnAdmin
+    End Function
+
+    ''' <summary>
+    ''' The bitmap from the file is handed to TrimTransparentBorders. It is either returned itself
+    ''' or disposed after copying.
+    ''' </summary>
+    Public Function fc(ByVal theFile As String) As Bitmap
+        Return fd(New Bitmap(theFile))
+    End Function
+
+    ''' <summary>
+    ''' Finds the opaque area by sampling every 4th pixel, searching at most a third inward from
+    ''' each edge. Alpha 0 counts as transparent.
+    ''' </summary>
+    Public Function fd(ByVal inBitmap As Bitmap) As Bitmap
+        Dim intWidth As Integer = inBitmap.Width
+        Dim intHeight As Integer = inBitmap.Height
+        Dim xStart As Integer = 0, yStart As Integer = 0
+        Try
+            Dim blnSet As Boolean = False
+            ' The bound is rounded, e.g. width 100 gives 33, so x = 0, 4, ..., 32. If nothing
+            ' opaque is found, the counter ends one step past, at 36.
+            For xStart = 0 To Convert.ToInt32(intWidth / 3) Step 4
+                For y As Integer = 0 To intHeight - 1 Step 4
+                    If inBitmap.GetPixel(xStart, y).A = 0 Then
+                        Continue For
+                    Else
+                        blnSet = True
+                        Exit For
+                    End If
+                Next
+                If blnSet Then
+                    Exit For
+                End If
+            Next
+            blnSet = False
+            For yStart = 0 To Convert.ToInt32(intHeight / 3) Step 4
+                For x As Integer = 0 To intWidth - 1 Step 4
+                    If inBitmap.GetPixel(x, yStart).A = 0 Then
+                        Continue For
+                    Else
+                        blnSet = True
+                        Exit For
+                    End If
+                Next
+                If blnSet Then
+                    Exit For
+                End If
+            Next
+
+            blnSet = False
+            ' Scans from the right edge inward to the rounded two-thirds point, e.g. 99 down to 67
+            ' for width 100. Only rows from yStart down are checked.
+            For intWidth = inBitmap.Width - 1 To Convert.ToInt32(inBitmap.Width - (inBitmap.Width / 3)) Step -4
+                For y As Integer = yStart To intHeight - 1 Step 4
+                    If inBitmap.GetPixel(intWidth, y).A = 0 Then
+                        Continue For
+                    Else
+                        blnSet = True
+                        Exit For
+                    End If
+                Next
+                If blnSet Then
+                    Exit For
+                End If
+            Next
+
+            blnSet = False
+            ' Scans from the bottom edge inward, checking only columns from xStart.
+            For intHeight = inBitmap.Height - 1 To Convert.ToInt32(inBitmap.Height - (inBitmap.Height / 3)) Step -4
+                For x As Integer = xStart To inBitmap.Width - 1 Step 4
+                    If inBitmap.GetPixel(x, intHeight).A = 0 Then
+                        Continue For
+                    Else
+                        blnSet = True
+                        Exit For
+                    End If
+                Next
+                If blnSet Then
+                    Exit For
+                End If
+            Next
+
+        Catch
+            ' Any error during sampling returns the input bitmap unchanged.
+            Return inBitmap
+        End Try
+
+        ' Returns the input as is when no edge moved. Otherwise it pads back out to cover the
+        ' 4-pixel sampling gap.
+        If Not xStart = 0 OrElse Not yStart = 0 OrElse Not intWidth = inBitmap.Width - 1 OrElse Not intHeight = inBitmap.Height - 1 Then
+            intWidth += 1
+            intHeight += 1
+            If xStart > 0 Then
+                ' Moves the left and top edges back by up to 5 pixels, e.g. an opaque hit at 20
+                ' gives 15.
+                xStart = xStart - 4
+            End If
+            If yStart > 0 Then
+                yStart = yStart - 4
+            End If
+            If xStart > 0 Then
+                xStart -= 1
+            End If
+            If yStart > 0 Then
+                yStart -= 1
+            End If
+            ' Moves the right and bottom edges out by up to 6 pixels including the +1 above, never
+            ' past the image size. For example, 79 becomes 85 on a 100-pixel side.
+            If intWidth < inBitmap.Width Then
+                intWidth = intWidth + 4
+            End If
+            If intHeight < inBitmap.Height Then
+                intHeight = intHeight + 4
+            End If
+            If intWidth < inBitmap.Width Then
+                intWidth = intWidth + 1
+            End If
+            If intHeight < inBitmap.Height Then
+                intHeight = intHeight + 1
+            End If
+            Dim intWidthFinal As Integer = intWidth - xStart
+            Dim intHeightFinal As Integer = intHeight - yStart
+            ' Rounds the final size up to an even number, e.g. 37 becomes 38.
+            While Not Convert.ToInt32(intWidthFinal / 2) = intWidthFinal / 2
+                intWidthFinal += 1
+            End While
+            While Not Convert.ToInt32(intHeightFinal / 2) = intHeightFinal / 2
+                intHeightFinal += 1
+            End While
+            Dim TrimmedBitmap As New Bitmap(intWidthFinal, intHeightFinal)
+            Dim TrimmedG As Graphics = Graphics.FromImage(TrimmedBitmap)
+            ' Drawing at negative offsets shifts the kept area to the origin of the new bitmap.
+            TrimmedG.DrawImage(inBitmap, -xStart, -yStart, inBitmap.Width, inBitmap.Height)
+            TrimmedG.Dispose()
+            ' The input is disposed here, so callers must use only the returned bitmap.
+            inBitmap.Dispose()
+            Return TrimmedBitmap
+        Else
+
+            Return inBitmap
+        End If
+
+
+    End Function
+
+    ''' <summary>
+    ''' sDirectoryName is the folder search pattern and sFileTypes a ";"-separated list of file
+    ''' patterns. Empty strings become "*.*". A Nothing sFileTypes lists no files from this folder.
+    ''' </summary>
+    Public Function FindFiles(ByVal sPath As String, ByVal sDirectoryName As String, ByVal sFileTypes As String, Optional bSub As Boolean = True, Optional bIgnoreErrors As Boolean = False) As String()
+        Dim alFiles As New ArrayList
+        Dim sTypes() As String
+        Dim sDirectories() As String
+
+        If Me.StopSearch Then
+            ' An empty array is returned, not Nothing.
+            Return CType(alFiles.ToArray(GetType(String)), String())
+        End If
+
+        ' Return immediately if directory is system volume
+        If LCase(sDirectoryName) Like "*ystem volume*" Then
+            ' Callers get Nothing here and must allow for it.
+            Return Nothing
+        ElseIf LCase(sPath) Like "*ystem volume*" Then
+            bSub = False
+        End If
+
+        Dim bTypes As Boolean = (Not (sDirectoryName Is Nothing))
+        Dim bFiles As Boolean = (Not (sFileTypes Is Nothing))
+        If bTypes AndAlso sDirectoryName.Length = 0 Then sDirectoryName = "*.*"
+        If bFiles AndAlso sFileTypes.Length = 0 Then sFileTypes = "*.*"
+
+        ProcessEvents()
+
+        If bFiles Then
+            sTypes = sFileTypes.Split(";"c)
+            For y As Integer = 0 To sTypes.Length - 1
+                If bIgnoreErrors Then
+                    ' These pauses apply only at the top level; recursive calls pass False.
+                    Threading.Thread.Sleep(10)
+                End If
+                Dim sType As String = sTypes(y)
+                If InStr(sType, "[") > 0 Then
+                    ' File patterns do not treat "[" specially but Like does. "[" is widened to
+                    ' "?" for the file listing, and "[[]" then matches a literal "[" with Like.
+                    ' "game[1].*" lists "game?1].*" and keeps names that are Like "game[[]1].*".
+                    Dim sFilesArr() As String = Directory.GetFiles(sPath, Replace(sType, "[", "?"))
+                    Dim sFilter As String = LCase(Replace(sType, "[", "[[]"))
+                    For Each strFile As String In sFilesArr
+                        Dim FileNameOnly As String = Mid(strFile, InStrRev(strFile, "\") + 1)
+                        If LCase(FileNameOnly) Like sFilter Then
+                            alFiles.Add(strFile)
+                        End If
+                    Next
+                Else
+                    alFiles.AddRange(Directory.GetFiles(sPath, sType))
+                End If
+            Next
+
+        End If
+
+        If bSub Then
+            sDirectories = Directory.GetDirectories(sPath, sDirectoryName)
+            For x As Integer = 0 To sDirectories.Length - 1
+                If bIgnoreErrors Then
+                    Threading.Thread.Sleep(10)
+                End If
+                Dim sDirectory As String = sDirectories(x)
+                ' Subfolders are always searched recursively from here.
+                alFiles.AddRange(FindFiles(sDirectory, sDirectoryName, sFileTypes, True, False))
+            Next
+        End If
+
+        Return CType(alFiles.ToArray(GetType(String)), String())
+    End Function
+
+    Private Function CleanText(ByVal sIN As String) As String
+        Dim sSB As String = ""
+        For x As Integer = 1 To Len(sIN)
+            ' Each character becomes two hex digits of its Asc code, so "Az" gives "417A". Only
+            ' the last two digits are kept.
+            sSB = sSB & Strings.Right("00" & Hex(Asc(Mid(sIN, x, 1))), 2)
+        Next
+        Return sSB
+    End Function
+
+    ''' <summary>Returns number of pages in PDF file</summary>
+    ''' <param name="PDFName">Full path of PDF</param>
+    Private Function GetPdfPageCount(PDFName As String) As Integer
+        ' Returns 0 for an empty or missing path, a failed launch, or output that is not a single
+        ' "text:number" pair.
+        Dim strAns As String = Nothing
+
+        Try
+            If String.IsNullOrEmpty(PDFName) Then Return 0
+            If Not File.Exists(PDFName) Then Return 0
+
+            Dim MyProc As New Process
+            MyProc.StartInfo.CreateNoWindow = True
+            MyProc.StartInfo.UseShellExecute = False
+            MyProc.StartInfo.RedirectStandardOutput = True
+            MyProc.StartInfo.WorkingDirectory = AppPaths.BasePath
+            MyProc.StartInfo.FileName = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles), "gs\gs\bin\gswin32c.exe")
+            MyProc.StartInfo.Arguments = String.Format("-q -sPDFname=""{0}"" ""{1}""", PDFName, Path.Combine(AppPaths.BasePath, "media\PDFPageCount.ps"))
+            MyProc.Start()
+            ' Output is read fully before waiting, so the child cannot block on a full pipe while
+            ' this thread waits for it to exit.
+            strAns = MyProc.StandardOutput.ReadToEnd()
+            MyProc.WaitForExit()
+        Catch
+
+        End Try
+
+        If strAns IsNot Nothing Then
+            Dim lines() As String = strAns.Split(":"c)
+            If lines.Length = 2 Then
+                ' The text after the colon must parse as an integer. This parse is outside the
+                ' Try.
+                Return Integer.Parse(lines(1))
+            End If
+        End If
+        Return 0
+
+    End Function
+
+    ''' <summary>Extracts files from a 7-Zip archive (7za.exe required)</summary>
+    Public Sub ExtractArchive(ByVal sFileName As String, ByVal sDestination As String)
+        Dim MyProc As New Process
+        MyProc.StartInfo.WorkingDirectory = sDestination
+        ' "x" keeps folder paths, -y answers yes to every prompt, and -bd turns off the progress
+        ' indicator. Files go to the working directory.
+        MyProc.StartInfo.Arguments = "x -bd -y " & Chr(34) & sFileName & Chr(34)
+        MyProc.StartInfo.FileName = AppPaths.BasePath & "\7za.exe"
+        MyProc.StartInfo.CreateNoWindow = True
+        MyProc.StartInfo.UseShellExecute = True
+        MyProc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+        MyProc.StartInfo.CreateNoWindow = True
+        MyProc.Start()
+        ' This blocks until extraction ends.
+        MyProc.WaitForExit()
+    End Sub
+
 End Class

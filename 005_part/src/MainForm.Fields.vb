@@ -10,6 +10,9 @@ Partial Public Class MainForm
     Private ActiveGameID As Integer
     Private activeVideo As Object
     Private activityChecked As Boolean
+    Private agj As Object()
+    Private agk As Object()
+    Private agt As Object
     Private agu As Boolean
     Private agx As Boolean
     Private agy As Boolean
@@ -24,7 +27,9 @@ Partial Public Class MainForm
     Private ahw As Boolean
     Private aib As Boolean
     Private aih As Object
+    Private aio As Object
     Private aiv As Object
+    Private aja As Object()
     Private aji As Object()
     Private ajo As Boolean
     Private ajq As GameEntry()
@@ -40,6 +45,7 @@ Partial Public Class MainForm
     Private akr As Object
     Private aks As Boolean
     Private akt As String
+    Private akv As Object()
     Private akw As Boolean
     Private akx As Boolean
     Private ala As Boolean
@@ -99,8 +105,13 @@ Partial Public Class MainForm
     Private aov As Object
     Private aow As Object
     Private aox As Integer
+    Private appFocused As Boolean
+    Private appLaunched As Boolean
+    Private appLoaded As Boolean
+    Private appLoading As Boolean
+    Private appSection As String
     Private AppsEnabled As Boolean
-    Private aq As Object
+    Private appVisible As Boolean
     Private ArrayMenuUI As Object()
     Private arrowDownRenderer As Object
     Private arrowUpRenderer As Object
@@ -126,6 +137,7 @@ Partial Public Class MainForm
     Private bEnableFileMatching As Object
     Private bExitProgram As Boolean
     Private BigBoxLayout As Boolean
+    Private blnCPUNameCalled As Boolean
     Private blnDMDStopGracefully As Boolean
     Private blnVPx_Filter_Favorites As Boolean
     Private blnVPx_Filter_LastPlayed As Boolean
@@ -153,6 +165,7 @@ Partial Public Class MainForm
     Private CecRunning As Boolean
     Public components As System.ComponentModel.IContainer
     Private configIni As IniFile3
+    Private cornerPressActive As Boolean
     Private Counter10 As Integer
     Private Counter11 As Integer
     Private Counter12 As Integer
@@ -179,6 +192,8 @@ Partial Public Class MainForm
     Private currentSlide As Object
     Private CurrentTable As Object()
     Private currentVideoPath As String
+    Private cursorHidden As Boolean
+    Private cursorsRestored As Boolean
     Private CustomScreen As Boolean
     Private DarkTime As Integer
     Private DdaGrabFailed As Boolean
@@ -230,6 +245,7 @@ Partial Public Class MainForm
     Private ExitRequested As Boolean
     Private ExtraEncoderArgs As Object
     Private ExtraQualityArgs As Object
+    Private fadeAlpha As Integer
     Private FadeAudio As Boolean
     Private FadeDC As IntPtr
     Private FadeInTime As Double
@@ -274,22 +290,27 @@ Partial Public Class MainForm
     Private gj As Object
     Private GoingInGame As Boolean
     Private GrabberExe As String
-    Private graphicsDevice As Object
+    Private graphicsReady As Boolean
     Private HardwareVideoCodec As Object
     Private hasRatings As Boolean
     Private hb As Object()
     Private HelpLayout As Boolean
+    Private hideCursorEnabled As Boolean
     Private hideUpdateNotice As Boolean
     Private hm As Boolean
     Private hooksEnabled As Object
     Private hp As Object()
     Private hq As Object
+    Private hr As Object
+    Private hs As Object
+    Private ht As Object()
+    Private hu As Object
     Private hv As Boolean
     Private hw As Boolean
     Private HWAccelerateVideo As Boolean
     Private hx As Boolean
-    Private hy As Boolean
-    Private hz As Boolean
+    Private hy As Object()
+    Private hz As Object()
     Private ia As Boolean
     Private ib As Boolean
     Private ic As Boolean
@@ -310,6 +331,7 @@ Partial Public Class MainForm
     Private infoBarRows As Object
     Private infoBarSpacing As Object
     Private infoTextRenderer As Object
+    Private IniReader As Object
     Private iniStatistics As IniFile3
     Private InitCursorPosition As Object
     Private InMenu As Boolean
@@ -385,6 +407,9 @@ Partial Public Class MainForm
     Private jD3D As Object
     Private jk As RenderContext
     Private jl As Object()
+    Private jr As Object
+    Private js As Object
+    Private jt As Object
     Private jumpInterval As Object
     Private keepAwakeEnabled As Boolean
     Private keyboardRenderer As Object
@@ -401,12 +426,15 @@ Partial Public Class MainForm
     Private LargeFont As Double
     Private lastActivityTick As Integer
     Private lastCursorPosition As Object
+    Private lastDrawTick As Integer
     Private lastFrameTick As Integer
+    Private lastInputTick As Integer
     Private lastJumpTick As Integer
     Private lastKeepAwakeTick As Integer
     Private lastSoundChannel As Object
     Private lastSoundTick As Integer
     Private lastSystemName As String
+    Private lastTick As Integer
     Private latestVersion As String
     Private launchChannel As Object
     Public LaunchFlags As Object
@@ -485,6 +513,7 @@ Partial Public Class MainForm
     Private MenuRedraw As Boolean
     Private menuSelection As Object
     Private menuStream As Object
+    Private middleSwipeActive As Boolean
     Private minimizedFullScreen As Boolean
     Private MinimumRating As Object
     Private mj As Integer
@@ -516,9 +545,15 @@ Partial Public Class MainForm
     Private nh As Integer
     Private ni As Integer
     Private NoAudiox As String
+    Private nr As Object
+    Private ns As Boolean
+    Private nt As String
     Private NumberValue1 As Double
     Private NumberValue2 As Double
     Private nx As Object
+    Private oe As String
+    Private [of] As Object
+    Private og As Boolean
     Private OnlineStatus As Integer
     Private OptionFlag1 As Boolean
     Private OptionFlag10 As Boolean
@@ -593,7 +628,6 @@ Partial Public Class MainForm
     Private overlayAlpha As Integer
     Private overlayChecked As Boolean
     Private overlayExists As Boolean
-    Private overlayPath As String
     Private OverlayRenderer As FrameRenderer
     Private PauseDuration As Object()
     Private PendingCommands As Object
@@ -650,8 +684,11 @@ Partial Public Class MainForm
     Private RightEdgeLatched As Boolean
     Private rightFlipperChannel As Object
     Private rightFlipperSample As Object
+    Private romMappings As RomMapping()
     Private RowImage As Object
     Private sampleVolume As Object
+    Private savedPriorityBoost As Object
+    Private savedPriorityClass As Object
     Private SaverLayout As Boolean
     Private ScreenMode As Integer
     Private screensaverActive As Boolean
@@ -672,7 +709,6 @@ Partial Public Class MainForm
     Private selectChannel As Object
     Private SelectedGame As Integer
     Private SelectedGameIndex As Object
-    Private SelectedIndex As Integer
     Private SelectedIndex2 As Integer
     Private SelectedTable As Object
     Private selectSample As Object
@@ -686,6 +722,7 @@ Partial Public Class MainForm
     Private showInfo As Boolean
     Private ShutdownOnExit As Boolean
     Private ShutdownRequested As Boolean
+    Private shuttingDown As Boolean
     Private skipFrames3 As Boolean
     Private skipFrames4 As Boolean
     Private skipFrames5 As Boolean
@@ -701,10 +738,12 @@ Partial Public Class MainForm
     Private SortMode As Object
     Private soundBusy As Object
     Private StartTick As Integer
+    Private startupHelper As Object
     Private statusMessage As Object
     Private statusState As Integer
     Private statusThread As Threading.Thread
     Private StopStreaming As Boolean
+    Private strCPUName As Object
     Private StreamAborted As Boolean
     Private StreamQuality As Object
     Private StreamSessionId As String
@@ -781,7 +820,6 @@ Partial Public Class MainForm
     Private underlayAlpha As Integer
     Private underlayChecked As Boolean
     Private underlayExists As Boolean
-    Private underlayPath As String
     Private underlayRenderer As FrameRenderer
     Private updateAvailable As Boolean
     Private UploadMediaName As Object
@@ -792,6 +830,8 @@ Partial Public Class MainForm
     Private UseIntroThemeAsVideoLoadingMedia As Object
     Private UserId As Object
     Private UseShapes As Boolean
+    Private vCurBrowseRoot As String
+    Private vDriveLst As Object()
     Private VideoCaptureCodec As String
     Private VideoCaptureCodecBackup As String
     Private VideoCaptureCRF As Integer
@@ -803,9 +843,9 @@ Partial Public Class MainForm
     Public VideoPlayer As NetVideoPlayer.CaptureVideoPlayer
     Private VideosLayout As Boolean
     Private VideosName As String
+    Private vLstIsDirty As Boolean
     Private WelcomeText As String
     Private WheelLayout As Boolean
-    Private wheelRenderer As Object
     Private WindowHandle As Object
     Public WindowIsFullscreen As Boolean
     Private yearRenderer As Object

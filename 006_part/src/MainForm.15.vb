@@ -78,42 +78,6 @@ Partial Public Class MainForm
         Return False
     End Function
 
-    ''' <summary>
-    ''' Same one-shot latch as DetectEdgeSwipe, so a held press fires once.
-    ''' </summary>
-    Public Function DetectMiddleSwipe() As Boolean
-        If Not InputState.IsMouseDown() Then
-            middleSwipeActive = False
-            Return False
-        End If
-        If middleSwipeActive Then
-            Return False
-        End If
-        middleSwipeActive = True
-        If DisplaySettings.DualMonitorFullScreen Then
-            Return False
-        End If
-        Dim intPos As Integer = System.Windows.Forms.Cursor.Position.X
-        Dim intStart As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.X
-        Dim intSize As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Width
-        If intPos > intStart + intSize Then
-            Return False
-        ElseIf intPos < intStart Then
-            Return False
-        End If
-        If DisplaySettings.Rotation <> 0 Then
-            intPos = System.Windows.Forms.Cursor.Position.Y
-            intSize = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Height
-            intStart = 0
-        End If
-        intPos -= intStart
-        ' The middle half of the axis, exclusive at both ends, e.g. 480 < pos < 1440 on 1920.
-        If intPos < intSize - intSize / 4 And intPos > intSize / 4 Then
-            Return True
-        End If
-        Return False
-    End Function
-
     Public Function PollExitHold() As Boolean
         ' Outside alternate mode a right-button corner press exits at once, without waiting for
         ' the hold timer.
@@ -248,50 +212,6 @@ Partial Public Class MainForm
         Return False
     End Function
 
-    ''' <summary>
-    ''' One-shot corner test. The latch means a held press reports once, and the 1/6 corner box
-    ''' matches IsCornerHeld.
-    ''' </summary>
-    Public Function DetectCornerPress() As Boolean
-        If Not InputState.IsMouseDown() Then
-            cornerPressActive = False
-            Return False
-        End If
-        If cornerPressActive Then
-            Return False
-        End If
-        cornerPressActive = True
-        If DisplaySettings.DualMonitorFullScreen Then
-            Return False
-        End If
-        Dim intX As Integer = System.Windows.Forms.Cursor.Position.X
-        Dim intY As Integer = System.Windows.Forms.Cursor.Position.Y
-        Dim intLeft As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.X
-        Dim intWidth As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Width
-        Dim intHeight As Integer = MonitorList.Monitors(DisplaySettings.MonitorIndex).Bounds.Height
-        If intX > intLeft + intWidth Then
-            Return False
-        ElseIf intX < intLeft Then
-            Return False
-        End If
-        intX -= intLeft
-        Select Case DisplaySettings.Rotation
-            Case 0
-                If intX < intWidth / 6 And intY < intHeight / 6 Then
-                    Return True
-                End If
-            Case 90
-                If intX > intWidth - intWidth / 6 And intY < intHeight / 6 Then
-                    Return True
-                End If
-            Case 270
-                If intX < intWidth / 6 And intY > intHeight - intHeight / 6 Then
-                    Return True
-                End If
-        End Select
-        Return False
-    End Function
-
     Public Function TryInitializeHandle() As Boolean
         Try
             ' On failure the handle is left as Nothing, so callers can test it instead of handling
@@ -305,17 +225,6 @@ Partial Public Class MainForm
             Return False
         End Try
         Return True
-    End Function
-
-    Public Function IsRunningAsAdministrator() As Boolean
-        Dim blnAdmin As Boolean
-        ' Any failure to read the identity is reported as not administrator.
-        Try
-            blnAdmin = New WindowsPrincipal(WindowsIdentity.GetCurrent()).IsInRole(WindowsBuiltInRole.Administrator)
-        Catch
-            blnAdmin = False
-        End Try
-        Return blnAdmin
     End Function
 
     Public Function GetOperatingSystemName(ByVal blnIncludeMemory As Boolean) As String
@@ -508,151 +417,9 @@ Partial Public Class MainForm
     'END FOR FUNCTION(s) FOR SETUP WIZARD AND IDENTIFY SETTINGS
 
 #Disable Warning CA1416 ' Validate platform compatibility
-    ''' <summary>
-    ''' The bitmap from the file is handed to TrimTransparentBorders. It is either returned itself
-    ''' or disposed after copying.
-    ''' </summary>
-    Public Function LoadTrimmedImage(ByVal theFile As String) As Bitmap
-        Return TrimTransparentBorders(New Bitmap(theFile))
-    End Function
 #Enable Warning CA1416 ' Validate platform compatibility
 
 #Disable Warning CA1416 ' Validate platform compatibility
-    ''' <summary>
-    ''' Finds the opaque area by sampling every 4th pixel, searching at most a third inward from
-    ''' each edge. Alpha 0 counts as transparent.
-    ''' </summary>
-    Public Function TrimTransparentBorders(ByVal inBitmap As Bitmap) As Bitmap
-        Dim intWidth As Integer = inBitmap.Width
-        Dim intHeight As Integer = inBitmap.Height
-        Dim xStart As Integer = 0, yStart As Integer = 0
-        Try
-            Dim blnSet As Boolean = False
-            ' The bound is rounded, e.g. width 100 gives 33, so x = 0, 4, ..., 32. If nothing
-            ' opaque is found, the counter ends one step past, at 36.
-            For xStart = 0 To Convert.ToInt32(intWidth / 3) Step 4
-                For y As Integer = 0 To intHeight - 1 Step 4
-                    If inBitmap.GetPixel(xStart, y).A = 0 Then
-                        Continue For
-                    Else
-                        blnSet = True
-                        Exit For
-                    End If
-                Next
-                If blnSet Then
-                    Exit For
-                End If
-            Next
-            blnSet = False
-            For yStart = 0 To Convert.ToInt32(intHeight / 3) Step 4
-                For x As Integer = 0 To intWidth - 1 Step 4
-                    If inBitmap.GetPixel(x, yStart).A = 0 Then
-                        Continue For
-                    Else
-                        blnSet = True
-                        Exit For
-                    End If
-                Next
-                If blnSet Then
-                    Exit For
-                End If
-            Next
-
-            blnSet = False
-            ' Scans from the right edge inward to the rounded two-thirds point, e.g. 99 down to 67
-            ' for width 100. Only rows from yStart down are checked.
-            For intWidth = inBitmap.Width - 1 To Convert.ToInt32(inBitmap.Width - (inBitmap.Width / 3)) Step -4
-                For y As Integer = yStart To intHeight - 1 Step 4
-                    If inBitmap.GetPixel(intWidth, y).A = 0 Then
-                        Continue For
-                    Else
-                        blnSet = True
-                        Exit For
-                    End If
-                Next
-                If blnSet Then
-                    Exit For
-                End If
-            Next
-
-            blnSet = False
-            ' Scans from the bottom edge inward, checking only columns from xStart.
-            For intHeight = inBitmap.Height - 1 To Convert.ToInt32(inBitmap.Height - (inBitmap.Height / 3)) Step -4
-                For x As Integer = xStart To inBitmap.Width - 1 Step 4
-                    If inBitmap.GetPixel(x, intHeight).A = 0 Then
-                        Continue For
-                    Else
-                        blnSet = True
-                        Exit For
-                    End If
-                Next
-                If blnSet Then
-                    Exit For
-                End If
-            Next
-
-        Catch
-            ' Any error during sampling returns the input bitmap unchanged.
-            Return inBitmap
-        End Try
-
-        ' Returns the input as is when no edge moved. Otherwise it pads back out to cover the
-        ' 4-pixel sampling gap.
-        If Not xStart = 0 OrElse Not yStart = 0 OrElse Not intWidth = inBitmap.Width - 1 OrElse Not intHeight = inBitmap.Height - 1 Then
-            intWidth += 1
-            intHeight += 1
-            If xStart > 0 Then
-                ' Moves the left and top edges back by up to 5 pixels, e.g. an opaque hit at 20
-                ' gives 15.
-                xStart = xStart - 4
-            End If
-            If yStart > 0 Then
-                yStart = yStart - 4
-            End If
-            If xStart > 0 Then
-                xStart -= 1
-            End If
-            If yStart > 0 Then
-                yStart -= 1
-            End If
-            ' Moves the right and bottom edges out by up to 6 pixels including the +1 above, never
-            ' past the image size. For example, 79 becomes 85 on a 100-pixel side.
-            If intWidth < inBitmap.Width Then
-                intWidth = intWidth + 4
-            End If
-            If intHeight < inBitmap.Height Then
-                intHeight = intHeight + 4
-            End If
-            If intWidth < inBitmap.Width Then
-                intWidth = intWidth + 1
-            End If
-            If intHeight < inBitmap.Height Then
-                intHeight = intHeight + 1
-            End If
-            Dim intWidthFinal As Integer = intWidth - xStart
-            Dim intHeightFinal As Integer = intHeight - yStart
-            ' Rounds the final size up to an even number, e.g. 37 becomes 38.
-            While Not Convert.ToInt32(intWidthFinal / 2) = intWidthFinal / 2
-                intWidthFinal += 1
-            End While
-            While Not Convert.ToInt32(intHeightFinal / 2) = intHeightFinal / 2
-                intHeightFinal += 1
-            End While
-            Dim TrimmedBitmap As New Bitmap(intWidthFinal, intHeightFinal)
-            Dim TrimmedG As Graphics = Graphics.FromImage(TrimmedBitmap)
-            ' Drawing at negative offsets shifts the kept area to the origin of the new bitmap.
-            TrimmedG.DrawImage(inBitmap, -xStart, -yStart, inBitmap.Width, inBitmap.Height)
-            TrimmedG.Dispose()
-            ' The input is disposed here, so callers must use only the returned bitmap.
-            inBitmap.Dispose()
-            Return TrimmedBitmap
-        Else
-
-            Return inBitmap
-        End If
-
-
-    End Function
 #Enable Warning CA1416 ' Validate platform compatibility
 
 
@@ -682,30 +449,6 @@ Partial Public Class MainForm
     End Sub
 
     'START - FOR FUNCTIONS THE GET THE CPU INFORMATION
-
-    Private Function GetProcessorName() As String
-        ' The flag is set before the lookup, so a failed or empty result is cached too and is not
-        ' retried.
-        If blnCPUNameCalled = True Then
-            Return strCPUName
-        End If
-        blnCPUNameCalled = True
-
-        Try
-            If RegistryAccess.GetValue(GlobalData.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "ProcessorNameString", "").ToString() <> "" Then
-                ' Null characters and trailing spaces are removed. Runs of spaces are then
-                ' collapsed over four passes, e.g. 5 spaces become 3 and then 1.
-                strCPUName = TextHelper.Replace(TextHelper.Replace(TextHelper.Replace(TextHelper.Replace(TextHelper.RTrim(TextHelper.Replace(RegistryAccess.GetValue(GlobalData.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "ProcessorNameString", "").ToString(), TextHelper.NullChar, "")), "   ", " "), "   ", " "), "  ", " "), "  ", " ")
-
-            ElseIf RegistryAccess.GetValue(GlobalData.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "Identifier", "").ToString() <> "" Then
-                strCPUName = TextHelper.Replace(TextHelper.Replace(TextHelper.Replace(TextHelper.Replace(TextHelper.RTrim(TextHelper.Replace(RegistryAccess.GetValue(GlobalData.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "Identifier", "").ToString(), TextHelper.NullChar, "")), "   ", " "), "   ", " "), "  ", " "), "  ", " ")
-            End If
-        Catch
-
-        End Try
-        strCPUName = TextHelper.RTrim(strCPUName)
-        Return strCPUName
-    End Function
 
 #Disable Warning CA1416 ' Validate platform compatibility
     Public Function CountCpuCores() As Integer
