@@ -78,7 +78,7 @@ Partial Public Class MainForm
             ' folder, so iFile must spell the same path apart from case.
             Return hw.TryGetValue(LCase(Trim(iFile)), tValue)
         Else
-            iFile = AppPaths.au(Path.GetFileName(iFile))
+            iFile = AppState.au(Path.GetFileName(iFile))
 
             If cm(tFolder) Then
                 agk = Directory.GetFiles(tFolder)
@@ -320,10 +320,10 @@ Partial Public Class MainForm
                 Else
                     Dim tRemotePath As String
                     ' The letter is recorded before the checks below, so each drive letter is
-                    ' tried at most once, even when it fails or is the AppPaths.amt drive.
+                    ' tried at most once, even when it fails or is the AppState.amt drive.
                     nt &= "---0-|" & LCase(iPath) & "---0-|"
-                    ' The drive holding AppPaths.amt is never remapped.
-                    If LCase(iPath) = Mid(LCase(AppPaths.amt), 1, 1) Then
+                    ' The drive holding AppState.amt is never remapped.
+                    If LCase(iPath) = Mid(LCase(AppState.amt), 1, 1) Then
                         Return False
                     Else
                         tRemotePath = GetLongPathName(iPath & ":")
@@ -478,15 +478,15 @@ Partial Public Class MainForm
 
             End If
 
-            If AppPaths.KeepCursor = True Then Exit Sub
+            If AppState.KeepCursor = True Then Exit Sub
 
 
 
 
-            AppPaths.ArrowCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", "").ToString
-            AppPaths.HandCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", "").ToString
+            AppState.ArrowCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", "").ToString
+            AppState.HandCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", "").ToString
 
-            If AppPaths.ArrowCursor <> "" Then
+            If AppState.ArrowCursor <> "" Then
                 RegistryAccess.CreateKey(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX")
             End If
 
@@ -497,23 +497,23 @@ Partial Public Class MainForm
                 ' Software\PinballX with the BlackDot.cur path, which would lose the user's own
                 ' cursors.
                 If cursorHidden = False Then
-                    If AppPaths.ArrowCursor <> "" Then
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", AppPaths.ArrowCursor, True)
+                    If AppState.ArrowCursor <> "" Then
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", AppState.ArrowCursor, True)
                     End If
 
-                    If AppPaths.HandCursor <> "" Then
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", AppPaths.HandCursor, True)
+                    If AppState.HandCursor <> "" Then
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", AppState.HandCursor, True)
                     End If
 
-                    If AppPaths.ArrowCursor <> "" Then
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", AppPaths.AppDir + "\BlackDot.cur", False)
+                    If AppState.ArrowCursor <> "" Then
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", AppState.AppPath + "\BlackDot.cur", False)
                     End If
 
-                    If AppPaths.HandCursor <> "" Then
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", AppPaths.AppDir + "\BlackDot.cur", True)
+                    If AppState.HandCursor <> "" Then
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", AppState.AppPath + "\BlackDot.cur", True)
                     End If
 
-                    AppPaths.SystemParametersInfo(87, 0, Nothing, 3)
+                    AppState.SystemParametersInfo(87, 0, Nothing, 3)
                     ' Parks the pointer at seven main screen widths to the right of the origin.
                     Cursor.Position = New Point(DisplayInfo.Forms2.MainScreen.Width * 7, 0)
                     Cursor.Hide()
@@ -524,20 +524,20 @@ Partial Public Class MainForm
                 If cursorHidden = True Then
                     cursorHidden = False
 
-                    AppPaths.ArrowCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "").ToString
-                    AppPaths.HandCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "").ToString
+                    AppState.ArrowCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "").ToString
+                    AppState.HandCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "").ToString
 
-                    If AppPaths.ArrowCursor <> "" Then
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", AppPaths.ArrowCursor, False)
+                    If AppState.ArrowCursor <> "" Then
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", AppState.ArrowCursor, False)
                         RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "", True)
                     End If
 
-                    If AppPaths.HandCursor <> "" Then
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", AppPaths.HandCursor, False)
+                    If AppState.HandCursor <> "" Then
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", AppState.HandCursor, False)
                         RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "", True)
                     End If
 
-                    AppPaths.SystemParametersInfo(87, 0, Nothing, 3)
+                    AppState.SystemParametersInfo(87, 0, Nothing, 3)
                 End If
 
                 ' Show runs on every restore call, even when this method did not hide the cursor.
@@ -558,7 +558,7 @@ Partial Public Class MainForm
 
         ' Taskbar and cursor are restored only when the screen is not rotated.
         If Not DisplaySettings.ScreenRotated Then
-            AppPaths.ShowTaskbar(True)
+            AppState.ShowTaskbar(True)
             dj(True)
         End If
 
@@ -697,7 +697,7 @@ Partial Public Class MainForm
             bool(i) = IniReader.ReadValue("PlugIn_" + (i).ToString, "Enabled", False)
         Next
 
-        For Each s In Directory.GetFiles(AppPaths.AppDir + "\PlugIns", "*.dll")
+        For Each s In Directory.GetFiles(AppState.AppPath + "\PlugIns", "*.dll")
             For i = 1 To 20
                 ' A DLL loads once for each enabled slot whose name matches its file name,
                 ' ignoring case. Two slots naming the same file load it twice.
@@ -756,7 +756,7 @@ Partial Public Class MainForm
 
     Public Sub dp()
 
-        If Not File.Exists(AppPaths.AppDir + "\PinEmHi.ini") Then
+        If Not File.Exists(AppState.AppPath + "\PinEmHi.ini") Then
             Exit Sub
         End If
 
@@ -765,7 +765,7 @@ Partial Public Class MainForm
         romMappings = New RomMapping(7000) {}
 
         Dim i As Integer = -1
-        Dim f As StreamReader = File.OpenText(AppPaths.AppDir + "\PinEmHi.ini")
+        Dim f As StreamReader = File.OpenText(AppState.AppPath + "\PinEmHi.ini")
         Dim b As Boolean = False
         While Not f.EndOfStream
             Dim s As String = f.ReadLine()
@@ -791,23 +791,23 @@ Partial Public Class MainForm
         ' errors are ignored.
         If i >= 0 Then
 
-            If Not Directory.Exists(AppPaths.AppDir + "\High Scores") Then
+            If Not Directory.Exists(AppState.AppPath + "\High Scores") Then
                 Try
-                    EnsureDirectory(AppPaths.AppDir + "\High Scores")
+                    EnsureDirectory(AppState.AppPath + "\High Scores")
                 Catch
                 End Try
             End If
 
-            If Not Directory.Exists(AppPaths.AppDir + "\High Scores\Future Pinball") Then
+            If Not Directory.Exists(AppState.AppPath + "\High Scores\Future Pinball") Then
                 Try
-                    EnsureDirectory(AppPaths.AppDir + "\High Scores\Future Pinball")
+                    EnsureDirectory(AppState.AppPath + "\High Scores\Future Pinball")
                 Catch
                 End Try
             End If
 
-            If Not Directory.Exists(AppPaths.AppDir + "\High Scores\Visual Pinball") Then
+            If Not Directory.Exists(AppState.AppPath + "\High Scores\Visual Pinball") Then
                 Try
-                    EnsureDirectory(AppPaths.AppDir + "\High Scores\Visual Pinball")
+                    EnsureDirectory(AppState.AppPath + "\High Scores\Visual Pinball")
                 Catch
                 End Try
             End If
@@ -855,7 +855,7 @@ Partial Public Class MainForm
         Try
             ' Returns True only when the call returns 0. A nonzero result or an exception returns
             ' False.
-            Dim var As UInt32 = AppPaths.WNetAddConnection2(NR, password, userName, numtries)
+            Dim var As UInt32 = AppState.WNetAddConnection2(NR, password, userName, numtries)
             If var <> 0 Then
                 Return False
             End If
@@ -874,7 +874,7 @@ Partial Public Class MainForm
         If client Is Nothing Then
             ' Handlers are attached only to a client made here. A passed-in client needs
             ' OnUploadStringCompleted attached already, or the loop below ends only through aio,
-            ' agt or AppPaths.ans.
+            ' agt or AppState.ans.
             client = New HttpSession(118500)
             AddHandler client.UploadProgressChanged, AddressOf OnUploadProgressChanged
             AddHandler client.UploadStringCompleted, AddressOf OnUploadStringCompleted
@@ -885,10 +885,10 @@ Partial Public Class MainForm
 
         Try
             client.UploadStringAsync(uri, data)
-            ' The loop polls every 5 ms. If it leaves early through aio, agt or AppPaths.ans, the
+            ' The loop polls every 5 ms. If it leaves early through aio, agt or AppState.ans, the
             ' return value is "" unless a reply has already arrived.
             Do Until [of]
-                If Not (aio = False AndAlso agt = False) OrElse AppPaths.ans Then
+                If Not (aio = False AndAlso agt = False) OrElse AppState.ans Then
                     Exit Do
                 End If
                 Threading.Thread.Sleep(5)
@@ -944,7 +944,7 @@ Partial Public Class MainForm
         Dim tmp_GroupList() As GroupInfo
         ReDim tmp_GroupList(60)
         i2 = -1 'Next array value to use
-        Dim files() As String = Directory.GetFiles(AppPaths.amt & "\Databases\Groups", "*.xml")
+        Dim files() As String = Directory.GetFiles(AppState.amt & "\Databases\Groups", "*.xml")
         For Each FF As String In files
             ' Each file adds at most one group, so at most 52 groups (indexes 0 to 51) are taken.
             ' tmp_GroupList has 61 slots.
@@ -1020,12 +1020,12 @@ Partial Public Class MainForm
                         If StringHelper.aa(s1) > 4 Then If StringHelper.ab(StringHelper.ah(s1, 4)) = ".xml" Then s1 = StringHelper.af(s1, 1, StringHelper.aa(s1) - 4)
 
                         ' s2 keeps the bare name stored in the group. s1 becomes a full path used
-                        ' only for the lookup, e.g. "Full Tilt" is looked up as AppPaths.amt &
+                        ' only for the lookup, e.g. "Full Tilt" is looked up as AppState.amt &
                         ' "\Databases\Full Tilt.xml".
                         s2 = s1
                         'Should be just a filename like "Full Tilt"
                         'Add databases path+filename
-                        s1 = StringHelper.ab(AppPaths.amt & "\Databases\" & s1 & ".xml")
+                        s1 = StringHelper.ab(AppState.amt & "\Databases\" & s1 & ".xml")
                         Dim bDidMatch As Boolean = False
                         ' The key goes through StringHelper.ab just as the entries of t did, so both
                         ' sides of the search are in the same form.
@@ -1116,7 +1116,7 @@ Partial Public Class MainForm
         End Select
 
         'Use same file as the wheel and game info stuff!
-        Dim strFile As String = AppPaths.av(StringHelper.ag(sTheme & "_" & gameList(index).w, " ", "_"))
+        Dim strFile As String = AppState.av(StringHelper.ag(sTheme & "_" & gameList(index).w, " ", "_"))
 
         Dim bHasStats As Boolean = js.HasSection(strFile)
         Dim sLastPlayed As String = ""
@@ -2091,9 +2091,9 @@ Partial Public Class MainForm
             MyProc.StartInfo.CreateNoWindow = True
             MyProc.StartInfo.UseShellExecute = False
             MyProc.StartInfo.RedirectStandardOutput = True
-            MyProc.StartInfo.WorkingDirectory = AppPaths.BasePath
+            MyProc.StartInfo.WorkingDirectory = AppState.BasePath
             MyProc.StartInfo.FileName = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles), "gs\gs\bin\gswin32c.exe")
-            MyProc.StartInfo.Arguments = String.Format("-q -sPDFname=""{0}"" ""{1}""", PDFName, Path.Combine(AppPaths.BasePath, "media\PDFPageCount.ps"))
+            MyProc.StartInfo.Arguments = String.Format("-q -sPDFname=""{0}"" ""{1}""", PDFName, Path.Combine(AppState.BasePath, "media\PDFPageCount.ps"))
             MyProc.Start()
             ' Output is read fully before waiting, so the child cannot block on a full pipe while
             ' this thread waits for it to exit.
@@ -2122,7 +2122,7 @@ Partial Public Class MainForm
         ' "x" keeps folder paths, -y answers yes to every prompt, and -bd turns off the progress
         ' indicator. Files go to the working directory.
         MyProc.StartInfo.Arguments = "x -bd -y " & Chr(34) & sFileName & Chr(34)
-        MyProc.StartInfo.FileName = AppPaths.BasePath & "\7za.exe"
+        MyProc.StartInfo.FileName = AppState.BasePath & "\7za.exe"
         MyProc.StartInfo.CreateNoWindow = True
         MyProc.StartInfo.UseShellExecute = True
         MyProc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden

@@ -112,6 +112,7 @@ Partial Public Class MainForm
     Private appSection As String
     Private AppsEnabled As Boolean
     Private appVisible As Boolean
+    Private aq As Object
     Private ArrayMenuUI As Object()
     Private arrowDownRenderer As Object
     Private arrowUpRenderer As Object
@@ -290,6 +291,7 @@ Partial Public Class MainForm
     Private gj As Object
     Private GoingInGame As Boolean
     Private GrabberExe As String
+    Private graphicsDevice As Object
     Private graphicsReady As Boolean
     Private HardwareVideoCodec As Object
     Private hasRatings As Boolean
@@ -628,6 +630,7 @@ Partial Public Class MainForm
     Private overlayAlpha As Integer
     Private overlayChecked As Boolean
     Private overlayExists As Boolean
+    Private overlayPath As String
     Private OverlayRenderer As FrameRenderer
     Private PauseDuration As Object()
     Private PendingCommands As Object
@@ -820,6 +823,7 @@ Partial Public Class MainForm
     Private underlayAlpha As Integer
     Private underlayChecked As Boolean
     Private underlayExists As Boolean
+    Private underlayPath As String
     Private underlayRenderer As FrameRenderer
     Private updateAvailable As Boolean
     Private UploadMediaName As Object
@@ -846,6 +850,7 @@ Partial Public Class MainForm
     Private vLstIsDirty As Boolean
     Private WelcomeText As String
     Private WheelLayout As Boolean
+    Private wheelRenderer As Object
     Private WindowHandle As Object
     Public WindowIsFullscreen As Boolean
     Private yearRenderer As Object
