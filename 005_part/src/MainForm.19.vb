@@ -2132,4 +2132,22 @@ Partial Public Class MainForm
         MyProc.WaitForExit()
     End Sub
 
+    Private Sub StopChannel(ByVal Form As Integer)
+        If Form = 0 Then Exit Sub
+        AudioEngine.BASS_ChannelStop(Form)
+    End Sub
+
+    Private Sub PlayStream(ByVal Form As Integer)
+        If Form = 0 Then Exit Sub
+        ' Minimized items are left as they are.
+        If AudioEngine.ChannelState(Form) = AudioEngine.PlaybackState.Playing Then Exit Sub
+        AudioEngine.BASS_ChannelPlay(Form, 0)
+    End Sub
+
+    Private Sub PauseStream(ByVal Form As Integer)
+        If Form = 0 Then Exit Sub
+        ' Only minimized items are deleted.
+        If AudioEngine.ChannelState(Form) = AudioEngine.PlaybackState.Playing Then AudioEngine.BASS_ChannelPause(Form)
+    End Sub
+
 End Class

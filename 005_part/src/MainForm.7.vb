@@ -1022,7 +1022,7 @@ CursorChecked:
                     ' When the screensaver track stops, it is freed. Menu music resumes unless it
                     ' is suppressed.
                     If screensaverStream <> Nothing Then
-                        If GetStreamState(screensaverStream) <> AudioEngine.PlaybackState.Playing Then
+                        If AudioEngine.ChannelState(screensaverStream) <> AudioEngine.PlaybackState.Playing Then
                             AudioEngine.FreeStream(screensaverStream)
                             If musicTracks.Count >= 1 And suppressMusic = False Then
                                 PlayStream(musicStream)

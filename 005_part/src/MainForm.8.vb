@@ -38,8 +38,8 @@ Partial Public Class MainForm
                     ' The title sound resumes only when at least one table exists and only from
                     ' the Paused state.
                     If TableList.Count >= 1 Then
-                        If DMDT_Status(DMDT_Title) = AudioEngine.PlaybackState.Paused Then
-                            DMDT_Play(DMDT_Title)
+                        If AudioEngine.ChannelState(DMDT_Title) = AudioEngine.PlaybackState.Paused Then
+                            PlayStream(DMDT_Title)
                         End If
                     End If
                 End If
@@ -168,7 +168,7 @@ Partial Public Class MainForm
                 Return
             End If
 
-            If DMDT_Status(LoginSound) <> AudioEngine.PlaybackState.Playing Then
+            If AudioEngine.ChannelState(LoginSound) <> AudioEngine.PlaybackState.Playing Then
                 LoginAlpha -= 10
             End If
 

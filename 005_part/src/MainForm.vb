@@ -187,7 +187,7 @@ Partial Public Class MainForm
             ' This rewinds to the start so a sound that is still playing restarts instead of
             ' continuing.
             AudioEngine.BASS_ChannelSetPosition(channel, 0L, 0)
-            StartChannel(channel)
+            PlayStream(channel)
             lastSoundChannel = channel
             lastSoundTick = Environment.TickCount
         Catch ex As Exception

@@ -782,26 +782,9 @@ Partial Public Class MainForm
 
     End Function
 
-    Private Sub ReleaseItem(ByVal Form As Integer)
-        If Form = 0 Then Exit Sub
-        Controller.Release(Form)
-    End Sub
-
     Private Sub SetItemValue(ByVal Form As Integer, left As Integer)
         If Form = 0 Then Exit Sub
         Controller.SetValue(Form, left)
     End Sub
 
-    Private Sub ResetItemIfNotSet(ByVal Form As Integer)
-        If Form = 0 Then Exit Sub
-        ' Minimized items are left as they are.
-        If GetItemStatus(Form) = Controller.ControlState.Minimized Then Exit Sub
-        Controller.SetValue(Form, 0)
-    End Sub
-
-    Private Sub DeleteItemIfNotSet(ByVal Form As Integer)
-        If Form = 0 Then Exit Sub
-        ' Only minimized items are deleted.
-        If GetItemStatus(Form) = Controller.ControlState.Minimized Then Controller.Delete(Form)
-    End Sub
 End Class
