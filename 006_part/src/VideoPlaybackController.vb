@@ -443,7 +443,7 @@ Public Class MediaDecoder
                 If IsPlaying Then
                     If surface IsNot Nothing Then
 
-                        Dim buffer As HandleSizePair
+                        Dim buffer As Handle
 
                         ' The first call on this instance returns without copying.
                         If frameSkipCount < 1 Then
@@ -469,7 +469,7 @@ Public Class MediaDecoder
                         End If
                         lastFrameTick = Environment.TickCount
 
-                        buffer = New HandleSizePair()
+                        buffer = New Handle()
 
                         Try
 
