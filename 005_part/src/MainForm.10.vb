@@ -49,9 +49,9 @@ Partial Public Class MainForm
                             End If
 
                             If My.Forms.BackGlassForm.Visible Then
-                                If My.Forms.BackGlassForm.MediaPicture.Image IsNot Nothing Then
-                                    My.Forms.BackGlassForm.MediaPicture.Image.Dispose()
-                                    My.Forms.BackGlassForm.MediaPicture.Image = Nothing
+                                If My.Forms.BackGlassForm.Display.Image IsNot Nothing Then
+                                    My.Forms.BackGlassForm.Display.Image.Dispose()
+                                    My.Forms.BackGlassForm.Display.Image = Nothing
                                 End If
                             End If
 
@@ -59,9 +59,9 @@ Partial Public Class MainForm
                                 My.Forms.BackGlassForm.Visible = True
                             End If
 
-                            If My.Forms.BackGlassForm.MediaPicture.Image IsNot Nothing Then
-                                My.Forms.BackGlassForm.MediaPicture.Image.Dispose()
-                                My.Forms.BackGlassForm.MediaPicture.Image = Nothing
+                            If My.Forms.BackGlassForm.Display.Image IsNot Nothing Then
+                                My.Forms.BackGlassForm.Display.Image.Dispose()
+                                My.Forms.BackGlassForm.Display.Image = Nothing
                             End If
 
                             ' Marks the loading screen as shown and stops search, scroll and
@@ -73,9 +73,9 @@ Partial Public Class MainForm
                             RepeatActive = False
 
                             My.Forms.BackGlassForm.Visible = True
-                            My.Forms.BackGlassForm.MediaPicture.Visible = True
+                            My.Forms.BackGlassForm.Display.Visible = True
 
-                            My.Forms.BackGlassForm.MediaPicture.Image = New Bitmap(1, 1)
+                            My.Forms.BackGlassForm.Display.Image = New Bitmap(1, 1)
 
                             ProcessEvents()
 
@@ -260,9 +260,9 @@ Partial Public Class MainForm
                                                 End If
 
                                                 If My.Forms.BackGlassForm.Visible Then
-                                                    If My.Forms.BackGlassForm.MediaPicture.Image IsNot Nothing Then
-                                                        My.Forms.BackGlassForm.MediaPicture.Image.Dispose()
-                                                        My.Forms.BackGlassForm.MediaPicture.Image = Nothing
+                                                    If My.Forms.BackGlassForm.Display.Image IsNot Nothing Then
+                                                        My.Forms.BackGlassForm.Display.Image.Dispose()
+                                                        My.Forms.BackGlassForm.Display.Image = Nothing
                                                     End If
                                                 End If
 
@@ -270,9 +270,9 @@ Partial Public Class MainForm
                                                     My.Forms.BackGlassForm.Visible = True
                                                 End If
 
-                                                If My.Forms.BackGlassForm.MediaPicture.Image IsNot Nothing Then
-                                                    My.Forms.BackGlassForm.MediaPicture.Image.Dispose()
-                                                    My.Forms.BackGlassForm.MediaPicture.Image = Nothing
+                                                If My.Forms.BackGlassForm.Display.Image IsNot Nothing Then
+                                                    My.Forms.BackGlassForm.Display.Image.Dispose()
+                                                    My.Forms.BackGlassForm.Display.Image = Nothing
                                                 End If
 
                                                 displayed = True
@@ -282,9 +282,9 @@ Partial Public Class MainForm
                                                 RepeatActive = False
 
                                                 My.Forms.BackGlassForm.Visible = True
-                                                My.Forms.BackGlassForm.MediaPicture.Visible = True
+                                                My.Forms.BackGlassForm.Display.Visible = True
 
-                                                My.Forms.BackGlassForm.MediaPicture.Image = New Bitmap(1, 1)
+                                                My.Forms.BackGlassForm.Display.Image = New Bitmap(1, 1)
                                                 FrameGrabberReady = True
                                                 If attempt = 1 Then Continue For
 
@@ -354,9 +354,9 @@ Partial Public Class MainForm
                         End If
 
                         If My.Forms.BackGlassForm.Visible Then
-                            If My.Forms.BackGlassForm.MediaPicture.Image IsNot Nothing Then
-                                My.Forms.BackGlassForm.MediaPicture.Image.Dispose()
-                                My.Forms.BackGlassForm.MediaPicture.Image = Nothing
+                            If My.Forms.BackGlassForm.Display.Image IsNot Nothing Then
+                                My.Forms.BackGlassForm.Display.Image.Dispose()
+                                My.Forms.BackGlassForm.Display.Image = Nothing
                             End If
                         End If
 
@@ -364,9 +364,9 @@ Partial Public Class MainForm
                             My.Forms.BackGlassForm.Visible = True
                         End If
 
-                        If My.Forms.BackGlassForm.MediaPicture.Image IsNot Nothing Then
-                            My.Forms.BackGlassForm.MediaPicture.Image.Dispose()
-                            My.Forms.BackGlassForm.MediaPicture.Image = Nothing
+                        If My.Forms.BackGlassForm.Display.Image IsNot Nothing Then
+                            My.Forms.BackGlassForm.Display.Image.Dispose()
+                            My.Forms.BackGlassForm.Display.Image = Nothing
                         End If
 
                         displayed = True
@@ -376,9 +376,9 @@ Partial Public Class MainForm
                         RepeatActive = False
 
                         My.Forms.BackGlassForm.Visible = True
-                        My.Forms.BackGlassForm.MediaPicture.Visible = True
+                        My.Forms.BackGlassForm.Display.Visible = True
 
-                        My.Forms.BackGlassForm.MediaPicture.Image = New Bitmap(1, 1)
+                        My.Forms.BackGlassForm.Display.Image = New Bitmap(1, 1)
 
                         ProcessEvents()
 
@@ -422,9 +422,9 @@ Partial Public Class MainForm
                     End If
 
                     If My.Forms.BackGlassForm.Visible Then
-                        If My.Forms.BackGlassForm.MediaPicture.Image IsNot Nothing Then
-                            My.Forms.BackGlassForm.MediaPicture.Image.Dispose()
-                            My.Forms.BackGlassForm.MediaPicture.Image = Nothing
+                        If My.Forms.BackGlassForm.Display.Image IsNot Nothing Then
+                            My.Forms.BackGlassForm.Display.Image.Dispose()
+                            My.Forms.BackGlassForm.Display.Image = Nothing
                         End If
                     End If
 
@@ -432,9 +432,9 @@ Partial Public Class MainForm
                         My.Forms.BackGlassForm.Visible = True
                     End If
 
-                    If My.Forms.BackGlassForm.MediaPicture.Image IsNot Nothing Then
-                        My.Forms.BackGlassForm.MediaPicture.Image.Dispose()
-                        My.Forms.BackGlassForm.MediaPicture.Image = Nothing
+                    If My.Forms.BackGlassForm.Display.Image IsNot Nothing Then
+                        My.Forms.BackGlassForm.Display.Image.Dispose()
+                        My.Forms.BackGlassForm.Display.Image = Nothing
                     End If
 
                     displayed = True
@@ -444,9 +444,9 @@ Partial Public Class MainForm
                     RepeatActive = False
 
                     My.Forms.BackGlassForm.Visible = True
-                    My.Forms.BackGlassForm.MediaPicture.Visible = True
+                    My.Forms.BackGlassForm.Display.Visible = True
 
-                    My.Forms.BackGlassForm.MediaPicture.Image = New Bitmap(1, 1)
+                    My.Forms.BackGlassForm.Display.Image = New Bitmap(1, 1)
 
                     ProcessEvents()
 
