@@ -22,6 +22,18 @@ Public NotInheritable Class AppState
         End Get
     End Property
 
+    Public Shared ReadOnly Property amt As String
+        Get
+            Return AppPath
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property BasePath As String
+        Get
+            Return AppPath
+        End Get
+    End Property
+
     Public Shared ReadOnly Property aqf As String
         Get
             Return AppPath
@@ -87,6 +99,16 @@ Public NotInheritable Class AppState
     Public Shared Function MediaFoundationAvailable() As Boolean
         Return Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Environment.OSVersion.Version >= New Version(6, 2)
     End Function
+
+    ' Mouse cursors saved while the front end hides them, and the switch that leaves them alone;
+    ' ans stops a pending upload wait.
+    Public Shared ArrowCursor As String = ""
+    Public Shared HandCursor As String = ""
+    Public Shared KeepCursor As Boolean
+    Public Shared ans As Boolean
+
+    Public Declare Function SystemParametersInfo Lib "user32" (ByVal action As Integer, ByVal param As Integer, ByVal value As String, ByVal update As Integer) As Integer
+    Public Declare Auto Function WNetAddConnection2 Lib "mpr.dll" (ByRef resource As NetResource, ByVal password As String, ByVal userName As String, ByVal flags As UInteger) As UInteger
 
     ' [Input] flags.
     Public Shared bEnableGun As Boolean
@@ -155,6 +177,15 @@ Public NotInheritable Class AppState
 
     Public Shared Function be(ByVal name As String) As String
         Return SanitizeFileName(name)
+    End Function
+
+    Public Shared Function av(ByVal name As String) As String
+        Return SanitizeFileName(name)
+    End Function
+
+    ''' <summary>A file name as the media lookups store it: trimmed and in lower case.</summary>
+    Public Shared Function au(ByVal name As String) As String
+        Return LCase(Trim(name))
     End Function
 
     Public Shared Function PlatformIsArm() As Boolean

@@ -39,4 +39,19 @@ Public NotInheritable Class DisplayInfo
         End Get
     End Property
 
+    ''' <summary>The monitors as one set: MainScreen is the primary monitor's rectangle.</summary>
+    Public Class MonitorSet
+        Public ReadOnly Property MainScreen As Rectangle
+            Get
+                Return Screen.PrimaryScreen.Bounds
+            End Get
+        End Property
+    End Class
+
+    Public Shared ReadOnly Property Forms2 As MonitorSet
+        Get
+            Return New MonitorSet
+        End Get
+    End Property
+
 End Class

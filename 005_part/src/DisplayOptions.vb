@@ -6,10 +6,13 @@ Public NotInheritable Class DisplayOptions
 
     Public Shared frmMain As MainForm
 
-    Public Shared ReadOnly Property AppSettings As MainForm
+    Public Shared Property AppSettings As MainForm
         Get
             Return frmMain
         End Get
+        Set(ByVal value As MainForm)
+            frmMain = value
+        End Set
     End Property
 
     Public Shared bUseMediaFoundation As Boolean

@@ -34,6 +34,9 @@ Public NotInheritable Class DisplaySettings
     Public Shared FlipHorizontal As Boolean
     Public Shared FlipVertical As Boolean
     Public Shared Stretched As Boolean
+    Public Shared NoPanView As Boolean
+    Public Shared GraphicsStretch As Integer
+    Public Shared GraphicMode As Integer
     Public Shared CaptureFrameRate As String = "10"
 
     Public Shared ReadOnly Property ScreenWidth As Integer
@@ -87,6 +90,30 @@ Public NotInheritable Class DisplaySettings
     Public Shared ReadOnly Property Windowed As Boolean
         Get
             Return i
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property GraphicsWidth As Integer
+        Get
+            Return a
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property GraphicsHeight As Integer
+        Get
+            Return b
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property ScreenRotated As Boolean
+        Get
+            Return h <> 0
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property DualMonitorFullScreen As Boolean
+        Get
+            Return InputLocked
         End Get
     End Property
 

@@ -95,6 +95,11 @@ Public Class FrameRenderer
         Draw(target, alpha)
     End Sub
 
+    ''' <summary>Fills a rectangle of the screen in black with an alpha.</summary>
+    Public Sub FillRectangle(ByVal target As Rectangle, ByVal alpha As Byte)
+        Draw(target, alpha)
+    End Sub
+
     ' Drawing in parts: f begins, a draws one part tinted with a colour, g ends.
     Public Sub f()
         If sprite IsNot Nothing AndAlso Not sprite.IsBegun Then sprite.Begin(SpriteFlags.AlphaBlend)

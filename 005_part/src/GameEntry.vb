@@ -306,4 +306,58 @@ Public Structure GameEntry
         End Set
     End Property
 
+    Public Property ak As String
+        Get
+            Return LastPlayed
+        End Get
+        Set(ByVal value As String)
+            LastPlayed = value
+        End Set
+    End Property
+
+    Public Property an As Long
+        Get
+            Return PlaySeconds
+        End Get
+        Set(ByVal value As Long)
+            PlaySeconds = value
+        End Set
+    End Property
+
+    Public Property at As String
+        Get
+            Return Rom
+        End Get
+        Set(ByVal value As String)
+            Rom = value
+        End Set
+    End Property
+
+    Public Property ao As String
+        Get
+            Return HighScore1
+        End Get
+        Set(ByVal value As String)
+            HighScore1 = value
+        End Set
+    End Property
+
+    Public Property ap As String
+        Get
+            Return HighScore2
+        End Get
+        Set(ByVal value As String)
+            HighScore2 = value
+        End Set
+    End Property
+
+    Public Property aq As String
+        Get
+            Return HighScore3
+        End Get
+        Set(ByVal value As String)
+            HighScore3 = value
+        End Set
+    End Property
+
 End Structure

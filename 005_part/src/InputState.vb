@@ -223,4 +223,8 @@ Public NotInheritable Class InputState
         Return Control.MouseButtons <> MouseButtons.None
     End Function
 
+    Public Shared Function IsMouseDown() As Boolean
+        Return EdgeInputEnabled()
+    End Function
+
 End Class

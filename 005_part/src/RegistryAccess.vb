@@ -36,6 +36,16 @@ Public NotInheritable Class RegistryAccess
         End Try
     End Function
 
+    ''' <summary>Writes a value; with createKey False the key must exist already.</summary>
+    Public Shared Function SetValue(ByVal root As RegistryAccess2.RegistryRoots, ByVal keyPath As String, ByVal valueName As String, ByVal value As Object, ByVal createKey As Boolean) As Boolean
+        If Not createKey AndAlso Not bdh(root, keyPath) Then Return False
+        Return SetValue(root, keyPath, valueName, value)
+    End Function
+
+    Public Shared Sub CreateKey(ByVal root As RegistryAccess2.RegistryRoots, ByVal keyPath As String)
+        b(root, keyPath)
+    End Sub
+
     Public Shared Function a(ByVal root As RegistryAccess2.RegistryRoots, ByVal keyPath As String, ByVal valueName As String, ByVal defaultValue As Object) As Object
         Return GetValue(root, keyPath, valueName, defaultValue)
     End Function

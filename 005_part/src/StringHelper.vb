@@ -248,6 +248,106 @@ Public NotInheritable Class StringHelper
         Return IntToByte(value)
     End Function
 
+    ' Further names of the same helpers.
+    Public Const NullChar As String = vbNullChar
+    Public Const ControlChar As String = vbTab
+    Public Const aqe As String = vbCrLf
+
+    Public Shared Function aa(ByVal text As String) As Integer
+        Return detectStringLength(text)
+    End Function
+
+    Public Shared Function ab(ByVal text As String) As String
+        Return LowerText(text)
+    End Function
+
+    Public Shared Function ak(ByVal text As String) As String
+        Return Trim(text)
+    End Function
+
+    Public Shared Function TrimText(ByVal text As String) As String
+        Return Trim(text)
+    End Function
+
+    Public Shared Function RTrim(ByVal text As String) As String
+        Return Strings.RTrim(ToText(text))
+    End Function
+
+    Public Shared Function FormatName(ByVal text As String) As String
+        Return Trim(text)
+    End Function
+
+    Public Shared Function z(ByVal text As String, ByVal find As String) As Integer
+        Return InStr(text, find)
+    End Function
+
+    Public Shared Function y(ByVal start As Integer, ByVal text As String, ByVal find As String) As Integer
+        Return Strings.InStr(start, ToText(text), ToText(find))
+    End Function
+
+    Public Shared Function LastIndexOfText(ByVal text As String, ByVal find As String) As Integer
+        Return InStrRev(ToText(text), ToText(find))
+    End Function
+
+    Public Shared Function af(ByVal text As String, ByVal start As Integer, ByVal length As Integer) As String
+        Return subString(text, start, length)
+    End Function
+
+    Public Shared Function MidText(ByVal text As String, ByVal start As Integer, ByVal length As Integer) As String
+        Return subString(text, start, length)
+    End Function
+
+    Public Shared Function MidFrom(ByVal text As String, ByVal start As Integer) As String
+        Return Mid(ToText(text), start)
+    End Function
+
+    Public Shared Function ah(ByVal text As String, ByVal length As Integer) As String
+        Return Right(text, length)
+    End Function
+
+    Public Shared Function ag(ByVal text As String, ByVal find As String, ByVal replacement As String) As String
+        Return Replace(text, find, replacement)
+    End Function
+
+    Public Shared Function ai(ByVal text As String, ByVal delimiter As String) As String()
+        Return Split(text, delimiter)
+    End Function
+
+    Public Shared Function ar(ByVal items As Array) As Integer
+        Return UpperBound(items)
+    End Function
+
+    ''' <summary>The Like operator, ignoring case.</summary>
+    Public Shared Function IsLike(ByVal text As String, ByVal pattern As String) As Boolean
+        Return CompilerServices.LikeOperator.LikeString(ToText(text), ToText(pattern), CompareMethod.Text)
+    End Function
+
+    Public Shared Function ax(ByVal text As String, ByVal pattern As String) As Boolean
+        Return IsLike(text, pattern)
+    End Function
+
+    Public Shared Function av() As DateTime
+        Return Now
+    End Function
+
+    Public Shared Function at(ByVal interval As Integer, ByVal number As Double, ByVal value As DateTime) As DateTime
+        Return dateADD(interval, number, value)
+    End Function
+
+    ''' <summary>True when the text is a date.</summary>
+    Public Shared Function j(ByVal text As String) As Boolean
+        Return IsDate(text)
+    End Function
+
+    ''' <summary>True when the date is set.</summary>
+    Public Shared Function k(ByVal value As DateTime) As Boolean
+        Return value <> Nothing
+    End Function
+
+    Public Shared Function AlphaColor(ByVal value As Double) As Byte
+        Return IntToByte(value)
+    End Function
+
     ''' <summary>Installed memory in bytes, 0 when it cannot be read.</summary>
     Public Shared Function o() As ULong
         Try

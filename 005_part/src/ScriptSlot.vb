@@ -1,0 +1,5 @@
+''' <summary>
+''' One slot of the script list.
+''' </summary>
+Public Class ScriptSlot
+End Class
