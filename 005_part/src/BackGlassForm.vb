@@ -16,7 +16,7 @@ Partial Public Class BackGlassForm
     Private backdrop As FrameRenderer = Nothing
     Private activeRenderer As FrameRenderer = Nothing
     Private overlay As FrameRenderer = Nothing
-    Private renderSurface As RenderContext = Nothing
+    Public renderSurface As RenderContext = Nothing
     Private canvasSurface As RenderState = New RenderState()
 
     Private canvasWidth As Integer

@@ -398,28 +398,28 @@ Partial Public Class MainForm
             ' Each form's overlays are disposed before its RenderContext is released through u().
             ' The context field is then cleared so a later check sees no context.
             If IsNothing(My.Forms.m_BackGlassForm) = False Then
-                If IsNothing(My.Forms.BackGlassForm.z) = False Then
+                If IsNothing(My.Forms.BackGlassForm.renderSurface) = False Then
                     DisposeQuietly(My.Forms.BackGlassForm.y)
                     DisposeQuietly(My.Forms.BackGlassForm.x)
-                    My.Forms.BackGlassForm.z.u()
-                    My.Forms.BackGlassForm.z = Nothing
+                    My.Forms.BackGlassForm.renderSurface.u()
+                    My.Forms.BackGlassForm.renderSurface = Nothing
                 End If
             End If
 
             If IsNothing(My.Forms.m_DmdForm) = False Then
-                If IsNothing(My.Forms.DmdForm.s) = False Then
+                If IsNothing(My.Forms.DmdForm.DisplayFX) = False Then
                     DisposeQuietly(My.Forms.DmdForm.r)
                     DisposeQuietly(My.Forms.DmdForm.p)
-                    My.Forms.DmdForm.s.u()
-                    My.Forms.DmdForm.s = Nothing
+                    My.Forms.DmdForm.DisplayFX.u()
+                    My.Forms.DmdForm.DisplayFX = Nothing
                 End If
             End If
 
             If IsNothing(My.Forms.m_TopperForm) = False Then
-                If IsNothing(My.Forms.TopperForm.q) = False Then
+                If IsNothing(My.Forms.TopperForm.m_game) = False Then
                     DisposeQuietly(My.Forms.TopperForm.p)
-                    My.Forms.TopperForm.q.u()
-                    My.Forms.TopperForm.q = Nothing
+                    My.Forms.TopperForm.m_game.u()
+                    My.Forms.TopperForm.m_game = Nothing
                 End If
             End If
 
@@ -526,11 +526,11 @@ Partial Public Class MainForm
                 My.Forms.BackGlassForm.Height = 500
                 My.Forms.BackGlassForm.Left = 0
                 My.Forms.BackGlassForm.Top = 0
-                My.Forms.BackGlassForm.z = New RenderContext(My.Forms.BackGlassForm, My.Forms.BackGlassForm.Width, My.Forms.BackGlassForm.Height, True, Not flipmode, False, 0, 0)
+                My.Forms.BackGlassForm.renderSurface = New RenderContext(My.Forms.BackGlassForm, My.Forms.BackGlassForm.Width, My.Forms.BackGlassForm.Height, True, Not flipmode, False, 0, 0)
 
                 If dr(AppState.aqf & "\media\images\backglass_overlay.png") Then
                     Try
-                        My.Forms.BackGlassForm.y = New FrameRenderer(AppState.aqf & "\media\images\backglass_overlay.png", My.Forms.BackGlassForm.z)
+                        My.Forms.BackGlassForm.y = New FrameRenderer(AppState.aqf & "\media\images\backglass_overlay.png", My.Forms.BackGlassForm.renderSurface)
                     Catch
                         DisposeQuietly(My.Forms.BackGlassForm.y)
                     End Try
@@ -546,7 +546,7 @@ Partial Public Class MainForm
                 My.Forms.DmdForm.Height = 240
                 My.Forms.DmdForm.Left = DisplayInfo.a.a.Width - 320
                 My.Forms.DmdForm.Top = 0
-                My.Forms.DmdForm.s = New RenderContext(My.Forms.DmdForm, My.Forms.DmdForm.Width, My.Forms.DmdForm.Height, True, Not flipmode, False, 0, 0)
+                My.Forms.DmdForm.DisplayFX = New RenderContext(My.Forms.DmdForm, My.Forms.DmdForm.Width, My.Forms.DmdForm.Height, True, Not flipmode, False, 0, 0)
                 If silent = False Then WriteLog("Created DirectX DMD Window")
             End If
 
@@ -558,7 +558,7 @@ Partial Public Class MainForm
                 My.Forms.TopperForm.Height = 240
                 My.Forms.TopperForm.Left = DisplayInfo.a.a.Width - 700
                 My.Forms.TopperForm.Top = 0
-                My.Forms.TopperForm.q = New RenderContext(My.Forms.TopperForm, My.Forms.TopperForm.Width, My.Forms.TopperForm.Height, True, Not flipmode, False, 0, 0)
+                My.Forms.TopperForm.m_game = New RenderContext(My.Forms.TopperForm, My.Forms.TopperForm.Width, My.Forms.TopperForm.Height, True, Not flipmode, False, 0, 0)
                 If silent = False Then WriteLog("Created DirectX Topper Window")
             End If
 
@@ -608,12 +608,12 @@ Partial Public Class MainForm
                             My.Forms.BackGlassForm.Height = DisplayInfo.a(AppState.ars).a.Height
                         End If
                         gx()
-                        My.Forms.BackGlassForm.z = New RenderContext(My.Forms.BackGlassForm, My.Forms.BackGlassForm.Width, My.Forms.BackGlassForm.Height, True, Not flipmode, False, 0, 0)
+                        My.Forms.BackGlassForm.renderSurface = New RenderContext(My.Forms.BackGlassForm, My.Forms.BackGlassForm.Width, My.Forms.BackGlassForm.Height, True, Not flipmode, False, 0, 0)
 
 
                         If dr(AppState.aqf & "\media\images\backglass_overlay.png") Then
                             Try
-                                My.Forms.BackGlassForm.y = New FrameRenderer(AppState.aqf & "\media\images\backglass_overlay.png", My.Forms.BackGlassForm.z)
+                                My.Forms.BackGlassForm.y = New FrameRenderer(AppState.aqf & "\media\images\backglass_overlay.png", My.Forms.BackGlassForm.renderSurface)
                             Catch
                                 DisposeQuietly(My.Forms.BackGlassForm.y)
                             End Try
@@ -650,10 +650,10 @@ Partial Public Class MainForm
 
                                 gx()
 
-                                My.Forms.BackGlassForm.z = New RenderContext(My.Forms.BackGlassForm, My.Forms.BackGlassForm.Width, My.Forms.BackGlassForm.Height, True, Not flipmode, False, 0, 0)
+                                My.Forms.BackGlassForm.renderSurface = New RenderContext(My.Forms.BackGlassForm, My.Forms.BackGlassForm.Width, My.Forms.BackGlassForm.Height, True, Not flipmode, False, 0, 0)
                                 If dr(AppState.aqf & "\media\images\backglass_overlay.png") Then
                                     Try
-                                        My.Forms.BackGlassForm.y = New FrameRenderer(AppState.aqf & "\media\images\backglass_overlay.png", My.Forms.BackGlassForm.z)
+                                        My.Forms.BackGlassForm.y = New FrameRenderer(AppState.aqf & "\media\images\backglass_overlay.png", My.Forms.BackGlassForm.renderSurface)
                                     Catch
                                         DisposeQuietly(My.Forms.BackGlassForm.y)
                                     End Try
@@ -670,13 +670,13 @@ Partial Public Class MainForm
                                 End Try
 
                                 Try
-                                    My.Forms.BackGlassForm.z.u()
+                                    My.Forms.BackGlassForm.renderSurface.u()
                                 Catch
 
                                 End Try
 
                                 Try
-                                    My.Forms.BackGlassForm.z = Nothing
+                                    My.Forms.BackGlassForm.renderSurface = Nothing
                                 Catch
 
                                 End Try
@@ -706,13 +706,13 @@ Partial Public Class MainForm
                             End Try
 
                             Try
-                                My.Forms.BackGlassForm.z.u()
+                                My.Forms.BackGlassForm.renderSurface.u()
                             Catch
 
                             End Try
 
                             Try
-                                My.Forms.BackGlassForm.z = Nothing
+                                My.Forms.BackGlassForm.renderSurface = Nothing
                             Catch
 
                             End Try
@@ -755,16 +755,16 @@ Partial Public Class MainForm
                         AppState.ao(My.Forms.DmdForm.Handle)
                     End If
                     Try
-                        My.Forms.DmdForm.s = New RenderContext(My.Forms.DmdForm, My.Forms.DmdForm.Width, My.Forms.DmdForm.Height, True, Not flipmode, False, 0, 0)
+                        My.Forms.DmdForm.DisplayFX = New RenderContext(My.Forms.DmdForm, My.Forms.DmdForm.Width, My.Forms.DmdForm.Height, True, Not flipmode, False, 0, 0)
                         If silent = False Then WriteLog("Created DirectX DMD Window")
                     Catch
                         Try
-                            My.Forms.DmdForm.s.u()
+                            My.Forms.DmdForm.DisplayFX.u()
                         Catch
 
                         End Try
                         Try
-                            My.Forms.DmdForm.s = Nothing
+                            My.Forms.DmdForm.DisplayFX = Nothing
                         Catch
 
                         End Try
@@ -804,16 +804,16 @@ Partial Public Class MainForm
                         AppState.ao(My.Forms.TopperForm.Handle)
                     End If
                     Try
-                        My.Forms.TopperForm.q = New RenderContext(My.Forms.TopperForm, My.Forms.TopperForm.Width, My.Forms.TopperForm.Height, True, Not flipmode, False, 0, 0)
+                        My.Forms.TopperForm.m_game = New RenderContext(My.Forms.TopperForm, My.Forms.TopperForm.Width, My.Forms.TopperForm.Height, True, Not flipmode, False, 0, 0)
                         If silent = False Then WriteLog("Created DirectX Topper Window")
                     Catch
                         Try
-                            My.Forms.TopperForm.q.u()
+                            My.Forms.TopperForm.m_game.u()
                         Catch
 
                         End Try
                         Try
-                            My.Forms.TopperForm.q = Nothing
+                            My.Forms.TopperForm.m_game = Nothing
                         Catch
 
                         End Try
@@ -2079,7 +2079,7 @@ Partial Public Class MainForm
                     If My.Forms.BackGlassForm.Created Then
                         If My.Forms.BackGlassForm.Visible Then
 
-                            My.Forms.BackGlassForm.z.ae(jk.aa())
+                            My.Forms.BackGlassForm.renderSurface.ae(jk.aa())
 
 
                             If Me.TopMost Then Me.TopMost = False
@@ -2096,7 +2096,7 @@ Partial Public Class MainForm
                     If My.Forms.DmdForm.Created Then
                         If My.Forms.DmdForm.Visible Then
 
-                            My.Forms.DmdForm.s.ae(jk.aa())
+                            My.Forms.DmdForm.DisplayFX.ae(jk.aa())
 
                             If Me.TopMost Then Me.TopMost = False
                             AppState.ao(My.Forms.DmdForm.Handle)
@@ -2111,7 +2111,7 @@ Partial Public Class MainForm
                     If My.Forms.TopperForm.Created Then
                         If My.Forms.TopperForm.Visible Then
 
-                            My.Forms.TopperForm.q.ae(jk.aa())
+                            My.Forms.TopperForm.m_game.ae(jk.aa())
 
                             If Me.TopMost Then Me.TopMost = False
                             AppState.ao(My.Forms.TopperForm.Handle)
