@@ -712,6 +712,7 @@ Partial Public Class MainForm
     Private selectChannel As Object
     Private SelectedGame As Integer
     Private SelectedGameIndex As Object
+    Private SelectedIndex As Integer
     Private SelectedIndex2 As Integer
     Private SelectedTable As Object
     Private selectSample As Object
