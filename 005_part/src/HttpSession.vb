@@ -1,0 +1,21 @@
+Imports System.Net
+
+''' <summary>
+''' A web client whose requests time out after the given number of milliseconds.
+''' </summary>
+Public Class HttpSession
+    Inherits WebClient
+
+    Private ReadOnly timeout As Integer
+
+    Public Sub New(ByVal timeout As Integer)
+        Me.timeout = timeout
+    End Sub
+
+    Protected Overrides Function GetWebRequest(ByVal address As Uri) As WebRequest
+        Dim request As WebRequest = MyBase.GetWebRequest(address)
+        request.Timeout = timeout
+        Return request
+    End Function
+
+End Class
