@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The plug-in side of input: the key-change flags of the current frame, the settings handed to
-''' plug-ins, and the requests plug-ins can make. No plug-in is loaded by this build, so Dispatch
-''' reaches none and no plug-in request is ever set.
+''' plug-ins, and the requests plug-ins can make. The plug-in calls for key events and requests
+''' are not part of the plug-in contract Config uses, so Dispatch hands nothing on and no request is set.
 ''' </summary>
 Public NotInheritable Class Input
 
