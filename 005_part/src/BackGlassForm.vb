@@ -22,7 +22,7 @@ Partial Public Class BackGlassForm
     Private canvasWidth As Integer
     Private canvasHeight As Integer
     Private mediaPath As String
-    Private stopRequested As Boolean
+    Public stopRequested As Boolean
     Private loading As Boolean
     Private cancelRequested As Boolean
     Private windowX As Integer

@@ -110,18 +110,18 @@ Partial Public Class MainForm
 
             ht = DirectCast(hs.ToArray(GetType(String)), String())
 
-            ReDim hy(UBound(ht))
+            ReDim logoSortKeys(UBound(ht))
 
             For xl As Integer = 0 To UBound(ht)
-                hy(xl) = ht(xl) & Chr(0) & "00" & xl.ToString & Chr(0) & tFolder
+                logoSortKeys(xl) = ht(xl) & Chr(0) & "00" & xl.ToString & Chr(0) & tFolder
             Next
 
             Array.Sort(Of String)(ht)
-            Array.Sort(Of String)(hy)
+            Array.Sort(Of String)(logoSortKeys)
 
-            ReDim hz(UBound(ht))
+            ReDim logoSortIndex(UBound(ht))
             For xl As Integer = 0 To UBound(ht)
-                hz(xl) = Integer.Parse(Split(hy(xl), Chr(0))(1))
+                logoSortIndex(xl) = Integer.Parse(Split(logoSortKeys(xl), Chr(0))(1))
             Next
 
             Return hw.TryGetValue(LCase(Trim(iFile)), tValue)
@@ -185,12 +185,12 @@ Partial Public Class MainForm
 
         If tDirNameIndex > -1 Then
 
-            ' agj is reloaded from hr only when the folder differs from the last one looked up. hz
+            ' agj is reloaded from hr only when the folder differs from the last one looked up. logoSortIndex
             ' turns the sorted ht position into the hr index.
             If ia <> tDirNameIndex Or ib <> tFolder Then
                 ia = tDirNameIndex
                 ib = tFolder
-                Dim tStartIndex As Integer = hz(tDirNameIndex)
+                Dim tStartIndex As Integer = logoSortIndex(tDirNameIndex)
                 agj = DirectCast(hr(tStartIndex), String())
             End If
 
@@ -262,21 +262,21 @@ Partial Public Class MainForm
 
             ht = DirectCast(hs.ToArray(GetType(String)), String())
 
-            ReDim hy(UBound(ht))
+            ReDim logoSortKeys(UBound(ht))
 
             For xl As Integer = 0 To UBound(ht)
-                ' Each hy entry starts with its ht key and carries the key's position in hs, which
-                ' is also its index in hr. Sorting ht and hy the same way lets hz map a sorted ht
+                ' Each logoSortKeys entry starts with its ht key and carries the key's position in hs, which
+                ' is also its index in hr. Sorting ht and logoSortKeys the same way lets logoSortIndex map a sorted ht
                 ' position back to the matching hr list.
-                hy(xl) = ht(xl) & Chr(0) & "00" & xl.ToString & Chr(0) & tFolder
+                logoSortKeys(xl) = ht(xl) & Chr(0) & "00" & xl.ToString & Chr(0) & tFolder
             Next
 
             Array.Sort(Of String)(ht)
-            Array.Sort(Of String)(hy)
+            Array.Sort(Of String)(logoSortKeys)
 
-            ReDim hz(UBound(ht))
+            ReDim logoSortIndex(UBound(ht))
             For xl As Integer = 0 To UBound(ht)
-                hz(xl) = Integer.Parse(Split(hy(xl), Chr(0))(1))
+                logoSortIndex(xl) = Integer.Parse(Split(logoSortKeys(xl), Chr(0))(1))
             Next
 
             If UBound(tDir) < 0 Then 'In case directory is empty
@@ -842,9 +842,9 @@ Partial Public Class MainForm
             Throw New ArgumentException("No UNC path specified", "UncPath")
         End If
         Dim NR As New NetResource
-        NetResource.dwType = 1UI
-        NetResource.lpLocalName = CChar(driveLetter) + ":"
-        NetResource.lpRemoteName = uncPath
+        NR.dwType = 1UI
+        NR.lpLocalName = CChar(driveLetter) + ":"
+        NR.lpRemoteName = uncPath
         ' Nothing makes this 0, so a non-persistent mapping passes no flags.
         Dim numtries As UInt32 = Nothing
         If persistent = True Then
@@ -1844,7 +1844,7 @@ Partial Public Class MainForm
         Dim blnAdmin As Boolean
         ' Any failure to read the identity is reported as not administrator.
         Try
-            blnAdmin = New WindowsPrincipal(WindowsIdentity.GetCurrent()).IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
+            blnAdmin = New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent()).IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
         Catch
             blnAdmin = False
         End Try

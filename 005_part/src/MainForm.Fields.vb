@@ -5,12 +5,11 @@ Partial Public Class MainForm
     End Enum
 
     Private _lastSystemFilter As Object
-    Private ab As Object
     Private activeCommand As PendingCommand
     Private ActiveGameID As Integer
     Private activeVideo As Object
     Private activityChecked As Boolean
-    Private agj As Object()
+    Private agj As String()
     Private agk As Object()
     Private agt As Object
     Private agu As Boolean
@@ -122,7 +121,7 @@ Partial Public Class MainForm
     Private attractRenderer As Object
     Private audioInitialized As Boolean
     Private audioReady As Boolean
-    Private AutoPlayList As ArrayList
+    Private AutoPlayList As New ArrayList
     Private AutoPlayMonitor As Integer
     Private BackColour As Color
     Private BackglassLayout As Boolean
@@ -264,7 +263,6 @@ Partial Public Class MainForm
     Private FfmpegExecutable As Object
     Private FfmpegFailureCount As Integer
     Private FfmpegPath As Object
-    Private FilterINIs As Object
     Private FixedFrameRate As Boolean
     Private flyerRenderer As Object
     Private FormatVideo As String
@@ -288,7 +286,6 @@ Partial Public Class MainForm
     Private GameStatus As String
     Public GameWindowReady As Boolean
     Private gifBackgroundColor As Object
-    Private gj As Object
     Private GoingInGame As Boolean
     Private GrabberExe As String
     Private graphicsDevice As Object
@@ -303,16 +300,16 @@ Partial Public Class MainForm
     Private hooksEnabled As Object
     Private hp As Object()
     Private hq As Object
-    Private hr As Object
-    Private hs As Object
-    Private ht As Object()
-    Private hu As Object
+    Private hr As New ArrayList
+    Private hs As New ArrayList
+    Private ht As String()
+    Private hu As New Dictionary(Of String, Integer)
     Private hv As Boolean
     Private hw As Boolean
     Private HWAccelerateVideo As Boolean
     Private hx As Boolean
-    Private hy As Object()
-    Private hz As Object()
+    Private hy As Boolean
+    Private hz As Boolean
     Private ia As Boolean
     Private ib As Boolean
     Private ic As Boolean
@@ -358,14 +355,14 @@ Partial Public Class MainForm
     Private IsRefreshing As Boolean
     Public IsRenderActive As Boolean
     Private ItemHeight As Object
-    Private ItemList1 As ArrayList
-    Private ItemList2 As ArrayList
-    Private ItemList3 As ArrayList
-    Private ItemList4 As ArrayList
-    Private ItemList5 As ArrayList
-    Private ItemList6 As ArrayList
-    Private ItemList7 As ArrayList
-    Private ItemList8 As ArrayList
+    Private ItemList1 As New ArrayList
+    Private ItemList2 As New ArrayList
+    Private ItemList3 As New ArrayList
+    Private ItemList4 As New ArrayList
+    Private ItemList5 As New ArrayList
+    Private ItemList6 As New ArrayList
+    Private ItemList7 As New ArrayList
+    Private ItemList8 As New ArrayList
     Private ItemSlot1 As Object
     Private ItemSlot10 As Object
     Private ItemSlot11 As Object
@@ -477,15 +474,17 @@ Partial Public Class MainForm
     Private LoginSound As Object
     Private LoginState As Integer
     Private LoginTextList As Object()
-    Private logLock As New Object()
+    Private logLock As New Object
     Private logoFrames As Object()
     Private LogoPlayerAvailable As Boolean
     Private logoRenderer As Object
+    Private logoSortIndex As Integer()
+    Private logoSortKeys As String()
     Private logWriter As StreamWriter
-    Private Lookup1 As Dictionary(Of String, Integer)
-    Private Lookup2 As Dictionary(Of String, Integer)
-    Private Lookup3 As Dictionary(Of String, Integer)
-    Private Lookup4 As Dictionary(Of String, Integer)
+    Private Lookup1 As New Dictionary(Of String, Integer)
+    Private Lookup2 As New Dictionary(Of String, Integer)
+    Private Lookup3 As New Dictionary(Of String, Integer)
+    Private Lookup4 As New Dictionary(Of String, Integer)
     Private lostDeviceHandled As Boolean
     Private lowActivity As Boolean
     Private lp As Integer
@@ -642,7 +641,6 @@ Partial Public Class MainForm
     Private PlayfieldLayout As Boolean
     Private playfieldRenderer As Object
     Private PlaylistEntries As PlaylistEntry()
-    Private PlayMovieInRealDMDThread As Object
     Private PlayMovieRealDMD As Threading.Thread
     Private playStartupVideo As Object
     Private PopularOnly As Boolean
@@ -656,7 +654,6 @@ Partial Public Class MainForm
     Private previewVideo As Object
     Private PreviousSound As Object
     Private Processes As ProcessManager
-    Public ProcessEvents As Object
     Private ProgramEXEFolder As String
     Private RatingFilter As Object
     Private ratingRenderer As Object
