@@ -6,25 +6,13 @@ namespace SharpDX.Direct3D9
 {
     public class Device : ComObject
     {
+        private readonly int adapter;
+
         public Device(Direct3D direct3D, int adapter, DeviceType deviceType, IntPtr controlHandle, CreateFlags createFlags, params PresentParameters[] presentParameters)
         {
-            Direct3D = direct3D;
-            Adapter = adapter;
-            DeviceType = deviceType;
-            ControlHandle = controlHandle;
-            CreateFlags = createFlags;
+            this.adapter = adapter;
             PresentParameters = presentParameters.Length > 0 ? presentParameters[0] : new PresentParameters();
         }
-
-        public Direct3D Direct3D { get; private set; }
-
-        public int Adapter { get; private set; }
-
-        public DeviceType DeviceType { get; private set; }
-
-        public IntPtr ControlHandle { get; private set; }
-
-        public CreateFlags CreateFlags { get; private set; }
 
         public PresentParameters PresentParameters { get; private set; }
 
@@ -34,8 +22,8 @@ namespace SharpDX.Direct3D9
         public DisplayMode GetDisplayMode(int swapChain)
         {
             Screen[] screens = Screen.AllScreens;
-            Screen screen = Adapter >= 0 && Adapter < screens.Length ? screens[Adapter] : Screen.PrimaryScreen;
-            return new DisplayMode { Width = screen.Bounds.Width, Height = screen.Bounds.Height, Format = Format.X8R8G8B8 };
+            Screen screen = adapter >= 0 && adapter < screens.Length ? screens[adapter] : Screen.PrimaryScreen;
+            return new DisplayMode { Width = screen.Bounds.Width, Height = screen.Bounds.Height };
         }
 
         public void BeginScene()
@@ -93,30 +81,23 @@ namespace SharpDX.Direct3D9
     public enum DeviceType
     {
         Hardware = 1,
-        Reference = 2,
-        Software = 3,
     }
 
     [Flags]
     public enum CreateFlags
     {
-        None = 0,
         Multithreaded = 0x4,
-        SoftwareVertexProcessing = 0x20,
         HardwareVertexProcessing = 0x40,
     }
 
     public enum SwapEffect
     {
         Discard = 1,
-        Flip = 2,
-        Copy = 3,
     }
 
     [Flags]
     public enum PresentInterval
     {
-        Default = 0,
         One = 1,
         Immediate = unchecked((int)0x80000000),
     }
@@ -124,7 +105,5 @@ namespace SharpDX.Direct3D9
     public enum TextureFilter
     {
         None = 0,
-        Point = 1,
-        Linear = 2,
     }
 }

@@ -17,8 +17,6 @@ namespace SharpDX.Direct3D9
         }
 
         public List<AdapterInformation> Adapters { get { return adapters; } }
-
-        public int AdapterCount { get { return adapters.Count; } }
     }
 
     public class Direct3DEx : Direct3D
@@ -29,23 +27,15 @@ namespace SharpDX.Direct3D9
     {
         internal AdapterInformation(int adapter, Screen screen)
         {
-            Adapter = adapter;
-            Details = new AdapterDetails { Description = screen.DeviceName, DeviceName = screen.DeviceName, DeviceId = adapter };
-            CurrentDisplayMode = new DisplayMode { Width = screen.Bounds.Width, Height = screen.Bounds.Height, Format = Format.X8R8G8B8 };
+            Details = new AdapterDetails { Description = screen.DeviceName, DeviceId = adapter };
         }
 
-        public int Adapter { get; private set; }
-
         public AdapterDetails Details { get; private set; }
-
-        public DisplayMode CurrentDisplayMode { get; private set; }
     }
 
     public class AdapterDetails
     {
         public string Description { get; set; }
-
-        public string DeviceName { get; set; }
 
         public int DeviceId { get; set; }
     }
@@ -57,7 +47,5 @@ namespace SharpDX.Direct3D9
         public int Height { get; set; }
 
         public int RefreshRate { get; set; }
-
-        public Format Format { get; set; }
     }
 }

@@ -8,11 +8,8 @@ namespace SharpDX.Direct3D9
     {
         public Font(Device device, FontDescription description)
         {
-            Device = device;
             Description = description;
         }
-
-        public Device Device { get; private set; }
 
         public FontDescription Description { get; private set; }
 
@@ -45,8 +42,6 @@ namespace SharpDX.Direct3D9
     {
         public int Height { get; set; }
 
-        public int Width { get; set; }
-
         public FontWeight Weight { get; set; }
 
         public int MipLevels { get; set; }
@@ -68,18 +63,12 @@ namespace SharpDX.Direct3D9
     {
         public Sprite(Device device)
         {
-            Device = device;
         }
-
-        public Device Device { get; private set; }
 
         public bool IsBegun { get; private set; }
 
-        public SpriteFlags Flags { get; private set; }
-
         public void Begin(SpriteFlags flags)
         {
-            Flags = flags;
             IsBegun = true;
         }
 
@@ -92,13 +81,11 @@ namespace SharpDX.Direct3D9
     [Flags]
     public enum SpriteFlags
     {
-        None = 0,
         AlphaBlend = 0x10,
     }
 
     public enum FontWeight
     {
-        DoNotCare = 0,
         Normal = 400,
         Bold = 700,
     }
@@ -106,18 +93,15 @@ namespace SharpDX.Direct3D9
     public enum FontCharacterSet
     {
         Ansi = 0,
-        Default = 1,
     }
 
     public enum FontPrecision
     {
-        Default = 0,
         TrueType = 4,
     }
 
     public enum FontQuality
     {
-        Default = 0,
         Antialiased = 4,
     }
 
@@ -130,7 +114,5 @@ namespace SharpDX.Direct3D9
     public enum FontDrawFlags
     {
         Left = 0,
-        Center = 0x1,
-        Right = 0x2,
     }
 }

@@ -1,4 +1,4 @@
-// Stand-in for Direct3D 9 textures and surfaces: hold no pixels; keep their sizes, formats and pools.
+// Stand-in for Direct3D 9 textures and surfaces: hold no pixels; keep their sizes.
 using System;
 
 namespace SharpDX.Direct3D9
@@ -18,7 +18,7 @@ namespace SharpDX.Direct3D9
             }
             levels = new SurfaceDescription[count];
             for (int i = 0; i < count; i++)
-                levels[i] = new SurfaceDescription { Width = Math.Max(1, width >> i), Height = Math.Max(1, height >> i), Format = format, Usage = usage, Pool = pool };
+                levels[i] = new SurfaceDescription { Width = Math.Max(1, width >> i), Height = Math.Max(1, height >> i) };
         }
 
         // No resource is shared here: sharedHandle stays as it was.
@@ -26,8 +26,6 @@ namespace SharpDX.Direct3D9
             : this(device, width, height, levelCount, usage, format, pool)
         {
         }
-
-        public int LevelCount { get { return levels.Length; } }
 
         public SurfaceDescription GetLevelDescription(int level)
         {
@@ -55,17 +53,10 @@ namespace SharpDX.Direct3D9
         public int Width { get; set; }
 
         public int Height { get; set; }
-
-        public Format Format { get; set; }
-
-        public Usage Usage { get; set; }
-
-        public Pool Pool { get; set; }
     }
 
     public enum Format
     {
-        Unknown = 0,
         A8R8G8B8 = 21,
         X8R8G8B8 = 22,
     }
@@ -73,7 +64,6 @@ namespace SharpDX.Direct3D9
     [Flags]
     public enum Usage
     {
-        None = 0,
         RenderTarget = 0x1,
         Dynamic = 0x200,
     }
@@ -81,7 +71,5 @@ namespace SharpDX.Direct3D9
     public enum Pool
     {
         Default = 0,
-        Managed = 1,
-        SystemMemory = 2,
     }
 }

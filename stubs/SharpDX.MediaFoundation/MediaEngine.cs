@@ -166,8 +166,6 @@ namespace SharpDX.MediaFoundation
     [Flags]
     public enum MediaEngineCreateFlags
     {
-        None = 0,
-        AudioOnly = 0x1,
         WaitForStableState = 0x2,
     }
 

@@ -54,6 +54,5 @@ namespace SharpDX.MediaFoundation
     public enum SourceReaderIndex
     {
         FirstVideoStream = unchecked((int)0xFFFFFFFC),
-        FirstAudioStream = unchecked((int)0xFFFFFFFD),
     }
 }
