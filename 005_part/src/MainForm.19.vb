@@ -72,18 +72,18 @@ Partial Public Class MainForm
     Private Function cl(ByVal iFile As String) As Boolean
         Dim tFolder As String = Path.GetDirectoryName(iFile).ToLower
         Dim tValue As Integer = 0
-        ' Each folder is listed once, and later calls answer from hw without touching the disk.
+        ' Each folder is listed once, and later calls answer from logoFileIndex without touching the disk.
         If hu.TryGetValue(tFolder & "|", tValue) Then
-            ' hw holds full lowercase trimmed paths as returned by GetFiles for the lowercased
+            ' logoFileIndex holds full lowercase trimmed paths as returned by GetFiles for the lowercased
             ' folder, so iFile must spell the same path apart from case.
-            Return hw.TryGetValue(LCase(Trim(iFile)), tValue)
+            Return logoFileIndex.TryGetValue(LCase(Trim(iFile)), tValue)
         Else
             iFile = AppState.au(Path.GetFileName(iFile))
 
             If cm(tFolder) Then
                 agk = Directory.GetFiles(tFolder)
                 For i As Integer = 0 To UBound(agk)
-                    hw.Add(LCase(Trim(agk(i))), i)
+                    logoFileIndex.Add(LCase(Trim(agk(i))), i)
                 Next
                 For i As Integer = 0 To UBound(agk)
                     agk(i) = Path.GetFileName(agk(i).ToLower)
@@ -124,7 +124,7 @@ Partial Public Class MainForm
                 logoSortIndex(xl) = Integer.Parse(Split(logoSortKeys(xl), Chr(0))(1))
             Next
 
-            Return hw.TryGetValue(LCase(Trim(iFile)), tValue)
+            Return logoFileIndex.TryGetValue(LCase(Trim(iFile)), tValue)
         End If
     End Function
 
@@ -367,7 +367,7 @@ Partial Public Class MainForm
                 For hy = -2 To 2 Step 2
                     'skip center point which will be drawn later
                     If hy <> 0 OrElse hx <> 0 Then
-                        a.DrawTextAligned(t, w + hx, h + hy, nSize, bold, SC)
+                        a.DrawText2(t, w + hx, h + hy, nSize, bold, SC)
                     End If
                 Next hy
             Next hx
@@ -380,7 +380,7 @@ Partial Public Class MainForm
                 For hx = -4 To 4 Step 4
                     For hy = -4 To 4 Step 4
                         If Not (hy = 0 AndAlso hx = 0 AndAlso (DisplaySettings.GraphicsStretch <> 0 OrElse DisplaySettings.NoPanView)) OrElse DisplaySettings.ScreenRotated Then
-                            a.DrawTextAligned(t, w + hx, h + hy, nSize, bold, SC)
+                            a.DrawText2(t, w + hx, h + hy, nSize, bold, SC)
                         End If
                     Next hy
                 Next hx
@@ -392,7 +392,7 @@ Partial Public Class MainForm
                 For hx = -4 To 4 Step 4
                     For hy = -4 To 4 Step 4
                         If Not (hy = 0 AndAlso hx = 0 AndAlso (DisplaySettings.GraphicsStretch <> 0 OrElse DisplaySettings.NoPanView)) OrElse DisplaySettings.ScreenRotated Then
-                            a.DrawTextAligned(t, w + hx, h + hy, nSize, bold, SC)
+                            a.DrawText2(t, w + hx, h + hy, nSize, bold, SC)
                         End If
                     Next hy
                 Next hx

@@ -1277,7 +1277,7 @@ Partial Public Class MainForm
 
             ' Up to 31 adapter descriptions are kept. Adapters with the same DeviceId are listed
             ' once, using ";id;" markers.
-            alr.d = New String(30) {}
+            HardwareInfo.GpuNames = New String(30) {}
             Dim gpuIndex As Integer = -1
 
             Try
@@ -1290,7 +1290,7 @@ Partial Public Class MainForm
                             If InStr(adapterIds, ";" & adapter.Details.DeviceId.ToString & ";") <= 0 Then
                                 adapterIds = adapterIds & ";" & adapter.Details.DeviceId.ToString & ";"
                                 gpuIndex += 1
-                                alr.d(gpuIndex) = adapter.Details.Description
+                                HardwareInfo.GpuNames(gpuIndex) = adapter.Details.Description
                             End If
                         Catch
 
@@ -1303,13 +1303,13 @@ Partial Public Class MainForm
 
             ' The array is trimmed to the adapters found. With none, gpuIndex is -1 and the array
             ' is empty, so the GPU log loop does not run.
-            ReDim Preserve alr.d(gpuIndex)
+            ReDim Preserve HardwareInfo.GpuNames(gpuIndex)
 
-            alr.c = UBound(DisplayInfo.a) + 1
+            HardwareInfo.DisplayCount = UBound(DisplayInfo.a) + 1
 
-            alr.b = ff()
-            If alr.b <> "" Then
-                If silent = False Then WriteLog("CPU: " & alr.b)
+            HardwareInfo.CpuName = ff()
+            If HardwareInfo.CpuName <> "" Then
+                If silent = False Then WriteLog("CPU: " & HardwareInfo.CpuName)
 
                 ' A count of 1 uses the singular word, for example "1 core, 4 threads".
                 Dim coresText As String = AppState.aqo.ToString & " cores"
@@ -1321,16 +1321,16 @@ Partial Public Class MainForm
             End If
 
 
-            For gpuNumber As Integer = 0 To UBound(alr.d)
-                If silent = False Then WriteLog("GPU " & (gpuNumber + 1).ToString & ": " & alr.d(gpuNumber))
+            For gpuNumber As Integer = 0 To UBound(HardwareInfo.GpuNames)
+                If silent = False Then WriteLog("GPU " & (gpuNumber + 1).ToString & ": " & HardwareInfo.GpuNames(gpuNumber))
             Next
 
-            If alr.c > 0 Then
-                If silent = False Then WriteLog("Displays: " & alr.c.ToString)
+            If HardwareInfo.DisplayCount > 0 Then
+                If silent = False Then WriteLog("Displays: " & HardwareInfo.DisplayCount.ToString)
             End If
 
             ' The value is divided by 1024 twice. For example, 8589934592 gives 8192.
-            alr.a = Convert.ToInt32(StringHelper.o() / 1024 / 1024)
+            HardwareInfo.MemorySize = Convert.ToInt32(StringHelper.o() / 1024 / 1024)
 
             ReDim kj(2)
 

@@ -55,7 +55,6 @@ Partial Public Class MainForm
     Private alo As Object
     Private alp As Boolean
     Private alq As Boolean
-    Private alr As Object()
     Private als As String
     Private alu As Object
     Private alz As Integer
@@ -475,6 +474,7 @@ Partial Public Class MainForm
     Private LoginState As Integer
     Private LoginTextList As Object()
     Private logLock As New Object
+    Private logoFileIndex As New Dictionary(Of String, Integer)
     Private logoFrames As Object()
     Private LogoPlayerAvailable As Boolean
     Private logoRenderer As Object

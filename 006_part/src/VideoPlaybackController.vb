@@ -123,12 +123,12 @@ Public Class MediaDecoder
         If Not AppState.Closing Then
             AppState.Closing = True
             If AppState.Verbose Then
-                AppState.AppState2.Log("Using Media Foundation video playback")
+                AppState.AppState2.WriteLog("Using Media Foundation video playback")
             Else
                 If Not AppState.Active Then
-                    AppState.AppState2.Log("Using VMR 9 video playback")
+                    AppState.AppState2.WriteLog("Using VMR 9 video playback")
                 Else
-                    AppState.AppState2.Log("Using sample grabber playback")
+                    AppState.AppState2.WriteLog("Using sample grabber playback")
                 End If
 
             End If
@@ -330,7 +330,7 @@ Public Class MediaDecoder
                                     AppState.Verbose = False
 
                                 End If
-                                AppState.AppState2.Log("Detected no VMR 9. Switching to Media Foundation")
+                                AppState.AppState2.WriteLog("Detected no VMR 9. Switching to Media Foundation")
 
                                 Return (Open(form, context, mode, fileName, startFlag, withAudio))
                             End If
@@ -402,7 +402,7 @@ Public Class MediaDecoder
                                 AppState.Verbose = False
 
                             End If
-                            AppState.AppState2.Log("Detected no VMR 9. Switching to Media Foundation")
+                            AppState.AppState2.WriteLog("Detected no VMR 9. Switching to Media Foundation")
                             Return (Open(form, context, mode, fileName, startFlag, withAudio))
                         End If
                     End If
