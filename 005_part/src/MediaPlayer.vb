@@ -1,0 +1,10 @@
+''' <summary>
+''' Stand-in for the proxy of the online service's login web service (the program reaches it
+''' through My.WebServices). No such service can be had here; the values it hands out are empty.
+''' </summary>
+Public Class MediaPlayer
+
+    Public LoginInput As String = ""
+    Public a As String = ""
+
+End Class
