@@ -8,15 +8,15 @@ Public Class ApronForm
     Private the_overlay As System.Drawing.Bitmap = Nothing
     Private the_frame As System.Drawing.Bitmap = Nothing
     Private stop_painting As Boolean = False
-    Private handle_created As Boolean = False
+    Public handle_created As Boolean = False
     Private th_handle As Threading.Thread = Nothing
     Private rebuild_complete As Boolean = False
     Private the_handle As IntPtr = IntPtr.Zero
     Private using_video As Boolean = False
     Private the_file As String
-    Private t_fader As Threading.Thread = Nothing
+    Public t_fader As Threading.Thread = Nothing
     Private ap_sleep As Threading.ManualResetEvent = Nothing
-    Private stop_rebuild As Boolean
+    Public stop_rebuild As Boolean
     Private loading As Boolean
     Private aborted As Boolean
     Private pos_x As Integer
@@ -24,7 +24,7 @@ Public Class ApronForm
     Private the_width As Integer
     Private the_height As Integer
     Private image_fade As Threading.ManualResetEvent = Nothing
-    Private current_renderer As FrameRenderer = Nothing
+    Public current_renderer As FrameRenderer = Nothing
     Private next_renderer As FrameRenderer = Nothing
     Private render_state As New RenderState()
     Private base_path As String

@@ -9,12 +9,12 @@ Partial Public Class BackGlassForm
     Private canvas As Graphics = Nothing
     Private frameBuffer As Bitmap = Nothing
     Private suppressPaint As Boolean = False
-    Private threadBusy As Boolean = False
-    Private worker As Threading.Thread = Nothing
+    Public threadBusy As Boolean = False
+    Public worker As Threading.Thread = Nothing
     Private mediaPlayer As MediaDecoder = Nothing
     Private swfPlayer As SwfPlayerProcess = Nothing
     Private backdrop As FrameRenderer = Nothing
-    Private activeRenderer As FrameRenderer = Nothing
+    Public activeRenderer As FrameRenderer = Nothing
     Private overlay As FrameRenderer = Nothing
     Public renderSurface As RenderContext = Nothing
     Private canvasSurface As RenderState = New RenderState()

@@ -8,12 +8,12 @@ Public Class DmdForm
     Dim OverlayImage As Bitmap = Nothing
     Public ImageSet As Boolean = False
     Public ThreadActive As Boolean = False
-    Dim ImageThread As Threading.Thread = Nothing
+    Public ImageThread As Threading.Thread = Nothing
     Private ZoomIn As Boolean = True
     Dim VideoPlayer As MediaDecoder = Nothing
     Dim DisplayImage As FrameRenderer = Nothing
     Dim FileThread As Threading.Thread = Nothing
-    Dim Renderer As FrameRenderer = Nothing
+    Public Renderer As FrameRenderer = Nothing
     Public DisplayFX As RenderContext = Nothing
     Dim DisplayState As New RenderState
 

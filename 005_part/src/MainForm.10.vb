@@ -95,12 +95,12 @@ Partial Public Class MainForm
                                 FrameGrabber = New NetVideoPlayer.CaptureVideoPlayer()
                             End If
 
-                            If My.Forms.BackGlassForm IsNot Nothing AndAlso My.Forms.BackGlassForm.PlaybackThread IsNot Nothing Then
+                            If My.Forms.BackGlassForm IsNot Nothing AndAlso My.Forms.BackGlassForm.worker IsNot Nothing Then
                                 ' This blocks the UI thread until the backglass playback thread
                                 ' ends, raising AbortPlayback again every 6 ms. There is no
                                 ' timeout.
-                                While My.Forms.BackGlassForm.PlaybackThread.IsAlive
-                                    My.Forms.BackGlassForm.AbortPlayback = True
+                                While My.Forms.BackGlassForm.worker.IsAlive
+                                    My.Forms.BackGlassForm.stopRequested = True
                                     Thread.Sleep(6)
                                 End While
                             End If

@@ -588,12 +588,12 @@ Partial Public Class MainForm
         ' last about 20 seconds or more.
         TimeOutWaitCounter = 0
         If (My.Forms.BackGlassForm IsNot Nothing AndAlso My.Forms.BackGlassForm.Created) Then
-            My.Forms.BackGlassForm.StopPlayback = True
-            If (My.Forms.BackGlassForm.PlaybackThread IsNot Nothing) Then
+            My.Forms.BackGlassForm.stopRequested = True
+            If (My.Forms.BackGlassForm.worker IsNot Nothing) Then
                 ' StopPlayback is set again on every poll. The wait lasts while the thread is
                 ' alive or the form still reports playing.
-                While (My.Forms.BackGlassForm.PlaybackThread.IsAlive Or My.Forms.BackGlassForm.IsPlaying)
-                    My.Forms.BackGlassForm.StopPlayback = True
+                While (My.Forms.BackGlassForm.worker.IsAlive Or My.Forms.BackGlassForm.threadBusy)
+                    My.Forms.BackGlassForm.stopRequested = True
                     Thread.Sleep(5)
                     TimeOutWaitCounter += 1
                     '5 seconds
@@ -606,10 +606,10 @@ Partial Public Class MainForm
 
         TimeOutWaitCounter = 0
         If (My.Forms.ApronForm IsNot Nothing AndAlso My.Forms.ApronForm.Created) Then
-            My.Forms.ApronForm.StopPlayback = True
-            If (My.Forms.ApronForm.PlaybackThread IsNot Nothing) Then
-                While (My.Forms.ApronForm.PlaybackThread.IsAlive Or My.Forms.ApronForm.IsPlaying)
-                    My.Forms.ApronForm.StopPlayback = True
+            My.Forms.ApronForm.stop_rebuild = True
+            If (My.Forms.ApronForm.t_fader IsNot Nothing) Then
+                While (My.Forms.ApronForm.t_fader.IsAlive Or My.Forms.ApronForm.handle_created)
+                    My.Forms.ApronForm.stop_rebuild = True
                     Thread.Sleep(5)
                     TimeOutWaitCounter += 1
                     '5 seconds
@@ -622,10 +622,10 @@ Partial Public Class MainForm
 
         TimeOutWaitCounter = 0
         If (My.Forms.TopperForm IsNot Nothing AndAlso My.Forms.TopperForm.Created) Then
-            My.Forms.TopperForm.StopPlayback = True
-            If (My.Forms.TopperForm.PlaybackThread IsNot Nothing) Then
-                While (My.Forms.TopperForm.PlaybackThread.IsAlive Or My.Forms.TopperForm.IsPlaying)
-                    My.Forms.TopperForm.StopPlayback = True
+            My.Forms.TopperForm.m_workqueued = True
+            If (My.Forms.TopperForm.m_workthread IsNot Nothing) Then
+                While (My.Forms.TopperForm.m_workthread.IsAlive Or My.Forms.TopperForm.m_workbusy)
+                    My.Forms.TopperForm.m_workqueued = True
                     Thread.Sleep(5)
                     TimeOutWaitCounter += 1
                     '5 seconds
@@ -637,13 +637,13 @@ Partial Public Class MainForm
         End If
 
         If (My.Forms.BackGlassForm IsNot Nothing) Then
-            DisposeQuietly(My.Forms.BackGlassForm.Renderer)
+            DisposeQuietly(My.Forms.BackGlassForm.activeRenderer)
         End If
         If (My.Forms.ApronForm IsNot Nothing) Then
-            DisposeQuietly(My.Forms.ApronForm.Renderer)
+            DisposeQuietly(My.Forms.ApronForm.current_renderer)
         End If
         If (My.Forms.TopperForm IsNot Nothing) Then
-            DisposeQuietly(My.Forms.TopperForm.Renderer)
+            DisposeQuietly(My.Forms.TopperForm.m_movieB)
         End If
 
         DisposeQuietly(logoRenderer)

@@ -126,13 +126,13 @@ Partial Public Class MainForm
                     ' the attract player must stop before ReleaseDeviceResources is called.
                     If lostDeviceHandled = False Then
                         If Not My.Forms.DmdForm Is Nothing Then
-                            My.Forms.DmdForm.StopRequested = True
-                            If Not My.Forms.DmdForm.PlaybackThread Is Nothing Then
+                            My.Forms.DmdForm.ThreadStop = True
+                            If Not My.Forms.DmdForm.ImageThread Is Nothing Then
                                 ' This loop blocks the frame until the playback thread has exited
                                 ' and the window reports it is no longer playing. StopRequested is
                                 ' set again on every pass.
-                                While My.Forms.DmdForm.PlaybackThread.IsAlive = True Or My.Forms.DmdForm.IsPlaying = True
-                                    My.Forms.DmdForm.StopRequested = True
+                                While My.Forms.DmdForm.ImageThread.IsAlive = True Or My.Forms.DmdForm.ThreadActive = True
+                                    My.Forms.DmdForm.ThreadStop = True
                                     Thread.Sleep(5)
                                 End While
                             End If
@@ -140,8 +140,8 @@ Partial Public Class MainForm
                         End If
                         If Not My.Forms.BackGlassForm Is Nothing Then
                             My.Forms.BackGlassForm.StopRequested = True
-                            If Not My.Forms.BackGlassForm.PlaybackThread Is Nothing Then
-                                While My.Forms.BackGlassForm.PlaybackThread.IsAlive = True Or My.Forms.BackGlassForm.IsPlaying = True
+                            If Not My.Forms.BackGlassForm.worker Is Nothing Then
+                                While My.Forms.BackGlassForm.worker.IsAlive = True Or My.Forms.BackGlassForm.threadBusy = True
                                     My.Forms.BackGlassForm.StopRequested = True
                                     Thread.Sleep(5)
                                 End While
@@ -149,10 +149,10 @@ Partial Public Class MainForm
                             My.Forms.BackGlassForm.Visible = False
                         End If
                         If Not My.Forms.TopperForm Is Nothing Then
-                            My.Forms.TopperForm.StopRequested = True
-                            If Not My.Forms.TopperForm.PlaybackThread Is Nothing Then
-                                While My.Forms.TopperForm.PlaybackThread.IsAlive = True Or My.Forms.TopperForm.IsPlaying = True
-                                    My.Forms.TopperForm.StopRequested = True
+                            My.Forms.TopperForm.m_workqueued = True
+                            If Not My.Forms.TopperForm.m_workthread Is Nothing Then
+                                While My.Forms.TopperForm.m_workthread.IsAlive = True Or My.Forms.TopperForm.m_workbusy = True
+                                    My.Forms.TopperForm.m_workqueued = True
                                     Thread.Sleep(5)
                                 End While
                             End If
@@ -463,22 +463,22 @@ Partial Public Class MainForm
                         gameState = 4
                         Dim canContinue As Boolean = True
                         If Not My.Forms.BackGlassForm Is Nothing Then
-                            If Not My.Forms.BackGlassForm.PlaybackThread Is Nothing Then
-                                If My.Forms.BackGlassForm.PlaybackThread.IsAlive = True Or My.Forms.BackGlassForm.IsPlaying = True Then
+                            If Not My.Forms.BackGlassForm.worker Is Nothing Then
+                                If My.Forms.BackGlassForm.worker.IsAlive = True Or My.Forms.BackGlassForm.threadBusy = True Then
                                     canContinue = False
                                 End If
                             End If
                         End If
                         If Not My.Forms.TopperForm Is Nothing Then
-                            If Not My.Forms.TopperForm.PlaybackThread Is Nothing Then
-                                If My.Forms.TopperForm.PlaybackThread.IsAlive = True Or My.Forms.TopperForm.IsPlaying = True Then
+                            If Not My.Forms.TopperForm.m_workthread Is Nothing Then
+                                If My.Forms.TopperForm.m_workthread.IsAlive = True Or My.Forms.TopperForm.m_workbusy = True Then
                                     canContinue = False
                                 End If
                             End If
                         End If
                         If Not My.Forms.DmdForm Is Nothing Then
-                            If Not My.Forms.DmdForm.PlaybackThread Is Nothing Then
-                                If My.Forms.DmdForm.PlaybackThread.IsAlive = True Or My.Forms.DmdForm.IsPlaying = True Then
+                            If Not My.Forms.DmdForm.ImageThread Is Nothing Then
+                                If My.Forms.DmdForm.ImageThread.IsAlive = True Or My.Forms.DmdForm.ThreadActive = True Then
                                     canContinue = False
                                 End If
                             End If
@@ -798,12 +798,12 @@ Partial Public Class MainForm
                 End If
                 If games(selectedIndex).StopTopper = True Then
                     If Not My.Forms.TopperForm Is Nothing Then
-                        My.Forms.TopperForm.StopRequested = True
+                        My.Forms.TopperForm.m_workqueued = True
                     End If
                 End If
                 If games(selectedIndex).StopDmd = True Then
                     If Not My.Forms.DmdForm Is Nothing Then
-                        My.Forms.DmdForm.StopRequested = True
+                        My.Forms.DmdForm.ThreadStop = True
                     End If
                 End If
             Case 32
@@ -912,12 +912,12 @@ Partial Public Class MainForm
                 End If
                 If games(selectedIndex).StopTopper = True Then
                     If Not My.Forms.TopperForm Is Nothing Then
-                        My.Forms.TopperForm.StopRequested = True
+                        My.Forms.TopperForm.m_workqueued = True
                     End If
                 End If
                 If games(selectedIndex).StopDmd = True Then
                     If Not My.Forms.DmdForm Is Nothing Then
-                        My.Forms.DmdForm.StopRequested = True
+                        My.Forms.DmdForm.ThreadStop = True
                     End If
                 End If
             Case 42

@@ -185,8 +185,8 @@ Partial Public Class MainForm
             ' clears.
             If IsNothing(My.Forms.m_DmdForm) = False Then
                 My.Forms.DmdForm.m = True
-                If IsNothing(My.Forms.DmdForm.j) = False Then
-                    Do While My.Forms.DmdForm.j.IsAlive Or My.Forms.DmdForm.agn
+                If IsNothing(My.Forms.DmdForm.ImageThread) = False Then
+                    Do While My.Forms.DmdForm.ImageThread.IsAlive Or My.Forms.DmdForm.ThreadActive
                         My.Forms.DmdForm.m = True
                         Thread.Sleep(10)
                     Loop
@@ -194,8 +194,8 @@ Partial Public Class MainForm
             End If
             If IsNothing(My.Forms.m_TopperForm) = False Then
                 My.Forms.TopperForm.l = True
-                If IsNothing(My.Forms.TopperForm.j) = False Then
-                    Do While My.Forms.TopperForm.j.IsAlive Or My.Forms.TopperForm.e
+                If IsNothing(My.Forms.TopperForm.m_workthread) = False Then
+                    Do While My.Forms.TopperForm.m_workthread.IsAlive Or My.Forms.TopperForm.m_workbusy
                         My.Forms.TopperForm.l = True
                         Thread.Sleep(10)
                     Loop
@@ -203,8 +203,8 @@ Partial Public Class MainForm
             End If
             If IsNothing(My.Forms.m_ApronForm) = False Then
                 My.Forms.ApronForm.s = True
-                If IsNothing(My.Forms.ApronForm.q) = False Then
-                    Do While My.Forms.ApronForm.q.IsAlive Or My.Forms.ApronForm.k 'k = getting ready to display
+                If IsNothing(My.Forms.ApronForm.t_fader) = False Then
+                    Do While My.Forms.ApronForm.t_fader.IsAlive Or My.Forms.ApronForm.handle_created 'k = getting ready to display
                         My.Forms.ApronForm.s = True
                         Thread.Sleep(10)
                     Loop
@@ -212,8 +212,8 @@ Partial Public Class MainForm
             End If
             If IsNothing(My.Forms.m_BackGlassForm) = False Then
                 My.Forms.BackGlassForm.p = True
-                If IsNothing(My.Forms.BackGlassForm.m) = False Then
-                    Do While My.Forms.BackGlassForm.m.IsAlive Or My.Forms.BackGlassForm.k 'k = getting ready to display
+                If IsNothing(My.Forms.BackGlassForm.worker) = False Then
+                    Do While My.Forms.BackGlassForm.worker.IsAlive Or My.Forms.BackGlassForm.threadBusy 'k = getting ready to display
                         My.Forms.BackGlassForm.p = True
                         Thread.Sleep(10)
                     Loop
@@ -1035,19 +1035,19 @@ Partial Public Class MainForm
                     My.Forms.MediaSplash.BackgroundImage = Nothing
                 End If
 
-                If IsNothing(My.Forms.MediaSplash.c.Image) = False Then
+                If IsNothing(My.Forms.MediaSplash.PictureBox.Image) = False Then
                     Try
-                        My.Forms.MediaSplash.c.Image.Dispose()
+                        My.Forms.MediaSplash.PictureBox.Image.Dispose()
                     Catch
 
                     End Try
-                    My.Forms.MediaSplash.c.Image = Nothing
+                    My.Forms.MediaSplash.PictureBox.Image = Nothing
                 End If
 
                 My.Forms.MediaSplash.Visible = False
 
-                If My.Forms.MediaSplash.c.Visible Then
-                    My.Forms.MediaSplash.c.Visible = False
+                If My.Forms.MediaSplash.PictureBox.Visible Then
+                    My.Forms.MediaSplash.PictureBox.Visible = False
                 End If
             End If
         End If
@@ -1063,13 +1063,13 @@ Partial Public Class MainForm
                 My.Forms.MediaSplash.BackgroundImage = Nothing
             End If
 
-            If IsNothing(My.Forms.MediaSplash.c.Image) = False Then
+            If IsNothing(My.Forms.MediaSplash.PictureBox.Image) = False Then
                 Try
-                    My.Forms.MediaSplash.c.Image.Dispose()
+                    My.Forms.MediaSplash.PictureBox.Image.Dispose()
                 Catch
 
                 End Try
-                My.Forms.MediaSplash.c.Image = Nothing
+                My.Forms.MediaSplash.PictureBox.Image = Nothing
             End If
         End If
 

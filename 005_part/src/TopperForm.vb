@@ -6,13 +6,13 @@ Public Class TopperForm
     Dim m_drawing As Boolean = False 'are we drawing or not?
     Dim m_graphics As System.Drawing.Graphics = Nothing 'graphics
     Dim _buffer As System.Drawing.Bitmap = Nothing
-    Dim m_workthread As System.Threading.Thread = Nothing
-    Dim m_workbusy As Boolean
-    Dim m_workqueued As Boolean
+    Public m_workthread As System.Threading.Thread = Nothing
+    Public m_workbusy As Boolean
+    Public m_workqueued As Boolean
     Dim m_workfilename As String
     Dim m_vid As MediaDecoder = Nothing 'movies
     Dim m_small_img As FrameRenderer = Nothing 'small screen
-    Dim m_movieB As FrameRenderer = Nothing
+    Public m_movieB As FrameRenderer = Nothing
     Public m_game As RenderContext = Nothing
     Dim m_myspr As New RenderState
     Dim m_scrx As Integer = 0
