@@ -1,7 +1,8 @@
 ''' <summary>
 ''' One entry of the game list: a table read from a system's database XML, or a system or group
 ''' entry that opens a sub-list. The XML loader sets the named fields; the list builder and the
-''' media search use the one-letter names, which read and write the same fields.
+''' media search use the one-letter names, which read and write the same fields. The table's
+''' file name (GameName) is also read as FileName and, by the launch, as LaunchPath.
 ''' </summary>
 Public Structure GameEntry
 
@@ -36,8 +37,6 @@ Public Structure GameEntry
     Public Tags As String()
 
     ' Launch and state.
-    Public FileName As String
-    Public LaunchPath As String
     Public LoadingMedia As String
     Public IsCategory As Boolean
     Public IsFavourite As Boolean
@@ -357,6 +356,24 @@ Public Structure GameEntry
         End Get
         Set(ByVal value As String)
             HighScore3 = value
+        End Set
+    End Property
+
+    Public Property FileName As String
+        Get
+            Return GameName
+        End Get
+        Set(ByVal value As String)
+            GameName = value
+        End Set
+    End Property
+
+    Public Property LaunchPath As String
+        Get
+            Return GameName
+        End Get
+        Set(ByVal value As String)
+            GameName = value
         End Set
     End Property
 
