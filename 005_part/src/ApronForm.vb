@@ -25,7 +25,8 @@ Public Class ApronForm
     Private the_height As Integer
     Private image_fade As Threading.ManualResetEvent = Nothing
     Public current_renderer As FrameRenderer = Nothing
-    Private next_renderer As FrameRenderer = Nothing
+    Public next_renderer As FrameRenderer = Nothing
+    Public ac As RenderContext = Nothing
     Private render_state As New RenderState()
     Private base_path As String
     Private i_count As Integer ' to track if I should do a GC.Collect

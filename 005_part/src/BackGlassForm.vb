@@ -13,9 +13,9 @@ Partial Public Class BackGlassForm
     Public worker As Threading.Thread = Nothing
     Private mediaPlayer As MediaDecoder = Nothing
     Private swfPlayer As SwfPlayerProcess = Nothing
-    Private backdrop As FrameRenderer = Nothing
+    Public backdrop As FrameRenderer = Nothing
     Public activeRenderer As FrameRenderer = Nothing
-    Private overlay As FrameRenderer = Nothing
+    Public overlay As FrameRenderer = Nothing
     Public renderSurface As RenderContext = Nothing
     Private canvasSurface As RenderState = New RenderState()
 

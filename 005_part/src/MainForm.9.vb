@@ -184,37 +184,37 @@ Partial Public Class MainForm
             ' These loops have no time limit and end only when the thread stops and the busy flag
             ' clears.
             If IsNothing(My.Forms.m_DmdForm) = False Then
-                My.Forms.DmdForm.m = True
+                My.Forms.DmdForm.ThreadStop = True
                 If IsNothing(My.Forms.DmdForm.ImageThread) = False Then
                     Do While My.Forms.DmdForm.ImageThread.IsAlive Or My.Forms.DmdForm.ThreadActive
-                        My.Forms.DmdForm.m = True
+                        My.Forms.DmdForm.ThreadStop = True
                         Thread.Sleep(10)
                     Loop
                 End If
             End If
             If IsNothing(My.Forms.m_TopperForm) = False Then
-                My.Forms.TopperForm.l = True
+                My.Forms.TopperForm.m_workqueued = True
                 If IsNothing(My.Forms.TopperForm.m_workthread) = False Then
                     Do While My.Forms.TopperForm.m_workthread.IsAlive Or My.Forms.TopperForm.m_workbusy
-                        My.Forms.TopperForm.l = True
+                        My.Forms.TopperForm.m_workqueued = True
                         Thread.Sleep(10)
                     Loop
                 End If
             End If
             If IsNothing(My.Forms.m_ApronForm) = False Then
-                My.Forms.ApronForm.s = True
+                My.Forms.ApronForm.stop_rebuild = True
                 If IsNothing(My.Forms.ApronForm.t_fader) = False Then
                     Do While My.Forms.ApronForm.t_fader.IsAlive Or My.Forms.ApronForm.handle_created 'k = getting ready to display
-                        My.Forms.ApronForm.s = True
+                        My.Forms.ApronForm.stop_rebuild = True
                         Thread.Sleep(10)
                     Loop
                 End If
             End If
             If IsNothing(My.Forms.m_BackGlassForm) = False Then
-                My.Forms.BackGlassForm.p = True
+                My.Forms.BackGlassForm.stopRequested = True
                 If IsNothing(My.Forms.BackGlassForm.worker) = False Then
                     Do While My.Forms.BackGlassForm.worker.IsAlive Or My.Forms.BackGlassForm.threadBusy 'k = getting ready to display
-                        My.Forms.BackGlassForm.p = True
+                        My.Forms.BackGlassForm.stopRequested = True
                         Thread.Sleep(10)
                     Loop
                 End If
@@ -399,8 +399,8 @@ Partial Public Class MainForm
             ' The context field is then cleared so a later check sees no context.
             If IsNothing(My.Forms.m_BackGlassForm) = False Then
                 If IsNothing(My.Forms.BackGlassForm.renderSurface) = False Then
-                    DisposeQuietly(My.Forms.BackGlassForm.y)
-                    DisposeQuietly(My.Forms.BackGlassForm.x)
+                    DisposeQuietly(My.Forms.BackGlassForm.overlay)
+                    DisposeQuietly(My.Forms.BackGlassForm.backdrop)
                     My.Forms.BackGlassForm.renderSurface.u()
                     My.Forms.BackGlassForm.renderSurface = Nothing
                 End If
@@ -417,7 +417,7 @@ Partial Public Class MainForm
 
             If IsNothing(My.Forms.m_TopperForm) = False Then
                 If IsNothing(My.Forms.TopperForm.m_game) = False Then
-                    DisposeQuietly(My.Forms.TopperForm.p)
+                    DisposeQuietly(My.Forms.TopperForm.m_small_img)
                     My.Forms.TopperForm.m_game.u()
                     My.Forms.TopperForm.m_game = Nothing
                 End If
@@ -425,7 +425,7 @@ Partial Public Class MainForm
 
             If IsNothing(My.Forms.m_ApronForm) = False Then
                 If IsNothing(My.Forms.ApronForm.ac) = False Then
-                    DisposeQuietly(My.Forms.ApronForm.ab)
+                    DisposeQuietly(My.Forms.ApronForm.next_renderer)
                     My.Forms.ApronForm.ac.u()
                     My.Forms.ApronForm.ac = Nothing
                 End If
@@ -530,9 +530,9 @@ Partial Public Class MainForm
 
                 If dr(AppState.aqf & "\media\images\backglass_overlay.png") Then
                     Try
-                        My.Forms.BackGlassForm.y = New FrameRenderer(AppState.aqf & "\media\images\backglass_overlay.png", My.Forms.BackGlassForm.renderSurface)
+                        My.Forms.BackGlassForm.overlay = New FrameRenderer(AppState.aqf & "\media\images\backglass_overlay.png", My.Forms.BackGlassForm.renderSurface)
                     Catch
-                        DisposeQuietly(My.Forms.BackGlassForm.y)
+                        DisposeQuietly(My.Forms.BackGlassForm.overlay)
                     End Try
                 End If
                 If silent = False Then WriteLog("Created DirectX BackGlass Window")
@@ -613,9 +613,9 @@ Partial Public Class MainForm
 
                         If dr(AppState.aqf & "\media\images\backglass_overlay.png") Then
                             Try
-                                My.Forms.BackGlassForm.y = New FrameRenderer(AppState.aqf & "\media\images\backglass_overlay.png", My.Forms.BackGlassForm.renderSurface)
+                                My.Forms.BackGlassForm.overlay = New FrameRenderer(AppState.aqf & "\media\images\backglass_overlay.png", My.Forms.BackGlassForm.renderSurface)
                             Catch
-                                DisposeQuietly(My.Forms.BackGlassForm.y)
+                                DisposeQuietly(My.Forms.BackGlassForm.overlay)
                             End Try
                         End If
 
@@ -653,9 +653,9 @@ Partial Public Class MainForm
                                 My.Forms.BackGlassForm.renderSurface = New RenderContext(My.Forms.BackGlassForm, My.Forms.BackGlassForm.Width, My.Forms.BackGlassForm.Height, True, Not flipmode, False, 0, 0)
                                 If dr(AppState.aqf & "\media\images\backglass_overlay.png") Then
                                     Try
-                                        My.Forms.BackGlassForm.y = New FrameRenderer(AppState.aqf & "\media\images\backglass_overlay.png", My.Forms.BackGlassForm.renderSurface)
+                                        My.Forms.BackGlassForm.overlay = New FrameRenderer(AppState.aqf & "\media\images\backglass_overlay.png", My.Forms.BackGlassForm.renderSurface)
                                     Catch
-                                        DisposeQuietly(My.Forms.BackGlassForm.y)
+                                        DisposeQuietly(My.Forms.BackGlassForm.overlay)
                                     End Try
                                 End If
 
@@ -664,7 +664,7 @@ Partial Public Class MainForm
                             Else
 
                                 Try
-                                    DisposeQuietly(My.Forms.BackGlassForm.y)
+                                    DisposeQuietly(My.Forms.BackGlassForm.overlay)
                                 Catch
 
                                 End Try
@@ -700,7 +700,7 @@ Partial Public Class MainForm
                             End If
 
                             Try
-                                DisposeQuietly(My.Forms.BackGlassForm.y)
+                                DisposeQuietly(My.Forms.BackGlassForm.overlay)
                             Catch
 
                             End Try

@@ -11,7 +11,7 @@ Public Class TopperForm
     Public m_workqueued As Boolean
     Dim m_workfilename As String
     Dim m_vid As MediaDecoder = Nothing 'movies
-    Dim m_small_img As FrameRenderer = Nothing 'small screen
+    Public m_small_img As FrameRenderer = Nothing 'small screen
     Public m_movieB As FrameRenderer = Nothing
     Public m_game As RenderContext = Nothing
     Dim m_myspr As New RenderState
