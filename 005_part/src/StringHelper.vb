@@ -111,9 +111,9 @@ Public NotInheritable Class StringHelper
         Return InStr(text, find)
     End Function
 
-    ''' <summary>True when the text holds the term, ignoring case.</summary>
+    ''' <summary>True when the text holds the term, ignoring case; the term may use the Like wildcards.</summary>
     Public Shared Function Contains(ByVal text As String, ByVal term As String) As Boolean
-        Return Strings.InStr(ToText(text), ToText(term), CompareMethod.Text) > 0
+        Return IsLike(text, "*" & ToText(term) & "*")
     End Function
 
     Public Shared Function fullTextSearch(ByVal text As String, ByVal term As String) As Boolean
