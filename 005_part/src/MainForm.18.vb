@@ -56,7 +56,7 @@ retryCapture:
             End If
             ' A zero or negative length falls back to the INI value, with a default of 45 seconds.
             If seconds <= 0 Then seconds = SettingStore.Read("VideoCapture", "Seconds", 45)
-            Dim tempFile As String = String_Add(make_stln(Path.GetTempFileName()), ".tmp", "") & System.Convert.ToInt32(RandomSingle() * 1000000000).ToString & "11.mp4"
+            Dim tempFile As String = Replace(LCase(Path.GetTempFileName()), ".tmp", "") & System.Convert.ToInt32(Rnd() * 1000000000).ToString & "11.mp4"
             ' If a leftover temp file cannot be removed, the recording fails rather than mixing
             ' old and new data.
             Try
@@ -77,9 +77,9 @@ retryCapture:
                 minutes -= 1
                 hours += 1
             End While
-            Dim hoursText As String = set_stringlen("000" & hours.ToString, 2)
-            Dim minutesText As String = set_stringlen("000" & minutes.ToString, 2)
-            Dim secondsText As String = set_stringlen("000" & seconds.ToString, 2)
+            Dim hoursText As String = Strings.Right("000" & hours.ToString, 2)
+            Dim minutesText As String = Strings.Right("000" & minutes.ToString, 2)
+            Dim secondsText As String = Strings.Right("000" & seconds.ToString, 2)
             Dim frameRate As Integer = 30
             Dim arguments As String = ""
             arguments = "-f gdigrab -framerate " & frameRate.ToString & " -offset_x " & offsetX.ToString & " -offset_y " & offsetY.ToString & " -video_size " & captureWidth.ToString & "x" & captureHeight.ToString & " -t " & hoursText & ":" & minutesText & ":" & secondsText & " -i desktop -c:v " & FFMPEG_Codec_Video & " -an " & FFMPEG_pixfmt_RAW & " """ & tempFile & """"
@@ -108,11 +108,11 @@ retryCapture:
             If useDdaGrab = True And DdaGrabFailed = False Then
                 monitorArg = ""
                 monitorArg = ""
-                arguments = String_Add(arguments, "-f gdigrab", "-filter_complex " & ddaOutput & "hwdownload,format=bgra")
-                arguments = String_Add(arguments, " -offset_x " & offsetX.ToString, "")
-                arguments = String_Add(arguments, " -offset_y " & offsetY.ToString, "")
-                arguments = String_Add(arguments, " -video_size " & captureWidth.ToString & "x" & captureHeight.ToString, "")
-                arguments = String_Add(arguments, " -i desktop", "")
+                arguments = Replace(arguments, "-f gdigrab", "-filter_complex " & ddaOutput & "hwdownload,format=bgra")
+                arguments = Replace(arguments, " -offset_x " & offsetX.ToString, "")
+                arguments = Replace(arguments, " -offset_y " & offsetY.ToString, "")
+                arguments = Replace(arguments, " -video_size " & captureWidth.ToString & "x" & captureHeight.ToString, "")
+                arguments = Replace(arguments, " -i desktop", "")
             End If
             WriteLog(ffmpegExe & " " & arguments)
             Dim captureProcess As Process = New Process
@@ -171,11 +171,11 @@ retryCapture:
                         If useDdaGrab = True And DdaGrabFailed = False Then
                             monitorArg = ""
                             monitorArg = ""
-                            arguments = String_Add(arguments, "-f gdigrab", "-filter_complex " & ddaOutput & "hwdownload,format=bgra")
-                            arguments = String_Add(arguments, " -offset_x " & offsetX.ToString, "")
-                            arguments = String_Add(arguments, " -offset_y " & offsetY.ToString, "")
-                            arguments = String_Add(arguments, " -video_size " & captureWidth.ToString & "x" & captureHeight.ToString, "")
-                            arguments = String_Add(arguments, " -i desktop", "")
+                            arguments = Replace(arguments, "-f gdigrab", "-filter_complex " & ddaOutput & "hwdownload,format=bgra")
+                            arguments = Replace(arguments, " -offset_x " & offsetX.ToString, "")
+                            arguments = Replace(arguments, " -offset_y " & offsetY.ToString, "")
+                            arguments = Replace(arguments, " -video_size " & captureWidth.ToString & "x" & captureHeight.ToString, "")
+                            arguments = Replace(arguments, " -i desktop", "")
                         End If
                         startTick = Environment.TickCount
                         WriteLog(ffmpegExe & " " & arguments)
@@ -523,7 +523,7 @@ retryCapture:
     End Sub
 
     ''' <summary>
-    ''' This kills every process whose name matches "ffmpeg" according to String_Compare, and
+    ''' This kills every process whose name matches "ffmpeg" according to InStr, and
     ''' repeats while any match is found. It uses the same bounds: at most 18 passes, 100 ms apart,
     ''' with 500 ms before each kill after the first pass.
     ''' </summary>
@@ -535,7 +535,7 @@ retryCapture:
             Try
                 Dim processes As Process() = Process.GetProcesses
                 For Each proc As Process In processes
-                    If String_Compare(make_stln(proc.ProcessName), "ffmpeg") = 1 Then
+                    If InStr(LCase(proc.ProcessName), "ffmpeg") = 1 Then
                         found = True
                         If waited = True Then Thread.Sleep(500)
                         Try
@@ -579,7 +579,7 @@ retryCapture:
     End Function
 
     ''' <summary>
-    ''' The font strip holds 58 equal glyph cells in one row. The cell index is the Char_Asc code
+    ''' The font strip holds 58 equal glyph cells in one row. The cell index is the Asc code
     ''' minus 32, so codes outside 32 to 89 map off the strip. The caller owns the returned bitmap.
     ''' </summary>
     Public Function RenderHighScores(fontStrip As Bitmap) As Bitmap
@@ -594,9 +594,9 @@ retryCapture:
                 isFuturePinball = True
         End Select
         Dim scoreText As String = ""
-        If make_stln(GameList(SelectedGameIndex).SystemName) = "visualpinball" OrElse make_stln(GameList(SelectedGameIndex).SystemName) = "futurepinball" OrElse isVisualPinball OrElse isFuturePinball Then
+        If LCase(GameList(SelectedGameIndex).SystemName) = "visualpinball" OrElse LCase(GameList(SelectedGameIndex).SystemName) = "futurepinball" OrElse isVisualPinball OrElse isFuturePinball Then
             Dim scoreFile As String = ""
-            If make_stln(GameList(SelectedGameIndex).SystemName) = "visualpinball" OrElse isVisualPinball Then
+            If LCase(GameList(SelectedGameIndex).SystemName) = "visualpinball" OrElse isVisualPinball Then
                 scoreFile = ProgramEXEFolder & "\High Scores\Visual Pinball"
             Else
                 scoreFile = ProgramEXEFolder & "\High Scores\Future Pinball"
@@ -610,9 +610,9 @@ retryCapture:
                     reader.Dispose()
                     ' Trailing line breaks are stripped, and the text is never shortened below 4
                     ' characters.
-                    If String_Len(content) > 3 Then
-                        While String_Len(content) > 3 And set_stringlen(content, 2) = LineBreak
-                            content = set_stringpart(content, 1, String_Len(content) - 2)
+                    If Len(content) > 3 Then
+                        While Len(content) > 3 And Strings.Right(content, 2) = vbCrLf
+                            content = Mid(content, 1, Len(content) - 2)
                         End While
                     End If
                     scoreText = scoreText & content
@@ -639,9 +639,9 @@ retryCapture:
             If charHeight < 9 Then
                 ' For score file text, the height is (line count + 1) × 1.2 × line height; small
                 ' fonts add 2 px to each line.
-                bitmapHeight = Convert.ToInt32((String_Arraysize(String_Split(scoreText, LineBreak)) + 1) * ((charHeight + 2) * 1.2)) + edge
+                bitmapHeight = Convert.ToInt32((UBound(Split(scoreText, vbCrLf)) + 1) * ((charHeight + 2) * 1.2)) + edge
             Else
-                bitmapHeight = Convert.ToInt32((String_Arraysize(String_Split(scoreText, LineBreak)) + 1) * (charHeight * 1.2)) + edge
+                bitmapHeight = Convert.ToInt32((UBound(Split(scoreText, vbCrLf)) + 1) * (charHeight * 1.2)) + edge
             End If
 
         End If
@@ -676,40 +676,40 @@ retryCapture:
                 posX = edge
                 If (line = "") = False Then
                     Dim column As Integer = 0
-                    For Each part As String In String_Split(line, "|")
+                    For Each part As String In Split(line, "|")
                         If (part = "") = False Then
                             part.Trim()
                         End If
                         ' A second field of one or two characters is padded to three, so the
                         ' columns line up.
-                        If column = 1 And String_Len(part) > 0 And String_Len(part) < 3 Then
-                            If String_Len(part) = 1 Then part = part & "  "
-                            If String_Len(part) = 2 Then part = part & " "
+                        If column = 1 And Len(part) > 0 And Len(part) < 3 Then
+                            If Len(part) = 1 Then part = part & "  "
+                            If Len(part) = 2 Then part = part & " "
                         End If
                         ' A rank such as "1." is drawn as "1)".
-                        If column = 0 And String_Len(part) = 2 Then
-                            If String_Is_Numeric(set_stringpart(part, 1, 1)) = True And (set_stringpart(part, 2, 1) = ".") Then
-                                part = set_stringpart(part, 1, 1) & ")"
+                        If column = 0 And Len(part) = 2 Then
+                            If IsNumeric(Mid(part, 1, 1)) = True And (Mid(part, 2, 1) = ".") Then
+                                part = Mid(part, 1, 1) & ")"
                             End If
                         End If
-                        If column = 2 And String_Len(part) > 3 Then
-                            If String_Is_Numeric(part) = True And charHeight > 15 Then
+                        If column = 2 And Len(part) > 3 Then
+                            If IsNumeric(part) = True And charHeight > 15 Then
                                 ' Integer.Parse fails above 2,147,483,647. In that case the score
                                 ' is drawn without thousands separators.
                                 Try
-                                    part = String_formatted(Integer.Parse(part), "#,##0")
+                                    part = Format(Integer.Parse(part), "#,##0")
                                 Catch
                                 End Try
                             End If
                         End If
-                        If column = 2 And String_Arraysize(String_Split(line, "|")) = 2 Then
+                        If column = 2 And UBound(Split(line, "|")) = 2 Then
                             If (part = "") = False Then
-                                If String_Is_Numeric(part) = True Then
+                                If IsNumeric(part) = True Then
                                     If charHeight > 14 Then
-                                        part = set_stringlen("                         " & part, 19)
+                                        part = Strings.Right("                         " & part, 19)
                                     Else
-                                        If String_Len(part) < 12 Then
-                                            part = set_stringlen("                 " & part, 12)
+                                        If Len(part) < 12 Then
+                                            part = Strings.Right("                 " & part, 12)
                                         End If
                                     End If
                                 End If
@@ -718,8 +718,8 @@ retryCapture:
                         ' The trailing space gives a one-glyph gap between fields.
                         Dim cellText As String = part & " "
                         column += 1
-                        For i2 = 1 To String_Len(cellText)
-                            g.DrawImage(fontStrip, New RectangleF(posX, posY, charWidth, charHeight), New RectangleF(((Char_Asc(String_FirstChar(set_stringpart(cellText, i2, 1))) - 32) * charWidth), 0.0F, charWidth, charHeight), GraphicsUnit.Pixel)
+                        For i2 = 1 To Len(cellText)
+                            g.DrawImage(fontStrip, New RectangleF(posX, posY, charWidth, charHeight), New RectangleF(((Asc(UCase(Mid(cellText, i2, 1))) - 32) * charWidth), 0.0F, charWidth, charHeight), GraphicsUnit.Pixel)
                             posX = posX + spacing
                             posX = posX + charWidth
                         Next
@@ -742,27 +742,27 @@ retryCapture:
             If charHeight < 9 Then
                 Dim original As String = scoreText
                 scoreText = ""
-                For Each scoreLine As String In String_Split(original, LineBreak)
-                    If String_Len(String_Trim(scoreLine)) > 21 Then
-                        scoreLine = String_Trim(String_Add(scoreLine, ",", ""))
-                        If String_Len(scoreLine) < 21 And (String_InStr(scoreLine, " ") < String_Len(scoreLine)) And (String_InStr(scoreLine, " ") > 1) Then
+                For Each scoreLine As String In Split(original, vbCrLf)
+                    If Len(Trim(scoreLine)) > 21 Then
+                        scoreLine = Trim(Replace(scoreLine, ",", ""))
+                        If Len(scoreLine) < 21 And (InStrRev(scoreLine, " ") < Len(scoreLine)) And (InStrRev(scoreLine, " ") > 1) Then
                             Dim fill As String = ""
-                            For pad = String_Len(scoreLine) + 1 To 21
+                            For pad = Len(scoreLine) + 1 To 21
                                 fill = fill & " "
                             Next
-                            scoreLine = set_stringpart(scoreLine, 1, String_InStr(scoreLine, " ")) & fill & set_stringmid(scoreLine, String_InStr(scoreLine, " ") + 1)
+                            scoreLine = Mid(scoreLine, 1, InStrRev(scoreLine, " ")) & fill & Mid(scoreLine, InStrRev(scoreLine, " ") + 1)
                         End If
                     End If
-                    scoreText = scoreText & scoreLine & LineBreak
+                    scoreText = scoreText & scoreLine & vbCrLf
                 Next
             End If
-            For Each scoreLine As String In String_Split(scoreText, LineBreak)
-                scoreLine = String_Trim(scoreLine)
+            For Each scoreLine As String In Split(scoreText, vbCrLf)
+                scoreLine = Trim(scoreLine)
 
                 If (scoreLine = "") = False Then
                     posX = edge
-                    For i2 = 1 To String_Len(scoreLine)
-                        g.DrawImage(fontStrip, New RectangleF(posX, posY, charWidth, charHeight), New RectangleF(((Char_Asc(String_FirstChar(set_stringpart(scoreLine, i2, 1))) - 32) * charWidth), 0.0F, charWidth, charHeight), GraphicsUnit.Pixel)
+                    For i2 = 1 To Len(scoreLine)
+                        g.DrawImage(fontStrip, New RectangleF(posX, posY, charWidth, charHeight), New RectangleF(((Asc(UCase(Mid(scoreLine, i2, 1))) - 32) * charWidth), 0.0F, charWidth, charHeight), GraphicsUnit.Pixel)
                         posX = posX + spacing
                         posX = posX + charWidth
                     Next

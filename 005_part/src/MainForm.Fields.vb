@@ -443,7 +443,6 @@ Partial Public Class MainForm
     Private LeftEdgeLatched As Boolean
     Private leftFlipperChannel As Object
     Private leftFlipperSample As Object
-    Private LineBreak As String
     Private ListFilter As Object
     Private listFilters As String()
     Private ListName As String
