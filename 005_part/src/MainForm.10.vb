@@ -391,7 +391,7 @@ Partial Public Class MainForm
             Next
 
         Catch ex As Exception
-            LogError(ex.Message)
+            WriteLog(ex.Message)
         End Try
 
         Try

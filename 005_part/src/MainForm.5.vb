@@ -32,7 +32,7 @@ Partial Public Class MainForm
             strFFMPEG = "ffmpeg.exe"
         End If
 
-        If Not FileExists(AppState.strWorkingPath & "\" & strFFMPEG) Then strFFMPEG = "ffmpeg.exe"
+        If Not File.Exists(AppState.strWorkingPath & "\" & strFFMPEG) Then strFFMPEG = "ffmpeg.exe"
 
         If Not Stopwatch.IsHighResolution Then strFFMPEG = "ffmpeg.exe"
 
@@ -145,7 +145,7 @@ Partial Public Class MainForm
 
             UseIntroThemeAsVideoLoadingMedia = IsSettingOff(configIni.GetString("Interface", "UseTableLoadingMedia", "False"))
 
-            gifBackgroundColor = StrToCol(configIni.GetString("Interface", "GIFbackgroundcolor", ""), Color.Black)
+            gifBackgroundColor = de(configIni.GetString("Interface", "GIFbackgroundcolor", ""), Color.Black)
 
             DisplayExitScreen = False
             ' The exit screen is shown only if the section is enabled and at least one of Exit,

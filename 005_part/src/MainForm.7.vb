@@ -336,7 +336,7 @@ Partial Public Class MainForm
             renderer.Clear(Color.Black)
         Else
             If renderer.IsPresentDue() = True Then
-                WaitFrames(1)
+                Pause(1)
                 renderer.Present()
             Else
                 Thread.Sleep(1)
@@ -737,7 +737,7 @@ Partial Public Class MainForm
                 ' The launch sound waits until any queued sound has finished. A per-game launch
                 ' audio file takes precedence over the default launch sound.
                 Do While soundBusy = True
-                    WaitFrames(1)
+                    Pause(1)
                 Loop
                 If games(selectedIndex).LaunchAudio <> "" Then
                     launchSoundStream = AudioEngine.BASS_StreamCreateFile(AudioEngine.FlagState.Off, games(selectedIndex).LaunchAudio, 0, 0, AudioEngine.EncodeFlags.Encrypted)
@@ -859,7 +859,7 @@ Partial Public Class MainForm
                 DrawLoggedInNotice()
                 DrawOverlays()
                 Do While soundBusy = True
-                    WaitFrames(1)
+                    Pause(1)
                 Loop
                 AudioEngine.FreeStream(launchSoundStream)
                 PlaySoundIndex(launchSoundId)
@@ -1000,7 +1000,7 @@ CursorChecked:
                     ' The screensaver track waits until the queued "In Screensaver" sound has
                     ' finished.
                     Do While soundBusy = True
-                        WaitFrames(1)
+                        Pause(1)
                     Loop
                     If screensaverTracks.Count > 0 Then
                         Dim trackIndex = 0
@@ -1058,7 +1058,7 @@ CursorChecked:
         ' The frame overlay is drawn at zoom 1 and full opacity. Zoom and opacity are then
         ' restored, but FadeRate is set to 0.964 rather than to its saved value.
         If renderFrame = True Then
-            WaitFrames(1)
+            Pause(1)
             If showFrameOverlay = True Then
                 Dim savedZoom = renderer.GetZoom()
                 Dim savedOpacity = renderer.Opacity

@@ -590,7 +590,7 @@ Partial Public Class MainForm
         ' Auto-add needs the setting to be on and the caller to allow it. LoadGameFile always
         ' allows it.
         If IsSettingOff(SettingStore.GetValue("GameManager", "AutoAddTablesFrontEnd", "false")) And Not skipAutoAdd Then
-            If FolderExists(SettingStore.GetSystemValue(systemName, "tablepath")) Then
+            If Directory.Exists(SettingStore.GetSystemValue(systemName, "tablepath")) Then
                 Dim existingName As String
                 Dim dotPos As Integer
                 Dim baseName As String

@@ -256,34 +256,6 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Function GetLongPathName(ByVal a As String) As String
-
-
-        Dim b As StringBuilder = New StringBuilder(512)
-        Dim l As Integer = b.Capacity
-
-        If a.Length > 1 AndAlso a(1) = ":"c Then
-
-            Dim ch As Char = a(0)
-            If (ch >= "a"c AndAlso ch <= "z"c) OrElse (ch >= "A"c AndAlso ch <= "Z"c) Then
-
-                Dim Test As Integer = AppPaths.WNetGetConnection(a.Substring(0, 2), b, l)
-
-                ' Only a result of 1201 returns the buffer; any other result gives "". The buffer
-                ' holds the connection name for the drive alone, so the part of the path after
-                ' "X:" is not in the result. Paths without a drive letter come back unchanged.
-                If Test = 1201 Then
-                    Return b.ToString()
-                Else
-                    Return ""
-                End If
-            End If
-        End If
-
-        Return a
-
-    End Function
-
     Private Sub CheckForUpdate()
 
         Try
