@@ -154,7 +154,7 @@ Partial Public Class MainForm
         Dim backwardNextLetter As Integer
         Dim backwardFound As Boolean
         If WindowState <> FormWindowState.Minimized AndAlso DisplayDevice IsNot Nothing Then
-            If InputState.IsPressed(KeyAction.Instructions) OrElse AbortMonitor.IsTriggered(InputAction.Instructions) Then
+            If InputState.IsPressed(InputState.KeyAction.Instructions) OrElse AbortMonitor.IsTriggered(AbortMonitor.InputAction.Instructions) Then
                 If InstructionsLoader IsNot Nothing Then
                     ' Each opening of the instructions starts at page 0, drawn at the 10,10
                     ' offset.
@@ -171,7 +171,7 @@ Partial Public Class MainForm
                     Return
                 End If
             Else
-                If InputState.IsPressed(KeyAction.VolumeDown) Then
+                If InputState.IsPressed(InputState.KeyAction.VolumeDown) Then
                     lowerVolume = GetVolume()
                     ' Volume moves in steps of 10 within 0 to 255. For example, 250 raised gives
                     ' 255, and 5 lowered gives 0.
@@ -182,7 +182,7 @@ Partial Public Class MainForm
                     SetVolume(lowerVolume)
                     Return
                 End If
-                If InputState.IsPressed(KeyAction.VolumeUp) Then
+                If InputState.IsPressed(InputState.KeyAction.VolumeUp) Then
                     higherVolume = GetVolume()
                     higherVolume += 10
                     If higherVolume > 255 Then
@@ -191,7 +191,7 @@ Partial Public Class MainForm
                     SetVolume(higherVolume)
                     Return
                 End If
-                If InputState.IsPressed(KeyAction.Launch) OrElse AbortMonitor.IsTriggered(InputAction.Launch) Then
+                If InputState.IsPressed(InputState.KeyAction.Launch) OrElse AbortMonitor.IsTriggered(AbortMonitor.InputAction.Launch) Then
                     If gameList(SelectedIndex).IsCategory Then
                         If UpdateIdleState(False) Then
                             ' A category entry opens its table list in mode 10. Scrolling and any
@@ -214,7 +214,7 @@ Partial Public Class MainForm
                         ScreenMode = 30
                         Return
                     End If
-                ElseIf InputState.IsPressed(KeyAction.SelectItem) OrElse IsSelectGestureActivated() OrElse AbortMonitor.IsTriggered(InputAction.SelectItem) Then
+                ElseIf InputState.IsPressed(InputState.KeyAction.SelectItem) OrElse IsSelectGestureActivated() OrElse AbortMonitor.IsTriggered(AbortMonitor.InputAction.SelectItem) Then
                     If gameList(SelectedIndex).IsCategory Then
                         If UpdateIdleState(False) Then
                             ScreenMode = 10
@@ -254,7 +254,7 @@ Partial Public Class MainForm
                         Return
                     End If
                 Else
-                    If InputState.IsPressed(KeyAction.ExitMenu) OrElse IsExitGestureActivated() OrElse AbortMonitor.IsTriggered(InputAction.ExitMenu) Then
+                    If InputState.IsPressed(InputState.KeyAction.ExitMenu) OrElse IsExitGestureActivated() OrElse AbortMonitor.IsTriggered(AbortMonitor.InputAction.ExitMenu) Then
                         If UpdateIdleState(False) AndAlso IsSettingOff(SettingStore.ReadValue("ExitScreen", "Enabled", "True")) Then
                             ' The exit screen opens only if at least one of exit, shutdown or
                             ' restart is enabled. Each setting is treated as enabled when it is
@@ -298,7 +298,7 @@ Partial Public Class MainForm
                             End If
                         End If
                     End If
-                    If InputState.IsPressed(KeyAction.MoveNext) OrElse IsRightEdgeActivated() OrElse AbortMonitor.IsTriggered(InputAction.MoveNext) Then
+                    If InputState.IsPressed(InputState.KeyAction.MoveNext) OrElse IsRightEdgeActivated() OrElse AbortMonitor.IsTriggered(AbortMonitor.InputAction.MoveNext) Then
                         ' While an overlay is shown, next and previous turn instructions pages
                         ' instead of scrolling the table list.
                         If OverlayRenderer IsNot Nothing Then
@@ -314,7 +314,7 @@ Partial Public Class MainForm
                             ScrollPosition += ItemHeight
                         End If
                     End If
-                    If InputState.IsPressed(KeyAction.MovePrevious) OrElse IsLeftEdgeActivated() OrElse AbortMonitor.IsTriggered(InputAction.MovePrevious) Then
+                    If InputState.IsPressed(InputState.KeyAction.MovePrevious) OrElse IsLeftEdgeActivated() OrElse AbortMonitor.IsTriggered(AbortMonitor.InputAction.MovePrevious) Then
                         If OverlayRenderer IsNot Nothing Then
                             PlaySoundIndex(PreviousSound)
                             InstructionsPage -= 1
@@ -330,7 +330,7 @@ Partial Public Class MainForm
                             ScrollPosition -= ItemHeight
                         End If
                     End If
-                    If InputState.IsPressed(KeyAction.JumpNext) OrElse IsTopEdgeActivated() OrElse AbortMonitor.IsTriggered(InputAction.JumpNext) Then
+                    If InputState.IsPressed(InputState.KeyAction.JumpNext) OrElse IsTopEdgeActivated() OrElse AbortMonitor.IsTriggered(AbortMonitor.InputAction.JumpNext) Then
                         If UpdateIdleState(False) Then
                             StopPreview()
                             CloseOverlay()
@@ -382,7 +382,7 @@ Partial Public Class MainForm
                             PlaySoundIndex(NextSound)
                         End If
                     End If
-                    If InputState.IsPressed(KeyAction.JumpPrevious) OrElse IsBottomEdgeActivated() OrElse AbortMonitor.IsTriggered(InputAction.JumpPrevious) Then
+                    If InputState.IsPressed(InputState.KeyAction.JumpPrevious) OrElse IsBottomEdgeActivated() OrElse AbortMonitor.IsTriggered(AbortMonitor.InputAction.JumpPrevious) Then
                         If UpdateIdleState(False) Then
                             StopPreview()
                             CloseOverlay()
@@ -422,7 +422,7 @@ Partial Public Class MainForm
                             PlaySoundIndex(PreviousSound)
                         End If
                     End If
-                    If InputState.IsPressed(KeyAction.Rotate) OrElse AbortMonitor.IsTriggered(InputAction.Rotate) Then
+                    If InputState.IsPressed(InputState.KeyAction.Rotate) OrElse AbortMonitor.IsTriggered(AbortMonitor.InputAction.Rotate) Then
                         UpdateIdleState(False)
                         ScrollOffset = 0
                         ScrollPosition = 0
