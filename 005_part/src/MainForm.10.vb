@@ -77,11 +77,11 @@ Partial Public Class MainForm
 
                             My.Forms.BackGlassForm.Display.Image = New Bitmap(1, 1)
 
-                            ProcessEvents()
+                            PumpMessages()
 
                             My.Forms.BackGlassForm.PlayMedia(Games(CurrentGameIndex).LoadingMedia, False)
 
-                            ProcessEvents()
+                            PumpMessages()
 
                             Exit Sub
 
@@ -168,7 +168,7 @@ Partial Public Class MainForm
 
                                 End If
 
-                                ProcessEvents()
+                                PumpMessages()
                             End If
 
                             ' If FrameGrabberReady is already True, only attempt 2 runs. Otherwise
@@ -288,10 +288,10 @@ Partial Public Class MainForm
                                                 FrameGrabberReady = True
                                                 If attempt = 1 Then Continue For
 
-                                                ProcessEvents()
+                                                PumpMessages()
                                                 My.Forms.BackGlassForm.PlayMedia(snapshotPath, False)
 
-                                                ProcessEvents()
+                                                PumpMessages()
 
                                                 Exit Sub
 
@@ -380,11 +380,11 @@ Partial Public Class MainForm
 
                         My.Forms.BackGlassForm.Display.Image = New Bitmap(1, 1)
 
-                        ProcessEvents()
+                        PumpMessages()
 
                         My.Forms.BackGlassForm.PlayMedia(mediaFile, False)
 
-                        ProcessEvents()
+                        PumpMessages()
                         Exit Sub
 
                 End Select
@@ -448,7 +448,7 @@ Partial Public Class MainForm
 
                     My.Forms.BackGlassForm.Display.Image = New Bitmap(1, 1)
 
-                    ProcessEvents()
+                    PumpMessages()
 
                     If LCase(Replace(Path.GetExtension(mediaFile), ".", "")) = "gif" Then
                         My.Forms.BackGlassForm.PlayMedia(mediaFile, False)
@@ -456,7 +456,7 @@ Partial Public Class MainForm
                         My.Forms.BackGlassForm.PlayMedia(mediaFile, True)
                     End If
 
-                    ProcessEvents()
+                    PumpMessages()
                     Exit Sub
 
             End Select
@@ -598,7 +598,7 @@ Partial Public Class MainForm
                                 Thread.Sleep(16 - ElapsedTime)
                             End If
 
-                            ProcessEvents()
+                            PumpMessages()
                             eF -= 11
 
                         Loop While eF >= 0

@@ -502,7 +502,7 @@ Partial Class MainForm
                                                     MediaThread.Start()
                                                     RemoteCommand.Name = dat(2)
                                                     Me.QueueClear()
-                                                    WaitWithEvents(500)
+                                                    DelayForm1(500)
                                                 Else
 
                                                     RemoteCommand.Pending = True

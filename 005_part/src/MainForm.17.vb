@@ -282,7 +282,7 @@ Partial Public Class MainForm
                             End Try
                         End If
 
-                        Delay(40)
+                        Pause(40)
 
                         PumpMessages()
                         AbortMonitor.Poll()
@@ -535,7 +535,7 @@ Partial Public Class MainForm
                             Exit While
                         End Try
                     End If
-                    Delay(40)
+                    Pause(40)
                     PumpMessages()
                     AbortMonitor.Poll()
 
@@ -549,7 +549,7 @@ Partial Public Class MainForm
                         KillProcessWithRetries(myprocess1)
                         ' The pause comes before the deletes, so they run after the kill has had
                         ' time to take effect.
-                        Delay(200)
+                        Pause(200)
 
                         Try
                             File.Delete(path1)

@@ -209,7 +209,7 @@ retryCapture:
                                 Exit Do
                             End Try
                         End If
-                        WaitMs(40)
+                        Pause(40)
                         ' Cancelling kills ffmpeg and deletes partial files. RecordingCancelled
                         ' stays set, and the check near the top makes later calls return at once;
                         ' this method never clears it.
@@ -423,12 +423,12 @@ retryCapture:
                                 Exit Do
                             End Try
                         End If
-                        WaitMs(40)
+                        Pause(40)
                         If InputState.WasKeyPressed(InputState.KeyAction.Cancel) <> 0 OrElse IsShutdownRequested() Then
                             RecordingCancelled = True
                             KillProcessWithRetries(encodeProcess)
                             ' Pause before deleting, so the killed encoder has had time to exit.
-                            WaitMs(200)
+                            Pause(200)
                             Try
                                 File.Delete(tempFile)
                             Catch

@@ -2022,7 +2022,7 @@ Partial Public Class MainForm
         If bTypes AndAlso sDirectoryName.Length = 0 Then sDirectoryName = "*.*"
         If bFiles AndAlso sFileTypes.Length = 0 Then sFileTypes = "*.*"
 
-        ProcessEvents()
+        PumpMessages()
 
         If bFiles Then
             sTypes = sFileTypes.Split(";"c)

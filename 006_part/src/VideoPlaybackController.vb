@@ -1956,7 +1956,7 @@ Public Class MediaDecoder
                         ' Every fourth hop pumps the application's event queue, so the UI keeps
                         ' responding during a long stepped seek.
                         If pumpCounter = 4 Then
-                            AppState.AppState2.ProcessEvents()
+                            AppState.AppState2.PumpMessages()
                             pumpCounter = 0
 
                         End If
