@@ -222,7 +222,7 @@ Partial Public Class MainForm
             SetSize()
             FindMatchingEntry()
 
-        ElseIf ((InputState.KeyBoard(InputState.KeyAction.Enter) = True OrElse IsCenterActivated() = True _
+        ElseIf ((InputState.KeyBoard(InputState.KeyAction.Enter) = True OrElse IsSelectGestureActivated() = True _
                     OrElse AbortMonitor.Input_Check(AbortMonitor.InputAction.Enter) = True) _
                     Or InputState.KeyBoard(InputState.KeyAction.Execute) = True) OrElse AbortMonitor.Input_Check(AbortMonitor.InputAction.Execute) = True Then
 
@@ -273,7 +273,7 @@ Partial Public Class MainForm
             End If
 
         ElseIf InputState.KeyBoard(InputState.KeyAction.Data) = True _
-            OrElse IsRight() = True _
+            OrElse IsRightEdgeActivated() = True _
             OrElse AbortMonitor.Input_Check(AbortMonitor.InputAction.Data) Then
             UpdateIdleState(True)
             PlaySoundIndex(SelectSound)
