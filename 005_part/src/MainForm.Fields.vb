@@ -48,7 +48,7 @@ Partial Public Class MainForm
     Private akw As Boolean
     Private akx As Boolean
     Private ala As Boolean
-    Private alc As String
+    Private alc As Object
     Private ald As Object
     Private alg As Boolean
     Private aln As Object
@@ -742,6 +742,7 @@ Partial Public Class MainForm
     Private statusMessage As Object
     Private statusState As Integer
     Private statusThread As Threading.Thread
+    Public StopSearch As Boolean
     Private StopStreaming As Boolean
     Private strCPUName As Object
     Private StreamAborted As Boolean
