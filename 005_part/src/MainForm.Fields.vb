@@ -287,7 +287,7 @@ Partial Public Class MainForm
     Private gifBackgroundColor As Object
     Private GoingInGame As Boolean
     Private GrabberExe As String
-    Private graphicsDevice As Object
+    Private graphicsDevice As RenderContext
     Private graphicsReady As Boolean
     Private HardwareVideoCodec As Object
     Private hasRatings As Boolean
