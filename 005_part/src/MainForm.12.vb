@@ -172,23 +172,23 @@ Partial Public Class MainForm
                 End If
             Else
                 If InputState.IsPressed(InputState.KeyAction.VolumeDown) Then
-                    lowerVolume = GetVolume()
+                    lowerVolume = AudioEngine.BASS_GetVolume()
                     ' Volume moves in steps of 10 within 0 to 255. For example, 250 raised gives
                     ' 255, and 5 lowered gives 0.
                     lowerVolume -= 10
                     If lowerVolume < 0 Then
                         lowerVolume = 0
                     End If
-                    SetVolume(lowerVolume)
+                    AudioEngine.BASS_SetVolume(lowerVolume)
                     Return
                 End If
                 If InputState.IsPressed(InputState.KeyAction.VolumeUp) Then
-                    higherVolume = GetVolume()
+                    higherVolume = AudioEngine.BASS_GetVolume()
                     higherVolume += 10
                     If higherVolume > 255 Then
                         higherVolume = 255
                     End If
-                    SetVolume(higherVolume)
+                    AudioEngine.BASS_SetVolume(higherVolume)
                     Return
                 End If
                 If InputState.IsPressed(InputState.KeyAction.Launch) OrElse AbortMonitor.IsTriggered(AbortMonitor.InputAction.Launch) Then

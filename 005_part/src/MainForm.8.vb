@@ -191,20 +191,20 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub HandleMenuInput()
         If InputState.KeyBoard(InputState.KeyAction.VolDown) = True Then
-            Dim CurSet As Integer = GetAudioVolume()
+            Dim CurSet As Integer = AudioEngine.BASS_GetVolume()
             ' Volume moves in steps of 10 and is clamped to the range 0 to 255.
             CurSet -= 10
             If CurSet < 0 Then
                 CurSet = 0
             End If
-            SetAudioVolume(CurSet)
+            AudioEngine.BASS_SetVolume(CurSet)
         ElseIf InputState.KeyBoard(InputState.KeyAction.VolUp) = True Then
-            Dim CurSet As Integer = GetAudioVolume()
+            Dim CurSet As Integer = AudioEngine.BASS_GetVolume()
             CurSet += 10
             If CurSet > 255 Then
                 CurSet = 255
             End If
-            SetAudioVolume(CurSet)
+            AudioEngine.BASS_SetVolume(CurSet)
         ElseIf InputState.KeyBoard(InputState.KeyAction.Left) = True _
             OrElse AbortMonitor.Input_Check(AbortMonitor.InputAction.Left) Then
             DarkTime = 0
