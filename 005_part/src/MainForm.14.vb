@@ -473,7 +473,7 @@ Partial Class MainForm
                                                         If vol > 255 Then
                                                             vol = 255
                                                         End If
-                                                        SetVolume(vol)
+                                                        AudioEngine.BASS_SetVolume(vol)
                                                     Catch
 
                                                     End Try

@@ -316,18 +316,18 @@ Partial Public Class MainForm
         ' Volume moves in steps of 10 and is clamped to 0..255. For example, 250 goes up to 255
         ' and 5 goes down to 0.
         If InputState.WasPressed(InputState.KeyAction.VolumeUp) = True Then
-            volumeUp = GetVolume()
+            volumeUp = AudioEngine.BASS_GetVolume()
             volumeUp = volumeUp + 10
             If volumeUp > 255 Then volumeUp = 255
-            SetVolume(volumeUp)
+            AudioEngine.BASS_SetVolume(volumeUp)
         End If
 
         Dim volumeDown As Integer
         If InputState.WasPressed(InputState.KeyAction.VolumeDown) = True Then
-            volumeDown = GetVolume()
+            volumeDown = AudioEngine.BASS_GetVolume()
             volumeDown = volumeDown - 10
             If volumeDown < 0 Then volumeDown = 0
-            SetVolume(volumeDown)
+            AudioEngine.BASS_SetVolume(volumeDown)
         End If
 
         ' On skipped frames the back buffer is still presented when due, so the screen keeps
