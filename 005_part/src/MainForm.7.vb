@@ -706,13 +706,13 @@ Partial Public Class MainForm
                 DrawBackground()
                 Dim exitText As String = "Keep held to exit"
                 Dim textWidth As Double = textFont.MeasureText(exitText, CInt(tickerPosition), DisplaySettings.ScreenHeight * 2, CInt(theme.MenuFont.GetHeight() * 1.5), False, Color.White)
-                DrawShadowedText(textFont, exitText, CSng(DisplaySettings.ScreenWidth / 2 - textWidth / 2), CInt(DisplaySettings.ScreenHeight / 2) - theme.MenuFont.GetHeight() * 2, CInt(theme.MenuFont.GetHeight() * 1.5), False, Color.FromArgb(exitFade, textColor.R, textColor.G, textColor.B), Color.FromArgb(CInt(exitFade / 1.75), shadowColor.R, shadowColor.G, shadowColor.B))
+                DrawString(textFont, exitText, CSng(DisplaySettings.ScreenWidth / 2 - textWidth / 2), CInt(DisplaySettings.ScreenHeight / 2) - theme.MenuFont.GetHeight() * 2, CInt(theme.MenuFont.GetHeight() * 1.5), False, Color.FromArgb(exitFade, textColor.R, textColor.G, textColor.B), Color.FromArgb(CInt(exitFade / 1.75), shadowColor.R, shadowColor.G, shadowColor.B))
                 Dim countdown As String
                 ' DateDiff counts whole-second boundaries crossed, so the countdown shows 6, 5 …
                 ' down to 0 as the hold goes on.
                 countdown = (6 - CInt(Math.Abs(DateDiff(DateInterval.Second, exitHoldStart, Now)))).ToString()
                 textWidth = textFont.MeasureText(countdown, CInt(tickerPosition), DisplaySettings.ScreenHeight * 2, CInt(theme.MenuFont.GetHeight() * 1.8), False, Color.White)
-                DrawShadowedText(textFont, countdown, CSng(DisplaySettings.ScreenWidth / 2 - textWidth / 2), CInt(DisplaySettings.ScreenHeight / 2) + theme.MenuFont.GetHeight() * 1, CInt(theme.MenuFont.GetHeight() * 1.8), False, Color.FromArgb(exitFade, textColor.R, textColor.G, textColor.B), Color.FromArgb(CInt(exitFade / 1.75), shadowColor.R, shadowColor.G, shadowColor.B))
+                DrawString(textFont, countdown, CSng(DisplaySettings.ScreenWidth / 2 - textWidth / 2), CInt(DisplaySettings.ScreenHeight / 2) + theme.MenuFont.GetHeight() * 1, CInt(theme.MenuFont.GetHeight() * 1.8), False, Color.FromArgb(exitFade, textColor.R, textColor.G, textColor.B), Color.FromArgb(CInt(exitFade / 1.75), shadowColor.R, shadowColor.G, shadowColor.B))
                 ' The exit hold is resolved here. After more than 3 s, the exit is cancelled
                 ' (state -1) if the exit input is not held, or if it was never held in whole
                 ' seconds 1 to 3 (exitArmed). If the state is still not -1 after more than 5 s,
