@@ -722,31 +722,31 @@ Partial Public Class MainForm
                 bgOvDir = AppState.AppPath + "\Media\System Overlays Desktop\"
             End If
 
-            For i As Integer = 0 To StringHelper.UpperBound(systemMedia)
-                systemMedia(i).UnderlayPath = ""
-                systemMedia(i).OverlayPath = ""
+            For i As Integer = 0 To StringHelper.UpperBound(ajq)
+                ajq(i).UnderlayPath = ""
+                ajq(i).OverlayPath = ""
                 ' Lookup order per file is .gif, then .apng, then .png. A system with none keeps
                 ' an empty path and falls back to the defaults.
-                If (System.IO.File.Exists(bgAvDir + systemMedia(i).Name + ".gif")) Then
-                    systemMedia(i).UnderlayPath = bgAvDir + systemMedia(i).Name + ".gif"
+                If (System.IO.File.Exists(bgAvDir + ajq(i).Name + ".gif")) Then
+                    ajq(i).UnderlayPath = bgAvDir + ajq(i).Name + ".gif"
                 Else
-                    If (System.IO.File.Exists(bgAvDir + systemMedia(i).Name + ".apng")) Then
-                        systemMedia(i).UnderlayPath = bgAvDir + systemMedia(i).Name + ".apng"
+                    If (System.IO.File.Exists(bgAvDir + ajq(i).Name + ".apng")) Then
+                        ajq(i).UnderlayPath = bgAvDir + ajq(i).Name + ".apng"
                     Else
-                        If (System.IO.File.Exists(bgAvDir + systemMedia(i).Name + ".png")) Then
-                            systemMedia(i).UnderlayPath = bgAvDir + systemMedia(i).Name + ".png"
+                        If (System.IO.File.Exists(bgAvDir + ajq(i).Name + ".png")) Then
+                            ajq(i).UnderlayPath = bgAvDir + ajq(i).Name + ".png"
                         End If
                     End If
                 End If
 
-                If (System.IO.File.Exists(bgOvDir + systemMedia(i).Name + ".gif")) Then
-                    systemMedia(i).OverlayPath = bgOvDir + systemMedia(i).Name + ".gif"
+                If (System.IO.File.Exists(bgOvDir + ajq(i).Name + ".gif")) Then
+                    ajq(i).OverlayPath = bgOvDir + ajq(i).Name + ".gif"
                 Else
-                    If (System.IO.File.Exists(bgOvDir + systemMedia(i).Name + ".apng")) Then
-                        systemMedia(i).OverlayPath = bgOvDir + systemMedia(i).Name + ".apng"
+                    If (System.IO.File.Exists(bgOvDir + ajq(i).Name + ".apng")) Then
+                        ajq(i).OverlayPath = bgOvDir + ajq(i).Name + ".apng"
                     Else
-                        If (System.IO.File.Exists(bgOvDir + systemMedia(i).Name + ".png")) Then
-                            systemMedia(i).OverlayPath = bgOvDir + systemMedia(i).Name + ".png"
+                        If (System.IO.File.Exists(bgOvDir + ajq(i).Name + ".png")) Then
+                            ajq(i).OverlayPath = bgOvDir + ajq(i).Name + ".png"
                         End If
                     End If
                 End If
@@ -769,8 +769,8 @@ Partial Public Class MainForm
         Dim index As Integer = -1
 
         ' If several entries match, the last one wins.
-        For i As Integer = 0 To StringHelper.UpperBound(systemMedia)
-            If (StringCompare.Compare(systemMedia(i).SystemName, curSystemName, False) = 0) Then
+        For i As Integer = 0 To StringHelper.UpperBound(ajq)
+            If (StringCompare.Compare(ajq(i).SystemName, curSystemName, False) = 0) Then
                 index = i
             End If
         Next
@@ -838,7 +838,7 @@ Partial Public Class MainForm
             End If
         End If
 
-        If (StringCompare.Compare(systemMedia(index).UnderlayPath, "", False) = 0) Then
+        If (StringCompare.Compare(ajq(index).UnderlayPath, "", False) = 0) Then
             Dim ablkPath As String = defaultUnderlay
             If (desktopMode Or Not (display.RotatedLeft Or display.RotatedRight) And display.Orientation = 0) Then
                 ablkPath = defaultUnderlayHoriz
@@ -864,18 +864,18 @@ Partial Public Class MainForm
                 End If
             End If
         Else
-            If (StringCompare.Compare(underlayPath, systemMedia(index).UnderlayPath, False) <> 0) Then
+            If (StringCompare.Compare(underlayPath, ajq(index).UnderlayPath, False) <> 0) Then
                 underlayAlpha = 0
-                underlayPath = systemMedia(index).UnderlayPath
+                underlayPath = ajq(index).UnderlayPath
                 DisposeQuietly(underlayRenderer)
                 ' There is no existence check here; this path came from the File.Exists scan
                 ' during reload.
-                underlayRenderer = New FrameRenderer(systemMedia(index).UnderlayPath, graphicsDevice)
+                underlayRenderer = New FrameRenderer(ajq(index).UnderlayPath, graphicsDevice)
                 mediaChanged = True
             End If
         End If
 
-        If (StringCompare.Compare(systemMedia(index).OverlayPath, "", False) = 0) Then
+        If (StringCompare.Compare(ajq(index).OverlayPath, "", False) = 0) Then
             Dim wblkPath As String = defaultOverlay
             If (desktopMode Or Not (display.RotatedLeft Or display.RotatedRight) And display.Orientation = 0) Then
                 wblkPath = defaultOverlayHoriz
@@ -900,11 +900,11 @@ Partial Public Class MainForm
                 End If
             End If
         Else
-            If (StringCompare.Compare(overlayPath, systemMedia(index).OverlayPath, False) <> 0) Then
+            If (StringCompare.Compare(overlayPath, ajq(index).OverlayPath, False) <> 0) Then
                 overlayAlpha = 0
-                overlayPath = systemMedia(index).OverlayPath
+                overlayPath = ajq(index).OverlayPath
                 DisposeQuietly(overlayRenderer)
-                overlayRenderer = New FrameRenderer(systemMedia(index).OverlayPath, graphicsDevice)
+                overlayRenderer = New FrameRenderer(ajq(index).OverlayPath, graphicsDevice)
                 mediaChanged = True
             End If
         End If

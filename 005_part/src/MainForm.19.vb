@@ -463,15 +463,15 @@ Partial Public Class MainForm
             ' KeepCursor is set.
             If Not cursorsRestored Then
 
-                If RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "").ToString <> "" Then
-                    RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "").ToString, False)
-                    RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "", True)
+                If RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "Arrow", "").ToString <> "" Then
+                    RegistryAccess.SetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Control Panel\Cursors", "Arrow", RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "Arrow", "").ToString, False)
+                    RegistryAccess.SetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "Arrow", "", True)
                 End If
 
 
-                If RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "").ToString <> "" Then
-                    RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "").ToString, False)
-                    RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "", True)
+                If RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "Hand", "").ToString <> "" Then
+                    RegistryAccess.SetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Control Panel\Cursors", "Hand", RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "Hand", "").ToString, False)
+                    RegistryAccess.SetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "Hand", "", True)
                 End If
 
                 cursorsRestored = True
@@ -483,11 +483,11 @@ Partial Public Class MainForm
 
 
 
-            AppState.ArrowCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", "").ToString
-            AppState.HandCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", "").ToString
+            AppState.ArrowCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Control Panel\Cursors", "Arrow", "").ToString
+            AppState.HandCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Control Panel\Cursors", "Hand", "").ToString
 
             If AppState.ArrowCursor <> "" Then
-                RegistryAccess.CreateKey(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX")
+                RegistryAccess.CreateKey(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX")
             End If
 
 
@@ -498,19 +498,19 @@ Partial Public Class MainForm
                 ' cursors.
                 If cursorHidden = False Then
                     If AppState.ArrowCursor <> "" Then
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", AppState.ArrowCursor, True)
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "Arrow", AppState.ArrowCursor, True)
                     End If
 
                     If AppState.HandCursor <> "" Then
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", AppState.HandCursor, True)
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "Hand", AppState.HandCursor, True)
                     End If
 
                     If AppState.ArrowCursor <> "" Then
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", AppState.AppPath + "\BlackDot.cur", False)
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Control Panel\Cursors", "Arrow", AppState.AppPath + "\BlackDot.cur", False)
                     End If
 
                     If AppState.HandCursor <> "" Then
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", AppState.AppPath + "\BlackDot.cur", True)
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Control Panel\Cursors", "Hand", AppState.AppPath + "\BlackDot.cur", True)
                     End If
 
                     AppState.SystemParametersInfo(87, 0, Nothing, 3)
@@ -524,17 +524,17 @@ Partial Public Class MainForm
                 If cursorHidden = True Then
                     cursorHidden = False
 
-                    AppState.ArrowCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "").ToString
-                    AppState.HandCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "").ToString
+                    AppState.ArrowCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "Arrow", "").ToString
+                    AppState.HandCursor = RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "Hand", "").ToString
 
                     If AppState.ArrowCursor <> "" Then
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Arrow", AppState.ArrowCursor, False)
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Arrow", "", True)
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Control Panel\Cursors", "Arrow", AppState.ArrowCursor, False)
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "Arrow", "", True)
                     End If
 
                     If AppState.HandCursor <> "" Then
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Control Panel\Cursors", "Hand", AppState.HandCursor, False)
-                        RegistryAccess.SetValue(RegistryAccess2.RegistryContext.CurrentUser, "Software\PinballX", "Hand", "", True)
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Control Panel\Cursors", "Hand", AppState.HandCursor, False)
+                        RegistryAccess.SetValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "Hand", "", True)
                     End If
 
                     AppState.SystemParametersInfo(87, 0, Nothing, 3)
@@ -553,7 +553,7 @@ Partial Public Class MainForm
         shuttingDown = True
         exitRequested = True
         ReleaseResources()
-        startupHelper.Finish(AppContext.GetInstance().GetMainForm())
+        startupHelper.Finish(Me)
         startupHelper = Nothing
 
         ' Taskbar and cursor are restored only when the screen is not rotated.
@@ -1015,7 +1015,7 @@ Partial Public Class MainForm
                         s1 = StringHelper.af(s3, x2, n - x2)
                         s1 = StringHelper.ag(StringHelper.ak(s1), "/", "\")
                         'Strip a leading backslash
-                        If StringHelper.aa(s1) > 1 Then If StringHelper.af(s1, 1, 1) = "\" Then s1 = StringHelper.ae(s1, 2)
+                        If StringHelper.aa(s1) > 1 Then If StringHelper.af(s1, 1, 1) = "\" Then s1 = Mid(s1, 2)
                         'Make sure we trimmed any trailing ".xml" (just in case)
                         If StringHelper.aa(s1) > 4 Then If StringHelper.ab(StringHelper.ah(s1, 4)) = ".xml" Then s1 = StringHelper.af(s1, 1, StringHelper.aa(s1) - 4)
 
@@ -1825,13 +1825,13 @@ Partial Public Class MainForm
         blnCPUNameCalled = True
 
         Try
-            If RegistryAccess.GetValue(RegistryAccess2.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "ProcessorNameString", "").ToString() <> "" Then
+            If RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "ProcessorNameString", "").ToString() <> "" Then
                 ' Null characters and trailing spaces are removed. Runs of spaces are then
                 ' collapsed over four passes, e.g. 5 spaces become 3 and then 1.
-                strCPUName = StringHelper.Replace(StringHelper.Replace(StringHelper.Replace(StringHelper.Replace(StringHelper.RTrim(StringHelper.Replace(RegistryAccess.GetValue(RegistryAccess2.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "ProcessorNameString", "").ToString(), StringHelper.NullChar, "")), "   ", " "), "   ", " "), "  ", " "), "  ", " ")
+                strCPUName = StringHelper.Replace(StringHelper.Replace(StringHelper.Replace(StringHelper.Replace(StringHelper.RTrim(StringHelper.Replace(RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "ProcessorNameString", "").ToString(), StringHelper.NullChar, "")), "   ", " "), "   ", " "), "  ", " "), "  ", " ")
 
-            ElseIf RegistryAccess.GetValue(RegistryAccess2.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "Identifier", "").ToString() <> "" Then
-                strCPUName = StringHelper.Replace(StringHelper.Replace(StringHelper.Replace(StringHelper.Replace(StringHelper.RTrim(StringHelper.Replace(RegistryAccess.GetValue(RegistryAccess2.RegistryContext.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "Identifier", "").ToString(), StringHelper.NullChar, "")), "   ", " "), "   ", " "), "  ", " "), "  ", " ")
+            ElseIf RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "Identifier", "").ToString() <> "" Then
+                strCPUName = StringHelper.Replace(StringHelper.Replace(StringHelper.Replace(StringHelper.Replace(StringHelper.RTrim(StringHelper.Replace(RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.LocalMachine, "HARDWARE\DESCRIPTION\System\CentralProcessor\0", "Identifier", "").ToString(), StringHelper.NullChar, "")), "   ", " "), "   ", " "), "  ", " "), "  ", " ")
             End If
         Catch
 

@@ -31,7 +31,7 @@ Partial Public Class MainForm
     Private aja As Object()
     Private aji As Object()
     Private ajo As Boolean
-    Private ajq As GameEntry()
+    Private ajq As SystemEntry()
     Private ajt As Object
     Private aju As Object
     Private ajy As Object
@@ -768,7 +768,6 @@ Partial Public Class MainForm
     Private SuperTinyFont As Double
     Private suppressMusic As Boolean
     Private SystemFilter As Object
-    Private systemMedia As Object()
     Private Systems As Object()
     Private SystemsMenuEnabled As Boolean
     Private TableItems As TableItem()

@@ -115,7 +115,7 @@ Public Class MediaDecoder
         End If
         ' Falls back to the sample grabber when Media Foundation was chosen but isn't available on
         ' this system.
-        If AppState.Verbose = True And (AppPaths.MediaFoundationAvailable() = False) Then
+        If AppState.Verbose = True And (AppState.MediaFoundationAvailable() = False) Then
             AppState.Verbose = False
             AppState.Active = True
         End If
@@ -478,13 +478,13 @@ Public Class MediaDecoder
                             buffer = surface.LockBuffer()
 
 
-                            If surface.State.Active = False Then
-                                surface.State.Active = True
+                            If surface.State.IsActive = False Then
+                                surface.State.IsActive = True
 
                             End If
 
                             Try
-                                CapturePlayer.GrabSampleToMemory(buffer.Handle, Convert.ToInt32(buffer.Size))
+                                CapturePlayer.GrabSampleToMemory(buffer.Handle2, Convert.ToInt32(buffer.Length))
                             Catch
 
                             End Try
@@ -497,7 +497,7 @@ Public Class MediaDecoder
                             ' After an exception the buffer is unlocked only if the lock produced
                             ' a handle.
                             Try
-                                If buffer.Handle <> Nothing And buffer.Handle <> IntPtr.Zero Then
+                                If buffer.Handle2 <> Nothing And buffer.Handle2 <> IntPtr.Zero Then
                                     Try
                                         surface.UnlockBuffer()
 
