@@ -108,6 +108,7 @@ Public NotInheritable Class AppState
     Public Shared ans As Boolean
 
     Public Declare Function SystemParametersInfo Lib "user32" (ByVal action As Integer, ByVal param As Integer, ByVal value As String, ByVal update As Integer) As Integer
+    Public Declare Auto Function WNetGetConnection Lib "mpr.dll" (ByVal localName As String, ByVal remoteName As Text.StringBuilder, ByRef length As Integer) As Integer
     Public Declare Auto Function WNetAddConnection2 Lib "mpr.dll" (ByRef resource As NetResource, ByVal password As String, ByVal userName As String, ByVal flags As UInteger) As UInteger
 
     ' [Input] flags.
