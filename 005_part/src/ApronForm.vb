@@ -15,7 +15,8 @@ Public Class ApronForm
     Private using_video As Boolean = False
     Private the_file As String
     Public t_fader As Threading.Thread = Nothing
-    Private ap_sleep As Threading.ManualResetEvent = Nothing
+    Public ap_sleep As Threading.ManualResetEvent = Nothing
+    Public bExitFadePoint As Boolean
     Public stop_rebuild As Boolean
     Private loading As Boolean
     Private aborted As Boolean

@@ -11,7 +11,8 @@ Partial Public Class BackGlassForm
     Private suppressPaint As Boolean = False
     Public threadBusy As Boolean = False
     Public worker As Threading.Thread = Nothing
-    Private mediaPlayer As MediaDecoder = Nothing
+    Public mediaPlayer As MediaDecoder = Nothing
+    Public bExitFadePoint, IsVideoLoop As Boolean
     Private swfPlayer As SwfPlayerProcess = Nothing
     Public backdrop As FrameRenderer = Nothing
     Public activeRenderer As FrameRenderer = Nothing

@@ -10,8 +10,9 @@ Public Class DmdForm
     Public ThreadActive As Boolean = False
     Public ImageThread As Threading.Thread = Nothing
     Private ZoomIn As Boolean = True
-    Dim VideoPlayer As MediaDecoder = Nothing
-    Dim DisplayImage As FrameRenderer = Nothing
+    Public VideoPlayer As MediaDecoder = Nothing
+    Public bExitFadePoint, IsVideoLoop, DontStretch As Boolean
+    Public DisplayImage As FrameRenderer = Nothing
     Dim FileThread As Threading.Thread = Nothing
     Public Renderer As FrameRenderer = Nothing
     Public DisplayFX As RenderContext = Nothing

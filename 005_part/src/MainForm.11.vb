@@ -441,7 +441,7 @@ Partial Public Class MainForm
             MarginY = Convert.ToInt32(display.ScreenHeight / 2 - MarginHeight / 2)
 
             Dim overlayShown As Boolean = False
-            If (My.Forms.TopperForm IsNot Nothing AndAlso My.Forms.TopperForm.Created AndAlso My.Forms.TopperForm.CurrentMedia IsNot Nothing) Then
+            If (My.Forms.TopperForm IsNot Nothing AndAlso My.Forms.TopperForm.Created AndAlso My.Forms.TopperForm.m_movieB IsNot Nothing) Then
                 overlayShown = True
             End If
             ' While the topper form shows media, the preview and its backdrop are not drawn,

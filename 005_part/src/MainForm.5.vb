@@ -457,7 +457,7 @@ Partial Public Class MainForm
                                     Case "avi", "mpg", "mpeg", "mp4", "m4v", "f4v", "flv"
                                         If InStr(FileName.ToLower, "_backglass") > 0 Then
                                             WriteLog("Load Startup Video Backglass: " & FileName)
-                                            My.Forms.BackGlassForm.BindVideo(FileName)
+                                            My.Forms.BackGlassForm.Play(FileName)
                                             My.Forms.BackGlassForm.IsVideoLoop = True
                                             Exit For
                                         End If
@@ -475,7 +475,7 @@ Partial Public Class MainForm
 
                                         If InStr(FileName.ToLower, "_topper") > 0 Then
                                             WriteLog("Load Startup Video Topper: " & FileName)
-                                            My.Forms.TopperForm.BindVideo(FileName)
+                                            My.Forms.TopperForm.PlayFile(FileName)
                                             My.Forms.TopperForm.IsVideoLoop = True
                                             Exit For
                                         End If
@@ -496,7 +496,7 @@ Partial Public Class MainForm
                                         ' excluded explicitly.
                                         If InStr(FileName.ToLower, "_DMD".ToLower) > 0 And InStr(FileName.ToLower, "_realdmd".ToLower) <= 0 Then
                                             WriteLog("Load Startup Video DMD: " & FileName)
-                                            My.Forms.DmdForm.BindVideo(FileName)
+                                            My.Forms.DmdForm.PlayFile(FileName)
                                             My.Forms.DmdForm.IsVideoLoop = True
                                             Exit For
                                         End If
@@ -691,8 +691,8 @@ Partial Public Class MainForm
                 My.Forms.TopperForm.bExitFadePoint = True
             End If
 
-            If My.Forms.frmPlayer2 IsNot Nothing Then
-                My.Forms.frmPlayer2.bExitFadePoint = True
+            If My.Forms.ApronForm IsNot Nothing Then
+                My.Forms.ApronForm.bExitFadePoint = True
             End If
 
             Thread.Sleep(150)
@@ -893,10 +893,10 @@ Partial Public Class MainForm
             ' cleaned up.
             If My.Forms.DmdForm IsNot Nothing Then
 
-                If Not My.Forms.DmdForm.IpDxDisplay2 Is Nothing Then
+                If Not My.Forms.DmdForm.Renderer Is Nothing Then
                     Try
-                        My.Forms.DmdForm.IpDxDisplay2.Cleanup()
-                        My.Forms.DmdForm.IpDxDisplay2 = Nothing
+                        My.Forms.DmdForm.Renderer.Cleanup()
+                        My.Forms.DmdForm.Renderer = Nothing
                     Catch
                     End Try
                 End If
@@ -905,15 +905,15 @@ Partial Public Class MainForm
 
             If My.Forms.BackGlassForm IsNot Nothing Then
 
-                If Not My.Forms.BackGlassForm.ipDxDisplay2 Is Nothing Then
+                If Not My.Forms.BackGlassForm.activeRenderer Is Nothing Then
                     Try
                         ' The backglass video renderer is disposed before its display device.
-                        DisposeQuietly(My.Forms.BackGlassForm.VideoRenderer)
+                        DisposeQuietly(My.Forms.BackGlassForm.mediaPlayer)
                     Catch
                     End Try
                     Try
-                        My.Forms.BackGlassForm.ipDxDisplay2.Cleanup()
-                        My.Forms.BackGlassForm.ipDxDisplay2 = Nothing
+                        My.Forms.BackGlassForm.activeRenderer.Cleanup()
+                        My.Forms.BackGlassForm.activeRenderer = Nothing
                     Catch
                     End Try
 
@@ -923,10 +923,10 @@ Partial Public Class MainForm
 
             If My.Forms.TopperForm IsNot Nothing Then
 
-                If Not My.Forms.TopperForm.IpDxDisplay1 Is Nothing Then
+                If Not My.Forms.TopperForm.m_movieB Is Nothing Then
                     Try
-                        My.Forms.TopperForm.IpDxDisplay1.Cleanup()
-                        My.Forms.TopperForm.IpDxDisplay1 = Nothing
+                        My.Forms.TopperForm.m_movieB.Cleanup()
+                        My.Forms.TopperForm.m_movieB = Nothing
                     Catch
                     End Try
 
@@ -934,12 +934,12 @@ Partial Public Class MainForm
 
             End If
 
-            If My.Forms.frmPlayer2 IsNot Nothing Then
+            If My.Forms.ApronForm IsNot Nothing Then
 
-                If Not My.Forms.frmPlayer2.ipDxDisplay3 Is Nothing Then
+                If Not My.Forms.ApronForm.current_renderer Is Nothing Then
                     Try
-                        My.Forms.frmPlayer2.ipDxDisplay3.Cleanup()
-                        My.Forms.frmPlayer2.ipDxDisplay3 = Nothing
+                        My.Forms.ApronForm.current_renderer.Cleanup()
+                        My.Forms.ApronForm.current_renderer = Nothing
                     Catch
                     End Try
 
@@ -1029,8 +1029,8 @@ Partial Public Class MainForm
             My.Forms.DmdForm.bExitFadePoint = True
         End If
 
-        If My.Forms.frmPlayer2 IsNot Nothing Then
-            My.Forms.frmPlayer2.bExitFadePoint = True
+        If My.Forms.ApronForm IsNot Nothing Then
+            My.Forms.ApronForm.bExitFadePoint = True
         End If
 
         If My.Forms.TopperForm IsNot Nothing Then

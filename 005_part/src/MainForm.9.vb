@@ -226,27 +226,27 @@ Partial Public Class MainForm
             If IsNothing(kx) = False Then kx.Dispose()
 
             If IsNothing(My.Forms.m_BackGlassForm) = False Then
-                If IsNothing(My.Forms.BackGlassForm.n) = False Then
-                    My.Forms.BackGlassForm.n.Dispose()
-                    My.Forms.BackGlassForm.n = Nothing
+                If IsNothing(My.Forms.BackGlassForm.mediaPlayer) = False Then
+                    My.Forms.BackGlassForm.mediaPlayer.Dispose()
+                    My.Forms.BackGlassForm.mediaPlayer = Nothing
                 End If
             End If
             If IsNothing(My.Forms.m_DmdForm) = False Then
-                If IsNothing(My.Forms.DmdForm.l) = False Then
-                    My.Forms.DmdForm.l.Dispose()
-                    My.Forms.DmdForm.l = Nothing
+                If IsNothing(My.Forms.DmdForm.VideoPlayer) = False Then
+                    My.Forms.DmdForm.VideoPlayer.Dispose()
+                    My.Forms.DmdForm.VideoPlayer = Nothing
                 End If
             End If
             If IsNothing(My.Forms.m_TopperForm) = False Then
-                If IsNothing(My.Forms.TopperForm.k) = False Then
-                    My.Forms.TopperForm.k.Dispose()
-                    My.Forms.TopperForm.k = Nothing
+                If IsNothing(My.Forms.TopperForm.m_vid) = False Then
+                    My.Forms.TopperForm.m_vid.Dispose()
+                    My.Forms.TopperForm.m_vid = Nothing
                 End If
             End If
             If IsNothing(My.Forms.m_ApronForm) = False Then
-                If IsNothing(My.Forms.ApronForm.r) = False Then
-                    My.Forms.ApronForm.r.Dispose()
-                    My.Forms.ApronForm.r = Nothing
+                If IsNothing(My.Forms.ApronForm.ap_sleep) = False Then
+                    My.Forms.ApronForm.ap_sleep.Dispose()
+                    My.Forms.ApronForm.ap_sleep = Nothing
                 End If
             End If
         End If
@@ -408,8 +408,8 @@ Partial Public Class MainForm
 
             If IsNothing(My.Forms.m_DmdForm) = False Then
                 If IsNothing(My.Forms.DmdForm.DisplayFX) = False Then
-                    DisposeQuietly(My.Forms.DmdForm.r)
-                    DisposeQuietly(My.Forms.DmdForm.p)
+                    DisposeQuietly(My.Forms.DmdForm.Renderer)
+                    DisposeQuietly(My.Forms.DmdForm.DisplayImage)
                     My.Forms.DmdForm.DisplayFX.u()
                     My.Forms.DmdForm.DisplayFX = Nothing
                 End If
@@ -746,7 +746,7 @@ Partial Public Class MainForm
                     My.Forms.DmdForm.Top = DisplayInfo.a(AppState.art).a.Top + SettingStore.a("DMD", "Y", 0)
                     My.Forms.DmdForm.Width = SettingStore.a("DMD", "WIDTH", 900)
                     My.Forms.DmdForm.Height = SettingStore.a("DMD", "HEIGHT", 300)
-                    My.Forms.DmdForm.k = IsSettingOff(SettingStore.a("DMD", "DontStretch", "False"))
+                    My.Forms.DmdForm.DontStretch = IsSettingOff(SettingStore.a("DMD", "DontStretch", "False"))
                     gx()
                     ' When the DMD shares the backglass monitor, its handle is passed to
                     ' AppState.ao after it is placed and before its context is made. The topper
@@ -1234,7 +1234,7 @@ Partial Public Class MainForm
                 AppState.arx.Y = My.Forms.DmdForm.Top
                 AppState.arx.Width = My.Forms.DmdForm.Width
                 AppState.arx.Height = My.Forms.DmdForm.Height
-                If My.Forms.DmdForm.k Then
+                If My.Forms.DmdForm.DontStretch Then
                     ' DontStretch keeps the 128:32 shape inside the DMD form and centres it
                     ' vertically. For a form 512 wide, 300 high and at top 100: height = 32 * 512
                     ' / 128 = 128, and Y = (150 - 64) + 100 = 186.

@@ -10,7 +10,8 @@ Public Class TopperForm
     Public m_workbusy As Boolean
     Public m_workqueued As Boolean
     Dim m_workfilename As String
-    Dim m_vid As MediaDecoder = Nothing 'movies
+    Public m_vid As MediaDecoder = Nothing 'movies
+    Public bExitFadePoint, IsVideoLoop As Boolean
     Public m_small_img As FrameRenderer = Nothing 'small screen
     Public m_movieB As FrameRenderer = Nothing
     Public m_game As RenderContext = Nothing
