@@ -106,7 +106,7 @@ Public Class DmdForm
         Catch ex As Exception
 
             ThreadActive = False
-            DisplayOptions.AppSettings.PopError(ex.Message & StringHelper.Separator & ex.StackTrace)
+            DisplayOptions.AppSettings.WriteLog(ex.Message & StringHelper.Separator & ex.StackTrace)
             ThreadPlaying = False
         End Try
     End Sub
@@ -151,7 +151,7 @@ Public Class DmdForm
         Catch ex As Exception
 
             ThreadActive = False
-            DisplayOptions.AppSettings.PopError(ex.Message & StringHelper.Separator & ex.StackTrace)
+            DisplayOptions.AppSettings.WriteLog(ex.Message & StringHelper.Separator & ex.StackTrace)
             ThreadPlaying = False
         End Try
     End Sub

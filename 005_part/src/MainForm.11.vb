@@ -246,7 +246,7 @@ Partial Public Class MainForm
                 ' Within the last 2 units of Duration (the same units as GetPosition), the video
                 ' loops from 0 or, without loopVideo, ends with clear. This check is skipped while
                 ' loading is in progress.
-                If (storyBoardSuccess = False AndAlso videoPlayer.GetPosition() > videoPlayer.Duration - 2) Then
+                If (storyBoardSuccess = False AndAlso activeVideo.CurrentPosition() > activeVideo.Duration - 2) Then
                     If (loopVideo = False) Then
                         ' This early return skips the rotation restore at the end, so the
                         ' display's rotation is set back before clear.
@@ -261,7 +261,7 @@ Partial Public Class MainForm
                         ProcessCommand("clear")
                         Return
                     End If
-                    videoPlayer.SetPosition(0)
+                    activeVideo.SeekTo(0)
                 End If
 
                 If (slideRenderers(activeCurrent) IsNot Nothing) Then
@@ -269,7 +269,7 @@ Partial Public Class MainForm
                     ' stays True once set, so later calls redraw the last decoded frame even when
                     ' no new frame is read.
                     If (currentSlide = nextSlide) Then
-                        frameread = videoPlayer.RenderFrame(slideRenderers(activeCurrent), False)
+                        frameread = activeVideo.PresentedVideoSize(slideRenderers(activeCurrent), False)
                     End If
                     If (frameread = True) Then
                         slideFrameReady = True
@@ -286,19 +286,19 @@ Partial Public Class MainForm
 
                         ' Desktop uses the same fit-and-centre as the background, but with the
                         ' video's own size and a fixed alpha of 254 instead of backgroundAlpha.
-                        If (isDesktop AndAlso videoPlayer IsNot Nothing) Then
+                        If (isDesktop AndAlso activeVideo IsNot Nothing) Then
                             Dim MarginHeight As Integer = 0
                             Dim MarginWidth As Integer = 0
                             Dim MarginScale As Double = 0
 
                             MarginWidth = display.ScreenWidth
-                            MarginScale = display.ScreenWidth / videoPlayer.GetVideoWidth()
-                            MarginHeight = Convert.ToInt32(videoPlayer.GetVideoHeight() * MarginScale)
+                            MarginScale = display.ScreenWidth / activeVideo.VideoWidth()
+                            MarginHeight = Convert.ToInt32(activeVideo.VideoHeight() * MarginScale)
 
                             If (MarginHeight > display.ScreenHeight) Then
                                 MarginHeight = display.ScreenHeight
-                                MarginScale = display.ScreenHeight / videoPlayer.GetVideoHeight()
-                                MarginWidth = Convert.ToInt32(videoPlayer.GetVideoWidth() * MarginScale)
+                                MarginScale = display.ScreenHeight / activeVideo.VideoHeight()
+                                MarginWidth = Convert.ToInt32(activeVideo.VideoWidth() * MarginScale)
                             End If
 
                             Dim rectChapter As New Rectangle(Convert.ToInt32(display.ScreenWidth / 2 - MarginWidth / 2), Convert.ToInt32(display.ScreenHeight / 2 - MarginHeight / 2), MarginWidth, MarginHeight)

@@ -357,7 +357,7 @@ Partial Public Class MainForm
 
                         If RegistryTool.GetRegValue(RegistryAccess2.RegistryRoots.LocalMachine, "Software\PinballX", "U", "").ToString <> "" And loginPass <> "" Then
 
-                            frmLogin = DirectCast(CObj(My.WebServices), MediaPlayer).LoginInput
+                            frmLogin = New MediaPlayer().LoginInput
                             lngMenuTimeout = 2
 
                         End If
@@ -905,15 +905,15 @@ Partial Public Class MainForm
 
             If My.Forms.BackGlassForm IsNot Nothing Then
 
-                If Not My.Forms.BackGlassForm.activeRenderer Is Nothing Then
+                If Not My.Forms.BackGlassForm.backdrop Is Nothing Then
                     Try
                         ' The backglass video renderer is disposed before its display device.
-                        DisposeQuietly(My.Forms.BackGlassForm.mediaPlayer)
+                        DisposeQuietly(My.Forms.BackGlassForm.activeRenderer)
                     Catch
                     End Try
                     Try
-                        My.Forms.BackGlassForm.activeRenderer.Cleanup()
-                        My.Forms.BackGlassForm.activeRenderer = Nothing
+                        My.Forms.BackGlassForm.backdrop.Cleanup()
+                        My.Forms.BackGlassForm.backdrop = Nothing
                     Catch
                     End Try
 

@@ -431,7 +431,7 @@ Partial Public Class MainForm
                                 ' The intro ends when it is within 2 s of its end, when it is no
                                 ' longer running, or on any input or abort. An exception while
                                 ' checking is treated as the end of the video.
-                                If activeVideo.GetPosition() > activeVideo.Duration - 2 OrElse activeVideo.GetState(False) <> FilterState.Running OrElse InputState.AnyInput() OrElse abortMonitor.IsTriggered() Then
+                                If activeVideo.CurrentPosition() > activeVideo.Duration - 2 OrElse activeVideo.GetPlaybackState(False) <> FilterState.Running OrElse InputState.AnyInput() OrElse abortMonitor.IsTriggered() Then
                                     activeVideo.Dispose()
                                     activeVideo = Nothing
                                     DisposeQuietly(videoFrames(0))
@@ -629,7 +629,7 @@ Partial Public Class MainForm
                         DisposeQuietly(videoFrames(1))
                         DisposeQuietly(videoFrames(2))
                         currentVideoPath = ""
-                    ElseIf activeVideo.GetPosition() > activeVideo.Duration - 2 Then
+                    ElseIf activeVideo.CurrentPosition() > activeVideo.Duration - 2 Then
                         gameState = 10
                         suppressMusic = False
                         DisposeQuietly(videoFrames(0))

@@ -1183,7 +1183,7 @@ Partial Public Class MainForm
             ' becomes 1 unless it is already 2.
             If IsSettingOff(SettingStore.a("Login", "Enabled", "True")) Then
                 If RegistryAccess.a(RegistryAccess2.RegistryRoots.a, "Software\PinballX", "U", "").ToString <> "" And encr <> "" Then
-                    alu = CType(My.WebServices, MediaPlayer).a
+                    alu = New MediaPlayer().a
                     If alz <> 2 Then alz = 1
                 Else
                     alz = 4

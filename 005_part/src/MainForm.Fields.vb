@@ -7,7 +7,7 @@ Partial Public Class MainForm
     Private _lastSystemFilter As Object
     Private activeCommand As PendingCommand
     Private ActiveGameID As Integer
-    Private activeVideo As Object
+    Private activeVideo As MediaDecoder
     Private activityChecked As Boolean
     Private agj As String()
     Private agk As Object()
