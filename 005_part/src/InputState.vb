@@ -109,6 +109,8 @@ Public NotInheritable Class InputState
     Public Shared bCheckstartTime As Boolean
 
     Private Shared ReadOnly liveKeys As Boolean() = New Boolean(255) {}
+    ' Keys that went down since the last snapshot, so a tap between two frames still counts.
+    Private Shared ReadOnly pressedKeys As Boolean() = New Boolean(255) {}
     Private Shared previousKeys As Boolean() = New Boolean(255) {}
     Private Shared filter As KeyMessageFilter
 
@@ -116,6 +118,7 @@ Public NotInheritable Class InputState
         If code < 0 OrElse code > 255 Then Return
         SyncLock liveKeys
             liveKeys(code) = down
+            If down Then pressedKeys(code) = True
         End SyncLock
     End Sub
 
@@ -172,7 +175,10 @@ Public NotInheritable Class InputState
         If Keys Is Nothing OrElse Keys.Length < 256 Then Keys = New Boolean(255) {}
         previousKeys = CType(Keys.Clone(), Boolean())
         SyncLock liveKeys
-            Array.Copy(liveKeys, Keys, 256)
+            For code As Integer = 0 To 255
+                Keys(code) = liveKeys(code) OrElse pressedKeys(code)
+                pressedKeys(code) = False
+            Next
         End SyncLock
         For code As Integer = 0 To 255
             If Keys(code) AndAlso Not previousKeys(code) Then Input.KeyDownPending = True
