@@ -1,6 +1,6 @@
 ''' <summary>
-''' Stand-in for the proxy of the online service's login web service (the program reaches it
-''' through My.WebServices). No such service can be had here; the values it hands out are empty.
+''' Stand-in for the proxy of the online service's login web service. No such service can be had
+''' here; the values it hands out are empty.
 ''' </summary>
 Public Class MediaPlayer
 
