@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' Process-wide state of the front end: the application folder, the command-line switches that
-''' Main parses, the monitor numbers of the sub-screens and a few window helpers.
+''' Main parses, the monitor numbers of the sub-screens and a few window functions.
 ''' </summary>
 Public NotInheritable Class AppState
 

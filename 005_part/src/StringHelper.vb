@@ -1,7 +1,7 @@
 Imports System.Net
 
 ''' <summary>
-''' Text, array, date and alpha helpers used all over the front end. Most of them are the Visual
+''' Text, array, date and alpha functions used all over the front end. Most of them are the Visual
 ''' Basic runtime functions under the names the callers use; a Nothing string counts as "".
 ''' </summary>
 Public NotInheritable Class StringHelper
@@ -248,7 +248,7 @@ Public NotInheritable Class StringHelper
         Return IntToByte(value)
     End Function
 
-    ' Further names of the same helpers.
+    ' Further names of the same functions.
     Public Const NullChar As String = vbNullChar
     Public Const ControlChar As String = vbTab
     Public Const aqe As String = vbCrLf
