@@ -143,7 +143,7 @@ Public NotInheritable Class InputState
                 AddHandler window.KeyUp, AddressOf OnKeyUp
             Next
         End If
-        Dim settings As New IniFile3(AppState.AppPath & "\config\PinballX.ini")
+        Dim settings As New IniFile3(SettingsStore.FilePath)
         settings.GetKeys("Input", "MovePreviousKey", KeyAction.MovePrevious)
         settings.GetKeys("Input", "MoveNextKey", KeyAction.MoveNext)
         settings.GetKeys("Input", "JumpPreviousKey", KeyAction.JumpPrevious)

@@ -7,8 +7,15 @@ Public Class SettingsStore
 
     Private ReadOnly file As IniFile3
 
+    ''' <summary>The settings file under the application folder.</summary>
+    Public Shared ReadOnly Property FilePath As String
+        Get
+            Return AppState.AppPath & "\config\PinballX.ini"
+        End Get
+    End Property
+
     Public Sub New()
-        file = New IniFile3(AppState.AppPath & "\config\PinballX.ini")
+        file = New IniFile3(FilePath)
     End Sub
 
     ' Reads; the type of the default chooses the overload.
