@@ -1,5 +1,5 @@
 ''' <summary>
-''' The front end's settings, config\PinballX.ini under the application folder. Reads return the
+''' The front end's settings file (FilePath, under the application folder). Reads return the
 ''' default when the key is missing or does not parse as the default's type; each write is saved
 ''' to the file at once. The short and long member names are the ones the callers use.
 ''' </summary>
