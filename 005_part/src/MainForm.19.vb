@@ -2178,4 +2178,163 @@ Partial Public Class MainForm
 
     End Function
 
+    Private Sub FilterINIs()
+
+        Try
+            Dim myRequest As Net.WebClient
+
+            myRequest = New Net.WebClient()
+
+            Randomize()
+            ' A random number followed by eleven letters from A to Y makes each request URL
+            ' differ.
+            Dim str As String = Convert.ToInt32(Rnd() * 100000000).ToString
+            Dim i As Integer
+            For i = 0 To 10
+                str += ChrW(AscW("A") + Convert.ToInt32(Rnd() * 24))
+            Next
+
+            Dim returnString As String = ""
+
+            Try
+                returnString = myRequest.DownloadString("http://updates.example/version.php?rnd=" + str)
+            Catch
+            End Try
+
+            ' The reply must contain "<version>" after its first character. A failed download
+            ' leaves the reply empty and no update is flagged. The version is the text between
+            ' that tag and the next "<", so "x<version>7.30</version>" gives 7.30.
+            If InStr(returnString, "<version>") > 1 Then
+                Dim str2 As Integer = InStr(returnString, "<version>")
+                str2 = InStr(str2, returnString, ">") + 1
+                Dim str3 As Integer = InStr(str2, returnString, "<")
+
+                Dim s As Double = 0
+
+                Try
+                    s = dh(Mid(returnString, str2, str3 - str2))
+                Catch
+                End Try
+
+                ' Versions are compared as numbers, so "7.3" counts as newer and "7.10" (7.1) as
+                ' older. Keep the literal in step with the version passed to plugins in
+                ' LoadPlugins.
+                If s > dh("7.23") Then
+                    updateAvailable = True
+                    latestVersion = Mid(returnString, str2, str3 - str2)
+                End If
+
+            End If
+
+
+            myRequest.Dispose()
+
+            Return
+        Catch
+        End Try
+
+    End Sub
+
+    Private Sub CleanUpMenu()
+
+        appVisible = True
+        appFocused = False
+        appLaunched = False
+        Dim p As Process = Process.GetCurrentProcess()
+
+        savedPriorityClass = p.PriorityClass
+
+        savedPriorityBoost = p.PriorityBoostEnabled
+
+        appLoading = False
+        Dim sa() As GameEntry
+        ' While ReadXmlText runs, the game list is copied aside and replaced by one entry for
+        ' section "App_" + appSection. Afterwards the list is copied back and addedCount restored.
+        ' If gameList was empty beforehand, the temporary entry stays.
+        ReDim sa(UBound(gameList))
+        If UBound(sa) >= 0 Then Array.Copy(gameList, sa, UBound(sa) + 1)
+        ReDim gameList(0)
+
+        Dim d As String = "App_" + appSection
+        gameList(0).Description = SettingStore.ReadValue(d, "name", "")
+
+
+        ' hidemedia defaults to "true", so a missing key hides backglass, DMD and topper.
+        If IsSettingOff(SettingStore.ReadValue(d, "hidemedia", "true")) Then
+            gameList(0).HideBackglass = True
+            gameList(0).HideDmd = True
+            gameList(0).HideTopper = True
+        End If
+
+        Try
+            ReadXmlText()
+        Catch ex As Exception
+            WriteLog(ex.Message + vbCrLf + ex.StackTrace)
+        End Try
+
+
+        If UBound(sa) >= 0 Then
+            ReDim gameList(UBound(sa))
+            Array.Copy(sa, gameList, UBound(sa) + 1)
+        End If
+
+        p.PriorityBoostEnabled = savedPriorityBoost
+        p.PriorityClass = savedPriorityClass
+
+    End Sub
+
+    Public Function PrintStartupSettings(ByVal blnIncludeMemory As Boolean) As String
+        Dim strOSName As String = Nothing
+        Dim lngWinDirSize As Long = 0
+        Try
+            Try
+                Dim dirWindows As New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.Windows))
+                ' Cache key built from the Windows folder's last-write time, with separators
+                ' removed, e.g. 45000.5 gives 450005. When it matches the stored key the cached
+                ' name is reused; a parse error falls through to the registry read.
+                lngWinDirSize = Long.Parse(Replace(Replace(Replace(dirWindows.LastWriteTime.ToOADate().ToString(), " ", ""), ".", ""), ":", ""))
+                If SettingStore.a("internal", "LastWinDirSize", 1L) = lngWinDirSize Then
+                    strOSName = SettingStore.a("internal", "OSName", "")
+                End If
+            Catch
+            End Try
+            If strOSName = "" Then
+                ' Runs when the cache misses or holds an empty name. CSDVersion is appended only
+                ' when present.
+                strOSName = Replace(RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.LocalMachine, "SOFTWARE\Microsoft\Windows NT\CurrentVersion", "ProductName", "").ToString(), "10", "11")
+                Dim strCSDVersion As String = RegistryAccess.GetValue(RegistryAccess2.RegistryRoots.LocalMachine, "SOFTWARE\Microsoft\Windows NT\CurrentVersion", "CSDVersion", "").ToString()
+                If strCSDVersion <> "" Then
+                    strOSName = strOSName & " " & strCSDVersion
+                End If
+            End If
+            ' Pointer size reflects the running process, so a 32-bit process reports 32-bit on any
+            ' system.
+            If IntPtr.Size = 8 Then
+                strOSName &= " 64-bit"
+            Else
+                strOSName &= " 32-bit"
+            End If
+            If blnIncludeMemory Then
+                Try
+                    Dim lngMemory As Long
+                    lngMemory = StringHelper.o()
+                    If lngMemory > 0L Then
+                        ' Divided by 1024 twice with rounding, e.g. 17179869184 gives 16777216 and
+                        ' then 16.
+                        lngMemory = Convert.ToInt64(lngMemory / 1024)
+                        Dim strMemory As String = Convert.ToInt32(lngMemory / 1024).ToString()
+                        If InStr(strMemory, ".") > 0 Then
+                            strMemory = Mid(strMemory, 1, InStr(strMemory, ".") + 1)
+                        End If
+                        strOSName = strOSName & " (" & strMemory & "GB)"
+                    End If
+                Catch
+                End Try
+            End If
+            Return strOSName
+        Catch
+            Return "Unknown Operating System"
+        End Try
+    End Function
+
 End Class

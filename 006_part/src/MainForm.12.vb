@@ -37,59 +37,6 @@ Partial Public Class MainForm
         Return text
 
     End Function
-    Private Sub ConfigureSingleApp()
-
-        appVisible = True
-        appFocused = False
-        appLaunched = False
-        Dim p As Process = Process.GetCurrentProcess()
-
-        savedPriorityClass = p.PriorityClass
-
-        savedPriorityBoost = p.PriorityBoostEnabled
-
-        appLoading = False
-        Dim o As Integer
-        Dim sa() As GameEntry
-        ' While ReadXmlText runs, the game list is copied aside and replaced by one entry for
-        ' section "App_" + appSection. Afterwards the list is copied back and gameCount restored.
-        ' If games was empty beforehand, the temporary entry stays.
-        ReDim sa(UBound(games))
-        If UBound(sa) >= 0 Then Array.Copy(games, sa, UBound(sa) + 1)
-        o = gameCount
-        gameCount = 0
-        ReDim games(0)
-
-        games(0).Section = "App_" + appSection
-        Dim d As String = games(0).Section
-        games(0).Name = IniReader.ReadValue(d, "name", "")
-
-
-        ' hidemedia defaults to "true", so a missing key hides backglass, DMD and topper.
-        If IsSettingOff(IniReader.ReadValue(d, "hidemedia", "true")) Then
-            games(0).HideBackglass = True
-            games(0).HideDmd = True
-            games(0).HideTopper = True
-        End If
-
-        Try
-            ReadXmlText()
-        Catch ex As Exception
-            WriteLog(ex.Message + vbCrLf + ex.StackTrace)
-        End Try
-
-
-        gameCount = o
-
-        If UBound(sa) >= 0 Then
-            ReDim games(UBound(sa))
-            Array.Copy(sa, games, UBound(sa) + 1)
-        End If
-
-        p.PriorityBoostEnabled = savedPriorityBoost
-        p.PriorityClass = savedPriorityClass
-
-    End Sub
     Private Sub DoNothing()
 
 
@@ -256,62 +203,6 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub CheckForUpdate()
-
-        Try
-            Dim myRequest As WebClient
-
-            myRequest = New WebClient()
-
-            Randomize()
-            ' A random number followed by eleven letters from A to Y makes each request URL
-            ' differ.
-            Dim str As String = Convert.ToInt32(Rnd() * 100000000).ToString
-            Dim i As Integer
-            For i = 0 To 10
-                str += ChrW(AscW("A") + Convert.ToInt32(Rnd() * 24))
-            Next
-
-            Dim returnString As String = ""
-
-            Try
-                returnString = myRequest.DownloadString("http://updates.example/version.php?rnd=" + str)
-            Catch
-            End Try
-
-            ' The reply must contain "<version>" after its first character. A failed download
-            ' leaves the reply empty and no update is flagged. The version is the text between
-            ' that tag and the next "<", so "x<version>7.30</version>" gives 7.30.
-            If InStr(returnString, "<version>") > 1 Then
-                Dim str2 As Integer = InStr(returnString, "<version>")
-                str2 = InStr(str2, returnString, ">") + 1
-                Dim str3 As Integer = InStr(str2, returnString, "<")
-
-                Dim s As Double = 0
-
-                Try
-                    s = ParseVersionNumber(Mid(returnString, str2, str3 - str2))
-                Catch
-                End Try
-
-                ' Versions are compared as numbers, so "7.3" counts as newer and "7.10" (7.1) as
-                ' older. Keep the literal in step with the version passed to plugins in
-                ' LoadPlugins.
-                If s > ParseVersionNumber("7.23") Then
-                    updateAvailable = True
-                    latestVersion = Mid(returnString, str2, str3 - str2)
-                End If
-
-            End If
-
-
-            myRequest.Dispose()
-
-            Return
-        Catch
-        End Try
-
-    End Sub
     Private Function LookupRomList(ByVal a As String) As String
 
         Dim s As String

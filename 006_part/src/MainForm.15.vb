@@ -227,60 +227,6 @@ Partial Public Class MainForm
         Return True
     End Function
 
-    Public Function GetOperatingSystemName(ByVal blnIncludeMemory As Boolean) As String
-        Dim strOSName As String = Nothing
-        Dim lngWinDirSize As Long = 0
-        Try
-            Try
-                Dim dirWindows As New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.Windows))
-                ' Cache key built from the Windows folder's last-write time, with separators
-                ' removed, e.g. 45000.5 gives 450005. When it matches the stored key the cached
-                ' name is reused; a parse error falls through to the registry read.
-                lngWinDirSize = Long.Parse(TextHelper.Replace(TextHelper.Replace(TextHelper.Replace(dirWindows.LastWriteTime.ToOADate().ToString(), " ", ""), ".", ""), ":", ""))
-                If IniReader.Get_Value_Long("internal", "LastWinDirSize", 1L) = lngWinDirSize Then
-                    strOSName = IniReader.Get_Value("internal", "OSName", "")
-                End If
-            Catch
-            End Try
-            If strOSName = "" Then
-                ' Runs when the cache misses or holds an empty name. CSDVersion is appended only
-                ' when present.
-                strOSName = TextHelper.Replace(RegistryAccess.GetValue(GlobalData.RegistryContext.LocalMachine, "SOFTWARE\Microsoft\Windows NT\CurrentVersion", "ProductName", "").ToString(), "10", "11")
-                Dim strCSDVersion As String = RegistryAccess.GetValue(GlobalData.RegistryContext.LocalMachine, "SOFTWARE\Microsoft\Windows NT\CurrentVersion", "CSDVersion", "").ToString()
-                If strCSDVersion <> "" Then
-                    strOSName = strOSName & " " & strCSDVersion
-                End If
-            End If
-            ' Pointer size reflects the running process, so a 32-bit process reports 32-bit on any
-            ' system.
-            If IntPtr.Size = 8 Then
-                strOSName &= " 64-bit"
-            Else
-                strOSName &= " 32-bit"
-            End If
-            If blnIncludeMemory Then
-                Try
-                    Dim lngMemory As Long
-                    GetTotalMemory(lngMemory)
-                    If lngMemory > 0L Then
-                        ' Divided by 1024 twice with rounding, e.g. 17179869184 gives 16777216 and
-                        ' then 16.
-                        lngMemory = Convert.ToInt64(lngMemory / 1024)
-                        Dim strMemory As String = Convert.ToInt32(lngMemory / 1024).ToString()
-                        If TextHelper.InStr(strMemory, ".") > 0 Then
-                            strMemory = TextHelper.Mid(strMemory, 1, TextHelper.InStr(strMemory, ".") + 1)
-                        End If
-                        strOSName = strOSName & " (" & strMemory & "GB)"
-                    End If
-                Catch
-                End Try
-            End If
-            Return strOSName
-        Catch
-            Return "Unknown Operating System"
-        End Try
-    End Function
-
     Protected Overrides Sub Finalize()
         MyBase.Finalize()
     End Sub
