@@ -204,4 +204,22 @@ Public Class ApronForm
         Me.resize_count = 0
     End Sub
 
+    ''' <summary>
+    ''' The loader thread that StartPlayback starts: it decodes the_file, shows it in the picture box
+    ''' unless a newer request stopped it, and then frees the loader for the next call.
+    ''' </summary>
+    Private Sub ShowImageDuringLoad()
+        Try
+            If Not Me.stop_rebuild Then Me.LoadImage(Me.the_file)
+            If Not Me.stop_rebuild AndAlso Me.the_background IsNot Nothing Then
+                Me.the_frame = Me.the_background
+                Me.PictureBox1.Invalidate()
+            End If
+        Catch ex As Exception
+            DisplayOptions.AppSettings.WriteLog(ex.Message)
+        End Try
+        Me.loading = False
+        Me.handle_created = False
+    End Sub
+
 End Class

@@ -825,4 +825,19 @@ StopNow:
 
 #End Region
 
+    ''' <summary>
+    ''' Plays the current theme image's sound.
+    ''' </summary>
+    Public Sub CloseAllDMDImage()
+        Try
+            Dim main As MainForm = DisplayOptions.AppSettings
+            If main.DMD_Theme_Load AndAlso main.dmd_theme_use_type_x Then
+                Dim sound As String = main.DmdThemeImages(main.dmd_theme_image_x).Sound
+                If sound <> "" Then AudioEngine.BASS_ChannelPlay(AudioEngine.BASS_StreamCreateFile(AudioEngine.FlagState.Off, sound, 0, 0, 0))
+            End If
+        Catch ex As Exception
+            DisplayOptions.AppSettings.WriteLog(ex.Message)
+        End Try
+    End Sub
+
 End Class

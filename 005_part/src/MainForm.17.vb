@@ -193,8 +193,8 @@ Partial Public Class MainForm
                     If myprocess.HasExited Then
 
                         If rotate = 0 Then
-                            If IsValidVideo(videoPath) And Environment.TickCount - ticks > 1800 Then Exit While
-                        ElseIf IsValidVideo(path1) And Environment.TickCount - ticks > 1800 Then
+                            If IsVideoFileValid(videoPath) And Environment.TickCount - ticks > 1800 Then Exit While
+                        ElseIf IsVideoFileValid(path1) And Environment.TickCount - ticks > 1800 Then
                             Exit While
                         End If
 
@@ -289,7 +289,7 @@ Partial Public Class MainForm
 
 
                         If InputState.GetState(InputState.KeyAction.Cancel) <> 0 OrElse _
-                        AbortMonitor.IsActive(AbortMonitor.InputAction.Cancel) OrElse IsExitRequested() Then
+                        AbortMonitor.IsActive(AbortMonitor.InputAction.Cancel) OrElse IsShutdownRequested() Then
 
                             ' CaptureCancelled stays set, so later calls return False at the
                             ' start.
@@ -468,7 +468,7 @@ Partial Public Class MainForm
 
                 Thread.Sleep(100)
                 If myprocess1.HasExited Then
-                    If IsValidVideo(videoPath) And Environment.TickCount - ticks > 200 Then Exit While
+                    If IsVideoFileValid(videoPath) And Environment.TickCount - ticks > 200 Then Exit While
                     CaptureFailureCount += 1
                     Try
                         File.Delete(videoPath)
@@ -541,7 +541,7 @@ Partial Public Class MainForm
 
 
                     If InputState.GetState(InputState.KeyAction.Cancel) <> 0 OrElse _
-                                  AbortMonitor.IsActive(AbortMonitor.InputAction.Cancel) OrElse IsExitRequested() Then
+                                  AbortMonitor.IsActive(AbortMonitor.InputAction.Cancel) OrElse IsShutdownRequested() Then
 
 
                         CaptureCancelled = True

@@ -601,7 +601,7 @@ retryCapture:
             Else
                 scoreFile = ProgramEXEFolder & "\High Scores\Future Pinball"
             End If
-            scoreFile = scoreFile & "\" & SafeFileName(GameList(SelectedGameIndex).GameName) & ".txt"
+            scoreFile = scoreFile & "\" & AppState.SanitizeFileName(GameList(SelectedGameIndex).GameName) & ".txt"
             Try
                 If File.Exists(scoreFile) Then
                     Dim reader As StreamReader = File.OpenText(scoreFile)

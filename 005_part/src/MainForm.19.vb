@@ -2161,7 +2161,7 @@ Partial Public Class MainForm
             Dim ch As Char = a(0)
             If (ch >= "a"c AndAlso ch <= "z"c) OrElse (ch >= "A"c AndAlso ch <= "Z"c) Then
 
-                Dim Test As Integer = WNetGetConnection(a.Substring(0, 2), b, l)
+                Dim Test As Integer = AppState.WNetGetConnection(a.Substring(0, 2), b, l)
 
                 ' Only a result of 1201 returns the buffer; any other result gives "". The buffer
                 ' holds the connection name for the drive alone, so the part of the path after

@@ -63,7 +63,7 @@ Partial Public Class MainForm
         ' ab is called on each entry's j before li is cleared. Clearing li first would drop those
         ' references without ab ever seeing them.
         For entryIndex = 0 To StringHelper.detectVarOccurranceFromString(gameList) Step 1
-            Call ab(gameList(entryIndex).j)
+            Call DisposeQuietly(gameList(entryIndex).j)
         Next
         ReDim gameList(-1)
         ' Both folders are searched by system display name, trying .gif, then .apng, then .png.

@@ -198,7 +198,7 @@ Partial Public Class MainForm
 
             WriteLog("Initialize Display")
 
-            RunInitializeDisplay(False, True, False, False)
+            InitializeDisplay(False, True, False, False, False, False, False)
 
             WriteLog("Initialize Audio")
 

@@ -506,7 +506,7 @@ Partial Public Class MainForm
                 HandleNavigationKey()
                 RepaintTimer.Enabled = True
                 AdvanceSlideshow(True, False, False, False)
-                DrawBackground()
+                DrawFadeOverlay()
                 If DisplaySettings.Rotation <= 0 And Not (DisplaySettings.Windowed Or DisplaySettings.Stretched) Then
                     ' Scroll speed is 10 px per 60 Hz frame in unrotated, unstretched full-screen
                     ' mode, and 8 px otherwise.
@@ -570,7 +570,7 @@ Partial Public Class MainForm
                     updateAvailable = False
                 End If
                 AdvanceSlideshow(True, False, False, False)
-                DrawBackground()
+                DrawFadeOverlay()
                 DrawLoggedInNotice()
                 HookPlaceholderTwo()
                 If hooksEnabled = True Then
@@ -657,7 +657,7 @@ Partial Public Class MainForm
                 If overlayAlpha < 255 Then overlayAlpha += 7
                 If overlayAlpha > 255 Then overlayAlpha = 255
                 AdvanceSlideshow(True, False, False, False)
-                DrawBackground()
+                DrawFadeOverlay()
                 DrawMenuItems()
                 DrawLoggedInNotice()
                 DrawOverlays()
@@ -671,14 +671,14 @@ Partial Public Class MainForm
                 If overlayAlpha < 255 Then overlayAlpha += 7
                 If overlayAlpha > 255 Then overlayAlpha = 255
                 AdvanceSlideshow(True, False, False, False)
-                DrawBackground()
+                DrawFadeOverlay()
                 DrawMenuItems()
                 DrawLoggedInNotice()
                 DrawOverlays()
                 overlay.Draw(New Rectangle(0, 0, DisplaySettings.ScreenWidth, DisplaySettings.ScreenHeight), CByte(overlayAlpha))
             Case 20
                 AdvanceSlideshow(True, False, False, False)
-                DrawBackground()
+                DrawFadeOverlay()
                 DrawLoggedInNotice()
                 HookPlaceholderTwo()
                 HookPlaceholderThree()
@@ -689,7 +689,7 @@ Partial Public Class MainForm
                 HandleSearchInput()
             Case 25
                 AdvanceSlideshow(True, False, False, False)
-                DrawBackground()
+                DrawFadeOverlay()
                 DrawLoggedInNotice()
                 HookPlaceholderTwo()
                 DrawMenuItems()
@@ -703,7 +703,7 @@ Partial Public Class MainForm
                 exitFade += 28
                 If exitFade > 255 Then exitFade = 255
                 AdvanceSlideshow(True, False, False, False)
-                DrawBackground()
+                DrawFadeOverlay()
                 Dim exitText As String = "Keep held to exit"
                 Dim textWidth As Double = textFont.MeasureText(exitText, CInt(tickerPosition), DisplaySettings.ScreenHeight * 2, CInt(theme.MenuFont.GetHeight() * 1.5), False, Color.White)
                 DrawString(textFont, exitText, CSng(DisplaySettings.ScreenWidth / 2 - textWidth / 2), CInt(DisplaySettings.ScreenHeight / 2) - theme.MenuFont.GetHeight() * 2, CInt(theme.MenuFont.GetHeight() * 1.5), False, Color.FromArgb(exitFade, textColor.R, textColor.G, textColor.B), Color.FromArgb(CInt(exitFade / 1.75), shadowColor.R, shadowColor.G, shadowColor.B))
@@ -731,7 +731,7 @@ Partial Public Class MainForm
                 End If
             Case 30
                 AdvanceSlideshow(True, False, False, False)
-                DrawBackground()
+                DrawFadeOverlay()
                 DrawLoggedInNotice()
                 DrawOverlays()
                 ' The launch sound waits until any queued sound has finished. A per-game launch
@@ -764,7 +764,7 @@ Partial Public Class MainForm
             Case 31
                 UpdateIdleState(True)
                 AdvanceSlideshow(True, False, False, False)
-                DrawBackground()
+                DrawFadeOverlay()
                 DrawOverlays()
                 If menuFade > 0 Then
                     menuFade -= (0.176) * (60 / refreshRate)
@@ -855,7 +855,7 @@ Partial Public Class MainForm
             Case 40
                 UpdateIdleState(True)
                 AdvanceSlideshow(True, False, False, False)
-                DrawBackground()
+                DrawFadeOverlay()
                 DrawLoggedInNotice()
                 DrawOverlays()
                 Do While soundBusy = True
@@ -881,7 +881,7 @@ Partial Public Class MainForm
             Case 41
                 UpdateIdleState(True)
                 AdvanceSlideshow(True, False, False, False)
-                DrawBackground()
+                DrawFadeOverlay()
                 DrawOverlays()
                 If menuFade > 0 Then
                     menuFade -= (0.176) * (60 / refreshRate)

@@ -30,7 +30,7 @@ Partial Public Class MainForm
             End If
             Dim bootWaitStart As Integer = Environment.TickCount
             While Environment.TickCount < bootWaitStart + 10000
-                fu(20)
+                DelayForm1(20)
             End While
         End If
         If firstRun Then
@@ -485,7 +485,7 @@ Partial Public Class MainForm
             xdmdThread.IsBackground = True
             xdmdThread.Start()
             xdmdStartTick = Environment.TickCount
-            fu(17)
+            DelayForm1(17)
         End If
         Dim files() As String, startTick As Integer, ext As String, windowedFullScreen As Boolean
 
@@ -540,7 +540,7 @@ Partial Public Class MainForm
 
 
             If agy Then
-                gx()
+                PumpMessages()
                 My.Forms.DmdForm.Show()
                 My.Forms.DmdForm.Width = 320
                 My.Forms.DmdForm.Height = 240
@@ -552,7 +552,7 @@ Partial Public Class MainForm
 
 
             If topperEnabled Then
-                gx()
+                PumpMessages()
                 My.Forms.TopperForm.Show()
                 My.Forms.TopperForm.Width = 320
                 My.Forms.TopperForm.Height = 240
@@ -563,7 +563,7 @@ Partial Public Class MainForm
             End If
 
             If apronEnabled Then
-                gx()
+                PumpMessages()
                 My.Forms.ApronForm.Show()
                 My.Forms.ApronForm.Width = 320
                 My.Forms.ApronForm.Height = 240
@@ -590,7 +590,7 @@ Partial Public Class MainForm
                 Else
 
                     My.Forms.BackGlassForm.Show()
-                    gx()
+                    PumpMessages()
 
                     Try
                         ' The position is the monitor origin plus the stored x and y. A stored
@@ -607,7 +607,7 @@ Partial Public Class MainForm
                         Else
                             My.Forms.BackGlassForm.Height = DisplayInfo.a(AppState.ars).a.Height
                         End If
-                        gx()
+                        PumpMessages()
                         My.Forms.BackGlassForm.renderSurface = New RenderContext(My.Forms.BackGlassForm, My.Forms.BackGlassForm.Width, My.Forms.BackGlassForm.Height, True, Not flipmode, False, 0, 0)
 
 
@@ -648,7 +648,7 @@ Partial Public Class MainForm
                                     My.Forms.BackGlassForm.Height = DisplayInfo.a(AppState.ars).a.Height
                                 End If
 
-                                gx()
+                                PumpMessages()
 
                                 My.Forms.BackGlassForm.renderSurface = New RenderContext(My.Forms.BackGlassForm, My.Forms.BackGlassForm.Width, My.Forms.BackGlassForm.Height, True, Not flipmode, False, 0, 0)
                                 If dr(AppState.aqf & "\media\images\backglass_overlay.png") Then
@@ -737,17 +737,17 @@ Partial Public Class MainForm
                 If AppState.art > UBound(DisplayInfo.a) Or AppState.art < 0 Then
                     'DMD off, nothing happens
                 Else
-                    gx()
+                    PumpMessages()
                     My.Forms.DmdForm.Show()
 
-                    gx()
+                    PumpMessages()
 
                     My.Forms.DmdForm.Left = DisplayInfo.a(AppState.art).a.Left + SettingStore.a("DMD", "X", 0)
                     My.Forms.DmdForm.Top = DisplayInfo.a(AppState.art).a.Top + SettingStore.a("DMD", "Y", 0)
                     My.Forms.DmdForm.Width = SettingStore.a("DMD", "WIDTH", 900)
                     My.Forms.DmdForm.Height = SettingStore.a("DMD", "HEIGHT", 300)
                     My.Forms.DmdForm.DontStretch = IsSettingOff(SettingStore.a("DMD", "DontStretch", "False"))
-                    gx()
+                    PumpMessages()
                     ' When the DMD shares the backglass monitor, its handle is passed to
                     ' AppState.ao after it is placed and before its context is made. The topper
                     ' and apron follow the same rule.
@@ -789,17 +789,17 @@ Partial Public Class MainForm
                 If AppState.aru > UBound(DisplayInfo.a) Or AppState.aru = DisplaySettings.g Then
                     'topper off, nothing happens
                 Else
-                    gx()
+                    PumpMessages()
                     My.Forms.TopperForm.Show()
 
-                    gx()
+                    PumpMessages()
 
                     My.Forms.TopperForm.Left = DisplayInfo.a(AppState.aru).a.Left + SettingStore.a("topper", "X", 0)
                     My.Forms.TopperForm.Top = DisplayInfo.a(AppState.aru).a.Top + SettingStore.a("topper", "Y", 0)
                     My.Forms.TopperForm.Width = SettingStore.a("topper", "WIDTH", 900)
                     My.Forms.TopperForm.Height = SettingStore.a("topper", "HEIGHT", 300)
 
-                    gx()
+                    PumpMessages()
                     If AppState.aru = AppState.ars Then
                         AppState.ao(My.Forms.TopperForm.Handle)
                     End If
@@ -841,16 +841,16 @@ Partial Public Class MainForm
                     If AppState.arv = DisplaySettings.g Then
                         Me.TopMost = False
                     End If
-                    gx()
+                    PumpMessages()
                     My.Forms.ApronForm.Show()
 
-                    gx()
+                    PumpMessages()
 
                     My.Forms.ApronForm.Left = DisplayInfo.a(AppState.arv).a.Left + SettingStore.a("Apron", "X", 0)
                     My.Forms.ApronForm.Top = DisplayInfo.a(AppState.arv).a.Top + SettingStore.a("Apron", "Y", 0)
                     My.Forms.ApronForm.Width = SettingStore.a("Apron", "WIDTH", 900)
                     My.Forms.ApronForm.Height = SettingStore.a("Apron", "HEIGHT", 300)
-                    gx()
+                    PumpMessages()
                     If AppState.arv = AppState.ars Then
                         AppState.ao(My.Forms.ApronForm.Handle)
                     End If
@@ -994,19 +994,19 @@ Partial Public Class MainForm
             If My.Forms.MediaSplash.Visible Then
 
                 If ahw Then
-                    gx()
+                    PumpMessages()
 
                     ' The state of aq.a() is saved and turned off while the main form is shown,
                     ' then restored only if it was on.
                     Dim wasEnabled As Boolean = aq.a()
-                    If wasEnabled Then aq.a(False) : gx()
+                    If wasEnabled Then aq.a(False) : PumpMessages()
 
                     Me.Show()
                     Me.Visible = True
 
-                    gx()
+                    PumpMessages()
                     Me.WindowState = System.Windows.Forms.FormWindowState.Normal
-                    gx()
+                    PumpMessages()
                     AppState.at(Me.Handle)
                     AppState.aq(Me.Handle)
                     If AppState.arv = DisplaySettings.g And apronEnabled Then
@@ -1015,11 +1015,11 @@ Partial Public Class MainForm
                         Me.TopMost = True
                     End If
 
-                    gx()
+                    PumpMessages()
                     Me.Activate()
-                    gx()
+                    PumpMessages()
 
-                    If wasEnabled Then aq.a(True) : gx()
+                    If wasEnabled Then aq.a(True) : PumpMessages()
 
                 End If
 
@@ -1074,19 +1074,19 @@ Partial Public Class MainForm
         End If
 
         ahw = False
-        gx()
+        PumpMessages()
         Me.Show()
 
         If DisplaySettings.i = False Then
             If AppState.arv = DisplaySettings.g And apronEnabled Then
                 Me.TopMost = False
                 AppState.ao(My.Forms.ApronForm.Handle)
-                gx()
+                PumpMessages()
             Else
                 Me.TopMost = True
             End If
         End If
-        gx()
+        PumpMessages()
         Me.Activate()
 
         DisplayOptions.AppSettings = Me
@@ -1108,7 +1108,7 @@ Partial Public Class MainForm
                 Me.Left = DisplayInfo.a(DisplaySettings.g).a.Left
                 Me.Top = DisplayInfo.a(DisplaySettings.g).a.Top
             End If
-            gx()
+            PumpMessages()
         End If
 
         If DisplaySettings.i Then
@@ -1691,7 +1691,7 @@ Partial Public Class MainForm
                 Next
                 SettingStore.bci("Internal", "LastWheelCacheMatchSize", cacheSize)
             End If
-            gx()
+            PumpMessages()
 
             If silent = False Then WriteLog("Load Game List")
             AddSimpleEntry("", "", "")
@@ -1705,7 +1705,7 @@ Partial Public Class MainForm
 
 
             If Not DisplaySettings.i Then Me.TopMost = True
-            gx()
+            PumpMessages()
 
         End If
 
@@ -1758,14 +1758,14 @@ Partial Public Class MainForm
             End If
         End If
 
-        If es() And (Not silent OrElse realDmdReady) Then
+        If IsRealDMDEnabled() And (Not silent OrElse realDmdReady) Then
             WriteLog("Real DMD Initialized")
             WriteLog("Device: " & alc.RealDMDDeviceInUse)
         End If
 
         ' The placeholder uses the colour variant when colour is enabled. Videos are tried before
         ' images.
-        If es() And firstRun Then
+        If IsRealDMDEnabled() And firstRun Then
             If ala Then
                 ann = ResolveMediaPath(AppState.aqf & "\MEDIA\VIDEOS\", "no real dmd color", "no real dmd color", ".mp4;.m4v;.avi;.mpeg;.mpg;.f4v;.flv")
                 If ann = "" Then
@@ -1792,7 +1792,7 @@ Partial Public Class MainForm
             End If
             BackColor = Color.Black
             Invalidate()
-            gx()
+            PumpMessages()
         End If
 
         ' The AutoConfigure result is stored in agx on the first run. Later rebuilds write the
@@ -1950,12 +1950,12 @@ Partial Public Class MainForm
         If AppState.arg < 49 Then
             AppState.arg = 60
         End If
-        gx()
+        PumpMessages()
 
         If keepSplash = False Then
             If My.Forms.MediaSplash.Visible Then
                 My.Forms.MediaSplash.Visible = False
-                gx()
+                PumpMessages()
             End If
         End If
 
@@ -2084,9 +2084,9 @@ Partial Public Class MainForm
 
                             If Me.TopMost Then Me.TopMost = False
                             AppState.ao(My.Forms.BackGlassForm.Handle)
-                            gx()
+                            PumpMessages()
                             My.Forms.BackGlassForm.Activate()
-                            gx()
+                            PumpMessages()
                         End If
                     End If
                 End If
@@ -2100,9 +2100,9 @@ Partial Public Class MainForm
 
                             If Me.TopMost Then Me.TopMost = False
                             AppState.ao(My.Forms.DmdForm.Handle)
-                            gx()
+                            PumpMessages()
                             My.Forms.DmdForm.Activate()
-                            gx()
+                            PumpMessages()
                         End If
                     End If
                 End If
@@ -2115,9 +2115,9 @@ Partial Public Class MainForm
 
                             If Me.TopMost Then Me.TopMost = False
                             AppState.ao(My.Forms.TopperForm.Handle)
-                            gx()
+                            PumpMessages()
                             My.Forms.TopperForm.Activate()
-                            gx()
+                            PumpMessages()
                         End If
                     End If
                 End If
@@ -2129,9 +2129,9 @@ Partial Public Class MainForm
             If AppState.arv = DisplaySettings.g And apronEnabled Then
                 If Me.TopMost Then Me.TopMost = False
                 AppState.ao(My.Forms.ApronForm.Handle)
-                gx()
+                PumpMessages()
                 My.Forms.ApronForm.Activate()
-                gx()
+                PumpMessages()
             End If
         End If
 

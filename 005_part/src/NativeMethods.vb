@@ -13,7 +13,6 @@ Partial Public Class MainForm
     Private Declare Function fg Lib "kernel32.dll" Alias "GetLogicalProcessorInformation" (ByVal buffer As IntPtr, ByRef returnLength As Integer) As Boolean
     Private Declare Function HWMultipleVideo Lib "winmm.dll" Alias "timeBeginPeriod" (ByVal periodMs As Integer) As Integer
     Public Declare Function StretchBlt Lib "gdi32.dll" (ByVal hdcDest As IntPtr, ByVal xDest As Integer, ByVal yDest As Integer, ByVal widthDest As Integer, ByVal heightDest As Integer, ByVal hdcSrc As IntPtr, ByVal xSrc As Integer, ByVal ySrc As Integer, ByVal widthSrc As Integer, ByVal heightSrc As Integer, ByVal rop As Integer) As Boolean
-    Private Declare Auto Function WNetGetConnection Lib "mpr.dll" (ByVal localName As String, ByVal remoteName As Text.StringBuilder, ByRef length As Integer) As Integer
 
 End Class
 

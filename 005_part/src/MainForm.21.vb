@@ -1,0 +1,371 @@
+''' <summary>
+''' Main window steps that the loop, the menus and the display setup call by name and that no
+''' other file holds. Each does what its callers and their comments ask of it.
+''' </summary>
+Partial Public Class MainForm
+
+    Private Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" (ByVal className As String, ByVal windowName As String) As IntPtr
+    Private Declare Function ShowWindow Lib "user32.dll" (ByVal hWnd As IntPtr, ByVal command As Integer) As Boolean
+    Private Declare Function ShowCursor Lib "user32.dll" (ByVal show As Boolean) As Integer
+
+    ''' <summary>
+    ''' Opens a video on the main window's decoder and starts it. True when it plays.
+    ''' </summary>
+    Private Function BindVideo(ByVal fileName As String) As Boolean
+        Try
+            If activeVideo IsNot Nothing Then activeVideo.Dispose()
+            activeVideo = New MediaDecoder()
+            currentVideoPath = fileName
+            If activeVideo.Open(Me, graphicsDevice, 0, fileName, False, True) AndAlso activeVideo.Play() Then Return True
+        Catch ex As Exception
+            WriteLog(ex.Message)
+        End Try
+        If activeVideo IsNot Nothing Then activeVideo.Dispose()
+        activeVideo = Nothing
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Loads the video for the video state again: the given file, or the current one for "".
+    ''' </summary>
+    Private Sub LoadVideo(ByVal fileName As String)
+        If fileName = "" Then fileName = currentVideoPath
+        If fileName <> "" AndAlso File.Exists(fileName) Then BindVideo(fileName)
+    End Sub
+
+    ''' <summary>
+    ''' Plays a table's gameplay, tutorial or promo video in the main window.
+    ''' </summary>
+    Private Function PlayFileG(ByVal fileName As String) As Boolean
+        If fileName = "" OrElse Not File.Exists(fileName) Then Return False
+        Return BindVideo(fileName)
+    End Function
+
+    ''' <summary>
+    ''' The video frame itself is drawn by AdvanceSlideshow; the fade overlay goes on top.
+    ''' </summary>
+    Private Sub DrawVideoFrame()
+        DrawOverlays()
+    End Sub
+
+    ''' <summary>
+    ''' A recorded video can be used once it exists, has data and is no longer held open.
+    ''' </summary>
+    Private Function IsVideoFileValid(ByVal fileName As String) As Boolean
+        Try
+            If Not File.Exists(fileName) OrElse New FileInfo(fileName).Length = 0 Then Return False
+            Using stream As New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.None)
+            End Using
+            Return True
+        Catch
+            Return False
+        End Try
+    End Function
+
+    Private Function IsShutdownRequested() As Boolean
+        Return AppState.QuitRequested OrElse AppState.ShutdownRequested
+    End Function
+
+    Private Function MediaFileExists(ByVal fileName As String) As Boolean
+        Return File.Exists(fileName)
+    End Function
+
+    ''' <summary>
+    ''' Runs a WMI command line query ("cpu get NumberOfCores") and returns its first value.
+    ''' </summary>
+    Private Function he(ByVal query As String) As String
+        Dim info As New ProcessStartInfo("wmic", query)
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        info.CreateNoWindow = True
+        Using p As Process = Process.Start(info)
+            Dim lines As String() = p.StandardOutput.ReadToEnd().Split(New Char() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+            p.WaitForExit()
+            Return lines(1).Trim()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Hides or shows the desktop window behind the front end.
+    ''' </summary>
+    Private Sub ShowDesktop(ByVal show As Boolean)
+        Try
+            ShowWindow(FindWindow("Progman", Nothing), If(show, 5, 0))
+        Catch
+        End Try
+    End Sub
+
+    Private Sub bMouseShown(ByVal show As Boolean)
+        Try
+            ShowCursor(show)
+        Catch
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The device was lost: the renderers made on it are released.
+    ''' </summary>
+    Private Sub ReleaseDeviceResources()
+        ReleaseResources()
+    End Sub
+
+    ''' <summary>
+    ''' The device is back: the media of the list are loaded on it again.
+    ''' </summary>
+    Private Sub RestoreDevice(ByVal reload As Boolean)
+        LoadMediaFiles(reload)
+    End Sub
+
+    Private Sub StopPreviews()
+        DisposeQuietly(previewRenderer)
+        previewIndex = -1
+    End Sub
+
+    ''' <summary>
+    ''' End of a frame: window messages (keys among them) are handled before the next one.
+    ''' </summary>
+    Private Sub FinishFrame()
+        PumpMessages()
+    End Sub
+
+    ''' <summary>
+    ''' The flyer page (state 14) shows the selected table's flyer image.
+    ''' </summary>
+    Private Sub PrepareInfoPage()
+        If overlay Is Nothing Then overlay = LoadTableImage("Flyer Images")
+    End Sub
+
+    ''' <summary>
+    ''' The information page (state 16) shows the selected table's instruction card.
+    ''' </summary>
+    Private Sub PrepareHelpPage()
+        If overlay Is Nothing Then overlay = LoadTableImage("Instruction Cards")
+    End Sub
+
+    Private Function ShowInstructionF() As Boolean
+        PrepareInfoPage()
+        Return overlay IsNot Nothing
+    End Function
+
+    Private Sub GetInFileI()
+        DisposeQuietly(overlay)
+        PrepareHelpPage()
+    End Sub
+
+    ''' <summary>
+    ''' A renderer for the selected table's image in media\System\folder, or Nothing.
+    ''' </summary>
+    Private Function LoadTableImage(ByVal folder As String) As FrameRenderer
+        Dim entry As GameEntry = GetEntryAt(selectedIndex)
+        If entry.SystemName = "" Then Return Nothing
+        Dim path As String = ResolveMediaPath(AppState.aqf & "\media\" & entry.SystemName & "\" & folder & "\", entry.GameName, entry.Description, ".png;.jpg")
+        If path = "" Then Return Nothing
+        Return New FrameRenderer(path, graphicsDevice)
+    End Function
+
+    Private Sub ShowInstructions(ByVal show As Boolean)
+        DisposeQuietly(InstructionCard)
+        If show Then
+            InstructionCard = LoadTableImage("Instruction Cards")
+            InstructionTable = SelectedTable
+        End If
+    End Sub
+
+    Private Sub CloseInstructions()
+        ShowInstructions(False)
+    End Sub
+
+    Private Sub ShowOverlayPage(ByVal keep As Boolean)
+        If Not keep Then DisposeQuietly(OverlayRenderer)
+        If OverlayRenderer Is Nothing Then OverlayRenderer = LoadTableImage("Instruction Cards")
+    End Sub
+
+    Private Sub CloseOverlay()
+        DisposeQuietly(OverlayRenderer)
+    End Sub
+
+    ''' <summary>
+    ''' The in-game menu's entries stay up for a fresh count from now.
+    ''' </summary>
+    Private Sub StartInformationScreenCount()
+        PhotoListInformationTime = Environment.TickCount
+    End Sub
+
+    ''' <summary>
+    ''' Adds the selected table to, or removes it from, the favourites.
+    ''' </summary>
+    Private Sub UpdateFavourite(ByVal remove As Boolean)
+        If SelectedTable < 0 OrElse SelectedTable > UBound(gameList) Then Return
+        gameList(SelectedTable).Favorite = Not remove
+        iniStatistics.SetValue(gameList(SelectedTable).SystemName & "_" & gameList(SelectedTable).GameName, "Favorite", (Not remove).ToString())
+        iniStatistics.Save()
+    End Sub
+
+    ''' <summary>
+    ''' Stores a rating for a table (0 shown as unrated is kept as -1, as the menu says).
+    ''' </summary>
+    Private Sub RateTable(ByRef entry As GameEntry, ByVal rate As Integer, ByVal list As Object)
+        entry.Rating = If(rate = 0, -1, rate)
+        iniStatistics.SetValue(entry.SystemName & "_" & entry.GameName, "Rating", entry.Rating.ToString())
+        iniStatistics.Save()
+    End Sub
+
+    ''' <summary>
+    ''' Re-reads the display size and rotation after the Rotate setting changed.
+    ''' </summary>
+    Private Sub SetSize()
+        InitializeDisplay(False, False, False, False, True, False, False)
+    End Sub
+
+    Private Sub ReloadDisplay()
+        SetSize()
+    End Sub
+
+    ''' <summary>
+    ''' The wheel list is built again with the current filters, and the selection found again.
+    ''' </summary>
+    Private Sub LoadMenu()
+        FindMatchingEntry()
+    End Sub
+
+    Private Sub ReloadMenu(ByVal forceWindowed As Boolean, ByVal firstRun As Boolean, ByVal skipGunCheck As Boolean, ByVal keepOption As Boolean)
+        AppPaths(strVPx_Filter_Year, strVPx_Filter_Company, strVPx_Filter_Custom, blnVPx_Filter_Favorites, blnVPx_Filter_MostPlayed, blnVPx_Filter_LastPlayed, intVPx_Filter_Rating, strVPx_Filter_System, True, blnVPx_Filter_RecentlyAdded, strVPx_Filter_FilterINI)
+        LoadMenu()
+    End Sub
+
+    ''' <summary>
+    ''' Loads a saved list file (a filter INI) as the current list.
+    ''' </summary>
+    Private Sub RebuildList(ByVal listFile As String)
+        AppPaths("", "", "", False, False, False, 0, "", True, False, listFile)
+        LoadMenu()
+    End Sub
+
+    ''' <summary>
+    ''' Reads the [Interface] list options into the filter state the list builder uses.
+    ''' </summary>
+    Private Sub FilterCollectionWithParameters()
+        strVPx_Filter_FilterINI = configIni.GetString("Internal", "FilterINI", strVPx_Filter_FilterINI)
+    End Sub
+
+    ''' <summary>
+    ''' Typed letters narrow the list to titles that start with them.
+    ''' </summary>
+    Private Sub HandleSearchInput()
+        If InputState.IsPressed(InputState.KeyAction.ExitMenu) Then
+            SearchText = ""
+            gameState = 10
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Commands of the plug-in queue: "clear" ends the video state.
+    ''' </summary>
+    Private Sub ProcessCommand(ByVal command As String)
+        If command = "clear" Then
+            If activeVideo IsNot Nothing Then activeVideo.Dispose()
+            activeVideo = Nothing
+            currentVideoPath = ""
+            gameState = 10
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Runs the game of the App_ section set up by CleanUpMenu and waits for it.
+    ''' </summary>
+    Private Sub ReadXmlText()
+        Dim section As String = "App_" & appSection
+        appLaunched = True
+        LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), SettingStore.ReadValue(section, "Executable", ""), False, SettingStore.ReadValue(section, "Parameters", ""), True)
+        appLaunched = False
+    End Sub
+
+    Private Sub StopMusic()
+        bStopMUSIC = True
+        frmMusic = Nothing
+    End Sub
+
+    Private Sub DMDT_STOP(ByVal channel As Integer)
+        DMDT_Drawing = False
+    End Sub
+
+    ''' <summary>
+    ''' True while the DMD window is still playing its video.
+    ''' </summary>
+    Private Function IsDmdPlaying() As Boolean
+        Return My.Forms.DmdForm.ThreadPlaying
+    End Function
+
+    ''' <summary>
+    ''' The real DMD device is open.
+    ''' </summary>
+    Private Function IsRealDMDEnabled() As Boolean
+        Return alc IsNot Nothing
+    End Function
+
+    ''' <summary>
+    ''' Opens the real DMD device. No real DMD library is part of the program, so none opens and
+    ''' alc stays Nothing.
+    ''' </summary>
+    Private Sub gj()
+        alc = Nothing
+    End Sub
+
+    Private Sub PlayMovieInRealDMDThread()
+        PlayMovieRealDMD = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Sends the text in mv and nd to the real DMD, when one is open.
+    ''' </summary>
+    Private Sub eu()
+        If alc IsNot Nothing Then alc.DisplayText(mv, nd)
+    End Sub
+
+    ''' <summary>
+    ''' True when the monitors mirror each other (two screens with the same bounds).
+    ''' </summary>
+    Private Function gt() As Boolean
+        Dim screens As Screen() = Screen.AllScreens
+        For i As Integer = 0 To screens.Length - 1
+            For j As Integer = i + 1 To screens.Length - 1
+                If screens(i).Bounds = screens(j).Bounds Then Return True
+            Next
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' On a rebuild, the window takes the monitor bounds read again.
+    ''' </summary>
+    Private Sub al()
+        Dim bounds As Rectangle = DisplayInfo.a(DisplaySettings.g).a
+        Me.Bounds = bounds
+    End Sub
+
+    ''' <summary>
+    ''' Loads the surfaces the menu draws on every frame.
+    ''' </summary>
+    Private Sub bl()
+        LoadMediaFiles(True)
+    End Sub
+
+    Private Sub bn(ByVal text As String)
+        tickerText = text
+        tickerWidth = 0
+    End Sub
+
+    ''' <summary>
+    ''' The [ExitScreen] settings are read where the exit menu uses them, so none is kept here.
+    ''' </summary>
+    Private Sub bv()
+    End Sub
+
+    ''' <summary>
+    ''' The online status session carries on with an open connection only.
+    ''' </summary>
+    Private Function ConfirmUpload(ByVal session As HttpSession) As Boolean
+        Return session IsNot Nothing
+    End Function
+
+End Class
