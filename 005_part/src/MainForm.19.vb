@@ -36,7 +36,7 @@ Partial Public Class MainForm
 
             ' The file is opened and closed for every line, so nothing stays locked between lines.
             ' If the LOG folder is missing or the write fails, the line is dropped silently.
-            logWriter = File.AppendText(AppState.AppPath + "\LOG\log.txt")
+            logWriter = File.AppendText(AppState.AppPath + "\log\log.txt")
             Dim dt As DateTime = DateTime.Now
             ' Timestamp is hh:mm:ss.cc with hundredths. Example: 478 ms gives Floor(47.8) = 47, so
             ' "09:05:03.47", and 5 ms gives "00".
@@ -694,14 +694,14 @@ Partial Public Class MainForm
 
         ' Slots PlugIn_1 to PlugIn_20 are read; element 0 of bool stays unused.
         For i = 1 To 20
-            bool(i) = IniReader.ReadValue("PlugIn_" + (i).ToString, "Enabled", False)
+            bool(i) = SettingStore.ReadValue("PlugIn_" + (i).ToString, "Enabled", False)
         Next
 
         For Each s In Directory.GetFiles(AppState.AppPath + "\PlugIns", "*.dll")
             For i = 1 To 20
                 ' A DLL loads once for each enabled slot whose name matches its file name,
                 ' ignoring case. Two slots naming the same file load it twice.
-                If bool(i) = True AndAlso IniReader.ReadValue("PlugIn_" + (i).ToString, "name", "").ToLower = LCase(Mid(s, InStrRev(s, "\") + 1)) Then
+                If bool(i) = True AndAlso SettingStore.ReadValue("PlugIn_" + (i).ToString, "name", "").ToLower = LCase(Mid(s, InStrRev(s, "\") + 1)) Then
                     Dim instance As New Object
                     If Config.LoadPlugin(s, instance) Then
                         ' The plugin being set up is always the last element of Plugins, and every
@@ -940,7 +940,7 @@ Partial Public Class MainForm
         Dim array_temp() As String
 
         Dim rdr As StreamReader
-        ReDim aji(60)
+        ReDim amj(60)
         Dim tmp_GroupList() As GroupInfo
         ReDim tmp_GroupList(60)
         i2 = -1 'Next array value to use
@@ -1049,15 +1049,15 @@ Partial Public Class MainForm
         For i = 0 To i2
             If StringHelper.ar(tmp_GroupList(i).c) >= 0 Then
                 q += 1
-                aji(q).b = tmp_GroupList(i).b
-                aji(q).a = tmp_GroupList(i).a
-                ReDim aji(q).c(StringHelper.ar(tmp_GroupList(i).c))
+                amj(q).b = tmp_GroupList(i).b
+                amj(q).a = tmp_GroupList(i).a
+                ReDim amj(q).c(StringHelper.ar(tmp_GroupList(i).c))
                 sAdd = ""
-                Array.Copy(tmp_GroupList(i).c, aji(q).c, StringHelper.ar(tmp_GroupList(i).c) + 1)
+                Array.Copy(tmp_GroupList(i).c, amj(q).c, StringHelper.ar(tmp_GroupList(i).c) + 1)
                 ' Reusing i2 here is harmless to the outer loop: a VB For loop reads its end value
                 ' (i2) once, before the first pass, so the group count it walks is fixed.
-                For i2 = 0 To StringHelper.ar(aji(q).c)
-                    sAdd = StringHelper.ab(aji(q).c(i2).a)
+                For i2 = 0 To StringHelper.ar(amj(q).c)
+                    sAdd = StringHelper.ab(amj(q).c(i2).a)
                     For x = 0 To StringHelper.ar(gameList)
                         'Find all database names and add the group
                         If gameList(x).af <> "" Then
@@ -1080,7 +1080,7 @@ Partial Public Class MainForm
                 tmp(i) = gameList(i).af
             Next
             For i = 0 To q
-                tmp((StringHelper.ar(gameList)) + (i + 1)) = aji(i).b
+                tmp((StringHelper.ar(gameList)) + (i + 1)) = amj(i).b
             Next
             ' Sorting puts equal names next to each other, so comparing with the previous name
             ' removes duplicates. Empty names are dropped.
@@ -1099,8 +1099,8 @@ Partial Public Class MainForm
             ' With no names, lstCount stays -1 and akv becomes empty.
             ReDim Preserve akv(lstCount)
         End If
-        ' With no linked group, q is -1 and aji ends up empty.
-        ReDim Preserve aji(q)
+        ' With no linked group, q is -1 and amj ends up empty.
+        ReDim Preserve amj(q)
     End Sub
 
     Private Sub dv(ByVal index As Integer, ByVal forceUpdate As Boolean, ByVal isNewGame As Boolean)

@@ -98,7 +98,7 @@ Partial Public Class MainForm
             WriteLog("PinballX Core - Version 7.23" & versionNumberStr)
 
             ' Get the temp path
-            strTempPath = System.IO.Path.GetTempPath() & "\PinballX\WheelCache\"
+            akt = System.IO.Path.GetTempPath() & "\PinballX\WheelCache\"
 
             ' Everything below reads from this file. The same instance is written back once by
             ' Save during shutdown.

@@ -37,7 +37,7 @@ Partial Public Class MainForm
 
                     ' The title sound resumes only when at least one table exists and only from
                     ' the Paused state.
-                    If TableList.Count >= 1 Then
+                    If gameList.Length >= 1 Then
                         If AudioEngine.ChannelState(DMDT_Title) = AudioEngine.PlaybackState.Paused Then
                             PlayStream(DMDT_Title)
                         End If

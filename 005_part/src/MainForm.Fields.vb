@@ -29,10 +29,10 @@ Partial Public Class MainForm
     Private aio As Object
     Private aiv As Object
     Private aja As Object()
-    Private aji As Object()
+    Private aji As String()
     Private ajo As Boolean
-    Private ajq As SystemEntry()
-    Private ajt As Object
+    Private ajq As SystemEntry() = {}
+    Private ajt As New List(Of String)
     Private aju As Object
     Private ajy As Object
     Private akl As Object
@@ -62,7 +62,7 @@ Partial Public Class MainForm
     Private amf As Boolean
     Private amh As Headsoft.SWF
     Private ami As Integer
-    Private amj As Object()
+    Private amj As GroupInfo()
     Private amk As Object
     Private aml As Object
     Private amn As Object
@@ -70,7 +70,7 @@ Partial Public Class MainForm
     Private amq As Object
     Private amr As Object
     Private amt As String
-    Private amv As Object()
+    Private amv As CompanyLogo()
     Private amw As Boolean
     Private amz As Object()
     Private ana As Integer
@@ -114,7 +114,7 @@ Partial Public Class MainForm
     Private ArrayMenuUI As Object()
     Private arrowDownRenderer As Object
     Private arrowUpRenderer As Object
-    Private aryAmbiance As Object
+    Private aryAmbiance As New List(Of String)
     Private attractPlayer As Object
     Private attractPlayerId As Object
     Private attractRenderer As Object
@@ -186,7 +186,6 @@ Partial Public Class MainForm
     Private currentListName As Object
     Private currentListPath As Object
     Private CurrentlyPlayingThread As Object
-    Private currentMode As Object
     Private CurrentPlayingCount As Integer
     Private currentSlide As Object
     Private CurrentTable As Object()
@@ -276,7 +275,7 @@ Partial Public Class MainForm
     Private frmVirtualArcade As Object
     Private fullScreenUnderlay As Object
     Private GameDisplay_FPS As Object
-    Private GameList As GameEntry()
+    Private GameList As GameEntry() = {}
     Private Games As Object()
     Private GameSlots1 As GameEntry()
     Private GameSlots2 As GameEntry()
@@ -297,7 +296,7 @@ Partial Public Class MainForm
     Private hideUpdateNotice As Boolean
     Private hm As Boolean
     Private hooksEnabled As Object
-    Private hp As Object()
+    Private hp As GameEntry()
     Private hq As Object
     Private hr As New ArrayList
     Private hs As New ArrayList
@@ -329,7 +328,6 @@ Partial Public Class MainForm
     Private infoBarRows As Object
     Private infoBarSpacing As Object
     Private infoTextRenderer As Object
-    Private IniReader As Object
     Private iniStatistics As IniFile3
     Private InitCursorPosition As Object
     Private InMenu As Boolean
@@ -420,10 +418,10 @@ Partial Public Class MainForm
     Private kx As Object
     Private ky As Object
     Private kz As Object
-    Private la As Object()
+    Private la As InfoLine()
     Private LargeFont As Double
     Private lastActivityTick As Integer
-    Private lastCursorPosition As Object
+    Private lastCursorPosition As Point
     Private lastDrawTick As Integer
     Private lastFrameTick As Integer
     Private lastInputTick As Integer
@@ -435,7 +433,7 @@ Partial Public Class MainForm
     Private lastTick As Integer
     Private latestVersion As String
     Private launchChannel As Object
-    Public LaunchFlags As Object
+    Public LaunchFlags As LaunchOptions
     Private launchSample As Object
     Private launchSoundId As Object
     Private launchSoundStream As Object
@@ -455,7 +453,7 @@ Partial Public Class MainForm
     Private lngGoto As Object
     Private lngMenuTimeout As Integer
     Public Load_Video As Boolean
-    Private loadedListFiles As Object
+    Private loadedListFiles As New List(Of String)
     Private loadedMediaCount As Integer
     Private loadingThread As Threading.Thread
     Private LoadIni As Boolean
@@ -471,7 +469,7 @@ Partial Public Class MainForm
     Private loginSample As Object
     Private LoginSound As Object
     Private LoginState As Integer
-    Private LoginTextList As Object()
+    Private LoginTextList As TextLine()
     Private logLock As New Object
     Private logoFileIndex As New Dictionary(Of String, Integer)
     Private logoFrames As Object()
@@ -531,7 +529,7 @@ Partial Public Class MainForm
     Private mt As String
     Private MusicLayout As Boolean
     Private musicStream As Object
-    Private musicTracks As Object
+    Private musicTracks As New List(Of String)
     Private muteMusicInScreensaver As Object
     Private mv As String
     Private mw As String
@@ -630,9 +628,9 @@ Partial Public Class MainForm
     Private overlayExists As Boolean
     Private overlayPath As String
     Private OverlayRenderer As FrameRenderer
-    Private PauseDuration As Object()
-    Private PendingCommands As Object
-    Private PhotoListInformation As Object()
+    Private PauseDuration(2) As Object
+    Private PendingCommands As New List(Of PendingCommand)
+    Private PhotoListInformation As MenuEntry()
     Private PhotoListInformationT As Integer
     Private PhotoListInformationTime As Integer
     Private PhotoListLogoO As Integer
@@ -716,7 +714,7 @@ Partial Public Class MainForm
     Private SessionKey As String
     Private settingsChanged As Boolean
     Public SettingStore As SettingsStore
-    Private shadowColor As Object
+    Private shadowColor As Color
     Private showFrameOverlay As Object
     Private ShowGameLoadingMedia As Boolean
     Private showInfo As Boolean
@@ -757,7 +755,6 @@ Partial Public Class MainForm
     Private strPartner As Object
     Private strPLAYSPECIFICMUSICTHEME As String
     Private strSelfRestart As Object
-    Private strTempPath As Object
     Private strVPx_Filter_Company As String
     Private strVPx_Filter_Custom As String
     Private strVPx_Filter_FilterINI As String
@@ -771,14 +768,13 @@ Partial Public Class MainForm
     Private Systems As Object()
     Private SystemsMenuEnabled As Boolean
     Private TableItems As TableItem()
-    Private TableList As Object
     Public TableMode As Boolean
     Private TextAreaWidth As Object
     Private TextArray1 As String()
     Private TextArray2 As String()
     Private TextArray3 As String()
     Private TextBuffer As String()
-    Private textColor As Object
+    Private textColor As Color
     Private TextColourFavouriteMode As Color
     Private textFont As Object
     Private TextLines As TextLine()

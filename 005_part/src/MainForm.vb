@@ -50,7 +50,7 @@ Partial Public Class MainForm
 
         ' The queue takes game commands only while it holds 100 or fewer items, which is stricter
         ' than the 200 used for sounds and clears. Mode 4 drops every command.
-        If pendingCommands.Count <= 100 AndAlso currentMode <> 4 Then
+        If pendingCommands.Count <= 100 AndAlso OnlineStatus <> 4 Then
             gameIndex = -1
             For i As Integer = 0 To UBound(gameList)
                 Dim entry As GameEntry = gameList(i)
@@ -83,7 +83,7 @@ Partial Public Class MainForm
 
     Public Sub QueuePlaySound(ByVal soundName As String)
         Dim pending As PendingCommand = Nothing
-        If pendingCommands.Count <= 200 AndAlso currentMode <> 4 Then
+        If pendingCommands.Count <= 200 AndAlso OnlineStatus <> 4 Then
             pending.IsSound = True
             pending.Command = soundName
             pendingCommands.Add(pending)
@@ -92,7 +92,7 @@ Partial Public Class MainForm
 
     Public Sub QueueClear()
         Dim pending As PendingCommand = Nothing
-        If pendingCommands.Count <= 200 AndAlso currentMode <> 4 Then
+        If pendingCommands.Count <= 200 AndAlso OnlineStatus <> 4 Then
             pending.IsClear = True
             pending.Command = "clear"
             pendingCommands.Add(pending)
