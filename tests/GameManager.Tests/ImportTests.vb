@@ -1,0 +1,39 @@
+''' <summary>
+''' The row's import buttons, fed from files on disk.
+''' </summary>
+Public Class ImportTests
+
+    <Fact>
+    Public Sub ImportTableCopiesIntoTablePathAndNamesRow()
+        AppRun.Run(Sub(R)
+                       Dim F = R.Start()
+                       Dim Source As String = R.AppDir & "/Medieval Madness.vpx"
+                       File.WriteAllText(Source, "table")
+                       F.cmdAdd.PerformClick()
+                       Dim NewRow = F.PanelList.Controls.OfType(Of UserControl1).Single(Function(U) U.Name = "n2")
+                       R.PickFile(Source)
+                       NewRow.cmdImportTable.PerformClick()
+                       Assert.Equal("table", File.ReadAllText(R.AppDir & "/tables/Medieval Madness.vpx"))
+                       Assert.Equal("Medieval Madness", NewRow.txtGame.Text)
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ImportWheelCopiesIntoMediaFolderUnderDescription()
+        AppRun.Run(Sub(R)
+                       Dim F = R.Start()
+                       Dim Source As String = R.AppDir & "/picked.png"
+                       File.Copy(AppRun.SampleDir & "/media/visual pinball/wheel images/attack from mars (bally 1995).png", Source)
+                       Dim Row0 = F.PanelList.Controls.OfType(Of UserControl1).Single(Function(U) U.Name = "n0")
+                       Row0.DropImport.SelectedItem = "Wheel"
+                       R.PickFile(Source)
+                       Row0.cmdImport.PerformClick()
+                       ' Media\Visual Pinball\Wheel Images in the code's spelling; the copy lands in the
+                       ' sample's lower-case folder of that name.
+                       Dim Copied = Directory.GetFiles(R.AppDir & "/media", "Attack from Mars (Bally 1995).png", SearchOption.AllDirectories)
+                       Assert.Equal(File.ReadAllBytes(Source), File.ReadAllBytes(Copied.Single))
+                       Assert.Contains("wheel images", Copied.Single.ToLower)
+                   End Sub)
+    End Sub
+
+End Class
