@@ -986,9 +986,10 @@ Partial Public Class MainForm
         Next
         'Build an array of database names
         n = -1
-        t = New String(aja.Count - 1) {}
-        For i = 0 To aja.Count - 1
-            t(i) = StringHelper.ab(aja(i).ToString)
+        ' The names are the loaded list files' paths under Databases, without ".xml".
+        t = New String(loadedListFiles.Count - 1) {}
+        For i = 0 To loadedListFiles.Count - 1
+            t(i) = StringHelper.ab(Path.ChangeExtension(Mid(loadedListFiles(i), Len(AppState.aqf & "\Databases") + 1), Nothing))
         Next
         Array.Sort(t) 'Need to sort for "BinarySearch"
 
@@ -1118,11 +1119,11 @@ Partial Public Class MainForm
         'Use same file as the wheel and game info stuff!
         Dim strFile As String = AppState.av(StringHelper.ag(sTheme & "_" & gameList(index).w, " ", "_"))
 
-        Dim bHasStats As Boolean = js.HasSection(strFile)
+        Dim bHasStats As Boolean = iniStatistics.HasSection(strFile)
         Dim sLastPlayed As String = ""
 
         If bHasStats Then
-            sLastPlayed = js.GetString(strFile, "LastPlayed", "")
+            sLastPlayed = iniStatistics.GetString(strFile, "LastPlayed", "")
         End If
 
         Dim bIsVPX As Boolean = False
@@ -1143,7 +1144,7 @@ Partial Public Class MainForm
 
         'Favorite      ' True if marked as a favorite
         If bHasStats Then
-            gameList(index).aj = IsSettingOff(js.GetString(strFile, "Favorite", "False"))
+            gameList(index).aj = IsSettingOff(iniStatistics.GetString(strFile, "Favorite", "False"))
         Else
             gameList(index).aj = False
         End If
@@ -1153,13 +1154,13 @@ Partial Public Class MainForm
         If isNewGame Then
             If jt < 2 Then
                 Dim x5 As Date = StringHelper.at(8, 1.0, StringHelper.at(0, -2.0, New Date(StringHelper.av().Year, StringHelper.av().Month, StringHelper.av().Day)))
-                js.SetValue(strFile, "DateAdded", x5.ToString)
+                iniStatistics.SetValue(strFile, "DateAdded", x5.ToString)
                 tmpDate = x5
                 gameList(index).be = tmpDate
 
             Else
                 If StringHelper.k(gameList(index).be) = False Then
-                    Dim DateAdded As String = js.GetString(strFile, "DateAdded", "")
+                    Dim DateAdded As String = iniStatistics.GetString(strFile, "DateAdded", "")
                     If DateAdded <> "" Then
                         If StringHelper.j(DateAdded) Then
                             Try
@@ -1174,7 +1175,7 @@ Partial Public Class MainForm
                     ' DateAdded.
                     If Date.Compare(tmpDate, Date.MinValue) = 0 Then
                         tmpDate = StringHelper.av()
-                        js.SetValue(strFile, "DateAdded", tmpDate.ToString)
+                        iniStatistics.SetValue(strFile, "DateAdded", tmpDate.ToString)
                     End If
                     gameList(index).be = tmpDate
                 End If
@@ -1199,16 +1200,16 @@ Partial Public Class MainForm
                 End Try
 
                 'SecondsPlayed ' Total seconds the player has spent in the game
-                gameList(index).an = js.GetLong(strFile, "SecondsPlayed", 0L)
+                gameList(index).an = iniStatistics.GetLong(strFile, "SecondsPlayed", 0L)
                 'TimesPlayed   ' Total number of times the player launched the game. Even Partial plays are counted.
-                gameList(index).am = js.GetLong(strFile, "TimesPlayed", 0L)
+                gameList(index).am = iniStatistics.GetLong(strFile, "TimesPlayed", 0L)
                 'ROM           ' Name of the ROM file that was being played when the database was created.
-                gameList(index).at = js.GetString(strFile, "ROM", "")
+                gameList(index).at = iniStatistics.GetString(strFile, "ROM", "")
                 If StringHelper.ab(gameList(index).t) = StringHelper.ab("visualpinball") Or StringHelper.ab(gameList(index).t) = StringHelper.ab("futurepinball") Or bIsFuturePin Or bIsVPX Then
                     'High Scores
-                    gameList(index).ao = js.GetString(strFile, "HighScore_1", "")
-                    gameList(index).ap = js.GetString(strFile, "HighScore_2", "")
-                    gameList(index).aq = js.GetString(strFile, "HighScore_3", "")
+                    gameList(index).ao = iniStatistics.GetString(strFile, "HighScore_1", "")
+                    gameList(index).ap = iniStatistics.GetString(strFile, "HighScore_2", "")
+                    gameList(index).aq = iniStatistics.GetString(strFile, "HighScore_3", "")
                 End If
 
                 If Not isNewGame Then 'Only when not adding a new game

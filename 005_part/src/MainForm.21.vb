@@ -368,4 +368,24 @@ Partial Public Class MainForm
         Return session IsNot Nothing
     End Function
 
+    ''' <summary>A refresh rate as numerator (a) over denominator (b).</summary>
+    Private Structure RateFraction
+        Public a As UInteger
+        Public b As UInteger
+    End Structure
+
+    ''' <summary>The display mode of a window's monitor path: b is its refresh rate.</summary>
+    Private Structure MonitorPathMode
+        Public b As RateFraction
+    End Structure
+
+    ''' <summary>
+    ''' The display configuration's mode for the monitor a window is on. The display configuration
+    ''' query is a Windows call that is not to be had here, so the rate comes back empty (0 / 0) and
+    ''' the caller keeps the renderer's own rate.
+    ''' </summary>
+    Private Function hb(ByVal window As IntPtr) As MonitorPathMode
+        Return New MonitorPathMode()
+    End Function
+
 End Class

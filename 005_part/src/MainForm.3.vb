@@ -287,15 +287,15 @@ Partial Public Class MainForm
             For sysIdx = 0 To StringHelper.detectVarOccurranceFromString(ajq) Step 1
                 If ajq(sysIdx).a <> "" Then
                     ' And binds tighter than Or, and Not tighter than And, so this reads as anz Or
-                    ' ((Not (kw.i Or kw.k)) And kw.h = 0). Adding brackets elsewhere changes which
+                    ' ((Not (display.i Or display.k)) And display.h = 0). Adding brackets elsewhere changes which
                     ' table artwork, "_Horiz" or plain, is chosen.
-                    If anz Or Not (kw.i Or kw.k) And kw.h = 0 Then
+                    If anz Or Not (display.i Or display.k) And display.h = 0 Then
                         ajq(sysIdx).i = ResolveMediaPathWithFallback(AppState.aqf & "\media\" & ajq(sysIdx).a & "\Default Videos", "No Table_Horiz", "No Table_Horiz", ".mp4;.f4v", True)
                     Else
                         ajq(sysIdx).i = ResolveMediaPathWithFallback(AppState.aqf & "\media\" & ajq(sysIdx).a & "\Default Videos", "No Table", "No Table", ".mp4;.f4v", True)
                     End If
                     If ajq(sysIdx).i = "" Then
-                        If anz Or Not (kw.i Or kw.k) And kw.h = 0 Then
+                        If anz Or Not (display.i Or display.k) And display.h = 0 Then
                             ajq(sysIdx).i = ResolveMediaPathWithFallback(AppState.aqf & "\media\" & ajq(sysIdx).a & "\Default Images", "No Table_Horiz", "No Table_Horiz", ".apng;.png", True)
                         Else
                             ajq(sysIdx).i = ResolveMediaPathWithFallback(AppState.aqf & "\media\" & ajq(sysIdx).a & "\Default Images", "No Table", "No Table", ".apng;.png", True)
@@ -1259,12 +1259,12 @@ Partial Public Class MainForm
             If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 ReDim hp(StringHelper.detectVarOccurranceFromString(gameList))
                 Call WriteLog("Loading Game Statistics and Scores")
-                ku = kt.GetValue("General", "Version", 1)
+                ku = iniStatistics.GetValue("General", "Version", 1)
                 ' kv defaults to two units of dateADD interval code 0 before now. It is replaced
                 ' by the statistics file's last write time whenever that file exists.
                 kv = StringHelper.dateADD(0, -2, StringHelper.dateNOW)
-                If File.Exists(kt.LOC) = True Then
-                    Dim statsInfo As FileInfo = New FileInfo(kt.LOC)
+                If File.Exists(iniStatistics.LOC) = True Then
+                    Dim statsInfo As FileInfo = New FileInfo(iniStatistics.LOC)
                     If DateTime.Compare(statsInfo.LastWriteTime, Nothing) <> 0 Then
                         kv = statsInfo.LastWriteTime
                     End If
@@ -1278,14 +1278,14 @@ Partial Public Class MainForm
                 ' then flushed again with è set. ku is set to 2 so the rest of this run sees the
                 ' new version.
                 If ku < 2 Then
-                    kt.Write("General", "Version", 2)
-                    kt.Flush()
-                    kt.ReadDB()
-                    kt.è = True
-                    kt.Flush()
+                    iniStatistics.Write("General", "Version", 2)
+                    iniStatistics.Flush()
+                    iniStatistics.ReadDB()
+                    iniStatistics.è = True
+                    iniStatistics.Flush()
                     ku = 2
                 Else
-                    kt.Flush()
+                    iniStatistics.Flush()
                 End If
                 ' hp takes li as it stands after all the argument filters above, so later calls
                 ' start from that filtered set. bd is cleared on the hp entries.

@@ -28,7 +28,6 @@ Partial Public Class MainForm
     Private aih As Object
     Private aio As Object
     Private aiv As Object
-    Private aja As Object()
     Private aji As String()
     Private ajo As Boolean
     Private ajq As SystemEntry() = {}
@@ -205,7 +204,7 @@ Partial Public Class MainForm
     Private defaultUnderlay As Object
     Private defaultUnderlayHoriz As Object
     Private desktopMode As Boolean
-    Private display As Object
+    Private display As New ScreenLayout()
     Private DisplayDevice As Object
     Private DisplayExitScreen As Boolean
     Public dmd_orientation As Object
@@ -290,7 +289,6 @@ Partial Public Class MainForm
     Private graphicsReady As Boolean
     Private HardwareVideoCodec As Object
     Private hasRatings As Boolean
-    Private hb As Object()
     Private HelpLayout As Boolean
     Private hideCursorEnabled As Boolean
     Private hideUpdateNotice As Boolean
@@ -404,17 +402,14 @@ Partial Public Class MainForm
     Private jk As RenderContext
     Private jl As Object()
     Private jr As Object
-    Private js As Object
     Private jt As Object
     Private jumpInterval As Object
     Private keepAwakeEnabled As Boolean
     Private keyboardRenderer As Object
     Private KeyList As String()
     Private kj As Object()
-    Private kt As Object
     Private ku As Integer
     Private kv As Object
-    Private kw As Object
     Private kx As Object
     Private ky As Object
     Private kz As Object
