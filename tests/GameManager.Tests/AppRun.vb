@@ -113,13 +113,16 @@ Public Class AppRun
     End Sub
 
     ''' <summary>
-    ''' Answers an open-file dialog with the given file.
+    ''' Answers an open-file dialog with the given file: opens its folder, then picks it by name.
     ''' </summary>
     Public Sub PickFile(ByVal FileName As String)
         Answer(Function(W) W.GetType.FullName.Contains("CommonDialog"),
                Sub(W)
-                   AllControls(W).OfType(Of ComboBox).First(Function(C) C.GetType Is GetType(ComboBox) AndAlso C.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
-                   FindButton(W, "Open").PerformClick()
+                   Dim NameBox As ComboBox = AllControls(W).OfType(Of ComboBox).First(Function(C) C.GetType Is GetType(ComboBox) AndAlso C.DropDownStyle = ComboBoxStyle.DropDown)
+                   For Each Typed As String In {Path.GetDirectoryName(FileName), Path.GetFileName(FileName)}
+                       NameBox.Text = Typed
+                       FindButton(W, "Open").PerformClick()
+                   Next
                End Sub)
     End Sub
 
