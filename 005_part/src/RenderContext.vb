@@ -210,4 +210,21 @@ Public Class RenderContext
         u()
     End Sub
 
+    ' The fade length in seconds and the frame delay that the startup sets (Enable,
+    ' SetTimeoutSpeed), and Cleanup, the release under the name the shutdown calls.
+    Public FadeSeconds As Double
+    Public FrameDelay As Integer
+
+    Public Sub Enable(ByVal seconds As Double)
+        FadeSeconds = seconds
+    End Sub
+
+    Public Sub SetTimeoutSpeed(ByVal frames As Integer, ByVal wait As Boolean)
+        FrameDelay = frames
+    End Sub
+
+    Public Sub Cleanup()
+        u()
+    End Sub
+
 End Class
