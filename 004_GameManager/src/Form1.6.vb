@@ -93,6 +93,11 @@ Partial Public Class Form1
     Private Sub cmdGroups_Click(sender As System.Object, e As System.EventArgs) Handles cmdGroups.Click
 
         Form3.ShowDialog()
+        ' Form3 sets the shared list globals to its own "System \ List" entries.
+        LastSys = DropSystem.Items(DropSystem.SelectedIndex).ToString
+        LastSysSection = ArrSystemNames(DropSystem.SelectedIndex).ToString
+        LastSysIniSection = ArrCustomSystemNames(DropSystem.SelectedIndex).ToString
+        LastSysIndex = DropSystem.SelectedIndex
 
     End Sub
 
@@ -145,6 +150,7 @@ Partial Public Class Form1
                 For Cnt = 0 To CalviroVB.Ubound(GameList)
                     outputFile.WriteLine(vbTab & "<game name=" & Chr(34) & EncodeXML(GameList(Cnt).RomName) & Chr(34) & ">")
                     outputFile.WriteLine(vbTab & vbTab & "<description>" & EncodeXML(GameList(Cnt).GameName) & "</description>")
+                    outputFile.WriteLine(vbTab & vbTab & "<rom>" & EncodeXML(GameList(Cnt).ROM) & "</rom>")
                     outputFile.WriteLine(vbTab & vbTab & "<manufacturer>" & EncodeXML(GameList(Cnt).Manufacturer) & "</manufacturer>")
                     outputFile.WriteLine(vbTab & vbTab & "<year>" & EncodeXML(GameList(Cnt).year) & "</year>")
                     outputFile.WriteLine(vbTab & vbTab & "<type>" & EncodeXML(GameList(Cnt).Type) & "</type>")
@@ -153,6 +159,10 @@ Partial Public Class Form1
                     outputFile.WriteLine(vbTab & vbTab & "<hidebackglass>" & GameList(Cnt).HideBackglass.ToString & "</hidebackglass>")
                     outputFile.WriteLine(vbTab & vbTab & "<enabled>" & GameList(Cnt).Enabled.ToString & "</enabled>")
                     outputFile.WriteLine(vbTab & vbTab & "<rating>" & GameList(Cnt).Rating.ToString & "</rating>")
+                    If GameList(Cnt).Grid <> "" Then outputFile.WriteLine(vbTab & vbTab & "<gridposition>" & EncodeXML(GameList(Cnt).Grid) & "</gridposition>")
+                    If GameList(Cnt).AlternateExe <> "" Then outputFile.WriteLine(vbTab & vbTab & "<alternateexe>" & EncodeXML(GameList(Cnt).AlternateExe) & "</alternateexe>")
+                    If GameList(Cnt).SendKeysOnStart <> "" Then outputFile.WriteLine(vbTab & vbTab & "<sendkeysonstart>" & EncodeXML(GameList(Cnt).SendKeysOnStart) & "</sendkeysonstart>")
+                    If GameList(Cnt).SendKeysOnExit <> "" Then outputFile.WriteLine(vbTab & vbTab & "<sendkeysonexit>" & EncodeXML(GameList(Cnt).SendKeysOnExit) & "</sendkeysonexit>")
                     outputFile.WriteLine(vbTab & "</game>")
                 Next
                 'Footer

@@ -77,6 +77,7 @@ Public Class JobTests
                        F.cmdGroups.PerformClick()
                        Assert.Equal("<group name=""Tables"">" & vbLf & vbTab & "<database>Visual Pinball\Visual Pinball</database>" & vbLf & "</group>" & vbLf, Saved)
                        Assert.False(File.Exists(GroupFile))
+                       Assert.Equal("Visual Pinball", LastSys)
                    End Sub)
     End Sub
 
@@ -88,6 +89,7 @@ Public Class JobTests
                        F.cmdRatings.PerformClick()
                        ' Attack from Mars is rated 8.2 and Jurassic Park 7.6: both round to 8, less 4.
                        Assert.Equal(2, Split(ListXml(R), "<rating>4</rating>").Length - 1)
+                       Assert.Contains("<rom>afm_113b</rom>", ListXml(R))
                        Assert.Equal(5, Row(F, "n0").DropRating.SelectedIndex)
                    End Sub)
     End Sub
