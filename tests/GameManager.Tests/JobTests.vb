@@ -127,6 +127,26 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub StoredPasswordIsEncryptedAtStart()
+        AppRun.Run(Sub(R)
+                       Dim Key As String = "HKEY_CURRENT_USER\Software\PinballX"
+                       Registry.SetValue(Key, "pass", "secret")
+                       Try
+                           R.Start()
+                           Dim Stored As String = Registry.GetValue(Key, "pass", "").ToString
+                           Assert.EndsWith("|||EE", Stored)
+                           Dim Crypt As New SYC
+                           Crypt.SetServiceProvider(SYC.SymmProvEnum.DES)
+                           Assert.Equal("secret", Crypt.DecryptData(Split(Stored, "|||EE")(0), "ENCRYPTION_KEY_PLACEHOLDER"))
+                           ' The downloader decrypts with another key: that fails, as for no login.
+                           Assert.ThrowsAny(Of Exception)(Function() Crypt.Decrypt(Split(Stored, "|||EE")(0), "ENCRYPTION_KEY"))
+                       Finally
+                           Registry.CurrentUser.OpenSubKey("Software\PinballX", True).DeleteValue("pass")
+                       End Try
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DeletedRowLeavesListAndRenumbers()
         AppRun.Run(Sub(R)
                        Dim F = R.Start()
