@@ -33,6 +33,17 @@ Friend NotInheritable Class CachedTextRenderer
     ''' Returns a 1x1 rectangle in 3D mode or for empty text, so callers never divide by a zero
     ''' height.
     ''' </summary>
+    ''' <summary>
+    ''' The width in pixels of the text at this size in the renderer's font, measured without
+    ''' drawing; 0 where DrawText draws nothing (size below 2, empty text).
+    ''' </summary>
+    Public Function MeasureText(ByVal text As String, ByVal x As Single, ByVal y As Single, ByVal size As Single, ByVal centerText As Boolean, ByVal foreColor As System.Drawing.Color) As Integer
+        If size < 2 OrElse text = "" Then Return 0
+        Using measureFont As New System.Drawing.Font(_FontName, size, _FontStyle, GraphicsUnit.Pixel), canvas As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(canvas)
+            Return Convert.ToInt32(g.MeasureString(text, measureFont).Width)
+        End Using
+    End Function
+
     Public Function MeasureText(text As String) As Rectangle
         If _DirectXObj.Is3D OrElse text = "" Then
             Return New Rectangle(0, 0, 1, 1)

@@ -153,7 +153,7 @@ Partial Public Class MainForm
         Dim backwardLetter As Integer
         Dim backwardNextLetter As Integer
         Dim backwardFound As Boolean
-        If WindowState <> FormWindowState.Minimized AndAlso DisplayDevice IsNot Nothing Then
+        If WindowState <> FormWindowState.Minimized AndAlso renderer IsNot Nothing Then
             If InputState.IsPressed(InputState.KeyAction.Instructions) OrElse AbortMonitor.IsTriggered(AbortMonitor.InputAction.Instructions) Then
                 If InstructionsLoader IsNot Nothing Then
                     ' Each opening of the instructions starts at page 0, drawn at the 10,10
@@ -196,7 +196,7 @@ Partial Public Class MainForm
                         If UpdateIdleState(False) Then
                             ' A category entry opens its table list in mode 10. Scrolling and any
                             ' active search are reset so the new list starts at the top.
-                            ScreenMode = 10
+                            gameState = 10
                             ScrollOffset = 0
                             ScrollPosition = 0
                             PlaySoundIndex(SelectSound)
@@ -211,13 +211,13 @@ Partial Public Class MainForm
                     ElseIf UpdateIdleState(True) Then
                         DisposeQuietly(OverlayRenderer)
                         PlaySoundIndex(SelectSound)
-                        ScreenMode = 30
+                        gameState = 30
                         Return
                     End If
                 ElseIf InputState.IsPressed(InputState.KeyAction.SelectItem) OrElse IsSelectGestureActivated() OrElse AbortMonitor.IsTriggered(AbortMonitor.InputAction.SelectItem) Then
                     If gameList(SelectedIndex).IsCategory Then
                         If UpdateIdleState(False) Then
-                            ScreenMode = 10
+                            gameState = 10
                             ScrollOffset = 0
                             ScrollPosition = 0
                             PlaySoundIndex(SelectSound)
@@ -243,12 +243,12 @@ Partial Public Class MainForm
                         ' With LaunchWithoutMenu set, select behaves like the launch key and goes
                         ' straight to mode 30, skipping the menu.
                         If LaunchWithoutMenu Then
-                            ScreenMode = 30
+                            gameState = 30
                             Return
                         End If
                         MenuIndex = 0
                         PlaySoundIndex(SelectSound)
-                        ScreenMode = 20
+                        gameState = 20
                         MenuFade = 0
                         BuildMenuItems()
                         Return
@@ -292,7 +292,7 @@ Partial Public Class MainForm
                                     MenuItems(UBound(MenuItems)).Command = "RESTART"
                                 End If
                                 PlaySoundIndex(SelectSound)
-                                ScreenMode = 20
+                                gameState = 20
                                 MenuFade = 0
                                 Return
                             End If

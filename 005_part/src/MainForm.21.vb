@@ -122,9 +122,31 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' End of a frame: window messages (keys among them) are handled before the next one.
+    ''' End of a frame. In the menu (states 6 and 10), the exit key starts the "Keep held to exit" countdown (state
+    ''' 26); a countdown that was let go (state -1) returns to the menu. Window messages, keys
+    ''' among them, are then handled before the next frame.
     ''' </summary>
     Private Sub FinishFrame()
+        If (gameState = 6 OrElse gameState = 10) AndAlso InputState.GetState(InputState.KeyAction.Exit) <> 0 Then
+            exitHoldStart = Now
+            exitArmed = False
+            exitFade = 0
+            gameState = 26
+        ElseIf gameState = -1 Then
+            gameState = 10
+        End If
+        ' Each whole item height that the navigation keys scrolled moves the selection one entry
+        ' through the list, wrapping at both ends.
+        If ItemHeight > 0 AndAlso gameList.Length > 0 Then
+            Do While ScrollPosition >= ItemHeight
+                selectedIndex = (selectedIndex + 1) Mod gameList.Length
+                ScrollPosition -= ItemHeight
+            Loop
+            Do While ScrollPosition <= -ItemHeight
+                selectedIndex = (selectedIndex - 1 + gameList.Length) Mod gameList.Length
+                ScrollPosition += ItemHeight
+            Loop
+        End If
         PumpMessages()
     End Sub
 
@@ -275,6 +297,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub ReadXmlText()
         Dim section As String = "App_" & appSection
+        If SettingStore.ReadValue(section, "Executable", "") = "" Then Return
         appLaunched = True
         LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), SettingStore.ReadValue(section, "Executable", ""), False, SettingStore.ReadValue(section, "Parameters", ""), True)
         appLaunched = False
@@ -344,11 +367,24 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Loads the surfaces the menu draws on every frame.
+    ''' Loads the surfaces the menu draws on every frame: the text renderers (the loaded media
+    ''' font when there is one, sized from the screen height), the height of one list entry (the
+    ''' menu font's line height) and the system media.
     ''' </summary>
     Private Sub bl()
+        Dim fontName As String = If(aok, iq.Families(0).Name, FontFamily.GenericSansSerif.Name)
+        textFont = NewTextRenderer(fontName, MediumFont)
+        titleTextRenderer = NewTextRenderer(fontName, LargeFont)
+        infoTextRenderer = NewTextRenderer(fontName, TinyFont)
+        ItemHeight = CInt(theme.MenuFont.GetHeight())
         LoadMediaFiles(True)
     End Sub
+
+    Private Function NewTextRenderer(ByVal fontName As String, ByVal percentOfHeight As Double) As CachedTextRenderer
+        Dim size As Single = CSng(DisplaySettings.ScreenHeight * percentOfHeight / 100)
+        If aok Then Return New CachedTextRenderer(iq, fontName, jk, Me, fontName, size, Not DisplaySettings.Windowed, FontStyle.Regular)
+        Return New CachedTextRenderer(fontName, jk, Me, fontName, size, Not DisplaySettings.Windowed, FontStyle.Regular)
+    End Function
 
     Private Sub bn(ByVal text As String)
         tickerText = text

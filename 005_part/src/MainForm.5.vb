@@ -408,7 +408,7 @@ Partial Public Class MainForm
 
                                 If BindVideo(FileName) Then
                                     booStartUpMediaLoading = True
-                                    intStartupState = 4
+                                    gameState = 4
                                     Exit For
                                 End If
                             End If
@@ -510,11 +510,11 @@ Partial Public Class MainForm
                 End If
             End If
 
-            jD3D.Enable(3)
+            renderer.Enable(3)
             ' The timeout scales with the frame rate. For example, 60 fps gives 5, 30 fps gives
             ' 10, and 120 fps gives 2.5, which CInt rounds to even as 2. A rate of zero makes the
             ' conversion throw.
-            jD3D.SetTimeoutSpeed(CInt(5 * (60 / FramePerSecond)), True)
+            renderer.SetTimeoutSpeed(CInt(5 * (60 / refreshRate)), True)
 
             ' Reload filters from last session.
 
@@ -771,14 +771,14 @@ Partial Public Class MainForm
             End If
 
             ' Input is cleaned up before the Direct3D device. ReleaseResources must run before
-            ' jD3D.Cleanup.
+            ' renderer.Cleanup.
             Input.Cleanup()
 
-            If Not jD3D Is Nothing Then
+            If Not renderer Is Nothing Then
                 Try
                     ReleaseResources()
-                    jD3D.Cleanup()
-                    jD3D = Nothing
+                    renderer.Cleanup()
+                    renderer = Nothing
                     PumpMessages()
                 Catch
                 End Try

@@ -1143,7 +1143,7 @@ Partial Public Class MainForm
             bv()
 
             If SettingStore.a("Text", "WelcomeText", "") <> "" Then
-                kz = SettingStore.a("Text", "WelcomeText", "")
+                WelcomeText = SettingStore.a("Text", "WelcomeText", "")
             End If
             hq = IsSettingOff(SettingStore.a("Partner", "DontDisplayUpdateMessage", "False"))
 

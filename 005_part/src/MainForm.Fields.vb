@@ -20,6 +20,23 @@ Partial Public Class MainForm
     Private ahe As Object
     Private ahh As Object
     Private ahi As Integer
+
+    ' A confirmed exit hold is the quit request that the loop acts on.
+    Private Property exitConfirmed As Boolean
+        Get
+            Return AppState.QuitRequested
+        End Get
+        Set(ByVal value As Boolean)
+            AppState.QuitRequested = value
+        End Set
+    End Property
+
+    ' The display's frame rate, as InitializeDisplay stores it in ahi.
+    Private ReadOnly Property refreshRate As Integer
+        Get
+            Return ahi
+        End Get
+    End Property
     Private aho As Object
     Private ahp As Object
     Private ahv As Boolean
@@ -110,7 +127,7 @@ Partial Public Class MainForm
     Private AppsEnabled As Boolean
     Private appVisible As Boolean
     Private aq As Object
-    Private ArrayMenuUI As Object()
+    Private ArrayMenuUI As Object() = {}
     Private arrowDownRenderer As Object
     Private arrowUpRenderer As Object
     Private aryAmbiance As New List(Of String)
@@ -205,7 +222,6 @@ Partial Public Class MainForm
     Private defaultUnderlayHoriz As Object
     Private desktopMode As Boolean
     Private display As New ScreenLayout()
-    Private DisplayDevice As Object
     Private DisplayExitScreen As Boolean
     Public dmd_orientation As Object
     Public dmd_theme_image_x As Integer
@@ -234,11 +250,10 @@ Partial Public Class MainForm
     Private ExitBackColor As Object
     Private ExitCecArr As String()
     Private ExitCecCount As Integer
-    Private exitConfirmed As Boolean
     Private ExitEvent As Boolean
     Private exitFade As Integer
     Private ExitG1 As Boolean
-    Private exitHoldStart As Object
+    Private exitHoldStart As Date
     Private ExitRequested As Boolean
     Private ExtraEncoderArgs As Object
     Private ExtraQualityArgs As Object
@@ -266,7 +281,6 @@ Partial Public Class MainForm
     Private FrameGrabber As NetVideoPlayer.CaptureVideoPlayer
     Private FrameGrabberReady As Boolean
     Private frameOverlay As Object
-    Private FramePerSecond As Object
     Public FramePlaybackSpeed As playback_speed
     Private frameRate As String
     Private frmLogin As Object
@@ -279,13 +293,12 @@ Partial Public Class MainForm
     Private GameSlots1 As GameEntry()
     Private GameSlots2 As GameEntry()
     Public GameStarted As Boolean
-    Private gameState As Integer
+    Private gameState As Integer = 2
     Private GameStatus As String
     Public GameWindowReady As Boolean
     Private gifBackgroundColor As Object
     Private GoingInGame As Boolean
     Private GrabberExe As String
-    Private graphicsDevice As RenderContext
     Private graphicsReady As Boolean
     Private HardwareVideoCodec As Object
     Private hasRatings As Boolean
@@ -341,7 +354,6 @@ Partial Public Class MainForm
     Private InstructionsPage As Integer
     Private InstructionsTop As Integer
     Private InstructionTable As Integer
-    Private intStartupState As Integer
     Private intVirtualArcadeMultiplier As Integer
     Private intVPx_Filter_Rating As Integer
     Private ip As Object
@@ -349,7 +361,7 @@ Partial Public Class MainForm
     Private isClosing As Boolean
     Private IsRefreshing As Boolean
     Public IsRenderActive As Boolean
-    Private ItemHeight As Object
+    Private ItemHeight As Integer
     Private ItemList1 As New ArrayList
     Private ItemList2 As New ArrayList
     Private ItemList3 As New ArrayList
@@ -398,8 +410,24 @@ Partial Public Class MainForm
     Private ItemSlot7 As Object
     Private ItemSlot8 As Object
     Private ItemSlot9 As Object
-    Private jD3D As Object
     Private jk As RenderContext
+
+    ' The playfield's render context, under the other names the drawing code uses.
+    Private Property renderer As RenderContext
+        Get
+            Return jk
+        End Get
+        Set(ByVal value As RenderContext)
+            jk = value
+        End Set
+    End Property
+
+    Private ReadOnly Property graphicsDevice As RenderContext
+        Get
+            Return jk
+        End Get
+    End Property
+
     Private jl As Object()
     Private jr As Object
     Private jt As Object
@@ -412,7 +440,6 @@ Partial Public Class MainForm
     Private kv As Object
     Private kx As Object
     Private ky As Object
-    Private kz As Object
     Private la As InfoLine()
     Private LargeFont As Double
     Private lastActivityTick As Integer
@@ -657,7 +684,6 @@ Partial Public Class MainForm
     Private RECORDINGQUALITY As Integer
     Private RecordingSucceeded As Boolean
     Private refreshMedia As Boolean
-    Private refreshRate As Object
     Private RegistryStore As RegistryAccess2
     Private reloadVideo As Boolean
     Private reloadWithOptions As Object
@@ -665,7 +691,6 @@ Partial Public Class MainForm
     Private RemoteCommand As Object
     Private RemoteSettingsData As Object
     Private renderActive As Object
-    Private renderer As Object
     Private Renderers As FrameRenderer()
     Private renderFrame As Boolean
     Private RenderSizes As Size()
@@ -682,7 +707,6 @@ Partial Public Class MainForm
     Private savedPriorityBoost As Object
     Private savedPriorityClass As Object
     Private SaverLayout As Boolean
-    Private ScreenMode As Integer
     Private screensaverActive As Boolean
     Private screensaverDelay As Object
     Private screensaverEnabled As Object
@@ -792,13 +816,12 @@ Partial Public Class MainForm
     Private TextValue7 As String
     Private TextValue8 As String
     Private TextValue9 As String
-    Private theme As Object
+    Private theme As New MenuTheme()
     Public ThemeSoundTick As Integer
     Private ThreadAllowMultiple As Object
     Private ThreadFilterINIs As Threading.Thread
     Private ThreadRemoteDisk As Threading.Thread
     Private tickerPosition As Integer
-    Private tickerText As Object
     Private tickerWidth As Object
     Private TickValue As Long
     Private TimeOffsetHours As Object
@@ -837,6 +860,16 @@ Partial Public Class MainForm
     Private VideosName As String
     Private vLstIsDirty As Boolean
     Private WelcomeText As String
+
+    ' The welcome text as the ticker draws it.
+    Private Property tickerText As String
+        Get
+            Return WelcomeText
+        End Get
+        Set(ByVal value As String)
+            WelcomeText = value
+        End Set
+    End Property
     Private WheelLayout As Boolean
     Private wheelRenderer As Object
     Private WindowHandle As Object
