@@ -189,7 +189,7 @@ Partial Public Class MainForm
         DisposeQuietly(InstructionCard)
         If show Then
             InstructionCard = LoadTableImage("Instruction Cards")
-            InstructionTable = SelectedTable
+            InstructionTable = selectedIndex
         End If
     End Sub
 
@@ -217,9 +217,9 @@ Partial Public Class MainForm
     ''' Adds the selected table to, or removes it from, the favourites.
     ''' </summary>
     Private Sub UpdateFavourite(ByVal remove As Boolean)
-        If SelectedTable < 0 OrElse SelectedTable > UBound(gameList) Then Return
-        gameList(SelectedTable).Favorite = Not remove
-        iniStatistics.SetValue(gameList(SelectedTable).SystemName & "_" & gameList(SelectedTable).GameName, "Favorite", (Not remove).ToString())
+        If selectedIndex < 0 OrElse selectedIndex > UBound(gameList) Then Return
+        gameList(selectedIndex).Favorite = Not remove
+        iniStatistics.SetValue(gameList(selectedIndex).SystemName & "_" & gameList(selectedIndex).GameName, "Favorite", (Not remove).ToString())
         iniStatistics.Save()
     End Sub
 
@@ -386,8 +386,11 @@ Partial Public Class MainForm
         Return New CachedTextRenderer(fontName, jk, Me, fontName, size, Not DisplaySettings.Windowed, FontStyle.Regular)
     End Function
 
+    ''' <summary>
+    ''' The ticker is measured again on its next draw, with a new text when one is given.
+    ''' </summary>
     Private Sub bn(ByVal text As String)
-        tickerText = text
+        If text <> "" Then tickerText = text
         tickerWidth = 0
     End Sub
 

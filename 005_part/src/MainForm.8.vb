@@ -232,7 +232,7 @@ Partial Public Class MainForm
             If InstructionCard IsNot Nothing Then
                 CloseInstructions()
             Else
-                SelectedGame = -1
+                gameState = -1
             End If
         ElseIf InputState.KeyBoard(InputState.KeyAction.Down) = True OrElse IsRightEdgeActivated() = True _
                             OrElse AbortMonitor.Input_Check(AbortMonitor.InputAction.Down) Then
@@ -287,7 +287,7 @@ Partial Public Class MainForm
                 Dim tb() As String = StringHelper.Split(PhotoListInformation(PhotoListInformationT).GetOut, "|")
                 Dim Rate As Integer = Integer.Parse(tb(1))
                 If Rate = -2 Then Rate = 0
-                RateTable(CurrentTable(SelectedTable), Rate, CurrentTable)
+                RateTable(gameList(selectedIndex), Rate, gameList)
                 If Login_LoggedIn Then
                     Login_Vote = -1
                     Login_VoteN = ""
@@ -316,11 +316,11 @@ Partial Public Class MainForm
 
                     StartInformationScreenCount()
                 Case "exitgame"
-                    SelectedGame = -1
+                    gameState = -1
                     ExitG1 = True
 
                 Case "return"
-                    SelectedGame = -1
+                    gameState = -1
                 Case "shutdown"
                     IsClosing = True
                     MyBase.Close()
@@ -341,9 +341,9 @@ Partial Public Class MainForm
                     CurrentPlayingCount = 0
 
                     If ShowInstructionF() Then
-                        SelectedGame = 14
+                        gameState = 14
                     Else
-                        SelectedGame = 10
+                        gameState = 10
                     End If
 
                 Case "gameplay"
@@ -356,35 +356,35 @@ Partial Public Class MainForm
                     End If
 
                     GoingInGame = True
-                    If PlayFileG(CurrentTable(SelectedTable).GameplayVideo) Then
-                        SelectedGame = 13
+                    If PlayFileG(gameList(selectedIndex).GameplayVideo) Then
+                        gameState = 13
                     Else
-                        SelectedGame = 10
+                        gameState = 10
                     End If
                 Case "tutorial"
                     GoingInGame = True
-                    If PlayFileG(CurrentTable(SelectedTable).TutorialVideo) Then
-                        SelectedGame = 13
+                    If PlayFileG(gameList(selectedIndex).TutorialVideo) Then
+                        gameState = 13
                     Else
-                        SelectedGame = 10
+                        gameState = 10
                     End If
                 Case "promo"
                     GoingInGame = True
-                    If PlayFileG(CurrentTable(SelectedTable).PromoVideo) Then
-                        SelectedGame = 13
+                    If PlayFileG(gameList(selectedIndex).PromoVideo) Then
+                        gameState = 13
                     Else
-                        SelectedGame = 10
+                        gameState = 10
                     End If
                 Case "information"
                     DMDTInformationFileO = 0
                     CurrentPlayingCount = 0
                     GetInFileI()
 
-                    SelectedGame = 16
+                    gameState = 16
                 Case "instructions"
                     ' Choosing instructions again for the same table closes the card and clears
                     ' InstructionTable.
-                    If InstructionCard IsNot Nothing And SelectedTable = InstructionTable Then
+                    If InstructionCard IsNot Nothing And selectedIndex = InstructionTable Then
                         CloseInstructions()
                         InstructionTable = -1
                         Exit Sub
@@ -404,7 +404,7 @@ Partial Public Class MainForm
                     PhotoListInformationT = 0
                     PhotoListInformationTime = 0
 
-                    Dim tbp As Integer = CurrentTable(SelectedTable).Rating
+                    Dim tbp As Integer = gameList(selectedIndex).Rating
 
                     Dim DisplayNum As Integer = -1
 

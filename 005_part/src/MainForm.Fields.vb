@@ -37,6 +37,12 @@ Partial Public Class MainForm
             Return ahi
         End Get
     End Property
+
+    Private ReadOnly Property GameDisplay_FPS As Integer
+        Get
+            Return ahi
+        End Get
+    End Property
     Private aho As Object
     Private ahp As Object
     Private ahv As Boolean
@@ -204,7 +210,6 @@ Partial Public Class MainForm
     Private CurrentlyPlayingThread As Object
     Private CurrentPlayingCount As Integer
     Private currentSlide As Object
-    Private CurrentTable As Object()
     Private currentVideoPath As String
     Private cursorHidden As Boolean
     Private cursorsRestored As Boolean
@@ -287,7 +292,6 @@ Partial Public Class MainForm
     Private frmMusic As Object
     Private frmVirtualArcade As Object
     Private fullScreenUnderlay As Object
-    Private GameDisplay_FPS As Object
     Private GameList As GameEntry() = {}
     Private Games As Object()
     Private GameSlots1 As GameEntry()
@@ -491,7 +495,6 @@ Partial Public Class MainForm
     Private loginSample As Object
     Private LoginSound As Object
     Private LoginState As Integer
-    Private LoginTextList As TextLine()
     Private logLock As New Object
     Private logoFileIndex As New Dictionary(Of String, Integer)
     Private logoFrames As Object()
@@ -539,7 +542,6 @@ Partial Public Class MainForm
     Private mj As Integer
     Private mk As String
     Private ml As Boolean
-    Private MODEL As Object
     Private MonitorFile As System.IO.FileSystemWatcher()
     Private MonitorHyperPause As Object
     Private MonitorMPV As Object
@@ -702,7 +704,6 @@ Partial Public Class MainForm
     Private rightFlipperChannel As Object
     Private rightFlipperSample As Object
     Private romMappings As RomMapping()
-    Private RowImage As Object
     Private sampleVolume As Object
     Private savedPriorityBoost As Object
     Private savedPriorityClass As Object
@@ -723,11 +724,9 @@ Partial Public Class MainForm
     Private SearchIndex As Integer
     Private SearchText As String
     Private selectChannel As Object
-    Private SelectedGame As Integer
     Private SelectedGameIndex As Object
     Private SelectedIndex As Integer
     Private SelectedIndex2 As Integer
-    Private SelectedTable As Object
     Private selectSample As Object
     Private SelectSound As Object
     Private SessionKey As String
@@ -797,6 +796,25 @@ Partial Public Class MainForm
     Private TextColourFavouriteMode As Color
     Private textFont As Object
     Private TextLines As TextLine()
+
+    ' The notice lines, the menu text renderer and the menu's text row as the notice code names them.
+    Private ReadOnly Property LoginTextList As TextLine()
+        Get
+            Return TextLines
+        End Get
+    End Property
+
+    Private ReadOnly Property MODEL As Object
+        Get
+            Return textFont
+        End Get
+    End Property
+
+    Private ReadOnly Property RowImage As MenuTheme
+        Get
+            Return theme
+        End Get
+    End Property
     Private TextShadowColourFavouriteMode As Color
     Private TextValue1 As String
     Private TextValue10 As String
