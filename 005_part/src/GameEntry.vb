@@ -34,7 +34,6 @@ Public Structure GameEntry
     Public HideDmd As Boolean
     Public HideBackglass As Boolean
     Public HideTopper As Boolean
-    Public Tags As String()
 
     ' Launch and state.
     Public LoadingMedia As String
@@ -243,6 +242,16 @@ Public Structure GameEntry
     End Property
 
     Public Property x As String()
+        Get
+            Return FlyerFiles
+        End Get
+        Set(ByVal value As String())
+            FlyerFiles = value
+        End Set
+    End Property
+
+    ' The loader starts the flyer list empty under this name.
+    Public Property Tags As String()
         Get
             Return FlyerFiles
         End Get

@@ -477,7 +477,7 @@ Partial Public Class MainForm
                 ' The step is scaled by frame rate so the fade lasts about the same time. At 60
                 ' fps, 0.088 per frame reaches 1 on the 12th frame; at 30 fps, 0.176 reaches it on
                 ' the 6th. menuFade also slides the menu in from the left edge.
-                menuFade += 0.088 * (60 / frameRate)
+                menuFade += 0.088 * (60 / refreshRate)
             End If
             If (menuFade > 1) Then
                 menuFade = 1

@@ -71,7 +71,7 @@ Partial Public Class MainForm
             If Not RestrictedMode Then
                 ' UBound above 0 means at least two systems, so the Systems entry is hidden when
                 ' there is only one.
-                If UBound(Systems) > 0 And SystemsMenuEnabled Then
+                If UBound(ajq) > 0 And SystemsMenuEnabled Then
                     itemIndex += 1
                     MenuItems(itemIndex).Caption = Labels.Systems
                     MenuItems(itemIndex).Command = "Systems"
@@ -95,7 +95,7 @@ Partial Public Class MainForm
             End If
         Else
             If Not RestrictedMode Then
-                If UBound(Systems) > 0 And SystemsMenuEnabled Then
+                If UBound(ajq) > 0 And SystemsMenuEnabled Then
                     itemIndex += 1
                     MenuItems(itemIndex).Caption = Labels.Systems
                     MenuItems(itemIndex).Command = "Systems"

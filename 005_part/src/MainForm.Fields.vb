@@ -783,7 +783,6 @@ Partial Public Class MainForm
     Private SuperTinyFont As Double
     Private suppressMusic As Boolean
     Private SystemFilter As Object
-    Private Systems As Object()
     Private SystemsMenuEnabled As Boolean
     Private TableItems As TableItem()
     Public TableMode As Boolean
