@@ -250,16 +250,6 @@ Public Structure GameEntry
         End Set
     End Property
 
-    ' The loader starts the flyer list empty under this name.
-    Public Property Tags As String()
-        Get
-            Return FlyerFiles
-        End Get
-        Set(ByVal value As String())
-            FlyerFiles = value
-        End Set
-    End Property
-
     Public Property y As String
         Get
             Return InstructionsFile

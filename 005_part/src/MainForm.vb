@@ -414,7 +414,7 @@ Partial Public Class MainForm
                     If InStr(gameList(lastIndex).ShortName, "[") > 2 Then
                         gameList(lastIndex).ShortName = Trim(Mid(gameList(lastIndex).ShortName, 1, InStr(gameList(lastIndex).ShortName, "[") - 1))
                     End If
-                    gameList(lastIndex).Tags = New String() {}
+                    gameList(lastIndex).FlyerFiles = New String() {}
                 End If
 
                 If lastIndex >= 0 Then
@@ -642,7 +642,7 @@ Partial Public Class MainForm
                         gameList(lastIndex).HideBackglass = True
                         gameList(lastIndex).HideDmd = True
                         gameList(lastIndex).HideTopper = True
-                        gameList(lastIndex).Tags = New String() {}
+                        gameList(lastIndex).FlyerFiles = New String() {}
                         gameList(lastIndex).ShortName = gameList(lastIndex).GameName
                         If InStr(gameList(lastIndex).ShortName, "(") > 2 Then
                             gameList(lastIndex).ShortName = Trim(Mid(gameList(lastIndex).ShortName, 1, InStr(gameList(lastIndex).ShortName, "(") - 1))
