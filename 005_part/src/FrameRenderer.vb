@@ -68,6 +68,28 @@ Public Class FrameRenderer
         FinishedLoading = True
     End Sub
 
+    ''' <summary>The picture's size (from State) and the flips and turn it is drawn with.</summary>
+    Public Class FrameInfo
+        Public FlipX As Boolean
+        Public FlipY As Boolean
+        Public Rotated As Boolean
+        Private ReadOnly owner As FrameRenderer
+
+        Public Sub New(ByVal owner As FrameRenderer)
+            Me.owner = owner
+        End Sub
+
+        Public Function GetWidth() As Integer
+            Return owner.u.GetPrimaryIndex()
+        End Function
+
+        Public Function GetHeight() As Integer
+            Return owner.u.GetSecondaryIndex()
+        End Function
+    End Class
+
+    Public ReadOnly Property Frame As New FrameInfo(Me)
+
     Public ReadOnly Property State As RenderState
         Get
             Return u

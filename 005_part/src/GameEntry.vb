@@ -376,4 +376,29 @@ Public Structure GameEntry
         End Set
     End Property
 
+    ' The launch reads the launch audio (az) and the hide flags under these names.
+    Public ReadOnly Property LaunchAudio As String
+        Get
+            Return az
+        End Get
+    End Property
+
+    Public ReadOnly Property StopBackglass As Boolean
+        Get
+            Return HideBackglass
+        End Get
+    End Property
+
+    Public ReadOnly Property StopTopper As Boolean
+        Get
+            Return HideTopper
+        End Get
+    End Property
+
+    Public ReadOnly Property StopDmd As Boolean
+        Get
+            Return HideDmd
+        End Get
+    End Property
+
 End Structure

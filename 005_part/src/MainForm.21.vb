@@ -138,6 +138,8 @@ Partial Public Class MainForm
         ' Each whole item height that the navigation keys scrolled moves the selection one entry
         ' through the list, wrapping at both ends.
         If ItemHeight > 0 AndAlso gameList.Length > 0 Then
+            ' The list starts on its first entry (Sub New leaves the selection at -1).
+            If selectedIndex < 0 Then selectedIndex = 0
             Do While ScrollPosition >= ItemHeight
                 selectedIndex = (selectedIndex + 1) Mod gameList.Length
                 ScrollPosition -= ItemHeight
@@ -271,12 +273,38 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Typed letters narrow the list to titles that start with them.
+    ''' The table and exit menus (state 20): the navigation keys move through the rows that
+    ''' BuildMenuItems or the exit key put up, the select key runs the row's command and the
+    ''' menu-exit key closes the menu. Commands without a page of their own return to the list.
     ''' </summary>
     Private Sub HandleSearchInput()
-        If InputState.IsPressed(InputState.KeyAction.ExitMenu) Then
-            SearchText = ""
+        If InputState.IsPressed(InputState.KeyAction.MoveNext) Then
+            If MenuIndex < UBound(MenuItems) Then MenuIndex += 1
+        ElseIf InputState.IsPressed(InputState.KeyAction.MovePrevious) Then
+            If MenuIndex > 0 Then MenuIndex -= 1
+        ElseIf InputState.IsPressed(InputState.KeyAction.ExitMenu) Then
             gameState = 10
+        ElseIf InputState.IsPressed(InputState.KeyAction.SelectItem) Then
+            PlaySoundIndex(SelectSound)
+            gameState = 10
+            Select Case MenuItems(MenuIndex).Command
+                Case "PLAY"
+                    gameState = 30
+                Case "FLYER"
+                    If ShowInstructionF() Then gameState = 14
+                Case "INFORMATION"
+                    GetInFileI()
+                    gameState = 16
+                Case "GAMEPLAY", "TUTORIAL", "PROMO"
+                    Dim entry As GameEntry = gameList(selectedIndex)
+                    If PlayFileG(If(MenuItems(MenuIndex).Command = "GAMEPLAY", entry.GameplayVideo, If(MenuItems(MenuIndex).Command = "TUTORIAL", entry.TutorialVideo, entry.PromoVideo))) Then gameState = 13
+                Case "FAVADD", "FAVREMOVE"
+                    UpdateFavourite(MenuItems(MenuIndex).Command = "FAVREMOVE")
+                Case "EXIT", "SHUTDOWN", "RESTART"
+                    ShutdownOnExit = MenuItems(MenuIndex).Command = "SHUTDOWN"
+                    RestartOnExit = MenuItems(MenuIndex).Command = "RESTART"
+                    exitConfirmed = True
+            End Select
         End If
     End Sub
 
@@ -293,13 +321,21 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Runs the game of the App_ section set up by CleanUpMenu and waits for it.
+    ''' Runs the program of the App_ section set up by CleanUpMenu, or else the selected table
+    ''' with its system section's Executable in WorkingPath (Parameters, then the table under
+    ''' TablePath), and waits for it; the main window draws nothing meanwhile. Nothing runs
+    ''' while the front end quits.
     ''' </summary>
     Private Sub ReadXmlText()
-        Dim section As String = "App_" & appSection
+        If AppState.QuitRequested OrElse AppState.ShutdownRequested OrElse (appSection = "" AndAlso (selectedIndex < 0 OrElse selectedIndex > UBound(gameList))) Then Return
+        Dim section As String = If(appSection <> "", "App_" & appSection, gameList(selectedIndex).SystemName)
+        Dim args As String = SettingStore.ReadValue(section, "Parameters", "")
+        If appSection = "" Then args = Trim(args & " """ & Path.Combine(SettingStore.GetSystemValue(section, "tablepath"), gameList(selectedIndex).GameName) & """")
         If SettingStore.ReadValue(section, "Executable", "") = "" Then Return
         appLaunched = True
-        LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), SettingStore.ReadValue(section, "Executable", ""), False, SettingStore.ReadValue(section, "Parameters", ""), True)
+        IsRenderActive = False
+        LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), SettingStore.ReadValue(section, "Executable", ""), False, args, True)
+        IsRenderActive = True
         appLaunched = False
     End Sub
 
@@ -377,8 +413,24 @@ Partial Public Class MainForm
         titleTextRenderer = NewTextRenderer(fontName, LargeFont)
         infoTextRenderer = NewTextRenderer(fontName, TinyFont)
         ItemHeight = CInt(theme.MenuFont.GetHeight())
+        ' The menu panel spans the middle 70% of the screen between 4% margins; its rows and the
+        ' info bar are one menu-font line high.
+        Dim panelWidth As Integer = CInt(DisplaySettings.ScreenWidth * 0.7)
+        menuBackground = NewPlainRenderer(panelWidth, CInt(DisplaySettings.ScreenHeight * 0.92), Color.FromArgb(200, 0, 0, 0))
+        menuHighlight = NewPlainRenderer(panelWidth - 6, ItemHeight, Color.FromArgb(200, 90, 90, 90))
+        menuItemBackground = NewPlainRenderer(panelWidth - 6, ItemHeight, Color.FromArgb(200, 30, 30, 30))
+        infoBarRenderer = NewPlainRenderer(DisplaySettings.ScreenWidth, ItemHeight, Color.FromArgb(200, 0, 0, 0))
         LoadMediaFiles(True)
     End Sub
+
+    Private Function NewPlainRenderer(ByVal width As Integer, ByVal height As Integer, ByVal colour As Color) As FrameRenderer
+        Using picture As New Bitmap(Math.Max(width, 1), Math.Max(height, 1))
+            Using g As Graphics = Graphics.FromImage(picture)
+                g.Clear(colour)
+            End Using
+            Return New FrameRenderer(picture, jk)
+        End Using
+    End Function
 
     Private Function NewTextRenderer(ByVal fontName As String, ByVal percentOfHeight As Double) As CachedTextRenderer
         Dim size As Single = CSng(DisplaySettings.ScreenHeight * percentOfHeight / 100)

@@ -202,7 +202,6 @@ Partial Public Class MainForm
     Private CqValue As Object
     Private CRFExtension As String
     Private CrfValue As Object
-    Private CurrentGameIndex As Object
     Private CurrentListFile As Object
     Private currentListFilter As Object
     Private currentListName As Object
@@ -293,7 +292,13 @@ Partial Public Class MainForm
     Private frmVirtualArcade As Object
     Private fullScreenUnderlay As Object
     Private GameList As GameEntry() = {}
-    Private Games As Object()
+
+    ' The game list as the launch and loading-media code name it.
+    Private ReadOnly Property Games As GameEntry()
+        Get
+            Return GameList
+        End Get
+    End Property
     Private GameSlots1 As GameEntry()
     Private GameSlots2 As GameEntry()
     Public GameStarted As Boolean
@@ -339,7 +344,7 @@ Partial Public Class MainForm
     Private im As Object
     Private [in] As Object
     Private IndexArray As Integer()
-    Private infoBarRenderer As Object
+    Private infoBarRenderer As FrameRenderer
     Private infoBarRows As Object
     Private infoBarSpacing As Object
     Private infoTextRenderer As Object
@@ -364,7 +369,7 @@ Partial Public Class MainForm
     Private iq As System.Drawing.Text.PrivateFontCollection
     Private isClosing As Boolean
     Private IsRefreshing As Boolean
-    Public IsRenderActive As Boolean
+    Public IsRenderActive As Boolean = True
     Private ItemHeight As Integer
     Private ItemList1 As New ArrayList
     Private ItemList2 As New ArrayList
@@ -523,18 +528,24 @@ Partial Public Class MainForm
     Private MediumFadeTime As Double
     Private MediumFont As Double
     Private MenuActive As Boolean
-    Private menuBackground As Object
+    Private menuBackground As FrameRenderer
     Private MenuBarHeight As Object
     Private MenuBarSavedTableID As Object
     Private MenuDisplayStart As Integer
     Private MenuDisplayTime As Integer
     Private MenuFade As Integer
-    Private menuHighlight As Object
+    Private menuHighlight As FrameRenderer
     Private MenuIndex As Integer
-    Private menuItemBackground As Object
+    Private menuItemBackground As FrameRenderer
     Private MenuItems As MenuEntry()
     Private MenuRedraw As Boolean
-    Private menuSelection As Object
+
+    ' The menu's selected row as the menu drawing names it.
+    Private ReadOnly Property menuSelection As Integer
+        Get
+            Return MenuIndex
+        End Get
+    End Property
     Private menuStream As Object
     Private middleSwipeActive As Boolean
     Private minimizedFullScreen As Boolean
@@ -671,7 +682,7 @@ Partial Public Class MainForm
     Private previewBackground As Object
     Private previewBackgroundAlpha As Integer
     Private PreviewIndex As Integer
-    Private previewRenderer As Object
+    Private previewRenderer As FrameRenderer
     Private previewVideo As Object
     Private PreviousSound As Object
     Private Processes As ProcessManager
@@ -692,8 +703,27 @@ Partial Public Class MainForm
     Private RemoteActionPending As Boolean
     Private RemoteCommand As Object
     Private RemoteSettingsData As Object
-    Private renderActive As Object
+
+    ' The main window draws its media and menus (the sub-screen windows read IsRenderActive).
+    Private ReadOnly Property renderActive As Boolean
+        Get
+            Return IsRenderActive
+        End Get
+    End Property
     Private Renderers As FrameRenderer()
+
+    ' The three video frame renderers as the slideshow and the video state name them.
+    Private ReadOnly Property slideRenderers As FrameRenderer()
+        Get
+            Return Renderers
+        End Get
+    End Property
+
+    Private ReadOnly Property videoFrames As FrameRenderer()
+        Get
+            Return Renderers
+        End Get
+    End Property
     Private renderFrame As Boolean
     Private RenderSizes As Size()
     Private RenderStateInfo As RenderState
@@ -724,8 +754,20 @@ Partial Public Class MainForm
     Private SearchIndex As Integer
     Private SearchText As String
     Private selectChannel As Object
-    Private SelectedGameIndex As Object
     Private SelectedIndex As Integer
+
+    ' The selected entry as the loading media and high-score code name it.
+    Private ReadOnly Property CurrentGameIndex As Integer
+        Get
+            Return SelectedIndex
+        End Get
+    End Property
+
+    Private ReadOnly Property SelectedGameIndex As Integer
+        Get
+            Return SelectedIndex
+        End Get
+    End Property
     Private SelectedIndex2 As Integer
     Private selectSample As Object
     Private SelectSound As Object
@@ -747,7 +789,6 @@ Partial Public Class MainForm
     Private skipFrames8 As Boolean
     Private skipFrames9 As Boolean
     Private slideFrameReady As Boolean
-    Private slideRenderers As Object()
     Private slideshowAction As Integer
     Private slideSizes As Size()
     Private SoftwareVideoCodec As Object
@@ -869,7 +910,6 @@ Partial Public Class MainForm
     Private VideoCaptureCRF As Integer
     Private VideoCaptureCRFLow As Integer
     Private VideoCodec As String
-    Private videoFrames As FrameRenderer()
     Private videoLayout As Object
     Private videoLoading As Object
     Public VideoPlayer As NetVideoPlayer.CaptureVideoPlayer
