@@ -544,7 +544,7 @@ Partial Public Class MainForm
                 My.Forms.DmdForm.Show()
                 My.Forms.DmdForm.Width = 320
                 My.Forms.DmdForm.Height = 240
-                My.Forms.DmdForm.Left = DisplayInfo.a.a.Width - 320
+                My.Forms.DmdForm.Left = DisplayInfo.a(0).a.Width - 320
                 My.Forms.DmdForm.Top = 0
                 My.Forms.DmdForm.DisplayFX = New RenderContext(My.Forms.DmdForm, My.Forms.DmdForm.Width, My.Forms.DmdForm.Height, True, Not flipmode, False, 0, 0)
                 If silent = False Then WriteLog("Created DirectX DMD Window")
@@ -556,7 +556,7 @@ Partial Public Class MainForm
                 My.Forms.TopperForm.Show()
                 My.Forms.TopperForm.Width = 320
                 My.Forms.TopperForm.Height = 240
-                My.Forms.TopperForm.Left = DisplayInfo.a.a.Width - 700
+                My.Forms.TopperForm.Left = DisplayInfo.a(0).a.Width - 700
                 My.Forms.TopperForm.Top = 0
                 My.Forms.TopperForm.m_game = New RenderContext(My.Forms.TopperForm, My.Forms.TopperForm.Width, My.Forms.TopperForm.Height, True, Not flipmode, False, 0, 0)
                 If silent = False Then WriteLog("Created DirectX Topper Window")
@@ -567,7 +567,7 @@ Partial Public Class MainForm
                 My.Forms.ApronForm.Show()
                 My.Forms.ApronForm.Width = 320
                 My.Forms.ApronForm.Height = 240
-                My.Forms.ApronForm.Left = DisplayInfo.a.a.Width - 1020
+                My.Forms.ApronForm.Left = DisplayInfo.a(0).a.Width - 1020
                 My.Forms.ApronForm.Top = 0
                 My.Forms.ApronForm.ac = New RenderContext(My.Forms.ApronForm, My.Forms.ApronForm.Width, My.Forms.ApronForm.Height, True, Not flipmode, False, 0, 0)
                 If silent = False Then WriteLog("Created DirectX Apron Window")
