@@ -438,7 +438,13 @@ Partial Public Class MainForm
     End Property
 
     Private jl As Object()
-    Private jr As Object
+
+    ' The settings file, as the statistics loader reads a system's type from it.
+    Private ReadOnly Property jr As IniFile3
+        Get
+            Return configIni
+        End Get
+    End Property
     Private jt As Object
     Private jumpInterval As Object
     Private keepAwakeEnabled As Boolean
@@ -876,7 +882,13 @@ Partial Public Class MainForm
     Private TextValue9 As String
     Private theme As New MenuTheme()
     Public ThemeSoundTick As Integer
-    Private ThreadAllowMultiple As Object
+
+    ' The online status session's thread, as the shutdown waits for it.
+    Private ReadOnly Property ThreadAllowMultiple As Threading.Thread
+        Get
+            Return statusThread
+        End Get
+    End Property
     Private ThreadFilterINIs As Threading.Thread
     Private ThreadRemoteDisk As Threading.Thread
     Private tickerPosition As Integer
