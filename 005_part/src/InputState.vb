@@ -201,8 +201,11 @@ Public NotInheritable Class InputState
         Return IsDown(key) AndAlso WasUp(key)
     End Function
 
+    ''' <summary>As IsPressed, but the press is taken: later checks in the same frame no longer see it.</summary>
     Public Shared Function WasPressed(ByVal key As KeyCode) As Boolean
-        Return IsPressed(key)
+        If Not IsPressed(key) Then Return False
+        previousKeys(CInt(key) And &HFF) = True
+        Return True
     End Function
 
     Public Shared Function KeyBoard(ByVal key As KeyCode) As Boolean

@@ -553,6 +553,7 @@ Partial Public Class MainForm
         End Get
     End Property
     Private menuStream As Object
+    Private menuStreamFile As String
     Private middleSwipeActive As Boolean
     Private minimizedFullScreen As Boolean
     Private MinimumRating As Object

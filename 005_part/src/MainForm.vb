@@ -235,14 +235,14 @@ Partial Public Class MainForm
                 End If
                 ' Each pair is released before it is loaded again, so a second initialisation
                 ' replaces the sounds instead of stacking them.
-                ReleaseAudioHandles(selectChannel, selectSample)
-                TryLoadSound(AppState.AppPath & "\media\navigation sounds\select", selectSample, selectChannel)
-                ReleaseAudioHandles(leftFlipperChannel, leftFlipperSample)
-                TryLoadSound(AppState.AppPath & "\media\navigation sounds\lflipper", leftFlipperSample, leftFlipperChannel)
-                ReleaseAudioHandles(rightFlipperChannel, rightFlipperSample)
-                TryLoadSound(AppState.AppPath & "\media\navigation sounds\rflipper", rightFlipperSample, rightFlipperChannel)
-                ReleaseAudioHandles(launchChannel, launchSample)
-                TryLoadSound(AppState.AppPath & "\media\navigation sounds\launch", launchSample, launchChannel)
+                ReleaseAudioHandles(selectChannel, SelectSound)
+                TryLoadSound(AppState.AppPath & "\media\navigation sounds\select", SelectSound, selectChannel)
+                ReleaseAudioHandles(leftFlipperChannel, PreviousSound)
+                TryLoadSound(AppState.AppPath & "\media\navigation sounds\lflipper", PreviousSound, leftFlipperChannel)
+                ReleaseAudioHandles(rightFlipperChannel, NextSound)
+                TryLoadSound(AppState.AppPath & "\media\navigation sounds\rflipper", NextSound, rightFlipperChannel)
+                ReleaseAudioHandles(launchChannel, launchSoundId)
+                TryLoadSound(AppState.AppPath & "\media\navigation sounds\launch", launchSoundId, launchChannel)
                 ReleaseAudioHandles(loginChannel, loginSample)
                 TryLoadSound(AppState.AppPath & "\media\navigation sounds\login", loginSample, loginChannel)
                 ' The AudioNative timer runs only once audio is ready.
