@@ -932,7 +932,7 @@ TryAgain:
                             ' The wheel is shrunk to 1/4.2 of its size, so 840x420 becomes
                             ' 200x100. The source bitmap is disposed after drawing so the file is
                             ' not held open. An image that fails to load leaves the picture empty.
-                            Dim newbmp As Bitmap = New Bitmap(GameList(I).Wheel)
+                            Dim newbmp As Bitmap = New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(GameList(I).Wheel)))
                             Dim themx As Integer = CInt(newbmp.Width / 4.2)
                             Dim themy As Integer = CInt(newbmp.Height / 4.2)
                             Dim resized As New Bitmap(themx, themy)

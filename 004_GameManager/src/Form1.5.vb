@@ -500,7 +500,7 @@ Partial Public Class Form1
 
                         If foundwheel <> "" Then
                             Try
-                                Dim src As Bitmap = New Bitmap(foundwheel)
+                                Dim src As Bitmap = New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(foundwheel)))
                                 ' The thumbnail is 1/4.2 of the source size; 840x420 gives
                                 ' 200x100. A source narrower than 3 px rounds to width 0, the
                                 ' Bitmap constructor throws, and no image is set.

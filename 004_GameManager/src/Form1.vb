@@ -83,7 +83,7 @@ Partial Public Class Form1
             If System.IO.Directory.Exists(ApplicationStartupPath & "\DATABASES\VISUAL PINBAll") Then
                 ' Each XML or ini file becomes its own entry named after the file without its
                 ' extension, and all of them map to the same system.
-                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\VISUAL PINBALL", "*.XML")
+                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\VISUAL PINBALL", "*.xml")
                     DropSystem.Items.Add(System.IO.Path.GetFileNameWithoutExtension(pth))
                     ArrSystemNames.Add("Visual Pinball")
                     ArrCustomSystemNames.Add("VisualPinball")
@@ -106,7 +106,7 @@ Partial Public Class Form1
         If IsON(INI.ReadString("FuturePinball", "Enabled", "")) Or Not SkipSystemDisabledTest Then
 
             If System.IO.Directory.Exists(ApplicationStartupPath & "\DATABASES\Future PINBALL") Then
-                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\Future PINBALL", "*.XML")
+                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\Future PINBALL", "*.xml")
                     DropSystem.Items.Add(System.IO.Path.GetFileNameWithoutExtension(pth))
                     ArrSystemNames.Add("Future Pinball")
                     ArrCustomSystemNames.Add("FuturePinball")
@@ -136,7 +136,7 @@ Partial Public Class Form1
 
             HasSomeVP = False
             If System.IO.Directory.Exists(ApplicationStartupPath & "\DATABASES\Zaccaria") Then
-                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\Zaccaria", "*.XML")
+                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\Zaccaria", "*.xml")
                     DropSystem.Items.Add(System.IO.Path.GetFileNameWithoutExtension(pth))
                     ArrSystemNames.Add("Zaccaria")
                     ArrCustomSystemNames.Add("Zaccaria")
@@ -164,7 +164,7 @@ Partial Public Class Form1
 
             HasSomeVP = False
             If System.IO.Directory.Exists(ApplicationStartupPath & "\DATABASES\Pinball FX2") Then
-                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\Pinball FX2", "*.XML")
+                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\Pinball FX2", "*.xml")
                     DropSystem.Items.Add(System.IO.Path.GetFileNameWithoutExtension(pth))
                     ArrSystemNames.Add("Pinball FX2")
                     ArrCustomSystemNames.Add("Pinball FX2")
@@ -193,7 +193,7 @@ Partial Public Class Form1
 
             HasSomeVP = False
             If System.IO.Directory.Exists(ApplicationStartupPath & "\DATABASES\Pinball FX3") Then
-                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\Pinball FX3", "*.XML")
+                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\Pinball FX3", "*.xml")
                     DropSystem.Items.Add(System.IO.Path.GetFileNameWithoutExtension(pth))
                     ArrSystemNames.Add("Pinball FX3")
                     ArrCustomSystemNames.Add("Pinball FX3")
@@ -221,7 +221,7 @@ Partial Public Class Form1
         If IsON(INI.ReadString("PinballArcade", "Enabled", "")) Then
             HasSomeVP = False
             If System.IO.Directory.Exists(ApplicationStartupPath & "\DATABASES\Pinball Arcade") Then
-                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\Pinball Arcade", "*.XML")
+                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\Pinball Arcade", "*.xml")
                     DropSystem.Items.Add(System.IO.Path.GetFileNameWithoutExtension(pth))
                     ArrSystemNames.Add("Pinball Arcade")
                     ArrCustomSystemNames.Add("Pinball Arcade")
@@ -247,7 +247,7 @@ Partial Public Class Form1
         If IsON(INI.ReadString("MFME", "Enabled", "true")) Then
             HasSomeVP = False
             If System.IO.Directory.Exists(ApplicationStartupPath & "\DATABASES\MFME") Then
-                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\MFME", "*.XML")
+                For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\MFME", "*.xml")
                     DropSystem.Items.Add(System.IO.Path.GetFileNameWithoutExtension(pth))
                     ArrSystemNames.Add("MFME")
                     ArrCustomSystemNames.Add("MFME")
@@ -295,14 +295,14 @@ Partial Public Class Form1
                     End If
                 End If
                 If System.IO.Directory.Exists(ApplicationStartupPath & "\Databases\" & SystemName & "\") And (IsON(INI.ReadString("System_" & iniset.ToString, "Enabled", "")) Or Not SkipSystemDisabledTest) Then
-                    For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\" & SystemName, "*.XML")
+                    For Each pth As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\" & SystemName, "*.xml")
                         DropSystem.Items.Add(System.IO.Path.GetFileNameWithoutExtension(pth))
                         ArrSystemNames.Add(SystemName)
                         ArrCustomSystemNames.Add("System_" & iniset.ToString)
                     Next
                     ' UBound of an empty array is -1, so this adds an entry named after the system
                     ' only when it has no XML files.
-                    If UBound(Directory.GetFiles(ApplicationStartupPath & "\DATABASES\" & SystemName, "*.XML")) < 0 Then
+                    If UBound(Directory.GetFiles(ApplicationStartupPath & "\DATABASES\" & SystemName, "*.xml")) < 0 Then
                         DropSystem.Items.Add(SystemName)
                         ArrSystemNames.Add(SystemName)
                         ArrCustomSystemNames.Add("System_" & iniset.ToString)

@@ -22,7 +22,7 @@ Public Class Form3
         ArrCustomSystemNames.Clear()
 
         Dim FoundXML As Boolean = False
-        For Each F As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\VISUAL PINBALL", "*.XML")
+        For Each F As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\VISUAL PINBALL", "*.xml")
             DropSystem.Items.Add("Visual Pinball \ " & Path.GetFileNameWithoutExtension(F))
             ArrSystemNames.Add("Visual Pinball")
             ArrCustomSystemNames.Add("VisualPinball")
@@ -36,7 +36,7 @@ Public Class Form3
         End If
 
         FoundXML = False
-        For Each F As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\Future PINBALL", "*.XML")
+        For Each F As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\Future PINBALL", "*.xml")
             DropSystem.Items.Add("Future Pinball \ " & Path.GetFileNameWithoutExtension(F))
             ArrSystemNames.Add("Future Pinball")
             ArrCustomSystemNames.Add("FuturePinball")
@@ -48,13 +48,13 @@ Public Class Form3
             ArrCustomSystemNames.Add("FuturePinball")
         End If
 
-        ' Reads sections System_1 to System_20. Sections with an empty Name, or without a folder
+        ' Reads sections System_1 to System_40. Sections with an empty Name, or without a folder
         ' under Databases, add nothing.
-        For i As Integer = 1 To 20
+        For i As Integer = 1 To 40
             Dim X As String = INI.ReadString("System_" & (i).ToString, "Name", "")
             If X <> "" Then
                 If Directory.Exists(ApplicationStartupPath & "\Databases\" & X & "\") Then
-                    For Each F As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\" & X, "*.XML")
+                    For Each F As String In Directory.GetFiles(ApplicationStartupPath & "\DATABASES\" & X, "*.xml")
                         DropSystem.Items.Add(X & " \ " & Path.GetFileNameWithoutExtension(F))
                         ArrSystemNames.Add(X)
                         ' The INI section name is stored in place of the display name, for
@@ -65,7 +65,7 @@ Public Class Form3
                     ' GetFiles returns an empty array when there are no matches, and UBound of it
                     ' is -1. So a configured system with no XML files still gets one entry named
                     ' after itself.
-                    If UBound(Directory.GetFiles(ApplicationStartupPath & "\DATABASES\" & X, "*.XML")) < 0 Then
+                    If UBound(Directory.GetFiles(ApplicationStartupPath & "\DATABASES\" & X, "*.xml")) < 0 Then
                         DropSystem.Items.Add(X & " \ " & X)
                         ArrSystemNames.Add(X)
                         ArrCustomSystemNames.Add("System_" & (i).ToString)
@@ -582,6 +582,7 @@ Public Class Form3
     End Function
 
     Private Sub DropSystem_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DropSystem.SelectedIndexChanged
+        If DropSystem.SelectedIndex < 0 Then Exit Sub
         LastSys = DropSystem.Items(DropSystem.SelectedIndex).ToString
         LastSysSection = ArrSystemNames(DropSystem.SelectedIndex).ToString
         LastSysIniSection = ArrCustomSystemNames(DropSystem.SelectedIndex).ToString
@@ -801,8 +802,8 @@ Public Class Form3
 
         Dim Stream As StreamReader = File.OpenText(ArrGroupFileNames(DropGroup.SelectedIndex).ToString)
         Dim Line As String = Stream.ReadToEnd
-        ' Group files are written with WriteLine, whose line breaks match vbNewLine on Windows.
-        Dim items() As String = Split(Line, vbNewLine)
+        ' Group files are written with WriteLine (CRLF on Windows, LF on Linux); a trailing CR is ignored.
+        Dim items() As String = Split(Line, vbLf)
         Dim StartPos, EndPos As Integer
 
         Stream.Close()

@@ -295,7 +295,7 @@ Module Module1
                             If tmpWheelImg = "" Then tmpWheelImg = FindFile(WheelDir, WheelName, WheelName, ".png")
                             If tmpWheelImg <> "" Then
                                 Try
-                                    Dim iBMP As New Bitmap(tmpWheelImg)
+                                    Dim iBMP As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(tmpWheelImg)))
                                     Dim iBMP2 As New Bitmap(CInt(iBMP.Width / 4.2), CInt(iBMP.Height / 4.2))
                                     Dim g As Graphics = Graphics.FromImage(iBMP2)
                                     g.DrawImage(iBMP, New Rectangle(0, 0, iBMP2.Width, iBMP2.Height))
@@ -516,7 +516,7 @@ Module Module1
 
             If LCase(AssetType) = LCase("wheel") Then
                 Try
-                    Dim tmpbmp As System.Drawing.Bitmap = New System.Drawing.Bitmap(DesFile)
+                    Dim tmpbmp As System.Drawing.Bitmap = New System.Drawing.Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(DesFile)))
                     Dim iBMP2 As New Bitmap(CInt(tmpbmp.Width / 4.2), CInt(tmpbmp.Height / 4.2))
                     Dim g As Graphics = Graphics.FromImage(iBMP2)
                     g.DrawImage(tmpbmp, New Rectangle(0, 0, iBMP2.Width, iBMP2.Height))
@@ -541,7 +541,7 @@ Module Module1
         Dim Dir As String = Path.GetDirectoryName(FileNamePath).ToLower
         Dim foundPosition2 As Int32 = 0
         If ArrFileMatchNamesStrDictionaryDir.TryGetValue(Dir + "|", foundPosition2) = True Then
-            Return ArrFileMatchNamesStrDictionary.TryGetValue(LCase(Trim(FileNamePath)), foundPosition2)
+            Return ArrFileMatchNamesStrDictionary.TryGetValue(LCase(Path.GetFullPath(Trim(FileNamePath))), foundPosition2)
         End If
         Dim tmpordfilename As String = FileNamePath
         FileNamePath = ReplaceInvalidFileChars(Path.GetFileName(FileNamePath))
@@ -581,7 +581,7 @@ Module Module1
             ArrFileMatchNamesIndex(I) = CType(Split(ArrFileMatchNamesStrIndex(I), Chr(0))(1), Int32)
         Next
 
-        Return ArrFileMatchNamesStrDictionary.ContainsKey(LCase(Trim(tmpordfilename)))
+        Return ArrFileMatchNamesStrDictionary.ContainsKey(LCase(Path.GetFullPath(Trim(tmpordfilename))))
     End Function
     Private FindFileMatch_tmpfiles As String()
 
@@ -1097,7 +1097,7 @@ Module Module1
     Public Sub LoadDescriptions_(ByVal Ref As UserControl1)
         Form2.loadform(False, False, False, True, False)
         Form2.ShowDialog()
-        If SelecteFile <> "" Then
+        If SelecteFile <> "" AndAlso SelecteFile <> "-1" Then
             Dim info As IPDBGameInfo = IPDBList(CInt(SelecteFile))
             Ref.txtDesc.Text = info.Name & " (" & info.Manufacturer & " " & info.Year & ")"
             Ref.txtManu.Text = info.Manufacturer
@@ -1219,7 +1219,7 @@ Module Module1
                     LoadSystemIniSection = Replace(LastSysSection, " ", "")
                 Else
                     Dim tmpint As Int32
-                    For tmpint = 1 To 20
+                    For tmpint = 1 To 40
                         If INI.ReadString("System_" + tmpint.ToString, "Name", "") = LastSysSection Then
                             LoadSystemIniSection = "System_" + tmpint.ToString : Exit For
                         End If

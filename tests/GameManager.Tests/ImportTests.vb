@@ -28,11 +28,9 @@ Public Class ImportTests
                        Row0.DropImport.SelectedItem = "Wheel"
                        R.PickFile(Source)
                        Row0.cmdImport.PerformClick()
-                       ' Media\Visual Pinball\Wheel Images in the code's spelling; the copy lands in the
-                       ' sample's lower-case folder of that name.
-                       Dim Copied = Directory.GetFiles(R.AppDir & "/media", "Attack from Mars (Bally 1995).png", SearchOption.AllDirectories)
-                       Assert.Equal(File.ReadAllBytes(Source), File.ReadAllBytes(Copied.Single))
-                       Assert.Contains("wheel images", Copied.Single.ToLower)
+                       ' Media\Visual Pinball\Wheel Images in the code's spelling is a link to the
+                       ' sample's lower-case folder, where the lookups find it.
+                       Assert.Equal(File.ReadAllBytes(Source), File.ReadAllBytes(R.AppDir & "/media/visual pinball/wheel images/Attack from Mars (Bally 1995).png"))
                    End Sub)
     End Sub
 

@@ -5,7 +5,7 @@ Imports Microsoft.Win32
 ''' </summary>
 Public Class JobTests
 
-    Private Shared Function Row(ByVal F As Form1, ByVal Name As String) As UserControl1
+    Friend Shared Function Row(ByVal F As Form1, ByVal Name As String) As UserControl1
         Return F.PanelList.Controls.OfType(Of UserControl1).Single(Function(U) U.Name = Name)
     End Function
 
@@ -43,6 +43,8 @@ Public Class JobTests
                        R.Click("No")
                        F.cmdNewList.PerformClick()
                        Assert.Equal("<menu>" & vbLf & "</menu>" & vbLf, File.ReadAllText(R.AppDir & "/Databases/Visual Pinball/Favourites.xml"))
+                       Assert.Equal("Favourites", F.DropSystem.Text)
+                       Assert.Equal(1, F.DropSystem.Items.Cast(Of Object).Count(Function(X) X.ToString = "Visual Pinball"))
 
                        R.Choose("Visual Pinball")
                        R.Click("OK", "Auto")
@@ -63,10 +65,7 @@ Public Class JobTests
                        R.Answer(Of Form3)(Sub(F3) F3.cmdNewList.PerformClick())
                        R.Click("OK", "Tables")
                        R.Answer(Of Form3)(Sub(F3)
-                                              ' Mono raises SelectedIndexChanged with no selection when
-                                              ' cmdAdd removes the added list from DropSystem; the group
-                                              ' file is written before that.
-                                              Assert.Throws(Of ArgumentOutOfRangeException)(Sub() F3.cmdAdd.PerformClick())
+                                              F3.cmdAdd.PerformClick()
                                               Saved = File.ReadAllText(GroupFile)
                                               F3.PanelList.Controls.OfType(Of UserControl2).Single.cmdDelete.PerformClick()
                                               R.WaitFor(Function() Not File.ReadAllText(GroupFile).Contains("<database>"))
