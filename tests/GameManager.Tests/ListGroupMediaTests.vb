@@ -66,7 +66,7 @@ Public Class ListGroupMediaTests
         AppRun.Run(Sub(R)
                        Dim F = R.Start()
                        Assert.NotNull(JobTests.Row(F, "n0").PictureBox1.Image)
-                       Assert.DoesNotContain("Wheel", JobTests.Row(F, "n0").lblMissing.Text)
+                       Assert.Equal("Missing: None", JobTests.Row(F, "n0").lblMissing.Text)
                    End Sub)
     End Sub
 
