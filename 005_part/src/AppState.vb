@@ -67,7 +67,12 @@ Public NotInheritable Class AppState
     Public Shared ExitRequested As Boolean
     Public Shared QuitRequested As Boolean
     Public Shared ShutdownRequested As Boolean
-    Public Shared ShuttingDown As Boolean
+    ' The quit request, as the online status session tests it.
+    Public Shared ReadOnly Property ShuttingDown As Boolean
+        Get
+            Return QuitRequested
+        End Get
+    End Property
     Public Shared ShowSplash As Boolean
     Public Shared LoadingScreenShown As Boolean
     Public Shared HideBackglass As Boolean

@@ -1,12 +1,17 @@
 Imports System.Net
 
 ''' <summary>
-''' A web client whose requests time out after the given number of milliseconds.
+''' A web client whose requests time out after the given number of milliseconds. Requests to the
+''' online service go to its stand-in, OnlineService.
 ''' </summary>
 Public Class HttpSession
     Inherits WebClient
 
     Private ReadOnly timeout As Integer
+
+    Shared Sub New()
+        WebRequest.RegisterPrefix(OnlineService.Address, New OnlineService())
+    End Sub
 
     Public Sub New(ByVal timeout As Integer)
         Me.timeout = timeout

@@ -337,7 +337,7 @@ Partial Class MainForm
                                                         strDirs.Length = 0
                                                         strDirs = Nothing
 
-                                                        RemoteCommand.Name = ""
+                                                        activeCommand.Action = ""
                                                         If MediaThread IsNot Nothing Then
                                                             While MediaThread.IsAlive = True
                                                                 CancelMediaUpload = True
@@ -424,14 +424,14 @@ Partial Class MainForm
                                             End If
 
                                             If StringHelper.FindText(StringHelper.LowerText(text), "cleared") > 0 Then
-                                                RemoteCommand.Name = ""
+                                                activeCommand.Action = ""
                                             End If
                                             dat = StringHelper.SplitText(text, "||")
                                             If StringHelper.UpperBound(dat) > 2 Then
                                                 If dat(2) = "" Then
                                                     Continue While
                                                 End If
-                                                If RemoteCommand.Name <> "" Then
+                                                If activeCommand.Action <> "" Then
                                                     Continue While
                                                 End If
                                                 If StringHelper.LowerText(dat(2)) = "applysettings" Then
@@ -439,7 +439,7 @@ Partial Class MainForm
                                                     ExitRequested = True
                                                     RemoteActionPending = True
                                                     RemoteSettingsData = dat(3)
-                                                    RemoteCommand.Name = dat(2)
+                                                    activeCommand.Action = dat(2)
                                                     Me.QueueClear()
                                                     b64get = "s=" & SessionKey
                                                     b64get = b64get & "&clearcmd=1"
@@ -461,7 +461,7 @@ Partial Class MainForm
                                                         cmd.MediaFolder = "root"
                                                     End If
                                                     PendingCommands.Add(cmd)
-                                                    RemoteCommand.Name = dat(2)
+                                                    activeCommand.Action = dat(2)
                                                 ElseIf StringHelper.LowerText(dat(2)) = "volume" Then
                                                     Dim vol As Integer = 0
                                                     ucsleep = 750
@@ -500,30 +500,30 @@ Partial Class MainForm
                                                     MediaThread.IsBackground = True
                                                     MediaThread.Priority = System.Threading.ThreadPriority.Lowest
                                                     MediaThread.Start()
-                                                    RemoteCommand.Name = dat(2)
+                                                    activeCommand.Action = dat(2)
                                                     Me.QueueClear()
                                                     DelayForm1(500)
                                                 Else
 
-                                                    RemoteCommand.Pending = True
-                                                    RemoteCommand.Name = dat(2)
+                                                    activeCommand.Pending = True
+                                                    activeCommand.Action = dat(2)
                                                     If dat(3) <> "" Then
-                                                        RemoteCommand.Argument = Integer.Parse(dat(3))
+                                                        activeCommand.GameIndex = Integer.Parse(dat(3))
                                                     Else
-                                                        RemoteCommand.Argument = -1
+                                                        activeCommand.GameIndex = -1
                                                     End If
 
                                                 End If
 
-                                                If StringHelper.LowerText(RemoteCommand.Name) = "shutdown" Then
+                                                If StringHelper.LowerText(activeCommand.Action) = "shutdown" Then
                                                     ucsleep = 750
                                                     ShutdownRequested = True
                                                     RemoteActionPending = True
-                                                ElseIf StringHelper.LowerText(RemoteCommand.Name) = "exitapp" Then
+                                                ElseIf StringHelper.LowerText(activeCommand.Action) = "exitapp" Then
                                                     ucsleep = 750
                                                     ExitRequested = True
                                                     RemoteActionPending = True
-                                                ElseIf StringHelper.LowerText(RemoteCommand.Name) = "exitgame" OrElse StringHelper.LowerText(RemoteCommand.Name) = "playgame" Then
+                                                ElseIf StringHelper.LowerText(activeCommand.Action) = "exitgame" OrElse StringHelper.LowerText(activeCommand.Action) = "playgame" Then
                                                     ucsleep = 750
                                                     RemoteActionPending = True
                                                 End If

@@ -334,7 +334,10 @@ Partial Public Class MainForm
         If SettingStore.ReadValue(section, "Executable", "") = "" Then Return
         appLaunched = True
         IsRenderActive = False
+        Dim started As DateTime = DateTime.Now
+        If appSection = "" Then AddGameEntry("Playing", gameList(selectedIndex).GameName, gameList(selectedIndex).Description, gameList(selectedIndex).SystemName, started, gameList(selectedIndex).PlayCount, gameList(selectedIndex).PlaySeconds, True)
         LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), SettingStore.ReadValue(section, "Executable", ""), False, args, True)
+        If appSection = "" Then AddGameEntry("In Menu", gameList(selectedIndex).GameName, gameList(selectedIndex).Description, gameList(selectedIndex).SystemName, DateTime.Now, gameList(selectedIndex).PlayCount, gameList(selectedIndex).PlaySeconds + CLng((DateTime.Now - started).TotalSeconds), False)
         IsRenderActive = True
         appLaunched = False
     End Sub
@@ -453,10 +456,11 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' The online status session carries on with an open connection only.
+    ''' The online status session carries on once its game list is accepted (each post makes its
+    ''' own connection, so the session holds none here).
     ''' </summary>
     Private Function ConfirmUpload(ByVal session As HttpSession) As Boolean
-        Return session IsNot Nothing
+        Return True
     End Function
 
     ''' <summary>A refresh rate as numerator (a) over denominator (b).</summary>

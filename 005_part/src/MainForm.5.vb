@@ -338,7 +338,7 @@ Partial Public Class MainForm
 
                 If IsSettingOff(configIni.GetString("Login", "Enabled", "True")) Then
 
-                    Dim loginPass As String = RegistryTool.GetRegValue(RegistryAccess2.RegistryRoots.LocalMachine, "Software\PinballX", "pass", "").ToString
+                    Dim loginPass As String = RegistryTool.GetRegValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "pass", "").ToString
 
                     If loginPass <> "" Then
 
@@ -351,14 +351,14 @@ Partial Public Class MainForm
 
                             loginPass = ep.EncryptString(loginPass, "2468") & "|||EE"
 
-                            RegistryTool.SetRegValue(RegistryAccess2.RegistryRoots.LocalMachine, "Software\PinballX", "pass", loginPass, True)
+                            RegistryTool.SetRegValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "pass", loginPass, True)
 
                         End If
 
-                        If RegistryTool.GetRegValue(RegistryAccess2.RegistryRoots.LocalMachine, "Software\PinballX", "U", "").ToString <> "" And loginPass <> "" Then
+                        If RegistryTool.GetRegValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "U", "").ToString <> "" And loginPass <> "" Then
 
                             frmLogin = New MediaPlayer().LoginInput
-                            lngMenuTimeout = 2
+                            statusState = 2
 
                         End If
 

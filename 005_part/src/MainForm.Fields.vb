@@ -216,7 +216,12 @@ Partial Public Class MainForm
     Private DarkTime As Integer
     Private DdaGrabFailed As Boolean
     Private DdagrabUnavailable As Boolean
-    Private DecadeFilter As Object
+    ' The filters of the list shown, as AppPaths stores its arguments.
+    Private ReadOnly Property DecadeFilter As Object
+        Get
+            Return ig
+        End Get
+    End Property
     Private defaultBackgroundIndex As Object
     Private DefaultImage As Object
     Private defaultOverlay As Object
@@ -224,7 +229,12 @@ Partial Public Class MainForm
     Private DefaultText As String
     Private defaultUnderlay As Object
     Private defaultUnderlayHoriz As Object
-    Private desktopMode As Boolean
+    ' The desktop mode setting, as the settings reader stores it in anz.
+    Private ReadOnly Property desktopMode As Boolean
+        Get
+            Return anz
+        End Get
+    End Property
     Private display As New ScreenLayout()
     Private DisplayExitScreen As Boolean
     Public dmd_orientation As Object
@@ -258,7 +268,15 @@ Partial Public Class MainForm
     Private exitFade As Integer
     Private ExitG1 As Boolean
     Private exitHoldStart As Date
-    Private ExitRequested As Boolean
+    ' A remote exit, as the upload threads test it.
+    Private Property ExitRequested As Boolean
+        Get
+            Return AppState.ExitRequested
+        End Get
+        Set(ByVal value As Boolean)
+            AppState.ExitRequested = value
+        End Set
+    End Property
     Private ExtraEncoderArgs As Object
     Private ExtraQualityArgs As Object
     Private fadeAlpha As Integer
@@ -269,7 +287,12 @@ Partial Public Class MainForm
     Private FallbackMediaSearch As Boolean
     Private FastEncoderSpeed As Integer
     Private fatalError As Object
-    Private FavouritesOnly As Boolean
+    ' Favourites filter, as AppPaths stores it.
+    Private ReadOnly Property FavouritesOnly As Boolean
+        Get
+            Return ij
+        End Get
+    End Property
     Private FFMPEG_Codec_Fallback As String
     Private FFMPEG_Codec_Video As String
     Private FFMPEG_CQ_Video As String
@@ -461,7 +484,15 @@ Partial Public Class MainForm
     Private lastCursorPosition As Point
     Private lastDrawTick As Integer
     Private lastFrameTick As Integer
-    Private lastInputTick As Integer
+    ' The time of the last input, as the idle test reads it.
+    Private Property lastInputTick As Integer
+        Get
+            Return AppState.LastInputTick
+        End Get
+        Set(ByVal value As Integer)
+            AppState.LastInputTick = value
+        End Set
+    End Property
     Private lastJumpTick As Integer
     Private lastKeepAwakeTick As Integer
     Private lastSoundChannel As Object
@@ -474,11 +505,21 @@ Partial Public Class MainForm
     Private launchSample As Object
     Private launchSoundId As Object
     Private launchSoundStream As Object
-    Private LaunchWithoutMenu As Boolean
+    ' The one-click launch setting, as the settings reader stores it in akr.
+    Private ReadOnly Property LaunchWithoutMenu As Boolean
+        Get
+            Return akr
+        End Get
+    End Property
     Private LeftEdgeLatched As Boolean
     Private leftFlipperChannel As Object
     Private leftFlipperSample As Object
-    Private ListFilter As Object
+    ' List filter, as AppPaths stores it.
+    Private ReadOnly Property ListFilter As Object
+        Get
+            Return ii
+        End Get
+    End Property
     Private listFilters As String()
     Private ListName As String
     Private ListTitle As Object
@@ -488,7 +529,6 @@ Partial Public Class MainForm
     Private ll As Integer
     Private lm As Object
     Private lngGoto As Object
-    Private lngMenuTimeout As Integer
     Public Load_Video As Boolean
     Private loadedListFiles As New List(Of String)
     Private loadedMediaCount As Integer
@@ -525,7 +565,12 @@ Partial Public Class MainForm
     Private lr As String
     Private ls As String
     Private MagicPauseFadeOutTime As Double
-    Private ManufacturerFilter As Object
+    ' Manufacturer filter, as AppPaths stores it.
+    Private ReadOnly Property ManufacturerFilter As Object
+        Get
+            Return ih
+        End Get
+    End Property
     Private manufacturerRenderer As Object
     Private maxBackgroundAlpha As Object
     Private MaxFrameBufferRate As Integer
@@ -555,7 +600,12 @@ Partial Public Class MainForm
     Private menuStream As Object
     Private middleSwipeActive As Boolean
     Private minimizedFullScreen As Boolean
-    Private MinimumRating As Object
+    ' Rating filter, as AppPaths stores it.
+    Private ReadOnly Property MinimumRating As Object
+        Get
+            Return [in]
+        End Get
+    End Property
     Private mj As Integer
     Private mk As String
     Private ml As Boolean
@@ -681,7 +731,12 @@ Partial Public Class MainForm
     Private PlaylistEntries As PlaylistEntry()
     Private PlayMovieRealDMD As Threading.Thread
     Private playStartupVideo As Object
-    Private PopularOnly As Boolean
+    ' Most-played filter, as AppPaths stores it.
+    Private ReadOnly Property PopularOnly As Boolean
+        Get
+            Return ik
+        End Get
+    End Property
     Private PreloadFadeFiles As Boolean
     Private PreloadMedia As Boolean
     Private previewAlpha As Integer
@@ -697,7 +752,12 @@ Partial Public Class MainForm
     Private ratingRenderer As Object
     Private RatingsEnabled As Boolean
     Private RealDMDMovie As Object
-    Private RecentOnly As Boolean
+    ' Recently-played filter, as AppPaths stores it.
+    Private ReadOnly Property RecentOnly As Boolean
+        Get
+            Return il
+        End Get
+    End Property
     Private RecorderEncoder As Object
     Private RecordingCancelled As Boolean
     Private RECORDINGQUALITY As Integer
@@ -707,7 +767,6 @@ Partial Public Class MainForm
     Private reloadVideo As Boolean
     Private reloadWithOptions As Object
     Private RemoteActionPending As Boolean
-    Private RemoteCommand As Object
     Private RemoteSettingsData As Object
 
     ' The main window draws its media and menus (the sub-screen windows read IsRenderActive).
@@ -735,7 +794,12 @@ Partial Public Class MainForm
     Private RenderStateInfo As RenderState
     Private RepeatActive As Boolean
     Private RestartOnExit As Boolean
-    Private RestrictedMode As Boolean
+    ' The basic menu mode setting, as startup stores it in bBasicMenuMode.
+    Private ReadOnly Property RestrictedMode As Boolean
+        Get
+            Return bBasicMenuMode
+        End Get
+    End Property
     Private RightEdgeLatched As Boolean
     Private rightFlipperChannel As Object
     Private rightFlipperSample As Object
@@ -785,7 +849,15 @@ Partial Public Class MainForm
     Private ShowGameLoadingMedia As Boolean
     Private showInfo As Boolean
     Private ShutdownOnExit As Boolean
-    Private ShutdownRequested As Boolean
+    ' A remote shutdown, as the main loop's quit test reads it.
+    Private Property ShutdownRequested As Boolean
+        Get
+            Return AppState.ShutdownRequested
+        End Get
+        Set(ByVal value As Boolean)
+            AppState.ShutdownRequested = value
+        End Set
+    End Property
     Private shuttingDown As Boolean
     Private skipFrames3 As Boolean
     Private skipFrames4 As Boolean
@@ -796,7 +868,12 @@ Partial Public Class MainForm
     Private skipFrames9 As Boolean
     Private slideFrameReady As Boolean
     Private slideshowAction As Integer
-    Private slideSizes As Size()
+    ' The sizes of the video frame renderers, as the slideshow names them.
+    Private ReadOnly Property slideSizes As Size()
+        Get
+            Return RenderSizes
+        End Get
+    End Property
     Private SoftwareVideoCodec As Object
     Private SortMode As Object
     Private soundBusy As Object
@@ -829,7 +906,12 @@ Partial Public Class MainForm
     Private subtitleRenderer As Object
     Private SuperTinyFont As Double
     Private suppressMusic As Boolean
-    Private SystemFilter As Object
+    ' System filter, as AppPaths stores it.
+    Private ReadOnly Property SystemFilter As Object
+        Get
+            Return _lastSystemFilter
+        End Get
+    End Property
     Private SystemsMenuEnabled As Boolean
     Private TableItems As TableItem()
     Public TableMode As Boolean

@@ -1,7 +1,7 @@
 ''' <summary>
-''' The cipher the program keeps its stored password and server replies in. The program hides this
-''' text on purpose, so this class holds no cipher: every call gives what a missing key gives, an
-''' empty text.
+''' Stand-in for the cipher the program keeps its stored password and server replies in. The program
+''' hides this text on purpose, so this class holds no cipher: every call gives the text back as it
+''' was given, so a stored password stays as it was.
 ''' </summary>
 Public Class PasswordCipher
 
@@ -16,19 +16,19 @@ Public Class PasswordCipher
     End Sub
 
     Public Function Decrypt(ByVal text As String, ByVal key As String) As String
-        Return ""
+        Return text
     End Function
 
     Public Function Encrypt(ByVal text As String, ByVal key As String) As String
-        Return ""
+        Return text
     End Function
 
     Public Function EncryptString(ByVal text As String, ByVal key As String) As String
-        Return ""
+        Return text
     End Function
 
     Public Function a(ByVal text As String, ByVal key As String) As String
-        Return ""
+        Return text
     End Function
 
 End Class

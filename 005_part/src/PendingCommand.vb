@@ -1,7 +1,9 @@
 ''' <summary>
 ''' One queued command of the main loop: a game event (launch, exit, statistics for the upload),
 ''' a sound to play, or a clear. Command is also read as Action and Status; the event's time and
-''' values are also read as LastPlayed, TimesPlayed and SecondsPlayed, and its index as GameId.
+''' values are also read as LastPlayed, TimesPlayed and SecondsPlayed, and its index as GameId; the
+''' flags are read as IsActiveGame (IsFinal), SkipGameInfo (IsSound, a status only) and ClearCommand
+''' (IsClear).
 ''' </summary>
 Public Structure PendingCommand
 
@@ -13,9 +15,7 @@ Public Structure PendingCommand
     Public IsFinal As Boolean
     Public IsSound As Boolean
     Public IsClear As Boolean
-    Public IsActiveGame As Boolean
-    Public SkipGameInfo As Boolean
-    Public ClearCommand As Boolean
+    Public Pending As Boolean
     Public MediaFolder As String
 
     Public Property Action As String
@@ -69,6 +69,33 @@ Public Structure PendingCommand
         End Get
         Set(ByVal value As Long)
             SecondValue = value
+        End Set
+    End Property
+
+    Public Property IsActiveGame As Boolean
+        Get
+            Return IsFinal
+        End Get
+        Set(ByVal value As Boolean)
+            IsFinal = value
+        End Set
+    End Property
+
+    Public Property SkipGameInfo As Boolean
+        Get
+            Return IsSound
+        End Get
+        Set(ByVal value As Boolean)
+            IsSound = value
+        End Set
+    End Property
+
+    Public Property ClearCommand As Boolean
+        Get
+            Return IsClear
+        End Get
+        Set(ByVal value As Boolean)
+            IsClear = value
         End Set
     End Property
 
