@@ -90,6 +90,15 @@ Public Class FrameRenderer
 
     Public ReadOnly Property Frame As New FrameInfo(Me)
 
+    ''' <summary>The picture's width and height, as the list background's slideshow reads them.</summary>
+    Public Function SourceWidth() As Integer
+        Return Frame.GetWidth()
+    End Function
+
+    Public Function SourceHeight() As Integer
+        Return Frame.GetHeight()
+    End Function
+
     Public ReadOnly Property State As RenderState
         Get
             Return u

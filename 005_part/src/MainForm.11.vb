@@ -558,15 +558,15 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub ReleaseResources()
         If (titleTextRenderer IsNot Nothing) Then
-            titleTextRenderer.Release()
+            titleTextRenderer.Dispose3()
             titleTextRenderer = Nothing
         End If
         If (textFont IsNot Nothing) Then
-            textFont.Release()
+            textFont.Dispose3()
             textFont = Nothing
         End If
         If (infoTextRenderer IsNot Nothing) Then
-            infoTextRenderer.Release()
+            infoTextRenderer.Dispose3()
             infoTextRenderer = Nothing
         End If
 

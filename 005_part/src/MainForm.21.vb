@@ -148,6 +148,7 @@ Partial Public Class MainForm
                 selectedIndex = (selectedIndex - 1 + gameList.Length) Mod gameList.Length
                 ScrollPosition += ItemHeight
             Loop
+            backgroundIndex = selectedIndex
         End If
         PumpMessages()
     End Sub
@@ -424,7 +425,37 @@ Partial Public Class MainForm
         menuItemBackground = NewPlainRenderer(panelWidth - 6, ItemHeight, Color.FromArgb(200, 30, 30, 30))
         infoBarRenderer = NewPlainRenderer(DisplaySettings.ScreenWidth, ItemHeight, Color.FromArgb(200, 0, 0, 0))
         LoadMediaFiles(True)
+        ' The list's backgrounds load on their own thread; the slideshow fades them in to full.
+        maxBackgroundAlpha = 255
+        loadingThread = New Threading.Thread(AddressOf LoadBackgrounds)
+        loadingThread.IsBackground = True
+        loadingThread.Start()
     End Sub
+
+    ''' <summary>
+    ''' The list's backgrounds, one for each entry: the table image that its system's media folder
+    ''' holds (the entry's playfield media when that is an image, from Table Images, or Table Images
+    ''' Desktop in desktop mode), else the No Table image of Media\Images, which also stands one past
+    ''' the entries as the default background. Entries with the same image share its renderer.
+    ''' </summary>
+    Private Sub LoadBackgrounds()
+        Dim entries As GameEntry() = gameList
+        Dim loaded As New Dictionary(Of String, FrameRenderer)(StringComparer.OrdinalIgnoreCase)
+        Dim renderers(UBound(entries) + 1) As Object
+        For i As Integer = 0 To UBound(renderers)
+            Dim file As String = If(i <= UBound(entries) AndAlso IsImageFile(entries(i).e), entries(i).e, CStr(anl))
+            If Not IsImageFile(file) Then Continue For
+            If Not loaded.ContainsKey(file) Then loaded(file) = New FrameRenderer(file, jk)
+            renderers(i) = loaded(file)
+        Next
+        defaultBackgroundIndex = UBound(renderers)
+        backgroundRenderers = renderers
+    End Sub
+
+    Private Shared Function IsImageFile(ByVal fileName As String) As Boolean
+        Dim extension As String = LCase(Path.GetExtension(If(fileName, "")))
+        Return extension = ".png" OrElse extension = ".jpg" OrElse extension = ".apng"
+    End Function
 
     Private Function NewPlainRenderer(ByVal width As Integer, ByVal height As Integer, ByVal colour As Color) As FrameRenderer
         Using picture As New Bitmap(Math.Max(width, 1), Math.Max(height, 1))

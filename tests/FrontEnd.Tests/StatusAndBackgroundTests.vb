@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Runtime.Serialization
 Imports System.Threading
 Imports Microsoft.Win32
 Imports Xunit
@@ -50,6 +51,40 @@ Public Class StatusAndBackgroundTests
 
         Assert.Contains("status=Playing", posted)
         Assert.Contains("gameid=0&isactivegame=1", posted)
+    End Sub
+
+    <Fact>
+    Public Sub Slideshow_StepsThroughTheBackgroundImagesOfTheList()
+        Dim images As String = Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "..", "005_part", "sample", "media", "visual pinball", "table images")
+        Dim first As GameEntry = Entry("Attack from Mars", "Visual Pinball", "")
+        first.e = Path.Combine(images, "attack from mars.png")
+        Dim second As GameEntry = Entry("Medieval Madness", "Visual Pinball", "")
+        second.e = Path.Combine(images, "medieval madness.png")
+        Dim window As MainForm = NewWindow(New GameEntry() {first, second})
+        SetField(window, "jk", FormatterServices.GetUninitializedObject(GetType(RenderContext)))
+        SetField(window, "display", New ScreenLayout())
+        SetField(window, "Renderers", New FrameRenderer(2) {})
+        SetField(window, "ItemHeight", 10)
+        SetField(window, "maxBackgroundAlpha", 255)
+        window.IsRenderActive = True
+        Invoke(window, "LoadBackgrounds")
+        Dim backgrounds As Object() = CType(GetField(window, "backgroundRenderers"), Object())
+
+        Dim shown As Action = Sub()
+                                  Invoke(window, "FinishFrame")
+                                  Invoke(window, "AdvanceSlideshow", True, False, False, False)
+                              End Sub
+        Dim firstImage As FrameRenderer = CType(backgrounds(0), FrameRenderer)
+        Dim secondImage As FrameRenderer = CType(backgrounds(1), FrameRenderer)
+
+        shown()
+        Assert.Equal(64, firstImage.SourceWidth())
+        Assert.True(firstImage.Frame.FlipX)
+        Assert.False(secondImage.Frame.FlipX)
+        SetField(window, "ScrollPosition", 10)
+        shown()
+        Assert.True(secondImage.Frame.FlipX)
+        Assert.NotSame(firstImage, secondImage)
     End Sub
 
     Private Shared Sub Restore(ByVal name As String, ByVal value As Object)
