@@ -197,6 +197,11 @@ Public NotInheritable Class AppState
         Return False
     End Function
 
+    ''' <summary>True while a window of the program has the focus.</summary>
+    Public Shared Function IsAppActive() As Boolean
+        Return Form.ActiveForm IsNot Nothing
+    End Function
+
     ''' <summary>Brings the window of the handle to the front.</summary>
     Public Shared Sub ao(ByVal handle As IntPtr)
         Dim window As Control = Control.FromHandle(handle)

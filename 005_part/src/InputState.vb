@@ -98,6 +98,11 @@ Public NotInheritable Class InputState
                     SetKey(m.WParam.ToInt32(), True)
                 Case &H101, &H105
                     SetKey(m.WParam.ToInt32(), False)
+                Case &H201, &H204
+                    ' The left and right mouse buttons count as Keys.LButton and Keys.RButton.
+                    SetKey(If(m.Msg = &H201, 1, 2), True)
+                Case &H202, &H205
+                    SetKey(If(m.Msg = &H202, 1, 2), False)
             End Select
             Return False
         End Function

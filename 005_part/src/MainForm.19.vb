@@ -1773,6 +1773,140 @@ Partial Public Class MainForm
         Return False
     End Function
 
+    Public Function PollExitHold() As Boolean
+        ' Outside alternate mode a right-button corner press exits at once, without waiting for
+        ' the hold timer.
+        If Not alternateExitMode Then
+            If IsCornerHeld() Then
+                Return True
+            End If
+        End If
+        ' A tick value of 0 means polling has not started yet.
+        If lastExitPollTick = 0 Then
+            lastExitPollTick = Environment.TickCount
+        End If
+        If CBool(InputState.GetState(Keys.RButton)) Then
+        End If
+        ' Samples at most every 200 ms, so hold timing advances in roughly 200 ms steps.
+        If Environment.TickCount - lastExitPollTick < 200 Then
+            Return False
+        End If
+        lastExitPollTick = Environment.TickCount
+        ' The first sample inside the corner only starts the timer. A sample outside resets it, so
+        ' the hold must be continuous for at least 2700 ms.
+        If IsCornerClick() Then
+            If cornerHoldStart = 0 Then
+                cornerHoldStart = Environment.TickCount
+            Else
+                If alternateExitMode Then
+                    If Not Environment.TickCount - cornerHoldStart < 2700 Then
+                        cornerHoldStart = 0
+                        ' The timer is cleared before returning, so the next exit needs a fresh
+                        ' full hold.
+                        Return True
+                    End If
+                Else
+                    If Not Environment.TickCount - cornerHoldStart < 2700 Then
+                        cornerHoldStart = 0
+                        Return True
+                    End If
+                End If
+            End If
+        Else
+            cornerHoldStart = 0
+        End If
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Left-button press in a screen corner. The corner box is 1/6 of each side, or 1/5 in
+    ''' alternate mode. On 1920x1080 that is 320x180, or 384x216.
+    ''' </summary>
+    Public Function IsCornerClick() As Boolean
+        If Not CBool(InputState.GetState(Keys.LButton)) Then
+            Return False
+        ElseIf DisplaySettings.DualMonitorFullScreen Then
+            Return False
+        End If
+        Dim intX As Integer = System.Windows.Forms.Cursor.Position.X
+        Dim intY As Integer = System.Windows.Forms.Cursor.Position.Y
+        Dim intLeft As Integer = DisplayInfo.Monitors(DisplaySettings.MonitorIndex).Bounds.X
+        Dim intWidth As Integer = DisplayInfo.Monitors(DisplaySettings.MonitorIndex).Bounds.Width
+        Dim intHeight As Integer = DisplayInfo.Monitors(DisplaySettings.MonitorIndex).Bounds.Height
+        Dim intDivider As Integer
+        If intX > intLeft + intWidth Then
+            Return False
+        ElseIf intX < intLeft Then
+            Return False
+        End If
+        ' Only X is made relative to the monitor; Y is compared without subtracting the monitor's
+        ' top edge.
+        intX -= intLeft
+        intDivider = 6
+        If alternateExitMode Then
+            intDivider = 5
+        End If
+        ' Rotation picks the corner: 0 top-left, 90 top-right, 270 bottom-left. Any other rotation
+        ' never matches.
+        Select Case DisplaySettings.Rotation
+            Case 0
+                If intX < intWidth / intDivider And intY < intHeight / intDivider Then
+                    Return True
+                End If
+            Case 90
+                If intX > intWidth - intWidth / intDivider And intY < intHeight / intDivider Then
+                    Return True
+                End If
+            Case 270
+                If intX < intWidth / intDivider And intY > intHeight - intHeight / intDivider Then
+                    Return True
+                End If
+        End Select
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Requires the application to be active and the right button pressed. The corner box is always
+    ''' 1/6 of each side.
+    ''' </summary>
+    Public Function IsCornerHeld() As Boolean
+        If Not AppState.IsAppActive() Then
+            Return False
+        ElseIf Not InputState.IsPressed(Keys.RButton) Then
+            Return False
+        End If
+        InputState.IsPressed(Keys.RButton)
+        If DisplaySettings.DualMonitorFullScreen Then
+            Return False
+        End If
+        Dim intX As Integer = System.Windows.Forms.Cursor.Position.X
+        Dim intY As Integer = System.Windows.Forms.Cursor.Position.Y
+        Dim intLeft As Integer = DisplayInfo.Monitors(DisplaySettings.MonitorIndex).Bounds.X
+        Dim intWidth As Integer = DisplayInfo.Monitors(DisplaySettings.MonitorIndex).Bounds.Width
+        Dim intHeight As Integer = DisplayInfo.Monitors(DisplaySettings.MonitorIndex).Bounds.Height
+        If intX > intLeft + intWidth Then
+            Return False
+        ElseIf intX < intLeft Then
+            Return False
+        End If
+        intX -= intLeft
+        Select Case DisplaySettings.Rotation
+            Case 0
+                If intX < intWidth / 6 And intY < intHeight / 6 Then
+                    Return True
+                End If
+            Case 90
+                If intX > intWidth - intWidth / 6 And intY < intHeight / 6 Then
+                    Return True
+                End If
+            Case 270
+                If intX < intWidth / 6 And intY > intHeight - intHeight / 6 Then
+                    Return True
+                End If
+        End Select
+        Return False
+    End Function
+
     ''' <summary>
     ''' One-shot corner test. The latch means a held press reports once, and the 1/6 corner box
     ''' matches IsCornerHeld.

@@ -80,6 +80,8 @@ Partial Public Class MainForm
     Private als As String
     Private alu As Object
     Private alz As Integer
+    ' Read only: the wider (1/5) exit corner is never switched on.
+    Private alternateExitMode As Boolean
     Private ame As Boolean
     Private amf As Boolean
     Private amh As Headsoft.SWF
@@ -187,6 +189,7 @@ Partial Public Class MainForm
     Public components As System.ComponentModel.IContainer
     Private configIni As IniFile3
     Private cornerPressActive As Boolean
+    Private cornerHoldStart As Integer
     Private Counter10 As Integer
     Private Counter11 As Integer
     Private Counter12 As Integer
@@ -460,6 +463,7 @@ Partial Public Class MainForm
     Private lastActivityTick As Integer
     Private lastCursorPosition As Point
     Private lastDrawTick As Integer
+    Private lastExitPollTick As Integer
     Private lastFrameTick As Integer
     Private lastInputTick As Integer
     Private lastJumpTick As Integer
