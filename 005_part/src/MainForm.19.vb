@@ -1104,6 +1104,50 @@ Partial Public Class MainForm
         ReDim Preserve amj(q)
     End Sub
 
+    Private Function GetDefaultFontName() As String
+
+        Dim s As String
+        If iq IsNot Nothing Then
+            s = iq.Families(UBound(iq.Families)).Name
+        End If
+        Return s
+
+    End Function
+
+    ' Gather information about how many times a game has been played, high scores and so forth
+    Private Sub RefreshEntry(ByVal index As Integer, ByVal forceUpdate As Boolean)
+        dv(index, forceUpdate, False)
+    End Sub
+
+    Public Sub OnUnhandledException(ByVal sender As Object, ByVal a As UnhandledExceptionEventArgs)
+        Try
+            Dim objW As StreamWriter = File.CreateText("C:\Users\CabinetUser\Documents\Error.txt")
+            objW.Close()
+        Catch
+        End Try
+
+        Try
+        Catch
+        End Try
+
+        ' The handler never returns, so the failing thread stays here.
+        Do : Loop
+    End Sub
+
+    Public Sub OnThreadException(ByVal sender As Object, ByVal a As Threading.ThreadExceptionEventArgs)
+        Try
+            Dim objW As StreamWriter = File.CreateText("C:\Users\CabinetUser\Documents\Error2.txt")
+            objW.Close()
+        Catch
+        End Try
+
+        Try
+        Catch
+        End Try
+
+        Do : Loop
+    End Sub
+
     Private Sub dv(ByVal index As Integer, ByVal forceUpdate As Boolean, ByVal isNewGame As Boolean)
         ' An index out of range returns without touching any record.
         If index > StringHelper.ar(gameList) Or index < 0 Then Exit Sub

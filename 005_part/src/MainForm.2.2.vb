@@ -276,6 +276,8 @@ Partial Public Class MainForm : Inherits Form
         OptionFlag70 = False
         Counter13 = 0
 
+        AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf OnUnhandledException
+        AddHandler Application.ThreadException, AddressOf OnThreadException
         ' GetProcessesByName includes this process, so UBound 0 means this is the only copy
         ' running. UBound of an empty result is -1, which also passes. With any second copy,
         ' UBound is at least 1 and neither the frontend nor the helper is started.

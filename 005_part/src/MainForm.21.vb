@@ -409,7 +409,7 @@ Partial Public Class MainForm
     ''' menu font's line height) and the system media.
     ''' </summary>
     Private Sub bl()
-        Dim fontName As String = If(aok, iq.Families(0).Name, FontFamily.GenericSansSerif.Name)
+        Dim fontName As String = If(aok, GetDefaultFontName(), FontFamily.GenericSansSerif.Name)
         textFont = NewTextRenderer(fontName, MediumFont)
         titleTextRenderer = NewTextRenderer(fontName, LargeFont)
         infoTextRenderer = NewTextRenderer(fontName, TinyFont)

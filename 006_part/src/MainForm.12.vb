@@ -8,15 +8,6 @@ Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
 
-    Private Function GetDefaultFontName() As String
-
-        Dim s As String
-        If customFonts IsNot Nothing Then
-            s = customFonts.Families(UBound(customFonts.Families)).Name
-        End If
-        Return s
-
-    End Function
     Public Function ReplaceAll(ByVal text As String, ByVal original As String, ByVal replacement As String) As String
 
         Dim pos As Integer = 0

@@ -41,35 +41,6 @@ Partial Public Class MainForm
     End Function
 
 
-    Public Sub OnUnhandledException(ByVal sender As Object, ByVal a As UnhandledExceptionEventArgs)
-        Try
-            Dim objW As StreamWriter = File.CreateText("C:\Users\CabinetUser\Documents\Error.txt")
-            objW.Close()
-        Catch
-        End Try
-
-        Try
-        Catch
-        End Try
-
-        ' The handler never returns, so the failing thread stays here.
-        Do : Loop
-    End Sub
-
-    Public Sub OnThreadException(ByVal sender As Object, ByVal a As ThreadExceptionEventArgs)
-        Try
-            Dim objW As StreamWriter = File.CreateText("C:\Users\CabinetUser\Documents\Error2.txt")
-            objW.Close()
-        Catch
-        End Try
-
-        Try
-        Catch
-        End Try
-
-        Do : Loop
-    End Sub
-
     ''' <summary>Merge scores bitmaps into one image</summary>
     Public Function RenderHighScores(ByVal iCurrent As Bitmap) As Bitmap
 
