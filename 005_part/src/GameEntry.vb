@@ -34,6 +34,8 @@ Public Structure GameEntry
     Public HideDmd As Boolean
     Public HideBackglass As Boolean
     Public HideTopper As Boolean
+    ' Only the rating write-back keeps it: the list holds enabled entries alone.
+    Public Enabled As Boolean
 
     ' Launch and state.
     Public LoadingMedia As String

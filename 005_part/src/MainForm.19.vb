@@ -1148,6 +1148,381 @@ Partial Public Class MainForm
         Do : Loop
     End Sub
 
+    ''' <summary>
+    ''' Each game's block in the database is found by line number and regenerated with the new
+    ''' rating. If nothing matches, the given entry is appended. The whole file is then rewritten
+    ''' from the lines held in memory.
+    ''' </summary>
+    Private Sub RateTable(ByRef CACHEOBJETO As GameEntry, ByVal iROM As Integer, ByRef ROMSLISTADOS As GameEntry())
+
+        Dim objR As StreamReader
+
+        objR = File.OpenText(AppState.aqf & "\Databases\" & CACHEOBJETO.DatabaseName & ".xml")
+        Dim F2 As Integer = 0
+        Dim lNumOrg As Integer = 0
+        ' The arrays hold indexes 0 to 30000. The first game lands at index 1, and index 0
+        ' receives tags seen before any game. A database with more than 30000 games overruns these
+        ' arrays.
+        Dim MiArray(lNumOrg + 30000) As GameEntry
+        Dim StartPos(lNumOrg + 30000) As Integer
+        Dim EndPos(lNumOrg + 30000) As Integer
+        Dim lNumRom As Integer = lNumOrg
+        Dim lBuscarEstado As Integer = 0
+        Dim lBuscarEstadoAND_GamesStarted As Integer = 0
+        Dim strLinea As String = ""
+        Dim strBuffer As String = ""
+        Dim ArrayLineasLeer As New ArrayList
+        Dim PreviousGroupEndPos As Integer = 0
+        Dim GroupStartLine As Integer = -1
+        Dim dupliArr As New ArrayList
+
+        Do While objR.EndOfStream = False
+            GroupStartLine += 1
+            strLinea = objR.ReadLine
+            ArrayLineasLeer.Add(strLinea)
+            strBuffer = LCase(strLinea)
+
+            ' Spaces and tabs are removed before matching, so "</ game>" also closes a block.
+            ' EndPos is the line before the closing tag.
+            If InStr(Replace(Replace(strBuffer, " ", ""), vbTab, ""), "</menu>") > 0 OrElse InStr(Replace(Replace(strBuffer, " ", ""), vbTab, ""), "</game>") > 0 Then
+
+                If Not lNumRom < 0 Then
+                    EndPos(lNumRom) = GroupStartLine - 1
+                End If
+            End If
+
+            ' The offset counts as found when positive. A new game line also closes the previous
+            ' block.
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, "<game name=""")
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                If Not lNumRom < 0 Then
+                    EndPos(lNumRom) = GroupStartLine - 1
+                End If
+                PreviousGroupEndPos = GroupStartLine
+                F2 += 1
+                lNumRom += 1
+                StartPos(lNumRom) = GroupStartLine
+                ' This moves past the opening quote of name="..."; the next search finds the
+                ' closing quote.
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, Chr(34)) + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, """")
+
+                MiArray(lNumRom).DatabaseName = CACHEOBJETO.DatabaseName
+                MiArray(lNumRom).GameName = DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted))
+                MiArray(lNumRom).ShortName = MiArray(lNumRom).GameName
+
+                MiArray(lNumRom).Media = Nothing
+
+                ' These defaults stand unless the block has the matching tags.
+                MiArray(lNumRom).HideDmd = True
+                MiArray(lNumRom).HideBackglass = True
+                MiArray(lNumRom).HideTopper = True
+                MiArray(lNumRom).Enabled = True
+                ' The short name is cut before the first "(" or "[" only when at least two
+                ' characters precede it. "Attack (1980)" becomes "Attack".
+                If InStr(MiArray(lNumRom).ShortName, "(") > 2 Then MiArray(lNumRom).ShortName = Trim(Mid(MiArray(lNumRom).ShortName, 1, InStr(MiArray(lNumRom).ShortName, "(") - 1))
+                If InStr(MiArray(lNumRom).ShortName, "[") > 2 Then MiArray(lNumRom).ShortName = Trim(Mid(MiArray(lNumRom).ShortName, 1, InStr(MiArray(lNumRom).ShortName, "[") - 1))
+
+                MiArray(lNumRom).FlyerFiles = New String() {}
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, "<description>")
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                MiArray(lNumRom).Description = DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted))
+                MiArray(lNumRom).ShortDescription = MiArray(lNumRom).Description
+                If InStr(MiArray(lNumRom).ShortDescription, "(") > 2 Then MiArray(lNumRom).ShortDescription = Trim(Mid(MiArray(lNumRom).ShortDescription, 1, InStr(MiArray(lNumRom).ShortDescription, "(") - 1))
+                If InStr(MiArray(lNumRom).ShortDescription, "[") > 2 Then MiArray(lNumRom).ShortDescription = Trim(Mid(MiArray(lNumRom).ShortDescription, 1, InStr(MiArray(lNumRom).ShortDescription, "[") - 1))
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, "<manufacturer>")
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                MiArray(lNumRom).Manufacturer = DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted))
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, "<gridposition>")
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                MiArray(lNumRom).GridPosition = Replace(LCase(DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted))), " ", "")
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, "<type>")
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                MiArray(lNumRom).TableType = DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted))
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, "<rom>")
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                MiArray(lNumRom).Rom = DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted))
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, "<year>")
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                MiArray(lNumRom).Year = Trim(DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)))
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, "<hidedmd>")
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                ' An empty tag value counts as True.
+                If lBuscarEstado = lBuscarEstadoAND_GamesStarted Then
+                    MiArray(lNumRom).HideDmd = True
+                Else
+                    MiArray(lNumRom).HideDmd = IsSettingOff(DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)))
+                End If
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, "<hidetopper>")
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                If lBuscarEstado = lBuscarEstadoAND_GamesStarted Then
+                    MiArray(lNumRom).HideTopper = True
+                Else
+                    MiArray(lNumRom).HideTopper = IsSettingOff(DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)))
+                End If
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, "<hidebackglass>")
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                If lBuscarEstado = lBuscarEstadoAND_GamesStarted Then
+                    MiArray(lNumRom).HideBackglass = True
+                Else
+                    MiArray(lNumRom).HideBackglass = IsSettingOff(DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)))
+                End If
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, "<rating>")
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                Dim sRating As String = Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)
+                Dim lRating As Integer = 0
+                If IsNumeric(sRating) Then
+                    Try
+                        lRating = Integer.Parse(sRating)
+                    Catch
+                    End Try
+                End If
+                ' Ratings that are non-numeric or outside -1 to 5 become 0.
+                If lRating < -1 OrElse lRating > 5 Then lRating = 0
+                ' HasRatings is set only for a non-zero rating of an entry that is not from a
+                ' sublist.
+                If lRating <> 0 And Not CACHEOBJETO.IsSublist Then HasRatings = True
+                MiArray(lNumRom).Rating = lRating
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, LCase("SendKeysOnStart"))
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                MiArray(lNumRom).SendKeysOnStart = DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted))
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, LCase("SendKeysOnExit"))
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                MiArray(lNumRom).SendKeysOnExit = DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted))
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, "alternateexe")
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                MiArray(lNumRom).AlternateExe = DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted))
+                ' The value is kept only if ".exe" appears after the first character.
+                If InStr(LCase(MiArray(lNumRom).AlternateExe), ".exe") <= 1 Then MiArray(lNumRom).AlternateExe = ""
+            End If
+
+            lBuscarEstadoAND_GamesStarted = FindTagPosition(strBuffer, "<enabled>")
+            If lBuscarEstadoAND_GamesStarted > 0 Then
+                lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
+                lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
+                If Not IsSettingOff(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)) Then MiArray(lNumRom).Enabled = False
+            End If
+
+        Loop
+
+        objR.Close()
+
+        If Not lNumRom < 0 Then
+            ' A last game with no closing tag ends at the file's last line.
+            If EndPos(lNumRom) = 0 Then EndPos(lNumRom) = GroupStartLine
+
+        End If
+        If Not lNumRom < 0 Then
+            ReDim Preserve MiArray(lNumRom)
+        Else
+            ReDim MiArray(-1)
+        End If
+
+        Dim lEnc As Integer
+        Dim ObjetoBuscandoDuplicados As GameEntry
+
+        For lEnc = 0 To UBound(MiArray)
+            ObjetoBuscandoDuplicados = MiArray(lEnc)
+            ' Entries match on description, name, manufacturer, year and database. Every match
+            ' gets the new rating, not just the first.
+            If CACHEOBJETO.Description = ObjetoBuscandoDuplicados.Description Then
+                If CACHEOBJETO.GameName = ObjetoBuscandoDuplicados.GameName Then
+                    If CACHEOBJETO.Manufacturer = ObjetoBuscandoDuplicados.Manufacturer Then
+                        If CACHEOBJETO.Year = ObjetoBuscandoDuplicados.Year Then
+                            If CACHEOBJETO.DatabaseName = ObjetoBuscandoDuplicados.DatabaseName Then
+                                ' Only blocks with at least two lines between the game line and
+                                ' EndPos are recorded for rewriting. Each record is
+                                ' "start|end|index", added in file order.
+                                If EndPos(lEnc) - 1 > StartPos(lEnc) Then
+                                    dupliArr.Add(StartPos(lEnc).ToString() & "|" & EndPos(lEnc).ToString() & "|" & lEnc.ToString())
+                                    CACHEOBJETO.Rating = iROM
+                                    MiArray(lEnc).Rating = iROM
+                                End If
+                            End If
+                        End If
+                    End If
+                End If
+            End If
+        Next
+
+        ' The in-memory list is updated even when no block in the file matched.
+        For lEnc = 0 To UBound(ROMSLISTADOS)
+            ObjetoBuscandoDuplicados = ROMSLISTADOS(lEnc)
+            If CACHEOBJETO.Description = ObjetoBuscandoDuplicados.Description Then
+                If CACHEOBJETO.GameName = ObjetoBuscandoDuplicados.GameName Then
+                    If CACHEOBJETO.Manufacturer = ObjetoBuscandoDuplicados.Manufacturer Then
+                        If CACHEOBJETO.Year = ObjetoBuscandoDuplicados.Year Then
+                            If CACHEOBJETO.DatabaseName = ObjetoBuscandoDuplicados.DatabaseName Then
+                                CACHEOBJETO.Rating = iROM
+                                ROMSLISTADOS(lEnc).Rating = iROM
+                            End If
+                        End If
+                    End If
+                End If
+            End If
+        Next
+
+        Dim WriteNewLines As Boolean = False
+        If dupliArr.Count = 0 Then
+            If Not UBound(MiArray) < 0 Then
+                CACHEOBJETO.Rating = iROM
+                lEnc = UBound(MiArray)
+                ' With no match, the entry is added as a one-line range at the line after the last
+                ' game's end. WriteNewLines then writes the original line after the new block.
+                dupliArr.Add((EndPos(lEnc) + 1).ToString() & "|" & (EndPos(lEnc) + 1).ToString() & "|" & (lEnc + 1).ToString())
+                ReDim Preserve MiArray(UBound(MiArray) + 1)
+                lEnc = UBound(MiArray)
+                MiArray(lEnc) = CACHEOBJETO
+                MiArray(lEnc).Rating = iROM
+                MiArray(lEnc).Enabled = True
+                WriteNewLines = True
+            Else
+                ' An empty database is left untouched and the given entry is not added.
+                Exit Sub
+            End If
+        End If
+
+        For lEnc = 0 To UBound(hp)
+            ObjetoBuscandoDuplicados = hp(lEnc)
+            If CACHEOBJETO.Description = ObjetoBuscandoDuplicados.Description Then
+                If CACHEOBJETO.GameName = ObjetoBuscandoDuplicados.GameName Then
+                    If CACHEOBJETO.Manufacturer = ObjetoBuscandoDuplicados.Manufacturer Then
+                        If CACHEOBJETO.Year = ObjetoBuscandoDuplicados.Year Then
+                            If CACHEOBJETO.DatabaseName = ObjetoBuscandoDuplicados.DatabaseName Then
+                                hp(lEnc).Rating = iROM
+                            End If
+                        End If
+                    End If
+                End If
+            End If
+        Next
+
+        'START WRITE NEW CACHE
+        Dim writer As StreamWriter = File.CreateText(AppState.aqf & "\Databases\" & CACHEOBJETO.DatabaseName & ".xml")
+        Dim indDuplis As Integer = 0
+        Dim WithinDuplicated As Boolean = False
+        Dim CurrentDupliStart As Integer = 0
+        Dim CurrentDupliEnd As Integer = 0
+
+        ' The records are consumed in ascending line order and indDuplis only moves forward, so
+        ' they must stay in file order. Inside a range, the regenerated block is written once at
+        ' the start line and the other lines are dropped. Tags not written below are not carried
+        ' over.
+        For X As Integer = 0 To ArrayLineasLeer.Count - 1
+            CurrentDupliStart = 0
+            CurrentDupliEnd = 0
+            Dim ArrayCount As Integer = 0
+            If dupliArr.Count - 1 >= indDuplis Then
+                CurrentDupliStart = Integer.Parse(Split(dupliArr(indDuplis).ToString(), "|")(0))
+                CurrentDupliEnd = Integer.Parse(Split(dupliArr(indDuplis).ToString(), "|")(1))
+                ArrayCount = Integer.Parse(Split(dupliArr(indDuplis).ToString(), "|")(2))
+            End If
+            If CurrentDupliEnd > 0 Then
+
+                If X = CurrentDupliStart Then
+                    WithinDuplicated = True
+                End If
+            End If
+            ' Leaving a range is checked before the write, so the first line past it is copied as
+            ' it was.
+            If WithinDuplicated And X > CurrentDupliEnd Then
+                WithinDuplicated = False
+                'found all entries V
+                'write them V
+                indDuplis = indDuplis + 1
+            End If
+            If WithinDuplicated Then
+                If X = CurrentDupliStart Then
+                    'write them V
+                    writer.WriteLine(vbTab & "<game name=""" & EncodeXmlApostrophes(MiArray(ArrayCount).GameName) & """>")
+                    writer.WriteLine(vbTab & vbTab & "<description>" & EncodeXmlApostrophes(MiArray(ArrayCount).Description) & "</description>")
+                    writer.WriteLine(vbTab & vbTab & "<rom>" & EncodeXmlApostrophes(MiArray(ArrayCount).Rom) & "</rom>")
+                    writer.WriteLine(vbTab & vbTab & "<manufacturer>" & EncodeXmlApostrophes(MiArray(ArrayCount).Manufacturer) & "</manufacturer>")
+                    writer.WriteLine(vbTab & vbTab & "<year>" & EncodeXmlApostrophes(MiArray(ArrayCount).Year) & "</year>")
+                    writer.WriteLine(vbTab & vbTab & "<type>" & EncodeXmlApostrophes(MiArray(ArrayCount).TableType) & "</type>")
+                    writer.WriteLine(vbTab & vbTab & "<hidedmd>" & MiArray(ArrayCount).HideDmd.ToString() & "</hidedmd>")
+                    writer.WriteLine(vbTab & vbTab & "<hidetopper>" & MiArray(ArrayCount).HideTopper.ToString() & "</hidetopper>")
+                    writer.WriteLine(vbTab & vbTab & "<hidebackglass>" & MiArray(ArrayCount).HideBackglass.ToString() & "</hidebackglass>")
+                    writer.WriteLine(vbTab & vbTab & "<enabled>" & MiArray(ArrayCount).Enabled.ToString() & "</enabled>")
+                    writer.WriteLine(vbTab & vbTab & "<rating>" & MiArray(ArrayCount).Rating.ToString() & "</rating>")
+                    If MiArray(ArrayCount).GridPosition <> "" Then
+                        writer.WriteLine(vbTab & vbTab & "<gridposition>" & EncodeXmlApostrophes(MiArray(ArrayCount).GridPosition) & "</gridposition>")
+                    End If
+                    If MiArray(ArrayCount).AlternateExe <> "" Then
+                        writer.WriteLine(vbTab & vbTab & "<alternateexe>" & EncodeXmlApostrophes(MiArray(ArrayCount).AlternateExe) & "</alternateexe>")
+                    End If
+                    If MiArray(ArrayCount).SendKeysOnStart <> "" Then
+                        writer.WriteLine(vbTab & vbTab & "<sendkeysonstart>" & EncodeXmlApostrophes(MiArray(ArrayCount).SendKeysOnStart) & "</sendkeysonstart>")
+                    End If
+                    If MiArray(ArrayCount).SendKeysOnExit <> "" Then
+                        writer.WriteLine(vbTab & vbTab & "<sendkeysonexit>" & EncodeXmlApostrophes(MiArray(ArrayCount).SendKeysOnExit) & "</sendkeysonexit>")
+                    End If
+                    writer.WriteLine(vbTab & "</game>")
+                    If WriteNewLines Then
+                        writer.WriteLine(ArrayLineasLeer(X).ToString())
+                    End If
+                End If
+            Else
+                'just loop and write original V
+                writer.WriteLine(ArrayLineasLeer(X).ToString())
+            End If
+        Next
+        writer.Flush()
+        writer.Close()
+    End Sub
+
     Private Sub dv(ByVal index As Integer, ByVal forceUpdate As Boolean, ByVal isNewGame As Boolean)
         ' An index out of range returns without touching any record.
         If index > StringHelper.ar(gameList) Or index < 0 Then Exit Sub

@@ -227,15 +227,6 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Stores a rating for a table (0 shown as unrated is kept as -1, as the menu says).
-    ''' </summary>
-    Private Sub RateTable(ByRef entry As GameEntry, ByVal rate As Integer, ByVal list As Object)
-        entry.Rating = If(rate = 0, -1, rate)
-        iniStatistics.SetValue(entry.SystemName & "_" & entry.GameName, "Rating", entry.Rating.ToString())
-        iniStatistics.Save()
-    End Sub
-
-    ''' <summary>
     ''' Re-reads the display size and rotation after the Rotate setting changed.
     ''' </summary>
     Private Sub SetSize()

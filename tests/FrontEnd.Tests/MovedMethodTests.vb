@@ -1,4 +1,5 @@
 Imports System.Drawing
+Imports System.IO
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -26,5 +27,40 @@ Public Class MovedMethodTests
             InputState.Keys = New Boolean(255) {}
         End Try
     End Sub
+
+    <Fact>
+    Public Sub RateTable_WritesTheRatingBackToTheSystemDatabase()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "FrontEndTests_" & Guid.NewGuid().ToString("N"))
+        Dim xmlPath As String = Path.Combine(folder, "Databases", "Visual Pinball", "Visual Pinball.xml")
+        Directory.CreateDirectory(Path.GetDirectoryName(xmlPath))
+        File.WriteAllText(xmlPath, "<menu>" & vbCrLf &
+            "<game name=""Attack from Mars"">" & vbCrLf & "<description>Attack from Mars (Bally 1995)</description>" & vbCrLf &
+            "<manufacturer>Bally</manufacturer>" & vbCrLf & "<rating>2</rating>" & vbCrLf & "</game>" & vbCrLf &
+            "<game name=""Twilight Zone"">" & vbCrLf & "<description>Twilight Zone (Bally 1993)</description>" & vbCrLf &
+            "<manufacturer>Bally</manufacturer>" & vbCrLf & "<year>1993</year>" & vbCrLf & "</game>" & vbCrLf & "</menu>")
+        Dim savedPath As String = AppState.AppPath
+        AppState.AppPath = folder
+        Try
+            Dim games As GameEntry() = LoadSystem(xmlPath)
+            Dim window As MainForm = NewWindow(games)
+            SetField(window, "hp", games.Clone())
+            Invoke(window, "RateTable", games(1), 4, games)
+
+            games = LoadSystem(xmlPath)
+            Assert.Equal(2, games(0).Rating)
+            Assert.Equal(4, games(1).Rating)
+            Assert.Equal("Twilight Zone (Bally 1993)", games(1).Description)
+            Assert.Equal("1993", games(1).Year)
+        Finally
+            AppState.AppPath = savedPath
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    Private Function LoadSystem(ByVal xmlPath As String) As GameEntry()
+        Dim window As MainForm = NewWindow(New GameEntry() {})
+        Invoke(window, "LoadGameList", xmlPath, "Visual Pinball", "Visual Pinball", False, "", "Visual Pinball\Visual Pinball", True, False)
+        Return CType(GetField(window, "gameList"), GameEntry())
+    End Function
 
 End Class
