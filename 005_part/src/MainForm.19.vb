@@ -1523,6 +1523,137 @@ Partial Public Class MainForm
         writer.Close()
     End Sub
 
+    'START FOR FUNCTION(s) FOR SETUP WIZARD AND IDENTIFY SETTINGS
+
+    Private Function CompressToBase64(ByVal strText As String) As String
+        Dim ms As New MemoryStream()
+        ' A space is appended before encoding, so the uploaded text always ends with one extra
+        ' space.
+        Dim arrBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(strText & " ")
+        Dim zip As New IO.Compression.GZipStream(ms, IO.Compression.CompressionMode.Compress)
+        zip.Write(arrBytes, 0, StringHelper.UBound(arrBytes) + 1)
+        ' The gzip stream must be closed before ToArray so its footer is flushed into the memory
+        ' stream; otherwise the payload is truncated.
+        zip.Close()
+        Dim strResult As String = Convert.ToBase64String(ms.ToArray())
+        ms.Close()
+        zip.Dispose()
+        ms.Dispose()
+        Return strResult
+    End Function
+
+    ''' <summary>
+    ''' Three posts in order: settings INI, rewritten wizard XML, then a completion marker. Each one
+    ''' counts as accepted only if the reply contains "||". Any failure or application exit stops
+    ''' the sequence and returns False.
+    ''' </summary>
+    Private Function ConfirmUpload(ByVal client As HttpSession) As Boolean
+        Dim getString As String = ""
+        getString = "s=" & SessionKey & "&streamdata=" & StringHelper.UrlEncode(CompressToBase64(configIni.ToText())) & "&settingsini=1&status=upload"
+        Dim getStringResult As String = ""
+        Try
+            getStringResult = PostToServer(client, "https://online.example/PublishStream.aspx", getString)
+        Catch
+        End Try
+        If StringHelper.InStr(getStringResult, "||") = 0 Then
+            Return False
+        End If
+
+
+        Dim r As StreamReader = File.OpenText(AppState.AppPath & "\config\setupwizard_en.xml")
+        getStringResult = r.ReadToEnd()
+        r.Close()
+
+        If AppState.bExitFadePoint = True Then
+            Return False
+        End If
+
+        ' The file is processed line by line, so each tag must sit on its own line for the
+        ' matching below.
+        Dim arrTags() As String = StringHelper.Split(getStringResult, StringHelper.NewLine)
+
+        Dim blnAllowInsert As Boolean = True
+        Dim strXMLWizard As New System.Text.StringBuilder
+
+        For Each strTag As String In arrTags
+            ' Spaces are stripped before matching, so "< section" and "<section" both match.
+            If StringHelper.InStr(StringHelper.Replace(StringHelper.Trim(strTag), " ", ""), "<section") > 0 Then
+
+                If StringHelper.InStr(StringHelper.Replace(StringHelper.Trim(strTag), " ", ""), " mode=" & Chr(34) & " advanced" & Chr(34) & "") > 0 Then
+                    blnAllowInsert = True
+
+                Else
+                    blnAllowInsert = True
+
+                End If
+
+            End If
+            If StringHelper.InStr(StringHelper.Replace(StringHelper.Trim(strTag), " ", ""), "<setting") > 0 Then
+                ' The wizardmode setting is rewritten to offer only these two options and closed
+                ' here. Insertion stays off until the next setting or section line, so its
+                ' original options and closing tag are dropped.
+                If StringHelper.InStr(StringHelper.Replace(StringHelper.Trim(strTag), " ", ""), "=" & Chr(34) & "wizardmode" & Chr(34) & "") > 0 Then
+                    'This is the original WizardMode section, we are going to junk most of it
+
+                    strXMLWizard.Append(strTag & StringHelper.NewLine)
+                    strXMLWizard.Append("<option name=" & Chr(34) & "Advanced" & Chr(34) & "/>" & StringHelper.NewLine)
+                    strXMLWizard.Append("<option name=" & Chr(34) & "Custom" & Chr(34) & "/>" & StringHelper.NewLine)
+
+                    strXMLWizard.Append("</setting>" & StringHelper.NewLine)
+                    blnAllowInsert = False
+                Else
+                    blnAllowInsert = True
+
+                End If
+            End If
+            If blnAllowInsert = True Then
+                strXMLWizard.Append(strTag & StringHelper.NewLine)
+            End If
+        Next
+
+        If AppState.bExitFadePoint = True Then
+            Return False
+        End If
+
+
+        ' The rewritten XML is compressed and URL-encoded the same way as the INI payload.
+        Dim getXMLWizardStream As String = StringHelper.UrlEncode(CompressToBase64(strXMLWizard.ToString()))
+
+        getString = "s=" & SessionKey & "&streamdata=" & getXMLWizardStream & "&settingsxml=1&status=upload"
+        If AppState.bExitFadePoint = True Then
+            Return False
+        End If
+        getStringResult = ""
+        Try
+            getStringResult = PostToServer(client, "https://online.example/PublishStream.aspx", getString)
+        Catch
+        End Try
+        If StringHelper.InStr(getStringResult, "||") = 0 Then
+            Return False
+        End If
+
+
+        If AppState.bExitFadePoint = True Then
+            Return False
+        End If
+
+
+        getString = "s=" & SessionKey & "&streamdata=1&settingsuploadcomplete=1&status=upload"
+        getStringResult = ""
+        Try
+            getStringResult = PostToServer(client, "https://online.example/PublishStream.aspx", getString)
+        Catch
+        End Try
+        If StringHelper.InStr(getStringResult, "||") = 0 Then
+            Return False
+        End If
+
+        Return True
+
+    End Function
+
+    'END FOR FUNCTION(s) FOR SETUP WIZARD AND IDENTIFY SETTINGS
+
     Private Sub dv(ByVal index As Integer, ByVal forceUpdate As Boolean, ByVal isNewGame As Boolean)
         ' An index out of range returns without touching any record.
         If index > StringHelper.ar(gameList) Or index < 0 Then Exit Sub

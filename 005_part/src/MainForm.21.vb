@@ -444,13 +444,6 @@ Partial Public Class MainForm
     Private Sub bv()
     End Sub
 
-    ''' <summary>
-    ''' The online status session carries on with an open connection only.
-    ''' </summary>
-    Private Function ConfirmUpload(ByVal session As HttpSession) As Boolean
-        Return session IsNot Nothing
-    End Function
-
     ''' <summary>A refresh rate as numerator (a) over denominator (b).</summary>
     Private Structure RateFraction
         Public a As UInteger
