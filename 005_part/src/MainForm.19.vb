@@ -2817,6 +2817,21 @@ Partial Public Class MainForm
         MyProc.WaitForExit()
     End Sub
 
+    Public Function DMDT_Status(ByVal Form As Integer) As AudioEngine.PlaybackState
+
+        ' Handle 0 means no item and reports Stopped without a call. Failed calls also report
+        ' Stopped.
+        If Form = 0 Then Return AudioEngine.PlaybackState.Stopped
+
+        Try
+            Return AudioEngine.BASS_ChannelIsActive(Form)
+        Catch
+            Return AudioEngine.PlaybackState.Stopped
+        End Try
+
+    End Function
+
+
     Private Sub StopChannel(ByVal Form As Integer)
         If Form = 0 Then Exit Sub
         AudioEngine.BASS_ChannelStop(Form)

@@ -38,7 +38,7 @@ Partial Public Class MainForm
                     ' The title sound resumes only when at least one table exists and only from
                     ' the Paused state.
                     If gameList.Length >= 1 Then
-                        If AudioEngine.ChannelState(DMDT_Title) = AudioEngine.PlaybackState.Paused Then
+                        If DMDT_Status(DMDT_Title) = AudioEngine.PlaybackState.Paused Then
                             PlayStream(DMDT_Title)
                         End If
                     End If
@@ -168,7 +168,7 @@ Partial Public Class MainForm
                 Return
             End If
 
-            If AudioEngine.ChannelState(LoginSound) <> AudioEngine.PlaybackState.Playing Then
+            If DMDT_Status(LoginSound) <> AudioEngine.PlaybackState.Playing Then
                 LoginAlpha -= 10
             End If
 

@@ -364,20 +364,6 @@ Partial Public Class MainForm
         StartBackgroundThread()
     End Sub
 
-    Public Function GetItemStatus(ByVal Form As Integer) As Controller.ControlState
-
-        ' Handle 0 means no item and reports Closed without a call. Failed calls also report
-        ' Closed.
-        If Form = 0 Then Return Controller.ControlState.Closed
-
-        Try
-            Return Controller.GetStatus(Form)
-        Catch
-            Return Controller.ControlState.Closed
-        End Try
-
-    End Function
-
     Private Sub SetItemValue(ByVal Form As Integer, left As Integer)
         If Form = 0 Then Exit Sub
         Controller.SetValue(Form, left)
