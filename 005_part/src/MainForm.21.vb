@@ -123,8 +123,9 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' End of a frame. In the menu (states 6 and 10), the exit key starts the "Keep held to exit" countdown (state
-    ''' 26) and a screen corner held down (PollExitHold) exits; a countdown that was let go (state -1) returns
-    ''' to the menu. Window messages, keys among them, are then handled before the next frame.
+    ''' 26); a countdown that was let go (state -1) returns to the menu. A screen corner held down (PollExitHold;
+    ''' its first press opens the exit menu) exits. Window messages, keys among them, are then handled before the
+    ''' next frame.
     ''' </summary>
     Private Sub FinishFrame()
         If (gameState = 6 OrElse gameState = 10) AndAlso InputState.GetState(InputState.KeyAction.Exit) <> 0 Then
@@ -135,7 +136,7 @@ Partial Public Class MainForm
         ElseIf gameState = -1 Then
             gameState = 10
         End If
-        If (gameState = 6 OrElse gameState = 10) AndAlso PollExitHold() Then exitConfirmed = True
+        If PollExitHold() Then exitConfirmed = True
         ' Each whole item height that the navigation keys scrolled moves the selection one entry
         ' through the list, wrapping at both ends.
         If ItemHeight > 0 AndAlso gameList.Length > 0 Then
