@@ -1114,11 +1114,6 @@ Partial Public Class MainForm
 
     End Function
 
-    ' Gather information about how many times a game has been played, high scores and so forth
-    Private Sub RefreshEntry(ByVal index As Integer, ByVal forceUpdate As Boolean)
-        dv(index, forceUpdate, False)
-    End Sub
-
     Public Sub OnUnhandledException(ByVal sender As Object, ByVal a As UnhandledExceptionEventArgs)
         Try
             Dim objW As StreamWriter = File.CreateText("C:\Users\CabinetUser\Documents\Error.txt")

@@ -157,6 +157,11 @@ Partial Public Class MainForm
     End Sub
 
     ' Gather information about how many times a game has been played, high scores and so forth
+    Private Sub RefreshEntry(ByVal index As Integer, ByVal forceUpdate As Boolean)
+        LoadEntryDetails(index, forceUpdate, False)
+    End Sub
+
+    ' Gather information about how many times a game has been played, high scores and so forth
 
     ' Uploads a string to the specified URI and waits for the reply.
 #End Region
