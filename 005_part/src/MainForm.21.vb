@@ -123,8 +123,9 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' End of a frame. In the menu (states 6 and 10), the exit key starts the "Keep held to exit" countdown (state
-    ''' 26); a countdown that was let go (state -1) returns to the menu. Window messages, keys
-    ''' among them, are then handled before the next frame.
+    ''' 26); a countdown that was let go (state -1) returns to the menu. A screen corner held down (PollExitHold;
+    ''' its first press opens the exit menu) exits. Window messages, keys among them, are then handled before the
+    ''' next frame.
     ''' </summary>
     Private Sub FinishFrame()
         If (gameState = 6 OrElse gameState = 10) AndAlso InputState.GetState(InputState.KeyAction.Exit) <> 0 Then
@@ -135,6 +136,7 @@ Partial Public Class MainForm
         ElseIf gameState = -1 Then
             gameState = 10
         End If
+        If PollExitHold() Then exitConfirmed = True
         ' Each whole item height that the navigation keys scrolled moves the selection one entry
         ' through the list, wrapping at both ends.
         If ItemHeight > 0 AndAlso gameList.Length > 0 Then
@@ -223,15 +225,6 @@ Partial Public Class MainForm
         If selectedIndex < 0 OrElse selectedIndex > UBound(gameList) Then Return
         gameList(selectedIndex).Favorite = Not remove
         iniStatistics.SetValue(gameList(selectedIndex).SystemName & "_" & gameList(selectedIndex).GameName, "Favorite", (Not remove).ToString())
-        iniStatistics.Save()
-    End Sub
-
-    ''' <summary>
-    ''' Stores a rating for a table (0 shown as unrated is kept as -1, as the menu says).
-    ''' </summary>
-    Private Sub RateTable(ByRef entry As GameEntry, ByVal rate As Integer, ByVal list As Object)
-        entry.Rating = If(rate = 0, -1, rate)
-        iniStatistics.SetValue(entry.SystemName & "_" & entry.GameName, "Rating", entry.Rating.ToString())
         iniStatistics.Save()
     End Sub
 
@@ -412,7 +405,7 @@ Partial Public Class MainForm
     ''' menu font's line height) and the system media.
     ''' </summary>
     Private Sub bl()
-        Dim fontName As String = If(aok, iq.Families(0).Name, FontFamily.GenericSansSerif.Name)
+        Dim fontName As String = If(aok, GetDefaultFontName(), FontFamily.GenericSansSerif.Name)
         textFont = NewTextRenderer(fontName, MediumFont)
         titleTextRenderer = NewTextRenderer(fontName, LargeFont)
         infoTextRenderer = NewTextRenderer(fontName, TinyFont)
@@ -485,14 +478,6 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub bv()
     End Sub
-
-    ''' <summary>
-    ''' The online status session carries on once its game list is accepted (each post makes its
-    ''' own connection, so the session holds none here).
-    ''' </summary>
-    Private Function ConfirmUpload(ByVal session As HttpSession) As Boolean
-        Return True
-    End Function
 
     ''' <summary>A refresh rate as numerator (a) over denominator (b).</summary>
     Private Structure RateFraction
