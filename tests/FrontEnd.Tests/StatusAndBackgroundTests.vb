@@ -14,16 +14,15 @@ Public Class StatusAndBackgroundTests
         Directory.CreateDirectory(Path.Combine(folder, "config"))
         File.WriteAllText(Path.Combine(folder, "config", "PinballX.ini"),
             "[VisualPinball]" & vbCrLf & "Executable=/bin/true" & vbCrLf & "TablePath=/tables" & vbCrLf)
+        File.Copy(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "..", "005_part", "sample", "config", "setupwizard_en.xml"),
+                  Path.Combine(folder, "config", "setupwizard_en.xml"))
         Dim savedPath As String = AppState.AppPath
-        Dim window As MainForm
-        Try
-            AppState.AppPath = folder
-            window = NewWindow(New GameEntry() {Entry("Attack from Mars", "VisualPinball", "")})
-        Finally
-            AppState.AppPath = savedPath
-        End Try
+        AppState.AppPath = folder
+        AppState.bExitFadePoint = False
+        Dim window As MainForm = NewWindow(New GameEntry() {Entry("Attack from Mars", "VisualPinball", "")})
         SetField(window, "SelectedIndex", 0)
         SetField(window, "logLock", New Object())
+        SetField(window, "configIni", New IniFile3(Path.Combine(folder, "config", "PinballX.ini")))
         Invoke(window, "ReadXmlText")
 
         Dim savedUser As Object = Registry.GetValue(LoginKey, "U", Nothing)
@@ -44,6 +43,7 @@ Public Class StatusAndBackgroundTests
             AppState.QuitRequested = True
             session.Join(10000)
             AppState.QuitRequested = False
+            AppState.AppPath = savedPath
             Restore("U", savedUser)
             Restore("pass", savedPass)
             Directory.Delete(folder, True)
