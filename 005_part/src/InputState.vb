@@ -38,10 +38,10 @@ Public NotInheritable Class InputState
         Public Shared n As KeyCode = KeyCode.None
         Public Shared o As KeyCode = KeyCode.None
 
-        ' The menus name some of the same keys differently.
+        ' The menus name some of the same keys differently; Left turns the display in state 25.
         Public Shared ReadOnly Property Left As KeyCode
             Get
-                Return MovePrevious
+                Return Rotate
             End Get
         End Property
 

@@ -153,10 +153,11 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' The flyer page (state 14) shows the selected table's flyer image.
+    ''' The flyer page (state 14) shows the selected table's flyer that DMDTInformationFileO counts
+    ''' in its FlyerFiles.
     ''' </summary>
     Private Sub PrepareInfoPage()
-        If overlay Is Nothing Then overlay = LoadTableImage("Flyer Images")
+        If overlay Is Nothing AndAlso DMDTInformationFileO <= UBound(gameList(selectedIndex).FlyerFiles) Then overlay = New FrameRenderer(gameList(selectedIndex).FlyerFiles(DMDTInformationFileO), graphicsDevice)
     End Sub
 
     ''' <summary>
@@ -199,9 +200,14 @@ Partial Public Class MainForm
         ShowInstructions(False)
     End Sub
 
+    ''' <summary>
+    ''' The instructions page: the selected table's instructions file, drawn over the list as its
+    ''' preview.
+    ''' </summary>
     Private Sub ShowOverlayPage(ByVal keep As Boolean)
         If Not keep Then DisposeQuietly(OverlayRenderer)
-        If OverlayRenderer Is Nothing Then OverlayRenderer = LoadTableImage("Instruction Cards")
+        If OverlayRenderer Is Nothing AndAlso InstructionsLoader IsNot Nothing Then OverlayRenderer = New FrameRenderer(CStr(InstructionsLoader), graphicsDevice)
+        PreviewIndex = selectedIndex
     End Sub
 
     Private Sub CloseOverlay()
@@ -275,7 +281,8 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The table and exit menus (state 20): the navigation keys move through the rows that
     ''' BuildMenuItems or the exit key put up, the select key runs the row's command and the
-    ''' menu-exit key closes the menu. Commands without a page of their own return to the list.
+    ''' menu-exit key closes the menu. Systems, Ratings, Lists and Apps put up their choices
+    ''' (rows "COMMAND|value"), which change the list or run the app.
     ''' </summary>
     Private Sub HandleSearchInput()
         If InputState.IsPressed(InputState.KeyAction.MoveNext) Then
@@ -287,10 +294,26 @@ Partial Public Class MainForm
         ElseIf InputState.IsPressed(InputState.KeyAction.SelectItem) Then
             PlaySoundIndex(SelectSound)
             gameState = 10
-            Select Case MenuItems(MenuIndex).Command
+            Dim command As String() = Split(MenuItems(MenuIndex).Command, "|")
+            Dim argument As String = If(command.Length > 1, command(1), "")
+            Select Case command(0)
                 Case "PLAY"
                     gameState = 30
+                Case "PLAYALT"
+                    playAlternate = True
+                    gameState = 30
+                Case "INSTRUCTIONS"
+                    ' As the Instructions key: the first page, and one blank menu row.
+                    InstructionsLeft = 10
+                    InstructionsTop = 10
+                    InstructionsPage = 0
+                    ShowOverlayPage(False)
+                    MenuItems = New MenuEntry(0) {}
+                    MenuIndex = 0
+                    MenuItems(0).Caption = ""
                 Case "FLYER"
+                    DMDTInformationFileO = 0
+                    DisposeQuietly(overlay)
                     If ShowInstructionF() Then gameState = 14
                 Case "INFORMATION"
                     GetInFileI()
@@ -300,11 +323,94 @@ Partial Public Class MainForm
                     If PlayFileG(If(MenuItems(MenuIndex).Command = "GAMEPLAY", entry.GameplayVideo, If(MenuItems(MenuIndex).Command = "TUTORIAL", entry.TutorialVideo, entry.PromoVideo))) Then gameState = 13
                 Case "FAVADD", "FAVREMOVE"
                     UpdateFavourite(MenuItems(MenuIndex).Command = "FAVREMOVE")
+                Case "RateTable"
+                    BuildRatingRows()
+                    gameState = 25
+                Case "Systems"
+                    strVPx_Filter_Name = Labels.AllSystems
+                    AddNamedEntry("", "", "", False, False, False, 0, "||ALLSYS||")
+                    ShowListStart()
+                Case "Ratings"
+                    MenuItems = New MenuEntry(-1) {}
+                    AddMenuRow("0 / 5", "RATING|-1")
+                    For rating As Integer = 1 To 5
+                        AddMenuRow(rating.ToString() & " / 5", "RATING|" & rating.ToString())
+                    Next
+                Case "RATING"
+                    AddEntryWithOptions("", "", "", False, False, False, CInt(argument), "", True, False)
+                    ShowListStart()
+                Case "Lists"
+                    MenuItems = New MenuEntry(-1) {}
+                    For Each listName As Object In aoc
+                        AddMenuRow(CStr(listName), "LIST|" & CStr(listName))
+                    Next
+                    If aji IsNot Nothing Then
+                        For Each listFile As String In aji
+                            AddMenuRow(Path.GetFileNameWithoutExtension(listFile), "FILTER|" & listFile)
+                        Next
+                    End If
+                Case "LIST"
+                    AddEntryWithOptions("", "", argument, False, False, False, 0, "", True, False)
+                    ShowListStart()
+                Case "FILTER"
+                    CurrentListFile = argument
+                    RefreshListDeferred(Nothing)
+                    ShowListStart()
+                Case "Apps"
+                    MenuItems = New MenuEntry(-1) {}
+                    For appIndex As Integer = 1 To 8
+                        If IsSettingOff(SettingStore.ReadValue("App_" & appIndex.ToString(), "Enabled", "False")) AndAlso SettingStore.ReadValue("App_" & appIndex.ToString(), "Name", "") <> "" Then
+                            AddMenuRow(SettingStore.ReadValue("App_" & appIndex.ToString(), "Name", ""), "APP|" & appIndex.ToString())
+                        End If
+                    Next
+                Case "APP"
+                    appSection = argument
+                    gameState = 40
+                Case "All"
+                    strVPx_Filter_Name = Labels.FilterNone & " " & Labels.FilterNameSuffix
+                    AddSimpleEntry("", "", "")
+                    ShowListStart()
                 Case "EXIT", "SHUTDOWN", "RESTART"
                     ShutdownOnExit = MenuItems(MenuIndex).Command = "SHUTDOWN"
                     RestartOnExit = MenuItems(MenuIndex).Command = "RESTART"
                     exitConfirmed = True
             End Select
+            ' A row that put up choices keeps the menu open on the first of them, with Back.
+            If command(0) = "Ratings" OrElse command(0) = "Lists" OrElse command(0) = "Apps" Then
+                AddMenuRow(Labels.Back, "RETURN")
+                MenuIndex = 0
+                gameState = 20
+            End If
+        End If
+    End Sub
+
+    Private Sub AddMenuRow(ByVal caption As String, ByVal command As String)
+        ReDim Preserve MenuItems(UBound(MenuItems) + 1)
+        MenuItems(UBound(MenuItems)).Caption = caption
+        MenuItems(UBound(MenuItems)).Command = command
+    End Sub
+
+    ''' <summary>
+    ''' A list that changed shows from its first entry.
+    ''' </summary>
+    Private Sub ShowListStart()
+        selectedIndex = 0
+        ScrollPosition = 0
+    End Sub
+
+    ''' <summary>
+    ''' The flyer (14) and information (16) pages close on the select and menu-exit keys and
+    ''' return to the list; on the flyer page the navigation keys step through the entry's flyers.
+    ''' </summary>
+    Private Sub HandleInfoPageInput()
+        If InputState.IsPressed(InputState.KeyAction.SelectItem) OrElse InputState.IsPressed(InputState.KeyAction.ExitMenu) Then
+            PlaySoundIndex(SelectSound)
+            DisposeQuietly(overlay)
+            gameState = 10
+        ElseIf gameState = 14 AndAlso (InputState.IsPressed(InputState.KeyAction.MoveNext) OrElse InputState.IsPressed(InputState.KeyAction.MovePrevious)) Then
+            Dim count As Integer = UBound(gameList(selectedIndex).FlyerFiles) + 1
+            DMDTInformationFileO = (DMDTInformationFileO + If(InputState.IsPressed(InputState.KeyAction.MoveNext), 1, count - 1)) Mod count
+            DisposeQuietly(overlay)
         End If
     End Sub
 
@@ -322,22 +428,39 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Runs the program of the App_ section set up by CleanUpMenu, or else the selected table
-    ''' with its system section's Executable in WorkingPath (Parameters, then the table under
-    ''' TablePath), and waits for it; the main window draws nothing meanwhile. Nothing runs
-    ''' while the front end quits.
+    ''' with its system section's Executable in WorkingPath (Parameters, then the table file
+    ''' under TablePath; AltExecutable and AltParameters for Play Alternate), and waits for it;
+    ''' the main window draws nothing meanwhile. Nothing runs while the front end quits.
     ''' </summary>
     Private Sub ReadXmlText()
+        Dim alternate As Boolean = playAlternate AndAlso appSection = ""
+        playAlternate = False
         If AppState.QuitRequested OrElse AppState.ShutdownRequested OrElse (appSection = "" AndAlso (selectedIndex < 0 OrElse selectedIndex > UBound(gameList))) Then Return
         Dim section As String = If(appSection <> "", "App_" & appSection, gameList(selectedIndex).SystemName)
-        Dim args As String = SettingStore.ReadValue(section, "Parameters", "")
-        If appSection = "" Then args = Trim(args & " """ & Path.Combine(SettingStore.GetSystemValue(section, "tablepath"), gameList(selectedIndex).GameName) & """")
-        If SettingStore.ReadValue(section, "Executable", "") = "" Then Return
+        Dim executable As String = SettingStore.ReadValue(section, If(alternate, "AltExecutable", "Executable"), "")
+        Dim args As String = SettingStore.ReadValue(section, If(alternate, "AltParameters", "Parameters"), "")
+        If appSection = "" Then args = Trim(args & " """ & GetTableFile(SettingStore.GetSystemValue(section, "tablepath"), gameList(selectedIndex).GameName) & """")
+        If executable = "" Then Return
         appLaunched = True
         IsRenderActive = False
-        LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), SettingStore.ReadValue(section, "Executable", ""), False, args, True)
+        LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), executable, False, args, True)
         IsRenderActive = True
         appLaunched = False
     End Sub
+
+    ''' <summary>
+    ''' The table file that TablePath holds for a listed name: the name itself, or the name with
+    ''' the first of the vpt, vpx and fpt extensions that exists.
+    ''' </summary>
+    Private Function GetTableFile(ByVal tablePath As String, ByVal name As String) As String
+        Dim table As String = Path.Combine(tablePath, name)
+        If Not File.Exists(table) Then
+            For Each extension As String In New String() {".vpt", ".vpx", ".fpt"}
+                If File.Exists(table & extension) Then Return table & extension
+            Next
+        End If
+        Return table
+    End Function
 
     Private Sub StopMusic()
         bStopMUSIC = True

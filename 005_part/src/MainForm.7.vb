@@ -662,6 +662,7 @@ Partial Public Class MainForm
                 DrawLoggedInNotice()
                 DrawOverlays()
                 overlay.Draw(New Rectangle(0, 0, DisplaySettings.ScreenWidth, DisplaySettings.ScreenHeight), CByte(overlayAlpha))
+                HandleInfoPageInput()
             Case 16
                 PrepareHelpPage()
                 If overlay Is Nothing Then
@@ -676,6 +677,7 @@ Partial Public Class MainForm
                 DrawLoggedInNotice()
                 DrawOverlays()
                 overlay.Draw(New Rectangle(0, 0, DisplaySettings.ScreenWidth, DisplaySettings.ScreenHeight), CByte(overlayAlpha))
+                HandleInfoPageInput()
             Case 20
                 AdvanceSlideshow(True, False, False, False)
                 DrawFadeOverlay()

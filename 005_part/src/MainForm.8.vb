@@ -401,84 +401,91 @@ Partial Public Class MainForm
                     PhotoListInformationTime = 0
                     StartInformationScreenCount()
                 Case "ratetable"
-                    PhotoListInformationT = 0
-                    PhotoListInformationTime = 0
-
-                    Dim tbp As Integer = gameList(selectedIndex).Rating
-
-                    Dim DisplayNum As Integer = -1
-
-                    ' The list is rebuilt from scratch, then trimmed at the end to the 8 entries
-                    ' used, indexes 0 to 7.
-                    ReDim PhotoListInformation(4000)
-
-                    DisplayNum += 1
-
-                    PhotoListInformation(DisplayNum).Name = Labels.PleaseRate
-                    PhotoListInformation(DisplayNum).GetOut = "Rate|0"
-                    ' "X" marks the entry matching the table's current rating.
-                    If tbp = 0 Then
-                        PhotoListInformation(DisplayNum).Displayed = "X"
-                    End If
-
-                    DisplayNum += 1
-
-                    PhotoListInformation(DisplayNum).Name = "0 / 5"
-                    PhotoListInformation(DisplayNum).GetOut = "Rate|-1"
-                    If tbp = -1 Then
-                        PhotoListInformation(DisplayNum).Displayed = "X"
-                    End If
-
-                    DisplayNum += 1
-
-                    PhotoListInformation(DisplayNum).Name = "1 / 5"
-                    PhotoListInformation(DisplayNum).GetOut = "Rate|1"
-                    If tbp = 1 Then
-                        PhotoListInformation(DisplayNum).Displayed = "X"
-                    End If
-
-                    DisplayNum += 1
-
-                    PhotoListInformation(DisplayNum).Name = "2 / 5"
-                    PhotoListInformation(DisplayNum).GetOut = "Rate|2"
-                    If tbp = 2 Then
-                        PhotoListInformation(DisplayNum).Displayed = "X"
-                    End If
-
-                    DisplayNum += 1
-
-                    PhotoListInformation(DisplayNum).Name = "3 / 5"
-                    PhotoListInformation(DisplayNum).GetOut = "Rate|3"
-                    If tbp = 3 Then
-                        PhotoListInformation(DisplayNum).Displayed = "X"
-                    End If
-
-                    DisplayNum += 1
-
-                    PhotoListInformation(DisplayNum).Name = "4 / 5"
-                    PhotoListInformation(DisplayNum).GetOut = "Rate|4"
-                    If tbp = 4 Then
-                        PhotoListInformation(DisplayNum).Displayed = "X"
-                    End If
-
-                    DisplayNum += 1
-
-                    PhotoListInformation(DisplayNum).Name = "5 / 5"
-                    PhotoListInformation(DisplayNum).GetOut = "Rate|5"
-                    If tbp = 5 Then
-                        PhotoListInformation(DisplayNum).Displayed = "X"
-                    End If
-
-                    DisplayNum += 1
-
-                    PhotoListInformation(DisplayNum).Name = Labels.ReturnLabel
-                    PhotoListInformation(DisplayNum).GetOut = "RETURNINGAME"
-
-                    ReDim Preserve PhotoListInformation(DisplayNum)
+                    BuildRatingRows()
 
             End Select
 
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The rating rows of the selected table; "X" marks its current rating.
+    ''' </summary>
+    Private Sub BuildRatingRows()
+        PhotoListInformationT = 0
+        PhotoListInformationTime = 0
+
+        Dim tbp As Integer = gameList(selectedIndex).Rating
+
+        Dim DisplayNum As Integer = -1
+
+        ' The list is rebuilt from scratch, then trimmed at the end to the 8 entries
+        ' used, indexes 0 to 7.
+        ReDim PhotoListInformation(4000)
+
+        DisplayNum += 1
+
+        PhotoListInformation(DisplayNum).Name = Labels.PleaseRate
+        PhotoListInformation(DisplayNum).GetOut = "Rate|0"
+        ' "X" marks the entry matching the table's current rating.
+        If tbp = 0 Then
+            PhotoListInformation(DisplayNum).Displayed = "X"
+        End If
+
+        DisplayNum += 1
+
+        PhotoListInformation(DisplayNum).Name = "0 / 5"
+        PhotoListInformation(DisplayNum).GetOut = "Rate|-1"
+        If tbp = -1 Then
+            PhotoListInformation(DisplayNum).Displayed = "X"
+        End If
+
+        DisplayNum += 1
+
+        PhotoListInformation(DisplayNum).Name = "1 / 5"
+        PhotoListInformation(DisplayNum).GetOut = "Rate|1"
+        If tbp = 1 Then
+            PhotoListInformation(DisplayNum).Displayed = "X"
+        End If
+
+        DisplayNum += 1
+
+        PhotoListInformation(DisplayNum).Name = "2 / 5"
+        PhotoListInformation(DisplayNum).GetOut = "Rate|2"
+        If tbp = 2 Then
+            PhotoListInformation(DisplayNum).Displayed = "X"
+        End If
+
+        DisplayNum += 1
+
+        PhotoListInformation(DisplayNum).Name = "3 / 5"
+        PhotoListInformation(DisplayNum).GetOut = "Rate|3"
+        If tbp = 3 Then
+            PhotoListInformation(DisplayNum).Displayed = "X"
+        End If
+
+        DisplayNum += 1
+
+        PhotoListInformation(DisplayNum).Name = "4 / 5"
+        PhotoListInformation(DisplayNum).GetOut = "Rate|4"
+        If tbp = 4 Then
+            PhotoListInformation(DisplayNum).Displayed = "X"
+        End If
+
+        DisplayNum += 1
+
+        PhotoListInformation(DisplayNum).Name = "5 / 5"
+        PhotoListInformation(DisplayNum).GetOut = "Rate|5"
+        If tbp = 5 Then
+            PhotoListInformation(DisplayNum).Displayed = "X"
+        End If
+
+        DisplayNum += 1
+
+        PhotoListInformation(DisplayNum).Name = Labels.ReturnLabel
+        PhotoListInformation(DisplayNum).GetOut = "RETURNINGAME"
+
+        ReDim Preserve PhotoListInformation(DisplayNum)
     End Sub
 
 End Class

@@ -108,7 +108,7 @@ Partial Public Class MainForm
     Private anx As Object
     Private anz As Boolean
     Private aoa As Boolean
-    Private aoc As Object()
+    Private aoc As Object() = New Object(700) {}
     Private aod As Object
     Private aoe As Object
     Private aof As Object
@@ -130,7 +130,12 @@ Partial Public Class MainForm
     Private appLoaded As Boolean
     Private appLoading As Boolean
     Private appSection As String
-    Private AppsEnabled As Boolean
+    ' The Apps menu row shows when an App_ section is on, as ie holds it.
+    Private ReadOnly Property AppsEnabled As Boolean
+        Get
+            Return ie
+        End Get
+    End Property
     Private appVisible As Boolean
     Private aq As Object
     Private ArrayMenuUI As Object() = {}
@@ -216,7 +221,12 @@ Partial Public Class MainForm
     Private DarkTime As Integer
     Private DdaGrabFailed As Boolean
     Private DdagrabUnavailable As Boolean
-    Private DecadeFilter As Object
+    ' The year filter AppPaths last applied.
+    Private ReadOnly Property DecadeFilter As Object
+        Get
+            Return ig
+        End Get
+    End Property
     Private defaultBackgroundIndex As Object
     Private DefaultImage As Object
     Private defaultOverlay As Object
@@ -269,7 +279,12 @@ Partial Public Class MainForm
     Private FallbackMediaSearch As Boolean
     Private FastEncoderSpeed As Integer
     Private fatalError As Object
-    Private FavouritesOnly As Boolean
+    ' The favourites filter AppPaths last applied.
+    Private ReadOnly Property FavouritesOnly As Boolean
+        Get
+            Return CBool(ij)
+        End Get
+    End Property
     Private FFMPEG_Codec_Fallback As String
     Private FFMPEG_Codec_Video As String
     Private FFMPEG_CQ_Video As String
@@ -359,7 +374,13 @@ Partial Public Class MainForm
     Private InstructionDelayStart As Integer
     Private InstructionLine As Integer
     Private InstructionsLeft As Integer
-    Private InstructionsLoader As Object
+    ' The instructions of the selected table: its instructions file, or Nothing when it has none.
+    Private ReadOnly Property InstructionsLoader As Object
+        Get
+            If selectedIndex < 0 OrElse selectedIndex > UBound(gameList) OrElse gameList(selectedIndex).InstructionsFile = "" Then Return Nothing
+            Return gameList(selectedIndex).InstructionsFile
+        End Get
+    End Property
     Private InstructionsPage As Integer
     Private InstructionsTop As Integer
     Private InstructionTable As Integer
@@ -478,7 +499,12 @@ Partial Public Class MainForm
     Private LeftEdgeLatched As Boolean
     Private leftFlipperChannel As Object
     Private leftFlipperSample As Object
-    Private ListFilter As Object
+    ' The list, or the list's filter file, that AppPaths last applied.
+    Private ReadOnly Property ListFilter As Object
+        Get
+            Return ii & ip
+        End Get
+    End Property
     Private listFilters As String()
     Private ListName As String
     Private ListTitle As Object
@@ -525,7 +551,12 @@ Partial Public Class MainForm
     Private lr As String
     Private ls As String
     Private MagicPauseFadeOutTime As Double
-    Private ManufacturerFilter As Object
+    ' The manufacturer filter AppPaths last applied.
+    Private ReadOnly Property ManufacturerFilter As Object
+        Get
+            Return ih
+        End Get
+    End Property
     Private manufacturerRenderer As Object
     Private maxBackgroundAlpha As Object
     Private MaxFrameBufferRate As Integer
@@ -555,7 +586,12 @@ Partial Public Class MainForm
     Private menuStream As Object
     Private middleSwipeActive As Boolean
     Private minimizedFullScreen As Boolean
-    Private MinimumRating As Object
+    ' The rating filter AppPaths last applied.
+    Private ReadOnly Property MinimumRating As Object
+        Get
+            Return CInt([in])
+        End Get
+    End Property
     Private mj As Integer
     Private mk As String
     Private ml As Boolean
@@ -668,12 +704,38 @@ Partial Public Class MainForm
     Private overlayChecked As Boolean
     Private overlayExists As Boolean
     Private overlayPath As String
-    Private OverlayRenderer As FrameRenderer
+    ' The instructions page is the selected entry's preview.
+    Private Property OverlayRenderer As FrameRenderer
+        Get
+            Return previewRenderer
+        End Get
+        Set(ByVal value As FrameRenderer)
+            previewRenderer = value
+        End Set
+    End Property
     Private PauseDuration(2) As Object
     Private PendingCommands As New List(Of PendingCommand)
-    Private PhotoListInformation As MenuEntry()
-    Private PhotoListInformationT As Integer
+    ' The rows and the selected row of the rating menu (state 25) are those of the menu drawn.
+    Private Property PhotoListInformation As MenuEntry()
+        Get
+            Return MenuItems
+        End Get
+        Set(ByVal value As MenuEntry())
+            MenuItems = value
+        End Set
+    End Property
+    ' The selected row of the rating menu.
+    Private Property PhotoListInformationT As Integer
+        Get
+            Return MenuIndex
+        End Get
+        Set(ByVal value As Integer)
+            MenuIndex = value
+        End Set
+    End Property
     Private PhotoListInformationTime As Integer
+    ' Play Alternate: the next launch runs AltExecutable with AltParameters.
+    Private playAlternate As Boolean
     Private PhotoListLogoO As Integer
     Private PinballArcadeInterfaceX As Object
     Private PlayfieldLayout As Boolean
@@ -681,7 +743,12 @@ Partial Public Class MainForm
     Private PlaylistEntries As PlaylistEntry()
     Private PlayMovieRealDMD As Threading.Thread
     Private playStartupVideo As Object
-    Private PopularOnly As Boolean
+    ' The most-played filter AppPaths last applied.
+    Private ReadOnly Property PopularOnly As Boolean
+        Get
+            Return CBool(ik)
+        End Get
+    End Property
     Private PreloadFadeFiles As Boolean
     Private PreloadMedia As Boolean
     Private previewAlpha As Integer
@@ -695,9 +762,19 @@ Partial Public Class MainForm
     Private ProgramEXEFolder As String
     Private RatingFilter As Object
     Private ratingRenderer As Object
-    Private RatingsEnabled As Boolean
+    ' The Ratings menu row shows with [Interface] ShowRatings, as amq holds it.
+    Private ReadOnly Property RatingsEnabled As Boolean
+        Get
+            Return CBool(amq)
+        End Get
+    End Property
     Private RealDMDMovie As Object
-    Private RecentOnly As Boolean
+    ' The last-played filter AppPaths last applied.
+    Private ReadOnly Property RecentOnly As Boolean
+        Get
+            Return CBool(il)
+        End Get
+    End Property
     Private RecorderEncoder As Object
     Private RecordingCancelled As Boolean
     Private RECORDINGQUALITY As Integer
@@ -734,7 +811,15 @@ Partial Public Class MainForm
     Private RenderSizes As Size()
     Private RenderStateInfo As RenderState
     Private RepeatActive As Boolean
-    Private RestartOnExit As Boolean
+    ' The exit menu's restart is the restart the exit code runs.
+    Private Property RestartOnExit As Boolean
+        Get
+            Return bRestartPC
+        End Get
+        Set(ByVal value As Boolean)
+            bRestartPC = value
+        End Set
+    End Property
     Private RestrictedMode As Boolean
     Private RightEdgeLatched As Boolean
     Private rightFlipperChannel As Object
@@ -784,7 +869,15 @@ Partial Public Class MainForm
     Private showFrameOverlay As Object
     Private ShowGameLoadingMedia As Boolean
     Private showInfo As Boolean
-    Private ShutdownOnExit As Boolean
+    ' The exit menu's shutdown is the shutdown the exit code runs.
+    Private Property ShutdownOnExit As Boolean
+        Get
+            Return bShutdownPC
+        End Get
+        Set(ByVal value As Boolean)
+            bShutdownPC = value
+        End Set
+    End Property
     Private ShutdownRequested As Boolean
     Private shuttingDown As Boolean
     Private skipFrames3 As Boolean
@@ -829,8 +922,18 @@ Partial Public Class MainForm
     Private subtitleRenderer As Object
     Private SuperTinyFont As Double
     Private suppressMusic As Boolean
-    Private SystemFilter As Object
-    Private SystemsMenuEnabled As Boolean
+    ' The system filter AppPaths last applied.
+    Private ReadOnly Property SystemFilter As Object
+        Get
+            Return _lastSystemFilter
+        End Get
+    End Property
+    ' The Systems menu row shows with [Interface] EnableSystemsList, as booSystemsListEnable holds it.
+    Private ReadOnly Property SystemsMenuEnabled As Boolean
+        Get
+            Return booSystemsListEnable
+        End Get
+    End Property
     Private TableItems As TableItem()
     Public TableMode As Boolean
     Private TextAreaWidth As Object

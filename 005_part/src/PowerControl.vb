@@ -1,17 +1,17 @@
 ''' <summary>
-''' Shuts the machine down (Level.One) or restarts it (Level.Two) with the system's shutdown
-''' command; force closes programs without asking.
+''' Shuts the machine down (Level.One) or restarts it (Level.Two); force closes programs without
+''' asking. On Windows the system's shutdown command does it. Elsewhere this is a stand-in: power
+''' belongs to the host, so the request (action, force) is only written to the log.
 ''' </summary>
 Public NotInheritable Class PowerControl
 
     Public Shared Sub ShutDown(ByVal action As Level, ByVal force As Boolean)
-        Dim arguments As String
         If Environment.OSVersion.Platform = PlatformID.Win32NT Then
-            arguments = If(action = Level.Two, "/r", "/s") & If(force, " /f", "") & " /t 0"
+            Dim arguments As String = If(action = Level.Two, "/r", "/s") & If(force, " /f", "") & " /t 0"
+            Process.Start(New ProcessStartInfo("shutdown", arguments) With {.UseShellExecute = False, .CreateNoWindow = True})
         Else
-            arguments = If(action = Level.Two, "-r", "-h") & " now"
+            DisplayOptions.AppSettings.WriteLog("PowerControl: " & action.ToString() & ", force " & force.ToString() & " (not run here)")
         End If
-        Process.Start(New ProcessStartInfo("shutdown", arguments) With {.UseShellExecute = False, .CreateNoWindow = True})
     End Sub
 
 End Class
