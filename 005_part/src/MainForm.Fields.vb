@@ -110,7 +110,7 @@ Partial Public Class MainForm
     Private anx As Object
     Private anz As Boolean
     Private aoa As Boolean
-    Private aoc As Object()
+    Private aoc As Object() = New Object(700) {}
     Private aod As Object
     Private aoe As Object
     Private aof As Object
@@ -132,7 +132,12 @@ Partial Public Class MainForm
     Private appLoaded As Boolean
     Private appLoading As Boolean
     Private appSection As String
-    Private AppsEnabled As Boolean
+    ' The Apps menu row shows when an App_ section is on, as ie holds it.
+    Private ReadOnly Property AppsEnabled As Boolean
+        Get
+            Return ie
+        End Get
+    End Property
     Private appVisible As Boolean
     Private aq As Object
     Private ArrayMenuUI As Object() = {}
@@ -219,7 +224,7 @@ Partial Public Class MainForm
     Private DarkTime As Integer
     Private DdaGrabFailed As Boolean
     Private DdagrabUnavailable As Boolean
-    ' The filters of the list shown, as AppPaths stores its arguments.
+    ' The year filter AppPaths last applied.
     Private ReadOnly Property DecadeFilter As Object
         Get
             Return ig
@@ -290,10 +295,10 @@ Partial Public Class MainForm
     Private FallbackMediaSearch As Boolean
     Private FastEncoderSpeed As Integer
     Private fatalError As Object
-    ' Favourites filter, as AppPaths stores it.
+    ' The favourites filter AppPaths last applied.
     Private ReadOnly Property FavouritesOnly As Boolean
         Get
-            Return ij
+            Return CBool(ij)
         End Get
     End Property
     Private FFMPEG_Codec_Fallback As String
@@ -385,7 +390,13 @@ Partial Public Class MainForm
     Private InstructionDelayStart As Integer
     Private InstructionLine As Integer
     Private InstructionsLeft As Integer
-    Private InstructionsLoader As Object
+    ' The instructions of the selected table: its instructions file, or Nothing when it has none.
+    Private ReadOnly Property InstructionsLoader As Object
+        Get
+            If selectedIndex < 0 OrElse selectedIndex > UBound(gameList) OrElse gameList(selectedIndex).InstructionsFile = "" Then Return Nothing
+            Return gameList(selectedIndex).InstructionsFile
+        End Get
+    End Property
     Private InstructionsPage As Integer
     Private InstructionsTop As Integer
     Private InstructionTable As Integer
@@ -518,10 +529,10 @@ Partial Public Class MainForm
     Private LeftEdgeLatched As Boolean
     Private leftFlipperChannel As Object
     Private leftFlipperSample As Object
-    ' List filter, as AppPaths stores it.
+    ' The list, or the list's filter file, that AppPaths last applied.
     Private ReadOnly Property ListFilter As Object
         Get
-            Return ii
+            Return ii & ip
         End Get
     End Property
     Private listFilters As String()
@@ -569,7 +580,7 @@ Partial Public Class MainForm
     Private lr As String
     Private ls As String
     Private MagicPauseFadeOutTime As Double
-    ' Manufacturer filter, as AppPaths stores it.
+    ' The manufacturer filter AppPaths last applied.
     Private ReadOnly Property ManufacturerFilter As Object
         Get
             Return ih
@@ -605,10 +616,10 @@ Partial Public Class MainForm
     Private menuStreamFile As String
     Private middleSwipeActive As Boolean
     Private minimizedFullScreen As Boolean
-    ' Rating filter, as AppPaths stores it.
+    ' The rating filter AppPaths last applied.
     Private ReadOnly Property MinimumRating As Object
         Get
-            Return [in]
+            Return CInt([in])
         End Get
     End Property
     Private mj As Integer
@@ -723,12 +734,38 @@ Partial Public Class MainForm
     Private overlayChecked As Boolean
     Private overlayExists As Boolean
     Private overlayPath As String
-    Private OverlayRenderer As FrameRenderer
+    ' The instructions page is the selected entry's preview.
+    Private Property OverlayRenderer As FrameRenderer
+        Get
+            Return previewRenderer
+        End Get
+        Set(ByVal value As FrameRenderer)
+            previewRenderer = value
+        End Set
+    End Property
     Private PauseDuration(2) As Object
     Private PendingCommands As New List(Of PendingCommand)
-    Private PhotoListInformation As MenuEntry()
-    Private PhotoListInformationT As Integer
+    ' The rows and the selected row of the rating menu (state 25) are those of the menu drawn.
+    Private Property PhotoListInformation As MenuEntry()
+        Get
+            Return MenuItems
+        End Get
+        Set(ByVal value As MenuEntry())
+            MenuItems = value
+        End Set
+    End Property
+    ' The selected row of the rating menu.
+    Private Property PhotoListInformationT As Integer
+        Get
+            Return MenuIndex
+        End Get
+        Set(ByVal value As Integer)
+            MenuIndex = value
+        End Set
+    End Property
     Private PhotoListInformationTime As Integer
+    ' Play Alternate: the next launch runs AltExecutable with AltParameters.
+    Private playAlternate As Boolean
     Private PhotoListLogoO As Integer
     Private PinballArcadeInterfaceX As Object
     Private PlayfieldLayout As Boolean
@@ -736,10 +773,10 @@ Partial Public Class MainForm
     Private PlaylistEntries As PlaylistEntry()
     Private PlayMovieRealDMD As Threading.Thread
     Private playStartupVideo As Object
-    ' Most-played filter, as AppPaths stores it.
+    ' The most-played filter AppPaths last applied.
     Private ReadOnly Property PopularOnly As Boolean
         Get
-            Return ik
+            Return CBool(ik)
         End Get
     End Property
     Private PreloadFadeFiles As Boolean
@@ -755,12 +792,17 @@ Partial Public Class MainForm
     Private ProgramEXEFolder As String
     Private RatingFilter As Object
     Private ratingRenderer As Object
-    Private RatingsEnabled As Boolean
+    ' The Ratings menu row shows with [Interface] ShowRatings, as amq holds it.
+    Private ReadOnly Property RatingsEnabled As Boolean
+        Get
+            Return CBool(amq)
+        End Get
+    End Property
     Private RealDMDMovie As Object
-    ' Recently-played filter, as AppPaths stores it.
+    ' The last-played filter AppPaths last applied.
     Private ReadOnly Property RecentOnly As Boolean
         Get
-            Return il
+            Return CBool(il)
         End Get
     End Property
     Private RecorderEncoder As Object
@@ -798,7 +840,15 @@ Partial Public Class MainForm
     Private RenderSizes As Size()
     Private RenderStateInfo As RenderState
     Private RepeatActive As Boolean
-    Private RestartOnExit As Boolean
+    ' The exit menu's restart is the restart the exit code runs.
+    Private Property RestartOnExit As Boolean
+        Get
+            Return bRestartPC
+        End Get
+        Set(ByVal value As Boolean)
+            bRestartPC = value
+        End Set
+    End Property
     ' The basic menu mode setting, as startup stores it in bBasicMenuMode.
     Private ReadOnly Property RestrictedMode As Boolean
         Get
@@ -853,7 +903,15 @@ Partial Public Class MainForm
     Private showFrameOverlay As Object
     Private ShowGameLoadingMedia As Boolean
     Private showInfo As Boolean
-    Private ShutdownOnExit As Boolean
+    ' The exit menu's shutdown is the shutdown the exit code runs.
+    Private Property ShutdownOnExit As Boolean
+        Get
+            Return bShutdownPC
+        End Get
+        Set(ByVal value As Boolean)
+            bShutdownPC = value
+        End Set
+    End Property
     ' A remote shutdown, as the main loop's quit test reads it.
     Private Property ShutdownRequested As Boolean
         Get
@@ -911,13 +969,18 @@ Partial Public Class MainForm
     Private subtitleRenderer As Object
     Private SuperTinyFont As Double
     Private suppressMusic As Boolean
-    ' System filter, as AppPaths stores it.
+    ' The system filter AppPaths last applied.
     Private ReadOnly Property SystemFilter As Object
         Get
             Return _lastSystemFilter
         End Get
     End Property
-    Private SystemsMenuEnabled As Boolean
+    ' The Systems menu row shows with [Interface] EnableSystemsList, as booSystemsListEnable holds it.
+    Private ReadOnly Property SystemsMenuEnabled As Boolean
+        Get
+            Return booSystemsListEnable
+        End Get
+    End Property
     Private TableItems As TableItem()
     Public TableMode As Boolean
     Private TextAreaWidth As Object
