@@ -4,7 +4,6 @@ Imports Xunit
 
 ' The menu tests press keys through the shared key state and set the quit request; no test of the
 ' assembly runs beside another.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
 ''' Each row of the table menu and the exit menu, chosen with the select key in state 20.

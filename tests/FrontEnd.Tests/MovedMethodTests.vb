@@ -3,8 +3,6 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports Xunit
 
-' The tests share the program's static state (AppState.AppPath, AppState.QuitRequested), so they run one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class MovedMethodTests
 
