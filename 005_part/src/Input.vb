@@ -37,12 +37,14 @@ Public NotInheritable Class Input
     Public Shared Sub Dispatch(ByVal keyStates As Boolean(), ByVal buttonStates As Boolean(), ByVal gameState As Integer)
     End Sub
 
+    ''' <summary>MenuKey: a key went down this frame, which ends attract mode.</summary>
     Public Shared Function IsPressed(ByVal key As InputKey) As Boolean
-        Return False
+        Return key = InputKey.MenuKey AndAlso KeyDownPending
     End Function
 
+    ''' <summary>Screensaver: no plug-in holds attract mode back.</summary>
     Public Shared Function IsEnabled(ByVal key As InputKey) As Boolean
-        Return False
+        Return key = InputKey.Screensaver
     End Function
 
     ''' <summary>True when a plug-in drives the DMD itself.</summary>

@@ -140,6 +140,9 @@ Partial Public Class MainForm
         If ItemHeight > 0 AndAlso gameList.Length > 0 Then
             ' The list starts on its first entry (Sub New leaves the selection at -1).
             If selectedIndex < 0 Then selectedIndex = 0
+            ' The attract jump's and the launch's scroll target moves the selection the same way.
+            ScrollPosition += scrollTarget
+            scrollTarget = 0
             Do While ScrollPosition >= ItemHeight
                 selectedIndex = (selectedIndex + 1) Mod gameList.Length
                 ScrollPosition -= ItemHeight
@@ -148,6 +151,7 @@ Partial Public Class MainForm
                 selectedIndex = (selectedIndex - 1 + gameList.Length) Mod gameList.Length
                 ScrollPosition += ItemHeight
             Loop
+            ShowTableMedia()
         End If
         PumpMessages()
     End Sub
@@ -334,7 +338,9 @@ Partial Public Class MainForm
         If SettingStore.ReadValue(section, "Executable", "") = "" Then Return
         appLaunched = True
         IsRenderActive = False
+        Dim started As Date = Now
         LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), SettingStore.ReadValue(section, "Executable", ""), False, args, True)
+        If appSection = "" Then SavePlayStatistics(started)
         IsRenderActive = True
         appLaunched = False
     End Sub

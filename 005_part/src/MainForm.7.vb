@@ -34,6 +34,7 @@ Partial Public Class MainForm
             Catch
             End Try
             isClosing = True
+            PlayExitImageFade()
             Try
                 Close()
             Catch
@@ -730,6 +731,7 @@ Partial Public Class MainForm
                     exitConfirmed = True
                 End If
             Case 30
+                ShowLoadingMedia(AppState.LoadingScreenShown, True)
                 AdvanceSlideshow(True, False, False, False)
                 DrawFadeOverlay()
                 DrawLoggedInNotice()

@@ -327,6 +327,8 @@ Partial Public Class MainForm
     Private HWAccelerateVideo As Boolean
     Private hx As Boolean
     Private hy As Boolean
+    ' A high-score text file read in place of PINemHi's output; none is named.
+    Private highScoreFile As String = ""
     Private hz As Boolean
     Private ia As Boolean
     Private ib As Boolean
@@ -350,7 +352,16 @@ Partial Public Class MainForm
     Private infoTextRenderer As Object
     Private iniStatistics As IniFile3
     Private InitCursorPosition As Object
-    Private InMenu As Boolean
+
+    ' Attract mode is on, as the idle state code names it.
+    Private Property InMenu As Boolean
+        Get
+            Return screensaverActive
+        End Get
+        Set(ByVal value As Boolean)
+            screensaverActive = value
+        End Set
+    End Property
     Private inputDelayStart As Object
     Private InstanceId As Object
     Private InstructionCard As Object
@@ -537,7 +548,16 @@ Partial Public Class MainForm
     Private menuBackground As FrameRenderer
     Private MenuBarHeight As Object
     Private MenuBarSavedTableID As Object
-    Private MenuDisplayStart As Integer
+
+    ' The last activity, as the idle state code names it.
+    Private Property MenuDisplayStart As Integer
+        Get
+            Return lastActivityTick
+        End Get
+        Set(ByVal value As Integer)
+            lastActivityTick = value
+        End Set
+    End Property
     Private MenuDisplayTime As Integer
     Private MenuFade As Integer
     Private menuHighlight As FrameRenderer
@@ -748,7 +768,7 @@ Partial Public Class MainForm
     Private screensaverDelay As Object
     Private screensaverEnabled As Object
     Private screensaverStream As Object
-    Private screensaverTracks As Object()
+    Private screensaverTracks As Object() = {}
     Private ScreenShot As Boolean
     Private ScreenShotName As String
     Private ScriptSlots As ScriptSlot()
@@ -927,6 +947,13 @@ Partial Public Class MainForm
     Public VideoPlayer As NetVideoPlayer.CaptureVideoPlayer
     Private VideosLayout As Boolean
     Private VideosName As String
+
+    ' The Visual Pinball folder, as the high-score lookup names it: its system's WorkingPath.
+    Private ReadOnly Property visualPinballPath As String
+        Get
+            Return SettingStore.c("visualpinball", "WorkingPath")
+        End Get
+    End Property
     Private vLstIsDirty As Boolean
     Private WelcomeText As String
 

@@ -21,6 +21,7 @@ Public Class LaunchTests
         End Try
         SetField(window, "SelectedIndex", 1)
         SetField(window, "logLock", New Object())
+        SetField(window, "iniStatistics", New IniFile3(Path.Combine(folder, "Statistics.ini")))
 
         Invoke(window, "ReadXmlText")
 

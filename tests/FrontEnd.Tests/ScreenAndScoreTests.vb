@@ -1,0 +1,184 @@
+Imports System.IO
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+' The front end's state is process-wide (AppState, DisplayOptions, the sub-screen windows), so
+' the test classes run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class ScreenAndScoreTests
+
+    Private Const Members As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    ' An application folder with the settings file; the window's AppState paths point at it.
+    Private Function NewAppFolder(ByVal settings As String) As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "FrontEndScreens_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(folder, "config"))
+        File.WriteAllText(Path.Combine(folder, "config", "PinballX.ini"), settings.Replace("{folder}", folder).Replace(vbLf, vbCrLf))
+        AppState.AppPath = folder
+        Return folder
+    End Function
+
+    Private Function Window(ByVal games As GameEntry()) As MainForm
+        Dim w As MainForm = NewWindow(games)
+        SetField(w, "logLock", New Object())
+        DisplayOptions.AppSettings = w
+        Return w
+    End Function
+
+    ' The default instance of a sub-screen window (My.Forms), shown.
+    Private Function SubWindow(ByVal name As String) As Form
+        Dim project As Type = GetType(MainForm).Assembly.GetType("My.MyProject")
+        Dim forms As Object = project.GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Nothing)
+        Dim form As Form = CType(forms.GetType().GetProperty(name).GetValue(forms), Form)
+        If Not form.Visible Then form.Show()
+        Return form
+    End Function
+
+    Private Function Table(ByVal name As String, ByVal rom As String) As GameEntry
+        Dim e As GameEntry = Entry(name, "VisualPinball", "")
+        e.Rom = rom
+        Return e
+    End Function
+
+    <Fact>
+    Public Sub SettlingOnATable_PlaysItsBackglassAndDmdMediaInThoseWindows()
+        Dim savedPath As String = AppState.AppPath
+        Try
+            NewAppFolder("[BackGlass]" & vbLf)
+            Dim second As GameEntry = Table("Twilight Zone", "")
+            second.k = "/media/backglass images/twilight zone.png"
+            second.m = "/media/dmd images/twilight zone.png"
+            Dim w As MainForm = Window({Table("Attack from Mars", ""), second})
+            Dim backglass As Form = SubWindow("BackGlassForm")
+            Dim dmd As Form = SubWindow("DmdForm")
+            SetField(w, "ItemHeight", 10)
+            SetField(w, "ScrollPosition", 10)
+
+            Invoke(w, "FinishFrame")
+
+            Assert.Equal(1, CInt(GetField(w, "SelectedIndex")))
+            Assert.Equal(second.k, GetType(BackGlassForm).GetField("mediaPath", Members).GetValue(backglass))
+            Assert.Equal(second.m, CType(dmd, DmdForm).DMDImage)
+        Finally
+            AppState.AppPath = savedPath
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Launch_ShowsALoadingImageOnTheBackglass()
+        Dim savedPath As String = AppState.AppPath
+        Try
+            Dim folder As String = NewAppFolder("[BackGlass]" & vbLf)
+            Directory.CreateDirectory(Path.Combine(folder, "Media", "Loading Images"))
+            Dim image As String = Path.Combine(folder, "Media", "Loading Images", "loading.png")
+            Using b As New Bitmap(4, 4)
+                b.Save(image, Imaging.ImageFormat.Png)
+            End Using
+            Dim w As MainForm = Window({Table("Attack from Mars", "")})
+            SetField(w, "_ScreenPicture", New PictureBox())
+            Dim backglass As Form = SubWindow("BackGlassForm")
+
+            Dim args As Object() = {False, True}
+            Invoke(w, "ShowLoadingMedia", args)
+
+            Assert.True(CBool(args(0)))
+            Assert.True(AppState.LoadingScreenShown)
+            Assert.EndsWith("loading.png", CStr(GetType(BackGlassForm).GetField("mediaPath", Members).GetValue(backglass)))
+        Finally
+            AppState.AppPath = savedPath
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AttractMode_EndsOnAKeyAndRestartsTheIdleTime()
+        Dim w As MainForm = Window({Table("Attack from Mars", "")})
+        SetField(w, "screensaverActive", True)
+        SetField(w, "lastActivityTick", 0)
+        Input.KeyDownPending = False
+
+        Assert.False(CBool(Invoke(w, "UpdateIdleState", False)))
+        Assert.True(CBool(GetField(w, "screensaverActive")))
+
+        Input.KeyDownPending = True
+        Try
+            Assert.True(CBool(Invoke(w, "UpdateIdleState", False)))
+        Finally
+            Input.KeyDownPending = False
+        End Try
+        Assert.False(CBool(GetField(w, "screensaverActive")))
+        Assert.NotEqual(0, CInt(GetField(w, "lastActivityTick")))
+    End Sub
+
+    ' A hand-made nvram of the ROM beachbms: rank 1 is "ABC" with 1,234,560 (see PINemHi's reader).
+    Private Sub WriteNvram(ByVal folder As String)
+        Directory.CreateDirectory(Path.Combine(folder, "VPinMAME", "nvram"))
+        Dim nvram(511) As Byte
+        Dim rank As Byte() = {4, 1, 4, 2, 4, 3, 0, 1, 2, 3, 4, 5, 6}
+        Array.Copy(rank, 0, nvram, 177, rank.Length)
+        File.WriteAllBytes(Path.Combine(folder, "VPinMAME", "nvram", "beachbms.nv"), nvram)
+    End Sub
+
+    Private Function PlayedWindow(ByVal folder As String, ByVal rom As String) As MainForm
+        Dim w As MainForm = Window({Table("Attack from Mars", rom)})
+        SetField(w, "SettingStore", New SettingsStore())
+        SetField(w, "configIni", New IniFile3(Path.Combine(folder, "config", "PinballX.ini")))
+        SetField(w, "iniStatistics", New IniFile3(Path.Combine(folder, "Databases", "Statistics.ini")))
+        SetField(w, "hp", New GameEntry() {})
+        SetField(w, "SelectedIndex", 0)
+        Return w
+    End Function
+
+    <Fact>
+    Public Sub Play_RunsPinemhiForTheRomAndItsScoresReachTheEntry()
+        Dim savedPath As String = AppState.AppPath
+        Dim savedDirectory As String = Environment.CurrentDirectory
+        Try
+            Dim folder As String = NewAppFolder("[VisualPinball]" & vbLf & "Executable=/bin/true" & vbLf & "WorkingPath={folder}" & vbLf)
+            Directory.CreateDirectory(Path.Combine(folder, "Databases"))
+            Directory.CreateDirectory(Path.Combine(folder, "High Scores", "Visual Pinball"))
+            File.WriteAllText(Path.Combine(folder, "PinEmHi.ini"), "[romfind]" & vbCrLf & "[options]" & vbCrLf & "buyins=0" & vbCrLf)
+            Process.Start("ln", "-s PinEmHi.ini " & Path.Combine(folder, "pinemhi.ini")).WaitForExit()
+            WriteNvram(folder)
+            ' The tests' build puts PINemHi beside them as pinemhi.exe; like the front end, it runs from
+            ' the application folder as the current folder.
+            File.Copy(Path.Combine(Path.GetDirectoryName(New Uri(GetType(ScreenAndScoreTests).Assembly.CodeBase).LocalPath), "pinemhi.exe"), Path.Combine(folder, "pinemhi.exe"))
+            Environment.CurrentDirectory = folder
+            Dim w As MainForm = PlayedWindow(folder, "beachbms")
+
+            Invoke(w, "ReadXmlText")
+
+            Dim played As GameEntry = CType(GetField(w, "gameList"), GameEntry())(0)
+            Assert.Equal("ABC|1234560", played.HighScore1)
+            Assert.Contains("ABC", File.ReadAllText(Path.Combine(folder, "High Scores", "Visual Pinball", "Attack from Mars.txt")))
+        Finally
+            Environment.CurrentDirectory = savedDirectory
+            AppState.AppPath = savedPath
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Play_CountsTheTableAndTheCountIsReadBackAfterARestart()
+        Dim savedPath As String = AppState.AppPath
+        Try
+            Dim folder As String = NewAppFolder("[VisualPinball]" & vbLf & "Executable=/bin/true" & vbLf)
+            Directory.CreateDirectory(Path.Combine(folder, "Databases"))
+            Dim first As MainForm = PlayedWindow(folder, "")
+            Invoke(first, "ReadXmlText")
+            Invoke(first, "ReadXmlText")
+            Assert.Equal(2L, CType(GetField(first, "gameList"), GameEntry())(0).PlayCount)
+
+            Dim restarted As MainForm = PlayedWindow(folder, "")
+            Invoke(restarted, "dv", 0, False, False)
+
+            Dim entry As GameEntry = CType(GetField(restarted, "gameList"), GameEntry())(0)
+            Assert.Equal(2L, entry.PlayCount)
+            Assert.NotEqual(Date.MinValue, entry.al)
+        Finally
+            AppState.AppPath = savedPath
+        End Try
+    End Sub
+
+End Class
