@@ -12,14 +12,22 @@ Public Class ScreenAndScoreTests
 
     Private Const Members As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
 
+    Private appFolder As String
+
     ' An application folder with the settings file; the window's AppState paths point at it.
     Private Function NewAppFolder(ByVal settings As String) As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "FrontEndScreens_" & Guid.NewGuid().ToString("N"))
+        appFolder = folder
         Directory.CreateDirectory(Path.Combine(folder, "config"))
         File.WriteAllText(Path.Combine(folder, "config", "PinballX.ini"), settings.Replace("{folder}", folder).Replace(vbLf, vbCrLf))
         AppState.AppPath = folder
         Return folder
     End Function
+
+    Private Sub Restore(ByVal savedPath As String)
+        AppState.AppPath = savedPath
+        Directory.Delete(appFolder, True)
+    End Sub
 
     Private Function Window(ByVal games As GameEntry()) As MainForm
         Dim w As MainForm = NewWindow(games)
@@ -63,7 +71,7 @@ Public Class ScreenAndScoreTests
             Assert.Equal(second.k, GetType(BackGlassForm).GetField("mediaPath", Members).GetValue(backglass))
             Assert.Equal(second.m, CType(dmd, DmdForm).DMDImage)
         Finally
-            AppState.AppPath = savedPath
+            Restore(savedPath)
         End Try
     End Sub
 
@@ -88,7 +96,7 @@ Public Class ScreenAndScoreTests
             Assert.True(AppState.LoadingScreenShown)
             Assert.EndsWith("loading.png", CStr(GetType(BackGlassForm).GetField("mediaPath", Members).GetValue(backglass)))
         Finally
-            AppState.AppPath = savedPath
+            Restore(savedPath)
         End Try
     End Sub
 
@@ -155,7 +163,7 @@ Public Class ScreenAndScoreTests
             Assert.Contains("ABC", File.ReadAllText(Path.Combine(folder, "High Scores", "Visual Pinball", "Attack from Mars.txt")))
         Finally
             Environment.CurrentDirectory = savedDirectory
-            AppState.AppPath = savedPath
+            Restore(savedPath)
         End Try
     End Sub
 
@@ -177,7 +185,7 @@ Public Class ScreenAndScoreTests
             Assert.Equal(2L, entry.PlayCount)
             Assert.NotEqual(Date.MinValue, entry.al)
         Finally
-            AppState.AppPath = savedPath
+            Restore(savedPath)
         End Try
     End Sub
 
