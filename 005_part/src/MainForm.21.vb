@@ -142,6 +142,9 @@ Partial Public Class MainForm
         If ItemHeight > 0 AndAlso gameList.Length > 0 Then
             ' The list starts on its first entry (Sub New leaves the selection at -1).
             If selectedIndex < 0 Then selectedIndex = 0
+            ' The attract jump's and the launch's scroll target moves the selection the same way.
+            ScrollPosition += scrollTarget
+            scrollTarget = 0
             Do While ScrollPosition >= ItemHeight
                 selectedIndex = (selectedIndex + 1) Mod gameList.Length
                 ScrollPosition -= ItemHeight
@@ -151,6 +154,7 @@ Partial Public Class MainForm
                 ScrollPosition += ItemHeight
             Loop
             backgroundIndex = selectedIndex
+            ShowTableMedia()
         End If
         PumpMessages()
     End Sub
@@ -441,6 +445,7 @@ Partial Public Class MainForm
         If appSection = "" Then AddGameEntry("Playing", gameList(selectedIndex).GameName, gameList(selectedIndex).Description, gameList(selectedIndex).SystemName, started, gameList(selectedIndex).PlayCount, gameList(selectedIndex).PlaySeconds, True)
         LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), executable, False, args, True)
         If appSection = "" Then AddGameEntry("In Menu", gameList(selectedIndex).GameName, gameList(selectedIndex).Description, gameList(selectedIndex).SystemName, DateTime.Now, gameList(selectedIndex).PlayCount, gameList(selectedIndex).PlaySeconds + CLng((DateTime.Now - started).TotalSeconds), False)
+        If appSection = "" Then SavePlayStatistics(started)
         IsRenderActive = True
         appLaunched = False
     End Sub
