@@ -313,10 +313,10 @@ Partial Public Class MainForm
         Dim media As String() = {If(entry.k <> "", entry.k, CStr(ano)), If(entry.m <> "", entry.m, CStr(anm)), If(entry.o <> "", entry.o, CStr(anp)), CStr(anq)}
         If screensaverActive AndAlso aih = True Then media(1) = HighScoreImage()
         WriteLog("Table media: " & String.Join(", ", media))
-        If media(0) <> "" Then My.Forms.BackGlassForm.Play(media(0))
-        If media(1) <> "" Then My.Forms.DmdForm.PlayFile(media(1))
-        If media(2) <> "" Then My.Forms.TopperForm.PlayFile(media(2))
-        If media(3) <> "" Then My.Forms.ApronForm.StartPlayback(media(3))
+        If media(0) <> "" AndAlso My.Forms.BackGlassForm.Visible Then My.Forms.BackGlassForm.Play(media(0))
+        If media(1) <> "" AndAlso My.Forms.DmdForm.Visible Then My.Forms.DmdForm.PlayFile(media(1))
+        If media(2) <> "" AndAlso My.Forms.TopperForm.Visible Then My.Forms.TopperForm.PlayFile(media(2))
+        If media(3) <> "" AndAlso My.Forms.ApronForm.Visible Then My.Forms.ApronForm.StartPlayback(media(3))
     End Sub
 
     ''' <summary>

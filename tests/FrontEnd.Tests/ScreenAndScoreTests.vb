@@ -4,10 +4,6 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 
-' The front end's state is process-wide (AppState, DisplayOptions, the sub-screen windows), so
-' the test classes run one after another.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 Public Class ScreenAndScoreTests
 
     Private Const Members As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic

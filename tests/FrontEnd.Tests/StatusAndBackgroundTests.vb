@@ -23,6 +23,7 @@ Public Class StatusAndBackgroundTests
         SetField(window, "SelectedIndex", 0)
         SetField(window, "logLock", New Object())
         SetField(window, "configIni", New IniFile3(Path.Combine(folder, "config", "PinballX.ini")))
+        SetField(window, "iniStatistics", New IniFile3(Path.Combine(folder, "Statistics.ini")))
         Invoke(window, "ReadXmlText")
 
         Dim savedUser As Object = Registry.GetValue(LoginKey, "U", Nothing)
@@ -61,6 +62,7 @@ Public Class StatusAndBackgroundTests
         Dim second As GameEntry = Entry("Medieval Madness", "Visual Pinball", "")
         second.e = Path.Combine(images, "medieval madness.png")
         Dim window As MainForm = NewWindow(New GameEntry() {first, second})
+        SetField(window, "logLock", New Object())
         SetField(window, "jk", FormatterServices.GetUninitializedObject(GetType(RenderContext)))
         SetField(window, "display", New ScreenLayout())
         SetField(window, "Renderers", New FrameRenderer(2) {})
