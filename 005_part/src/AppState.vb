@@ -77,8 +77,24 @@ Public NotInheritable Class AppState
     Public Shared WaitForprocess As String = ""
     Public Shared LastInputTick As Integer
     Public Shared RealDMDStartTickCount As Integer
-    Public Shared bPARTNERLAUNCH As Boolean
-    Public Shared bPARTNEREXIT As Boolean
+    ' A launch or a video capture that the game manager asked for on the command line.
+    Public Shared Property bPARTNERLAUNCH As Boolean
+        Get
+            Return LaunchRequested
+        End Get
+        Set(ByVal value As Boolean)
+            LaunchRequested = value
+        End Set
+    End Property
+
+    Public Shared Property bPARTNEREXIT As Boolean
+        Get
+            Return CreateVideos
+        End Get
+        Set(ByVal value As Boolean)
+            CreateVideos = value
+        End Set
+    End Property
     Public Shared bExitFadePoint As Boolean
 
     ' Video playback backend: Verbose chooses Media Foundation, Active the sample grabber, Changed
@@ -118,8 +134,18 @@ Public NotInheritable Class AppState
     Public Shared blnCursorMode As Boolean
 
     ' Monitors: playfield, and the BackGlass, DMD, Topper and Apron "Monitor" settings.
-    Public Shared PlayfieldMonitor As Integer
-    Public Shared BackglassMonitorIndex As Integer
+    Public Shared ReadOnly Property PlayfieldMonitor As Integer
+        Get
+            Return DisplaySettings.MonitorIndex
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property BackglassMonitorIndex As Integer
+        Get
+            Return ars
+        End Get
+    End Property
+
     Public Shared ars As Integer
     Public Shared art As Integer
     Public Shared aru As Integer

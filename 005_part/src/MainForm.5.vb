@@ -651,6 +651,8 @@ Partial Public Class MainForm
 
             WriteLog("Started")
 
+            StartCommandLineRequest()
+
             Dim startedTime As Integer = Environment.TickCount
 
             ' The loop ends only when the window handle is gone. A Close that throws is ignored,

@@ -841,6 +841,7 @@ Partial Public Class MainForm
                 Catch
                 End Try
                 CleanUp()
+                If AppState.bPARTNERLAUNCH Then exitConfirmed = True
                 ' If the form was closed during cleanup, it is not reloaded.
                 If Created = False Then Exit Sub
                 If reloadWithOptions = True Then

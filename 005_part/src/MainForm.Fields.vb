@@ -199,9 +199,7 @@ Partial Public Class MainForm
     Private Counter7 As Integer
     Private Counter8 As Integer
     Private Counter9 As Integer
-    Private CqValue As Object
     Private CRFExtension As String
-    Private CrfValue As Object
     Private CurrentListFile As Object
     Private currentListFilter As Object
     Private currentListName As Object
@@ -246,7 +244,6 @@ Partial Public Class MainForm
     Private EnableMPV As Boolean
     Private EnableMusic As Boolean
     Private EnableVideos As Boolean
-    Private EncoderH264 As String
     Private EncoderPath As Object
     Private EncoderPreset As String
     Private EncoderRateControl As String
@@ -259,8 +256,6 @@ Partial Public Class MainForm
     Private ExitG1 As Boolean
     Private exitHoldStart As Date
     Private ExitRequested As Boolean
-    Private ExtraEncoderArgs As Object
-    Private ExtraQualityArgs As Object
     Private fadeAlpha As Integer
     Private FadeAudio As Boolean
     Private FadeDC As IntPtr
@@ -270,18 +265,9 @@ Partial Public Class MainForm
     Private FastEncoderSpeed As Integer
     Private fatalError As Object
     Private FavouritesOnly As Boolean
-    Private FFMPEG_Codec_Fallback As String
-    Private FFMPEG_Codec_Video As String
-    Private FFMPEG_CQ_Video As String
-    Private FFMPEG_CRF_Fallback As String
-    Private FFMPEG_pixfmt_RAW As String
-    Private FFMPEG_pixfmt_Video As String
-    Private FfmpegExecutable As Object
     Private FfmpegFailureCount As Integer
-    Private FfmpegPath As Object
     Private FixedFrameRate As Boolean
     Private flyerRenderer As Object
-    Private FormatVideo As String
     Private FrameGrabber As NetVideoPlayer.CaptureVideoPlayer
     Private FrameGrabberReady As Boolean
     Private frameOverlay As Object
@@ -309,7 +295,6 @@ Partial Public Class MainForm
     Private GoingInGame As Boolean
     Private GrabberExe As String
     Private graphicsReady As Boolean
-    Private HardwareVideoCodec As Object
     Private hasRatings As Boolean
     Private HelpLayout As Boolean
     Private hideCursorEnabled As Boolean
@@ -692,7 +677,6 @@ Partial Public Class MainForm
     Private previewVideo As Object
     Private PreviousSound As Object
     Private Processes As ProcessManager
-    Private ProgramEXEFolder As String
     Private RatingFilter As Object
     Private ratingRenderer As Object
     Private RatingsEnabled As Boolean
@@ -797,7 +781,6 @@ Partial Public Class MainForm
     Private slideFrameReady As Boolean
     Private slideshowAction As Integer
     Private slideSizes As Size()
-    Private SoftwareVideoCodec As Object
     Private SortMode As Object
     Private soundBusy As Object
     Private StartTick As Integer
