@@ -334,7 +334,7 @@ Partial Public Class MainForm
         If SettingStore.ReadValue(section, "Executable", "") = "" Then Return
         appLaunched = True
         IsRenderActive = False
-        tableProcess = LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), SettingStore.ReadValue(section, "Executable", ""), False, args, Not AppState.CreateVideos)
+        tableProcess = LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), SettingStore.ReadValue(section, "Executable", ""), False, args, Not recordingClips)
         IsRenderActive = True
         appLaunched = False
     End Sub

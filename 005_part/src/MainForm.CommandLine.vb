@@ -9,8 +9,9 @@ Imports System.IO
 Partial Public Class MainForm
     Inherits Form
 
-    ' The table's program while its clips are recorded.
+    ' The table's program while its clips are recorded; Play does not wait for it then.
     Private tableProcess As Process
+    Private recordingClips As Boolean
 
     ' The capture settings as the recorders read them. The settings reader sets strFFMPEG and the
     ' VideoCapture* fields; the constructor's EncoderH264 and FormatVideo are their defaults.
@@ -142,8 +143,9 @@ Partial Public Class MainForm
         End If
         strVPx_Filter_System = AppState.CommandGame
         AddEntryWithOptions("", "", "", False, False, False, 0, strVPx_Filter_System, True, False)
+        ' The list repeats its aom entries to fill the wheel.
         Dim tables As New List(Of Integer)
-        For i As Integer = 0 To UBound(gameList)
+        For i As Integer = 0 To aom - 1
             If AppState.CreateVideosAll Then
                 If AppState.VideoFilter = "" OrElse LCase(Mid(gameList(i).DatabaseName, InStrRev(gameList(i).DatabaseName, "\") + 1)) = LCase(AppState.VideoFilter) Then tables.Add(i)
             ElseIf IsCommandTable(gameList(i)) Then
@@ -173,16 +175,17 @@ Partial Public Class MainForm
     ''' when a recording is cancelled.
     ''' </summary>
     Private Sub CreateTableVideos(ByVal tables As List(Of Integer))
+        recordingClips = True
         For Each index As Integer In tables
             If CaptureCancelled OrElse RecordingCancelled OrElse IsShutdownRequested() Then Exit For
             Dim entry As GameEntry = gameList(index)
-            Dim folder As String = AppState.aqf & "\media\" & entry.u & "\"
+            Dim folder As String = AppState.aqf & "\Media\" & entry.u & "\"
             Dim clips As New List(Of KeyValuePair(Of String, Form))
-            If Not AppState.SkipPlayfield Then clips.Add(New KeyValuePair(Of String, Form)(folder & If(anz, "table videos desktop", "table videos"), Me))
+            If Not AppState.SkipPlayfield Then clips.Add(New KeyValuePair(Of String, Form)(folder & If(anz, "Table Videos Desktop", "Table Videos"), Me))
             For Each window As Form In Application.OpenForms
                 If (TypeOf window Is BackGlassForm AndAlso Not AppState.SkipBackglass) Then clips.Add(New KeyValuePair(Of String, Form)(folder & "Backglass Videos", window))
                 If (TypeOf window Is DmdForm AndAlso Not AppState.SkipDmd) Then clips.Add(New KeyValuePair(Of String, Form)(folder & "DMD Videos", window))
-                If (TypeOf window Is TopperForm AndAlso Not AppState.SkipTopper) Then clips.Add(New KeyValuePair(Of String, Form)(folder & "topper Videos", window))
+                If (TypeOf window Is TopperForm AndAlso Not AppState.SkipTopper) Then clips.Add(New KeyValuePair(Of String, Form)(folder & "Topper Videos", window))
             Next
             For i As Integer = clips.Count - 1 To 0 Step -1
                 If File.Exists(clips(i).Key & "\" & AppState.SanitizeFileName(entry.GameName) & ".mp4") AndAlso Not AppState.CommandOption Then clips.RemoveAt(i)
