@@ -77,7 +77,7 @@ Public NotInheritable Class AppState
     Public Shared WaitForprocess As String = ""
     Public Shared LastInputTick As Integer
     Public Shared RealDMDStartTickCount As Integer
-    ' A launch or a video capture that the game manager asked for on the command line.
+    ' The game manager's requests on the command line: a launch, a video capture (Main sets them).
     Public Shared Property bPARTNERLAUNCH As Boolean
         Get
             Return LaunchRequested

@@ -183,9 +183,9 @@ Partial Public Class MainForm
             Dim clips As New List(Of KeyValuePair(Of String, Form))
             If Not AppState.SkipPlayfield Then clips.Add(New KeyValuePair(Of String, Form)(folder & If(anz, "Table Videos Desktop", "Table Videos"), Me))
             For Each window As Form In Application.OpenForms
-                If (TypeOf window Is BackGlassForm AndAlso Not AppState.SkipBackglass) Then clips.Add(New KeyValuePair(Of String, Form)(folder & "Backglass Videos", window))
-                If (TypeOf window Is DmdForm AndAlso Not AppState.SkipDmd) Then clips.Add(New KeyValuePair(Of String, Form)(folder & "DMD Videos", window))
-                If (TypeOf window Is TopperForm AndAlso Not AppState.SkipTopper) Then clips.Add(New KeyValuePair(Of String, Form)(folder & "Topper Videos", window))
+                If TypeOf window Is BackGlassForm AndAlso Not AppState.SkipBackglass Then clips.Add(New KeyValuePair(Of String, Form)(folder & "Backglass Videos", window))
+                If TypeOf window Is DmdForm AndAlso Not AppState.SkipDmd Then clips.Add(New KeyValuePair(Of String, Form)(folder & "DMD Videos", window))
+                If TypeOf window Is TopperForm AndAlso Not AppState.SkipTopper Then clips.Add(New KeyValuePair(Of String, Form)(folder & "Topper Videos", window))
             Next
             For i As Integer = clips.Count - 1 To 0 Step -1
                 If File.Exists(clips(i).Key & "\" & AppState.SanitizeFileName(entry.GameName) & ".mp4") AndAlso Not AppState.CommandOption Then clips.RemoveAt(i)

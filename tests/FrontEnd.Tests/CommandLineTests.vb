@@ -46,11 +46,14 @@ Public Class CommandLineTests
         AppState.SkipDmd = False
         AppState.SkipTopper = False
         AppState.QuitRequested = False
+        ' A front end that does not end by itself is told to quit after a minute.
+        Dim quit As New Threading.Timer(Sub(state) AppState.QuitRequested = True, Nothing, 60000, Threading.Timeout.Infinite)
         Try
             AppState.AppPath = folder
             Environment.CurrentDirectory = folder
             MainForm.Main(args)
         Finally
+            quit.Dispose()
             AppState.AppPath = savedPath
             Environment.CurrentDirectory = savedFolder
             AppState.QuitRequested = False
