@@ -443,7 +443,7 @@ Partial Public Class MainForm
         IsRenderActive = False
         Dim started As DateTime = DateTime.Now
         If appSection = "" Then AddGameEntry("Playing", gameList(selectedIndex).GameName, gameList(selectedIndex).Description, gameList(selectedIndex).SystemName, started, gameList(selectedIndex).PlayCount, gameList(selectedIndex).PlaySeconds, True)
-        LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), executable, False, args, True)
+        tableProcess = LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), executable, False, args, Not recordingClips)
         If appSection = "" Then AddGameEntry("In Menu", gameList(selectedIndex).GameName, gameList(selectedIndex).Description, gameList(selectedIndex).SystemName, DateTime.Now, gameList(selectedIndex).PlayCount, gameList(selectedIndex).PlaySeconds + CLng((DateTime.Now - started).TotalSeconds), False)
         If appSection = "" Then SavePlayStatistics(started)
         IsRenderActive = True

@@ -207,9 +207,7 @@ Partial Public Class MainForm
     Private Counter7 As Integer
     Private Counter8 As Integer
     Private Counter9 As Integer
-    Private CqValue As Object
     Private CRFExtension As String
-    Private CrfValue As Object
     Private CurrentListFile As Object
     Private currentListFilter As Object
     Private currentListName As Object
@@ -264,7 +262,6 @@ Partial Public Class MainForm
     Private EnableMPV As Boolean
     Private EnableMusic As Boolean
     Private EnableVideos As Boolean
-    Private EncoderH264 As String
     Private EncoderPath As Object
     Private EncoderPreset As String
     Private EncoderRateControl As String
@@ -285,8 +282,6 @@ Partial Public Class MainForm
             AppState.ExitRequested = value
         End Set
     End Property
-    Private ExtraEncoderArgs As Object
-    Private ExtraQualityArgs As Object
     Private fadeAlpha As Integer
     Private FadeAudio As Boolean
     Private FadeDC As IntPtr
@@ -301,18 +296,9 @@ Partial Public Class MainForm
             Return CBool(ij)
         End Get
     End Property
-    Private FFMPEG_Codec_Fallback As String
-    Private FFMPEG_Codec_Video As String
-    Private FFMPEG_CQ_Video As String
-    Private FFMPEG_CRF_Fallback As String
-    Private FFMPEG_pixfmt_RAW As String
-    Private FFMPEG_pixfmt_Video As String
-    Private FfmpegExecutable As Object
     Private FfmpegFailureCount As Integer
-    Private FfmpegPath As Object
     Private FixedFrameRate As Boolean
     Private flyerRenderer As Object
-    Private FormatVideo As String
     Private FrameGrabber As NetVideoPlayer.CaptureVideoPlayer
     Private FrameGrabberReady As Boolean
     Private frameOverlay As Object
@@ -340,7 +326,6 @@ Partial Public Class MainForm
     Private GoingInGame As Boolean
     Private GrabberExe As String
     Private graphicsReady As Boolean
-    Private HardwareVideoCodec As Object
     Private hasRatings As Boolean
     Private HelpLayout As Boolean
     Private hideCursorEnabled As Boolean
@@ -809,7 +794,6 @@ Partial Public Class MainForm
     Private previewVideo As Object
     Private PreviousSound As Object
     Private Processes As ProcessManager
-    Private ProgramEXEFolder As String
     Private RatingFilter As Object
     Private ratingRenderer As Object
     ' The Ratings menu row shows with [Interface] ShowRatings, as amq holds it.
@@ -957,7 +941,6 @@ Partial Public Class MainForm
             Return RenderSizes
         End Get
     End Property
-    Private SoftwareVideoCodec As Object
     Private SortMode As Object
     Private soundBusy As Object
     Private StartTick As Integer
