@@ -72,12 +72,18 @@ Public Structure GameEntry
     Public p As String
     Public q As String
 
-    ' Statistics: last played, date added; hidden flag and list item key.
+    ' Statistics: last played, date added; hidden flag.
     Public al As DateTime
     Public PlayCount As Long
     Public be As DateTime
     Public bc As Boolean
-    Public a As String
+
+    ' The list the entry was read from, as the groups name it (<system>\<list>).
+    Public ReadOnly Property a As String
+        Get
+            Return DatabaseName
+        End Get
+    End Property
 
     Public Property v As String
         Get

@@ -335,8 +335,8 @@ Partial Public Class MainForm
                             StopPreview()
                             CloseOverlay()
                             PreviewIndex = -1
-                            If SortMode > 1 Then
-                                ' Jumping only happens when SortMode is above 1. The loop bound is
+                            If aom > 1 Then
+                                ' Jumping only happens when aom, the real table count, is above 1. The loop bound is
                                 ' UBound(Games) - 8, so a list of fewer than nine entries never
                                 ' runs the loop and never jumps.
                                 For offset As Integer = 0 To UBound(gameList) - 8
@@ -387,7 +387,7 @@ Partial Public Class MainForm
                             StopPreview()
                             CloseOverlay()
                             PreviewIndex = -1
-                            If SortMode > 1 Then
+                            If aom > 1 Then
                                 For offset As Integer = 0 To UBound(gameList) - 8
                                     backwardIndex = SelectedIndex - offset
                                     backwardNextIndex = backwardIndex - 1

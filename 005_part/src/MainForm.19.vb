@@ -140,10 +140,10 @@ Partial Public Class MainForm
                 Return ns
             Else
                 nr = Trim(LCase(iPath))
-                ' A path that is neither UNC nor has Chr(58) as its second character is rejected
-                ' without touching the disk.
+                ' A path that is not UNC, not rooted at this platform's separator and has no Chr(58)
+                ' as its second character is rejected without touching the disk.
                 If Mid(iPath, 1, 2) <> "\\" Then
-                    If Mid(iPath, 2, 1) <> Chr(58).ToString Then
+                    If Mid(iPath, 2, 1) <> Chr(58).ToString AndAlso Mid(iPath, 1, 1) <> Path.DirectorySeparatorChar Then
                         ns = False
                         Return False
                     End If
@@ -408,7 +408,7 @@ Partial Public Class MainForm
             Return False
         End If
 
-        If Mid(a, 1, 2) <> "\\" AndAlso Mid(a, 2, 1) <> ":" Then
+        If Mid(a, 1, 2) <> "\\" AndAlso Mid(a, 2, 1) <> ":" AndAlso Mid(a, 1, 1) <> Path.DirectorySeparatorChar Then
             Return False
         End If
 
@@ -986,10 +986,10 @@ Partial Public Class MainForm
         Next
         'Build an array of database names
         n = -1
-        ' The names are the loaded list files' paths under Databases, without ".xml".
+        ' The names are the loaded list files' full paths with "\" as separator, as the lookup below builds them.
         t = New String(loadedListFiles.Count - 1) {}
         For i = 0 To loadedListFiles.Count - 1
-            t(i) = StringHelper.ab(Path.ChangeExtension(Mid(loadedListFiles(i), Len(AppState.aqf & "\Databases") + 1), Nothing))
+            t(i) = StringHelper.ab(Replace(loadedListFiles(i), "/", "\"))
         Next
         Array.Sort(t) 'Need to sort for "BinarySearch"
 
@@ -1026,7 +1026,7 @@ Partial Public Class MainForm
                         s2 = s1
                         'Should be just a filename like "Full Tilt"
                         'Add databases path+filename
-                        s1 = StringHelper.ab(AppState.amt & "\Databases\" & s1 & ".xml")
+                        s1 = StringHelper.ab(Replace(AppState.amt & "\Databases\" & s1 & ".xml", "/", "\"))
                         Dim bDidMatch As Boolean = False
                         ' The key goes through StringHelper.ab just as the entries of t did, so both
                         ' sides of the search are in the same form.

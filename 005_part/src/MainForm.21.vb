@@ -221,9 +221,21 @@ Partial Public Class MainForm
     Private Sub UpdateFavourite(ByVal remove As Boolean)
         If selectedIndex < 0 OrElse selectedIndex > UBound(gameList) Then Return
         gameList(selectedIndex).Favorite = Not remove
-        iniStatistics.SetValue(gameList(selectedIndex).SystemName & "_" & gameList(selectedIndex).GameName, "Favorite", (Not remove).ToString())
+        iniStatistics.SetValue(StatisticsSection(gameList(selectedIndex)), "Favorite", (Not remove).ToString())
         iniStatistics.Save()
     End Sub
+
+    ''' <summary>
+    ''' A table's section of the statistics file, spelled as the loader (dv) reads it.
+    ''' </summary>
+    Private Function StatisticsSection(ByVal entry As GameEntry) As String
+        Dim system As String = entry.SystemName
+        Select Case LCase(system)
+            Case "pinball fx2", "pinball fx3", "pinball arcade"
+                system = Replace(system, " ", "")
+        End Select
+        Return AppState.av(Replace(system & "_" & entry.GameName, " ", "_"))
+    End Function
 
     ''' <summary>
     ''' Stores a rating for a table (0 shown as unrated is kept as -1, as the menu says).

@@ -364,6 +364,7 @@ Partial Public Class MainForm
             Dim maxCustom As Integer = 4
             maxCustom = 700
             ReDim aji(-1)
+            ReDim aoc(maxCustom)
             'Load custom filtered databases
             If Directory.Exists(AppState.aqf & "\Databases\All Systems") Then
                 ' An INI in "All Systems" counts only if its Filter section has a non-empty System

@@ -610,7 +610,7 @@ Partial Public Class MainForm
             ' If the restored filters produced an empty list, every filter is cleared and the
             ' unfiltered list is built. This way a stale filter from the last session cannot leave
             ' the menu empty.
-            If UBound(ArrayMenuUI) < 0 And ((strVPx_Filter_FilterINI <> "" _
+            If UBound(GameList) < 0 And ((strVPx_Filter_FilterINI <> "" _
            OrElse strVPx_Filter_Company <> "" _
            OrElse strVPx_Filter_Custom <> "" _
            OrElse strVPx_Filter_Year <> "" _

@@ -1145,7 +1145,7 @@ Partial Public Class MainForm
             If SettingStore.a("Text", "WelcomeText", "") <> "" Then
                 WelcomeText = SettingStore.a("Text", "WelcomeText", "")
             End If
-            hq = IsSettingOff(SettingStore.a("Partner", "DontDisplayUpdateMessage", "False"))
+            hideUpdateNotice = IsSettingOff(SettingStore.a("Partner", "DontDisplayUpdateMessage", "False"))
 
             anm = ResolveMediaPath(AppState.aqf & "\MEDIA\VIDEOS\", "no dmd", "no dmd", ".mp4;.m4v;.avi;.mpeg;.mpg;.f4v;.flv")
             If anm = "" Then

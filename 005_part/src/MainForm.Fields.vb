@@ -317,7 +317,7 @@ Partial Public Class MainForm
     Private hm As Boolean
     Private hooksEnabled As Object
     Private hp As GameEntry()
-    Private hq As Object
+    Private hq As New ArrayList
     Private hr As New ArrayList
     Private hs As New ArrayList
     Private ht As String()
@@ -798,7 +798,6 @@ Partial Public Class MainForm
     Private slideshowAction As Integer
     Private slideSizes As Size()
     Private SoftwareVideoCodec As Object
-    Private SortMode As Object
     Private soundBusy As Object
     Private StartTick As Integer
     Private startupHelper As Object
