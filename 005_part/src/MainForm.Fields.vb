@@ -333,7 +333,7 @@ Partial Public Class MainForm
     Private hm As Boolean
     Private hooksEnabled As Object
     Private hp As GameEntry()
-    Private hq As Object
+    Private hq As New ArrayList
     Private hr As New ArrayList
     Private hs As New ArrayList
     Private ht As String()
@@ -941,7 +941,6 @@ Partial Public Class MainForm
             Return RenderSizes
         End Get
     End Property
-    Private SortMode As Object
     Private soundBusy As Object
     Private StartTick As Integer
     Private startupHelper As Object
