@@ -288,7 +288,7 @@ Partial Public Class MainForm
     Private Sub SavePlayStatistics(ByVal started As Date)
         Dim entry As GameEntry = gameList(selectedIndex)
         SelectedIndex2 = -1
-        Dim section As String = AppState.av(StringHelper.ag(entry.t & "_" & entry.w, " ", "_"))
+        Dim section As String = StatisticsSection(entry)
         iniStatistics.SetValue(section, "LastPlayed", Now.ToString())
         iniStatistics.SetLong(section, "TimesPlayed", iniStatistics.GetLong(section, "TimesPlayed", 0L) + 1)
         iniStatistics.SetLong(section, "SecondsPlayed", iniStatistics.GetLong(section, "SecondsPlayed", 0L) + CLng((Now - started).TotalSeconds))

@@ -243,8 +243,8 @@ Partial Public Class MainForm
                 TryLoadSound(AppState.AppPath & "\media\navigation sounds\rflipper", NextSound, rightFlipperChannel)
                 ReleaseAudioHandles(launchChannel, launchSoundId)
                 TryLoadSound(AppState.AppPath & "\media\navigation sounds\launch", launchSoundId, launchChannel)
-                ReleaseAudioHandles(loginChannel, loginSample)
-                TryLoadSound(AppState.AppPath & "\media\navigation sounds\login", loginSample, loginChannel)
+                ReleaseAudioHandles(loginChannel, LoginSound)
+                TryLoadSound(AppState.AppPath & "\media\navigation sounds\login", LoginSound, loginChannel)
                 ' The AudioNative timer runs only once audio is ready.
                 AudioNative.Enabled = True
             End If
