@@ -97,12 +97,17 @@ Public Class SoundTests
         Assert.Equal(245, AudioEngine.BASS_GetVolume())
     End Sub
 
+    ''' <summary>A list of two tables, the first with the given table audio file.</summary>
+    Private Shared Function TableAudioWindow(ByVal file As String) As MainForm
+        Dim games As GameEntry() = New GameEntry() {Entry("A", "Visual Pinball", ""), Entry("B", "Visual Pinball", "")}
+        games(0).f = file
+        Return ListWindow(games)
+    End Function
+
     <Fact>
     Public Sub SelectedTable_PlaysItsTableAudioUntilTheSelectionMovesOn()
         Dim file As String = Path.GetTempFileName()
-        Dim games As GameEntry() = New GameEntry() {Entry("A", "Visual Pinball", ""), Entry("B", "Visual Pinball", "")}
-        games(0).f = file
-        Dim window As MainForm = ListWindow(games)
+        Dim window As MainForm = TableAudioWindow(file)
         AudioEngine.BASS_Free()
         AudioEngine.BASS_Init(-1, 44100, 0, 0, 0)
 
@@ -115,6 +120,46 @@ Public Class SoundTests
         Assert.Equal(AudioEngine.PlaybackState.Stopped, AudioEngine.ChannelState(stream))
         Assert.Equal(0, CInt(GetField(window, "menuStream")))
         IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub AttractModeWithMuteAudio_PlaysNoTableAudio()
+        Dim file As String = Path.GetTempFileName()
+        Dim window As MainForm = TableAudioWindow(file)
+        ' What attract mode sets for [AttractMode] MuteAudio=True.
+        SetField(window, "screensaverActive", True)
+        SetField(window, "suppressMusic", True)
+        AudioEngine.BASS_Init(-1, 44100, 0, 0, 0)
+
+        Dim text As String = Reports(Sub() Invoke(window, "AudioNative_Tick", Nothing, EventArgs.Empty))
+
+        Assert.DoesNotContain("BASS_ChannelPlay", text)
+        Assert.Equal(0, CInt(GetField(window, "menuStream")))
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub StartupQueue_PlaysTheStartupSoundThenTheAmbianceTrackAsTheMenuMusic()
+        Dim sound As String = Path.GetTempFileName()
+        Dim track As String = Path.GetTempFileName()
+        Dim window As MainForm = ListWindow(New GameEntry() {Entry("A", "Visual Pinball", "")})
+        ' The queue as the startup fills it.
+        SetField(window, "aryAmbiance", New List(Of String) From {sound & "||STARTUP", track & "||NORMAL"})
+        SetField(window, "musicTracks", New List(Of String)())
+        AudioEngine.BASS_Init(-1, 44100, 0, 0, 0)
+
+        Dim text As String = Reports(Sub()
+                                         Invoke(window, "AmbianceNative_Tick", Nothing, EventArgs.Empty)
+                                         Invoke(window, "AmbianceNative_Tick", Nothing, EventArgs.Empty)
+                                     End Sub)
+
+        Dim plays As String() = Filter(Split(text, vbLf), "BASS_ChannelPlay")
+        Assert.Equal(2, plays.Length)
+        Assert.EndsWith(sound & " -> 1", plays(0))
+        Assert.EndsWith(track & " -> 1", plays(1))
+        Assert.Equal(AudioEngine.PlaybackState.Playing, AudioEngine.ChannelState(CInt(GetField(window, "musicStream"))))
+        IO.File.Delete(sound)
+        IO.File.Delete(track)
     End Sub
 
 End Class
