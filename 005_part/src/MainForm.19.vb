@@ -998,7 +998,7 @@ Partial Public Class MainForm
         For i = 0 To i2
             'Read database file into string array
             rdr = File.OpenText(tmp_GroupList(i).a)
-            array_temp = StringHelper.ai(rdr.ReadToEnd, StringHelper.aqe)
+            array_temp = StringHelper.ai(Replace(rdr.ReadToEnd, StringHelper.aqe, vbLf), vbLf)
             rdr.Close()
 
             ' x counts the matches for this group only and restarts at -1 for each group file.

@@ -306,6 +306,20 @@ Partial Public Class MainForm
             gameState = 10
             Dim command As String() = Split(MenuItems(MenuIndex).Command, "|")
             Dim argument As String = If(command.Length > 1, command(1), "")
+            ' A row that applies a filter replaces the whole saved filter, which the exit writes back.
+            If Array.IndexOf(New String() {"Systems", "RATING", "LIST", "FILTER", "All"}, command(0)) >= 0 Then
+                strVPx_Filter_Year = ""
+                strVPx_Filter_Company = ""
+                blnVPx_Filter_Favorites = False
+                blnVPx_Filter_MostPlayed = False
+                blnVPx_Filter_LastPlayed = False
+                blnVPx_Filter_RecentlyAdded = False
+                strVPx_Filter_Custom = If(command(0) = "LIST", argument, "")
+                strVPx_Filter_FilterINI = If(command(0) = "FILTER", argument, "")
+                intVPx_Filter_Rating = If(command(0) = "RATING", CInt(argument), 0)
+                strVPx_Filter_System = If(command(0) = "Systems", "||ALLSYS||", "")
+                strVPx_Filter_Name = MenuItems(MenuIndex).Caption & " " & Labels.FilterNameSuffix
+            End If
             Select Case command(0)
                 Case "PLAY"
                     gameState = 30
@@ -351,7 +365,8 @@ Partial Public Class MainForm
                     ShowListStart()
                 Case "Lists"
                     MenuItems = New MenuEntry(-1) {}
-                    For Each listName As Object In aoc
+                    ' The names the list's entries carry: the lists, with a group in place of its members.
+                    For Each listName As Object In If(akv, aoc)
                         AddMenuRow(CStr(listName), "LIST|" & CStr(listName))
                     Next
                     If aji IsNot Nothing Then

@@ -19,8 +19,9 @@ Public Class ListTests
     End Function
 
     ' The whole front end on the folder with the settings added, as Main starts it: it runs until
-    ' its list is up, then the exit flag ends the main loop and the settings are saved.
-    Private Shared Function RunFrontEnd(ByVal folder As String, ByVal settings As String) As MainForm
+    ' its list is up, the select key opens the table menu and chooses the rows given, then the exit
+    ' flag ends the main loop and the settings are saved.
+    Private Shared Function RunFrontEnd(ByVal folder As String, ByVal settings As String, ParamArray rows As String()) As MainForm
         File.AppendAllText(Path.Combine(folder, "config", "PinballX.ini"), settings & vbCrLf)
         Dim savedPath As String = AppState.AppPath
         Dim log As String = Path.Combine(folder, "log", "log.txt")
@@ -32,6 +33,11 @@ Public Class ListTests
                                               If File.Exists(log) AndAlso File.ReadAllText(log).Contains("Started") Then Exit For
                                           Catch
                                           End Try
+                                      Next
+                                      If rows.Length > 0 Then TapSelect(DisplayOptions.frmMain)
+                                      For Each caption As String In rows
+                                          SetField(DisplayOptions.frmMain, "MenuIndex", Array.IndexOf(MenuRows(DisplayOptions.frmMain), caption))
+                                          TapSelect(DisplayOptions.frmMain)
                                       Next
                                       started = True
                                       SetField(DisplayOptions.frmMain, "bExitProgram", True)
@@ -47,6 +53,23 @@ Public Class ListTests
             watcher.Join()
             AppState.AppPath = savedPath
         End Try
+    End Function
+
+    ' Taps the select key as the windows hand it on and waits until the main loop has acted on it.
+    Private Shared Sub TapSelect(ByVal window As MainForm)
+        Dim rows As Object = GetField(window, "MenuItems")
+        Dim state As Object = GetField(window, "gameState")
+        Dim setKey As MethodInfo = GetType(InputState).GetMethod("SetKey", BindingFlags.Static Or BindingFlags.NonPublic)
+        setKey.Invoke(Nothing, New Object() {13, True})
+        setKey.Invoke(Nothing, New Object() {13, False})
+        For i As Integer = 1 To 100
+            If GetField(window, "MenuItems") IsNot rows OrElse Not GetField(window, "gameState").Equals(state) Then Exit For
+            Thread.Sleep(100)
+        Next
+    End Sub
+
+    Private Shared Function MenuRows(ByVal window As MainForm) As String()
+        Return CType(GetField(window, "MenuItems"), MenuEntry()).Select(Function(r) r.Caption).ToArray()
     End Function
 
     Private Shared Function ListWindow(ByVal folder As String) As MainForm
@@ -106,14 +129,37 @@ Public Class ListTests
         Directory.Delete(folder, True)
     End Sub
 
+    ' The tables of the sample's group Classics, of its two lists.
+    Private Shared ReadOnly ClassicsTables As String() = {"Attack from Mars (Bally 1995)", "Black Knight (Williams 1980)", "Twilight Zone (Bally 1993)"}
+
     <Fact>
-    Public Sub Group_OfTwoListsFormsItsEntry()
+    Public Sub ListsRows_OfferTheGroupInPlaceOfItsMembers()
         Dim folder As String = SampleCopy()
+        Dim window As MainForm = RunFrontEnd(folder, "", "Lists", "Classics")
+
+        Assert.Equal(New String() {"Bally Tables", "Classics", "Williams", "Back"}, MenuRows(window))
+        Assert.Equal(ClassicsTables, Descriptions(window))
+        Directory.Delete(folder, True)
+    End Sub
+
+    <Fact>
+    Public Sub ListChosenInTheMenu_IsTheListAfterARestart()
+        Dim folder As String = SampleCopy()
+        RunFrontEnd(folder, "", "Lists", "Bally Tables")
+
+        Assert.Equal(New String() {"Attack from Mars (Bally 1995)", "Twilight Zone (Bally 1993)"}, Descriptions(RunFrontEnd(folder, "")))
+        Directory.Delete(folder, True)
+    End Sub
+
+    <Fact>
+    Public Sub Group_WrittenWithLineFeedsGathersBothLists()
+        Dim folder As String = SampleCopy()
+        ' As the game manager writes it, under its spelling of the folder.
+        File.WriteAllText(Path.Combine(folder, "Databases", "groups", "Classics.xml"), String.Join(vbLf, File.ReadAllLines(Path.Combine(folder, "Databases", "Groups", "Classics.xml"))) & vbLf)
         Dim window As MainForm = ListWindow(folder)
-        Assert.Contains("Classics", CType(GetField(window, "akv"), Object()))
         Invoke(window, "AddEntryWithOptions", "", "", "Classics", False, False, False, 0, "", True, False)
 
-        Assert.Equal(New String() {"Attack from Mars (Bally 1995)", "Black Knight (Williams 1980)", "Twilight Zone (Bally 1993)"}, Descriptions(window))
+        Assert.Equal(ClassicsTables, Descriptions(window))
         Directory.Delete(folder, True)
     End Sub
 
