@@ -142,12 +142,18 @@ Partial Public Class MainForm
             Return
         End If
         strVPx_Filter_System = AppState.CommandGame
-        AddEntryWithOptions("", "", "", False, False, False, 0, strVPx_Filter_System, True, False)
+        ' A list's entries carry its name, or its group's, which the list filter keeps.
+        Dim inList = Function(entry As GameEntry) LCase(Mid(entry.DatabaseName, InStrRev(entry.DatabaseName, "\") + 1)) = LCase(Path.GetFileNameWithoutExtension(AppState.VideoFilter))
+        Dim listName As String = ""
+        For Each entry As GameEntry In hp
+            If entry.u = AppState.CommandGame AndAlso inList(entry) Then listName = entry.af
+        Next
+        AddEntryWithOptions("", "", listName, False, False, False, 0, strVPx_Filter_System, True, False)
         ' The list repeats its aom entries to fill the wheel.
         Dim tables As New List(Of Integer)
         For i As Integer = 0 To aom - 1
             If AppState.CreateVideosAll Then
-                If AppState.VideoFilter = "" OrElse LCase(Mid(gameList(i).DatabaseName, InStrRev(gameList(i).DatabaseName, "\") + 1)) = LCase(AppState.VideoFilter) Then tables.Add(i)
+                If AppState.VideoFilter = "" OrElse inList(gameList(i)) Then tables.Add(i)
             ElseIf IsCommandTable(gameList(i)) Then
                 tables.Add(i)
                 Exit For
@@ -169,7 +175,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Plays each table in turn and records the clips of the playfield and of the open backglass,
     ''' DMD and topper windows, for 45 seconds or [VideoCapture] Seconds, into the media folders
-    ''' that the list reads. A clip that exists is kept unless the command line asks to replace
+    ''' that the list reads, under the table's name in lower case as the list looks it up. A clip that exists is kept unless the command line asks to replace
     ''' it; -createvideosall leaves out the screens given as pfalse, bfalse, dfalse or tfalse. The
     ''' table's program is closed after its clips, and the front end ends after the last table or
     ''' when a recording is cancelled.
@@ -188,7 +194,7 @@ Partial Public Class MainForm
                 If TypeOf window Is TopperForm AndAlso Not AppState.SkipTopper Then clips.Add(New KeyValuePair(Of String, Form)(folder & "Topper Videos", window))
             Next
             For i As Integer = clips.Count - 1 To 0 Step -1
-                If File.Exists(clips(i).Key & "\" & AppState.SanitizeFileName(entry.GameName) & ".mp4") AndAlso Not AppState.CommandOption Then clips.RemoveAt(i)
+                If File.Exists(clips(i).Key & "\" & AppState.SanitizeFileName(LCase(entry.GameName)) & ".mp4") AndAlso Not AppState.CommandOption Then clips.RemoveAt(i)
             Next
             If clips.Count = 0 Then Continue For
             WriteLog("Creating videos: " & entry.GameName)
@@ -199,7 +205,7 @@ Partial Public Class MainForm
             WaitForTableScreen()
             For Each clip As KeyValuePair(Of String, Form) In clips
                 Dim area As Rectangle = clip.Value.Bounds
-                Dim videoPath As String = clip.Key & "\" & AppState.SanitizeFileName(entry.GameName) & ".mp4"
+                Dim videoPath As String = clip.Key & "\" & AppState.SanitizeFileName(LCase(entry.GameName)) & ".mp4"
                 EnsureDirectory(clip.Key)
                 If clip.Value Is Me Then
                     RecordScreenClip(videoPath, 0, 0, area.X, area.Y, area.Width, area.Height, DisplaySettings.MonitorIndex, Not DisplaySettings.Windowed, False)

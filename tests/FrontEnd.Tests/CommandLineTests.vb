@@ -38,6 +38,7 @@ Public Class CommandLineTests
         AppState.LaunchRequested = False
         AppState.CreateVideos = False
         AppState.CreateVideosAll = False
+        AppState.VideoFilter = ""
         AppState.SkipPlayfield = False
         AppState.SkipBackglass = False
         AppState.SkipDmd = False
@@ -70,7 +71,7 @@ Public Class CommandLineTests
     End Function
 
     Private Function MediaFile(ByVal screen As String, ByVal table As String) As String
-        Return folder & "\Media\Visual Pinball\" & screen & "\" & table & ".mp4"
+        Return folder & "\Media\Visual Pinball\" & screen & "\" & LCase(table) & ".mp4"
     End Function
 
     <Fact>
@@ -103,13 +104,13 @@ Public Class CommandLineTests
     Public Sub CreateVideos_RecordsEachOpenScreenIntoTheTablesMediaFolder()
         NewAppFolder()
         Directory.CreateDirectory(Path.Combine(folder, "Media", "Visual Pinball", "DMD Videos"))
-        File.WriteAllText(Path.Combine(folder, "Media", "Visual Pinball", "DMD Videos", "Attack from Mars.mp4"), "kept")
+        File.WriteAllText(Path.Combine(folder, "Media", "Visual Pinball", "DMD Videos", "attack from mars.mp4"), "kept")
 
         RunMain("-createvideos", "Attack from Mars", "Attack from Mars (Bally 1995)", "Visual Pinball", "False")
 
         Assert.StartsWith("/tables/Attack from Mars", File.ReadAllText(Path.Combine(folder, "played.txt")).Trim())
         Assert.Equal({MediaFile("Table Videos", "Attack from Mars"), MediaFile("Backglass Videos", "Attack from Mars")}, FfmpegOutputs())
-        Assert.Equal("kept", File.ReadAllText(Path.Combine(folder, "Media", "Visual Pinball", "DMD Videos", "Attack from Mars.mp4")))
+        Assert.Equal("kept", File.ReadAllText(Path.Combine(folder, "Media", "Visual Pinball", "DMD Videos", "attack from mars.mp4")))
         Directory.Delete(folder, True)
     End Sub
 
@@ -126,6 +127,16 @@ Public Class CommandLineTests
             Assert.Contains(MediaFile("DMD Videos", table), outputs)
         Next
         Assert.Equal(6, outputs.Count)
+        Directory.Delete(folder, True)
+    End Sub
+
+    <Fact>
+    Public Sub CreateVideosAll_WithAListRecordsOnlyItsTables()
+        NewAppFolder()
+
+        RunMain("-createvideosall", "game", "description", "Visual Pinball", "True", "bally.xml", "pfalse", "btrue", "dfalse", "tfalse")
+
+        Assert.Equal({MediaFile("Backglass Videos", "Attack from Mars"), MediaFile("Backglass Videos", "Twilight Zone")}, FfmpegOutputs())
         Directory.Delete(folder, True)
     End Sub
 
