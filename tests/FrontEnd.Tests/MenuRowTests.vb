@@ -202,6 +202,8 @@ Public Class MenuRowTests
         If GetField(w, "hq") Is Nothing Then SetField(w, "hq", New ArrayList())
         SetField(w, "display", New ScreenLayout())
         SetField(w, "aoc", New Object(700) {})
+        ' As in the program, the group load sets the names of the lists only where a group links them.
+        SetField(w, "akv", Nothing)
         SetField(w, "akt", Path.Combine(folder, "cache"))
         Directory.CreateDirectory(Path.Combine(folder, "cache"))
         SetField(w, "iniStatistics", New IniFile3(Path.Combine(databases, "Statistics.ini")))
