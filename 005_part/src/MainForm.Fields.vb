@@ -585,7 +585,8 @@ Partial Public Class MainForm
     Private manufacturerRenderer As Object
     Private maxBackgroundAlpha As Object
     Private MaxFrameBufferRate As Integer
-    Public MediaRoot As String
+    ' The backglass video's withAudio flag as the backglass window reads it; no setting sets it, so its video is silent.
+    Public MediaRoot As Boolean
     Private MediaThread As System.Threading.Thread
     Private MediumFadeTime As Double
     Private MediumFont As Double
@@ -777,7 +778,12 @@ Partial Public Class MainForm
     Private playfieldRenderer As Object
     Private PlaylistEntries As PlaylistEntry()
     Private PlayMovieRealDMD As Threading.Thread
-    Private playStartupVideo As Object
+    ' The startup's request for the intro video, which state 4 reads under this name.
+    Private ReadOnly Property playStartupVideo As Boolean
+        Get
+            Return bPlayStartupVideoTry
+        End Get
+    End Property
     ' The most-played filter AppPaths last applied.
     Private ReadOnly Property PopularOnly As Boolean
         Get
