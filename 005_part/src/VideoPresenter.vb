@@ -29,6 +29,12 @@ Public Class VideoPresenter
         Return 0
     End Function
 
+    ''' <summary>The renderer's surface request: its native frame size is the video's; 0 is success.</summary>
+    Public Function InitializeDevice(ByVal userId As IntPtr, ByRef allocInfo As VMR9AllocationInfo, ByRef numBuffers As Integer) As Integer Implements IVMRSurfaceAllocator9.InitializeDevice
+        NativeSize = allocInfo.szNativeSize
+        Return 0
+    End Function
+
     ' A video is there once the renderer has given a frame size.
     Public ReadOnly Property HasVideo As Boolean
         Get

@@ -1,5 +1,6 @@
-// Stand-in for the DirectShow filter graph: renders files that exist but decodes nothing (no video size,
-// no duration); keeps its filters, its run/pause/stop state, position and volume.
+// Stand-in for the DirectShow filter graph: renders files that exist but decodes nothing (no video size
+// of its own, no duration; its Video Mixing Renderer 9 gets a nominal one); keeps its filters, its
+// run/pause/stop state, position and volume.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -41,6 +42,8 @@ namespace DirectShowLib
         {
             if (string.IsNullOrEmpty(file) || !File.Exists(file)) return E_FAIL;
             renderedFile = file;
+            foreach (IBaseFilter filter in filters)
+                if (filter is VideoMixingRenderer9) ((VideoMixingRenderer9)filter).Connect();
             return S_OK;
         }
 

@@ -1,12 +1,15 @@
-// Stand-in for the DirectShow Video Mixing Renderer 9: shows nothing and asks no allocator for surfaces;
+// Stand-in for the DirectShow Video Mixing Renderer 9: shows nothing; when the graph renders a file that
+// exists, it asks its allocator for surfaces of a nominal frame size (640x480, since nothing is decoded);
 // keeps its mixing preferences.
 using System;
+using System.Drawing;
 
 namespace DirectShowLib
 {
     public class VideoMixingRenderer9 : IBaseFilter, IVMRFilterConfig9, IVMRMixerControl9, IVMRSurfaceAllocatorNotify9
     {
         private VMR9MixerPrefs mixingPrefs = VMR9MixerPrefs.RenderTargetRGB;
+        private IVMRSurfaceAllocator9 allocator;
 
         public int SetRenderingMode(VMR9Mode renderingMode)
         {
@@ -32,13 +35,32 @@ namespace DirectShowLib
 
         public int AdviseSurfaceAllocator(IntPtr userId, IVMRSurfaceAllocator9 surfaceAllocator)
         {
+            allocator = surfaceAllocator;
             return 0;
         }
+
+        // The video pin is connected: the allocator is told the frame size.
+        internal void Connect()
+        {
+            if (allocator == null) return;
+            VMR9AllocationInfo info = new VMR9AllocationInfo { dwWidth = 640, dwHeight = 480, szNativeSize = new Size(640, 480) };
+            int buffers = 1;
+            allocator.InitializeDevice(IntPtr.Zero, ref info, ref buffers);
+        }
+    }
+
+    public struct VMR9AllocationInfo
+    {
+        public int dwWidth;
+        public int dwHeight;
+        public Size szNativeSize;
     }
 
     // The custom allocator-presenter that a renderless VMR9 draws through.
     public interface IVMRSurfaceAllocator9
     {
+        int InitializeDevice(IntPtr userId, ref VMR9AllocationInfo allocInfo, ref int numBuffers);
+
         int AdviseNotify(IVMRSurfaceAllocatorNotify9 surfaceAllocatorNotify);
     }
 
