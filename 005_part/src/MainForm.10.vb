@@ -505,7 +505,7 @@ Partial Public Class MainForm
                             Invalidate()
                         End If
 
-                        Dim tmpImage As New Bitmap(imageFile)
+                        Dim tmpImage As Bitmap = BitmapFromFile(imageFile)
 
                         ' The top-left pixel fills the area around the scaled image.
                         ExitBackColor = tmpImage.GetPixel(0, 0)
@@ -558,7 +558,6 @@ Partial Public Class MainForm
                         StartTime = Environment.TickCount
 
                         Dim g As Graphics = CreateGraphics()
-                        Dim hdc As IntPtr = g.GetHdc
                         Dim eF As Integer
                         Dim screenDC As IntPtr = GetDC(IntPtr.Zero)
 
@@ -567,6 +566,7 @@ Partial Public Class MainForm
                         FadeDC = CreateCompatibleDC(screenDC)
 
                         DeleteDC(screenDC)
+                        Dim hdc As IntPtr = g.GetHdc
 
                         StartTime = Environment.TickCount
 

@@ -185,12 +185,12 @@ Partial Public Class MainForm
                                                 ' loaded.
                                                 If LCase(Path.GetExtension(gameList(i).ba)) = ".gif" Or LCase(Path.GetExtension(gameList(i).ba)) = ".apng" Then
                                                     If cl(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & Path.GetFileNameWithoutExtension(gameList(i).ba) & ".png") Then
-                                                        logo = fd(New Bitmap(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & Path.GetFileNameWithoutExtension(gameList(i).ba) & ".png"))
+                                                        logo = fd(BitmapFromFile(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & Path.GetFileNameWithoutExtension(gameList(i).ba) & ".png"))
                                                     Else
-                                                        logo = fd(New Bitmap(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & gameList(i).ba))
+                                                        logo = fd(BitmapFromFile(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & gameList(i).ba))
                                                     End If
                                                 Else
-                                                    logo = fd(New Bitmap(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & gameList(i).ba))
+                                                    logo = fd(BitmapFromFile(AppState.aqf & "\MEDIA\COMPANY LOGOS\" & gameList(i).ba))
                                                 End If
                                             End If
                                             If ana = 3 Then
@@ -223,7 +223,7 @@ Partial Public Class MainForm
                                         Else
                                             If cachingAnnounced = False Then WriteLog("Also Creating and Caching Wheels for Overlays") : cachingAnnounced = True
                                             Dim sourceWheel As Bitmap
-                                            If anb = True Then sourceWheel = fc(gameList(i).i) Else sourceWheel = New Bitmap(gameList(i).i)
+                                            If anb = True Then sourceWheel = fc(gameList(i).i) Else sourceWheel = BitmapFromFile(gameList(i).i)
                                             ' The main logo starts at a quarter of the wheel
                                             ' width. Example: an 800-wide wheel and a 400-wide
                                             ' logo give a scale of 0.5, so the logo is drawn 200

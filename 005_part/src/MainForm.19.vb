@@ -2536,7 +2536,7 @@ Partial Public Class MainForm
     ''' or disposed after copying.
     ''' </summary>
     Public Function fc(ByVal theFile As String) As Bitmap
-        Return fd(New Bitmap(theFile))
+        Return fd(BitmapFromFile(theFile))
     End Function
 
     ''' <summary>

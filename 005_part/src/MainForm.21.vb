@@ -71,6 +71,14 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
+    ''' An image file's bitmap, decoded from the file's bytes: GDI+ opens a path as it is given (no
+    ''' mapping of backslashes here), while the file is read as the other paths are.
+    ''' </summary>
+    Private Shared Function BitmapFromFile(ByVal fileName As String) As Bitmap
+        Return New Bitmap(New MemoryStream(File.ReadAllBytes(fileName)))
+    End Function
+
+    ''' <summary>
     ''' Runs a WMI command line query ("cpu get NumberOfCores") and returns its first value.
     ''' </summary>
     Private Function he(ByVal query As String) As String

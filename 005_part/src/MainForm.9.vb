@@ -905,7 +905,7 @@ Partial Public Class MainForm
                             BackgroundImage.Dispose()
                             BackgroundImage = Nothing
                         End If
-                        Dim s1 As New Bitmap(imagePath)
+                        Dim s1 As Bitmap = BitmapFromFile(imagePath)
                         BackgroundImage = s1
                         If DisplaySettings.i = False Then
                             If DisplaySettings.h = 90 Then
