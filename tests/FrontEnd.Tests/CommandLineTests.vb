@@ -7,10 +7,10 @@ Imports Xunit
 ''' </summary>
 Public Class CommandLineTests
 
-    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "FrontEndTests_" & Guid.NewGuid().ToString("N"))
+    Friend ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "FrontEndTests_" & Guid.NewGuid().ToString("N"))
 
     ''' <summary>Copies the sample, plays tables with a script and puts the ffmpeg script beside it.</summary>
-    Private Sub NewAppFolder()
+    Friend Sub NewAppFolder()
         Dim sample As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until Directory.Exists(Path.Combine(sample, "005_part", "sample"))
             sample = Path.GetDirectoryName(sample)
@@ -32,7 +32,7 @@ Public Class CommandLineTests
     End Sub
 
     ''' <summary>Runs Sub Main in the application folder with fresh switches.</summary>
-    Private Sub RunMain(ParamArray args As String())
+    Friend Sub RunMain(ParamArray args As String())
         Dim savedPath As String = AppState.AppPath
         Dim savedFolder As String = Environment.CurrentDirectory
         AppState.LaunchRequested = False

@@ -97,6 +97,101 @@ Public Class ScreenAndScoreTests
     End Sub
 
     <Fact>
+    Public Sub BackglassVideo_ReachesThePlayersOpen()
+        Dim savedPath As String = AppState.AppPath
+        Try
+            Dim video As String = Path.Combine(NewAppFolder("[BackGlass]" & vbLf), "attack from mars.mp4")
+            File.WriteAllText(video, "")
+            Window({Table("Attack from Mars", "")})
+            Dim backglass As BackGlassForm = CType(SubWindow("BackGlassForm"), BackGlassForm)
+            backglass.renderSurface = New RenderContext(backglass, 64, 48, True, False, False, 0, 0)
+
+            backglass.Play(video)
+            Dim until As Integer = Environment.TickCount + 5000
+            Do Until (backglass.mediaPlayer IsNot Nothing AndAlso backglass.mediaPlayer.FilePath = video) OrElse Environment.TickCount > until
+                Threading.Thread.Sleep(10)
+            Loop
+            Dim opened As String = If(backglass.mediaPlayer Is Nothing, "", backglass.mediaPlayer.FilePath)
+            backglass.Play(" ")
+
+            Assert.Equal(video, opened)
+        Finally
+            Restore(savedPath)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GameplayRow_PlaysTheTablesVideoInTheVideoState()
+        Dim savedPath As String = AppState.AppPath
+        Try
+            Dim entry As GameEntry = Table("Attack from Mars", "")
+            entry.GameplayVideo = Path.Combine(NewAppFolder(""), "attack from mars.mp4")
+            File.WriteAllText(entry.GameplayVideo, "")
+            Dim w As MainForm = Window({entry})
+            SetField(w, "jk", New RenderContext(New Form(), 64, 48, True, False, False, 0, 0))
+            SetField(w, "MenuItems", New MenuEntry() {New MenuEntry With {.Command = "GAMEPLAY"}})
+            SetField(w, "gameState", 20)
+            InputState.Keys(Keys.Return) = True
+
+            Invoke(w, "HandleSearchInput")
+
+            Assert.Equal(13, CInt(GetField(w, "gameState")))
+            Assert.Equal(entry.GameplayVideo, CType(GetField(w, "activeVideo"), MediaDecoder).FilePath)
+        Finally
+            InputState.Keys = New Boolean(255) {}
+            Restore(savedPath)
+        End Try
+    End Sub
+
+    ' Sub Main on a copy of the sample (as the command line tests run it) with 4 x 4 images under the
+    ' given names in one of its media folders; watch gets the main window as soon as it exists.
+    Private Sub RunSampleWith(ByVal mediaFolder As String, ByVal watch As Action(Of MainForm), ParamArray names As String())
+        Dim run As New CommandLineTests()
+        run.NewAppFolder()
+        For Each name As String In names
+            Using b As New Bitmap(4, 4)
+                b.Save(Path.Combine(run.folder, "Media", mediaFolder, name), Imaging.ImageFormat.Png)
+            End Using
+        Next
+        DisplayOptions.frmMain = Nothing
+        Dim watcher As New Threading.Thread(Sub()
+                                                Dim until As Integer = Environment.TickCount + 60000
+                                                Do While DisplayOptions.frmMain Is Nothing AndAlso Environment.TickCount < until
+                                                Loop
+                                                If DisplayOptions.frmMain IsNot Nothing Then watch(DisplayOptions.frmMain)
+                                            End Sub)
+        watcher.Start()
+        run.RunMain()
+        watcher.Join()
+        Directory.Delete(run.folder, True)
+    End Sub
+
+    <Fact>
+    Public Sub StartupImage_IsTheMainWindowsBackgroundWhileItLoads()
+        Dim width As Integer = 0
+        RunSampleWith("Startup Images", Sub(w) AddHandler w.BackgroundImageChanged, Sub(sender, e)
+                                                                                          If w.BackgroundImage IsNot Nothing Then width = w.BackgroundImage.Width
+                                                                                          AppState.QuitRequested = True
+                                                                                      End Sub, "startup.png")
+        Assert.Equal(4, width)
+    End Sub
+
+    ' State 4 ends the intro (the decoder is let go) and then waits for the backglass's startup video.
+    <Fact>
+    Public Sub StartupVideo_IsPlayedInState4()
+        Dim played As Boolean = False
+        RunSampleWith("Startup Videos", Sub(w)
+                                            Dim until As Integer = Environment.TickCount + 30000
+                                            Do Until played OrElse Environment.TickCount > until
+                                                played = CInt(GetField(w, "gameState")) = 4 AndAlso GetField(w, "activeVideo") Is Nothing AndAlso CBool(GetField(w, "booStartUpMediaLoading"))
+                                                Threading.Thread.Sleep(1)
+                                            Loop
+                                            AppState.QuitRequested = True
+                                        End Sub, "intro.mp4", "intro_backglass.mp4")
+        Assert.True(played)
+    End Sub
+
+    <Fact>
     Public Sub AttractMode_EndsOnAKeyAndRestartsTheIdleTime()
         Dim w As MainForm = Window({Table("Attack from Mars", "")})
         SetField(w, "screensaverActive", True)
