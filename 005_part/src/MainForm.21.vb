@@ -468,7 +468,7 @@ Partial Public Class MainForm
     Private Sub ReadXmlText()
         Dim alternate As Boolean = playAlternate AndAlso appSection = ""
         playAlternate = False
-        If AppState.QuitRequested OrElse AppState.ShutdownRequested OrElse (appSection = "" AndAlso (selectedIndex < 0 OrElse selectedIndex > UBound(gameList))) Then Return
+        If IsShutdownRequested() OrElse (appSection = "" AndAlso (selectedIndex < 0 OrElse selectedIndex > UBound(gameList))) Then Return
         Dim section As String = If(appSection <> "", "App_" & appSection, gameList(selectedIndex).SystemName)
         Dim executable As String = SettingStore.ReadValue(section, If(alternate, "AltExecutable", "Executable"), "")
         Dim args As String = SettingStore.ReadValue(section, If(alternate, "AltParameters", "Parameters"), "")
