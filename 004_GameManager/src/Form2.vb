@@ -320,7 +320,7 @@ SearchAgain:
                         If LCase(LastSysSection) <> "mfme" And INI.ReadInteger(SystemNumber, "SystemType", -1) <> 4 Then
                             For i As Integer = 0 To UBound(TmpDirs)
                                 Count += 1
-                                FilesList(Count) = Mid(TmpDirs(i), InStrRev(TmpDirs(i), "\") + 1)
+                                FilesList(Count) = IO.Path.GetFileName(TmpDirs(i))
                             Next
                         End If
                         For i As Integer = 0 To UBound(TmpFiles)

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Groups of lists, the description picker, systems past System_20 and wheel
+''' Groups of lists, the description and file pickers, systems past System_20 and wheel
 ''' thumbnails, on a case-sensitive file system.
 ''' </summary>
 Public Class ListGroupMediaTests
@@ -41,6 +41,21 @@ Public Class ListGroupMediaTests
                                           End Sub)
                        JobTests.Row(F, "n0").cmdDesc.PerformClick()
                        Assert.Equal({"Attack from Mars (Bally 1995)", "Bally", "1995"}, {JobTests.Row(F, "n0").txtDesc.Text, JobTests.Row(F, "n0").txtManu.Text, JobTests.Row(F, "n0").txtYear.Text})
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FilePickerListsSubfolderAndTableByName()
+        AppRun.Run(Sub(R)
+                       Directory.CreateDirectory(R.AppDir & "/tables/Space Cadet")
+                       Dim F = R.Start()
+                       Dim Shown As New List(Of String)
+                       R.Answer(Of Form2)(Sub(F2)
+                                              Shown.AddRange(F2.ListBox1.Items.Cast(Of String))
+                                              F2.Close()
+                                          End Sub)
+                       JobTests.Row(F, "n0").cmdGame.PerformClick()
+                       Assert.Equal({"Attack from Mars", "Space Cadet"}, Shown)
                    End Sub)
     End Sub
 
