@@ -701,7 +701,7 @@ Partial Public Class MainForm
             For i = 1 To 20
                 ' A DLL loads once for each enabled slot whose name matches its file name,
                 ' ignoring case. Two slots naming the same file load it twice.
-                If bool(i) = True AndAlso SettingStore.ReadValue("PlugIn_" + (i).ToString, "name", "").ToLower = LCase(Mid(s, InStrRev(s, "\") + 1)) Then
+                If bool(i) = True AndAlso SettingStore.ReadValue("PlugIn_" + (i).ToString, "name", "").ToLower = LCase(Path.GetFileName(s)) Then
                     Dim instance As New Object
                     If Config.LoadPlugin(s, instance) Then
                         ' The plugin being set up is always the last element of Plugins, and every
