@@ -58,6 +58,32 @@ Public Class MovedMethodTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub PlugIn_OfAnEnabledSlotIsInitialised()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "FrontEndTests_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(folder, "config"))
+        Directory.CreateDirectory(Path.Combine(folder, "PlugIns"))
+        File.WriteAllText(Path.Combine(folder, "config", "PinballX.ini"), "[PlugIn_1]" & vbCrLf & "Enabled=True" & vbCrLf & "Name=MyPlugin.dll" & vbCrLf)
+        Dim source As String = "public class P { public string Name = ""P"", Version = ""1"", Author = ""A"", PluginVersion = ""1.1"", Got;" &
+            " public bool Initialize(string v, string p) { Got = v + ""|"" + p; return true; } }"
+        Dim options As New CodeDom.Compiler.CompilerParameters() With {.OutputAssembly = Path.Combine(folder, "PlugIns", "myplugin.dll")}
+        Assert.False(New Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(options, source).Errors.HasErrors)
+        Dim savedPath As String = AppState.AppPath
+        Try
+            AppState.AppPath = folder
+            Dim window As MainForm = NewWindow(New GameEntry() {})
+            SetField(window, "logLock", New Object())
+            Config.Plugins = New Object() {}
+            Invoke(window, "dg")
+            Dim got As String() = CStr(CallByName(Assert.Single(Config.Plugins), "Got", CallType.Get)).Split("|"c)
+            Assert.Equal("7.23", got(0))
+            Assert.EndsWith("myplugin.dll", got(1))
+        Finally
+            AppState.AppPath = savedPath
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
     Private Function LoadSystem(ByVal xmlPath As String) As GameEntry()
         Dim window As MainForm = NewWindow(New GameEntry() {})
         Invoke(window, "LoadGameList", xmlPath, "Visual Pinball", "Visual Pinball", False, "", "Visual Pinball\Visual Pinball", True, False)
