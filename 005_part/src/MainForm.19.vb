@@ -2251,7 +2251,7 @@ Partial Public Class MainForm
                                 pErray(ival).MediaType = "videos"
                                 pErray(ival).Title = StringHelper.MidText(foundfile.Name, 1, StringHelper.LastIndexOfText(foundfile.Name, ".") - 1)
                                 pErray(ival).FolderName = StringHelper.FormatName(StringHelper.MidFrom(pstr, StringHelper.LastIndexOfText(pstr, "\") + 1))
-                                pErray(ival).ParentPath = StringHelper.MidText(pErray(ival).FilePath, 1, StringHelper.LastIndexOfText(pErray(ival).FilePath, "\") - 1)
+                                pErray(ival).ParentPath = Path.GetDirectoryName(pErray(ival).FilePath)
                                 lastpindrive = ival
                                 ival = ival + 1
                             End If

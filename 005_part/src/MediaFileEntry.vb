@@ -12,17 +12,17 @@ Public Structure MediaFileEntry
     Public FolderName As String
     Public ParentPath As String
     ' Further columns of a record, kept in order when the list is sorted.
-    Public a As String
+    Public a As Integer
     Public b As String
     Public d As String
     Public f As String
-    Public h As String
-    Public i As String
+    Public h As Integer
+    Public i As Integer
     Public j As String
     Public o As String
     Public p As String
     Public q As String
-    Public w As String
+    Public w As Integer
     Public x As String
     Public k As Integer
     Public l As Integer
