@@ -2,7 +2,7 @@ Imports System.Net
 
 ''' <summary>
 ''' A web client whose requests time out after the given number of milliseconds. Requests to the
-''' online service go to its stand-in, OnlineService.
+''' online service and its publish address go to its stand-in, OnlineService.
 ''' </summary>
 Public Class HttpSession
     Inherits WebClient
@@ -11,6 +11,7 @@ Public Class HttpSession
 
     Shared Sub New()
         WebRequest.RegisterPrefix(OnlineService.Address, New OnlineService())
+        WebRequest.RegisterPrefix(OnlineService.PublishAddress, New OnlineService())
     End Sub
 
     Public Sub New(ByVal timeout As Integer)

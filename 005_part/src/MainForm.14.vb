@@ -489,11 +489,11 @@ Partial Class MainForm
                                                     End If
                                                     MediaThread = Nothing
                                                     CancelMediaUpload = False
-                                                    UploadSessionKey = SessionKey
+                                                    StreamSessionId = SessionKey
                                                     dll = dat(3)
                                                     Dim dlsp() As String = StringHelper.SplitText(dll, "@@-@@")
-                                                    UploadMediaPath = dlsp(0)
-                                                    UploadMediaName = dlsp(1)
+                                                    StreamSource = dlsp(0)
+                                                    StreamType = dlsp(1)
                                                     MediaThread = Nothing
 
                                                     MediaThread = New System.Threading.Thread(AddressOf EncodeAndUpload)

@@ -117,6 +117,13 @@ Partial Public Class MainForm
         End Get
     End Property
 
+    ' The encoder of the remote app's viewer (EncodeAndUpload), the same ffmpeg.exe as its probe.
+    Private ReadOnly Property EncoderPath As String
+        Get
+            Return strFFMPEG
+        End Get
+    End Property
+
     Private ReadOnly Property ProgramEXEFolder As String
         Get
             Return AppState.AppFolder

@@ -262,7 +262,6 @@ Partial Public Class MainForm
     Private EnableMPV As Boolean
     Private EnableMusic As Boolean
     Private EnableVideos As Boolean
-    Private EncoderPath As Object
     Private EncoderPreset As String
     Private EncoderRateControl As String
     Private exitArmed As Boolean
@@ -1065,9 +1064,6 @@ Partial Public Class MainForm
     Private underlayPath As String
     Private underlayRenderer As FrameRenderer
     Private updateAvailable As Boolean
-    Private UploadMediaName As Object
-    Private UploadMediaPath As Object
-    Private UploadSessionKey As Object
     Private UploadStatistics As Boolean
     Private UpSound As Object
     Private UseIntroThemeAsVideoLoadingMedia As Object

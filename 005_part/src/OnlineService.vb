@@ -5,14 +5,16 @@ Imports System.Threading.Tasks
 
 ''' <summary>
 ''' Stand-in for the online service that the status session posts to. The service can't be had
-''' here, so HttpSession hands it every request to the service's address and nothing leaves the
-''' machine. Each post is accepted with "ok||1||0" (the session's number 1, time offset 0 hours,
+''' here, so HttpSession hands it every request to the service's address and to its publish address
+''' (where the remote app's viewer uploads media) and nothing leaves the machine. Each post is
+''' accepted with "ok||1||0" (the session's number 1, time offset 0 hours,
 ''' no remote command); the last post is kept in LastRequest.
 ''' </summary>
 Public Class OnlineService
     Implements IWebRequestCreate
 
     Public Const Address As String = "https://online.example/"
+    Public Const PublishAddress As String = "https://publish-host.example/"
     Public Shared LastRequest As String = ""
 
     Public Function Create(ByVal uri As Uri) As WebRequest Implements IWebRequestCreate.Create
