@@ -1,5 +1,9 @@
+Imports System.Drawing
 Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
 Imports System.Runtime.Serialization
+Imports System.Text
 Imports System.Threading
 Imports Microsoft.Win32
 Imports Xunit
@@ -10,6 +14,43 @@ Public Class StatusAndBackgroundTests
 
     <Fact>
     Public Sub StatusSession_PostsTheGameEventQueuedByALaunch()
+        Dim posted As String = RunSession(Sub(window) Invoke(window, "ReadXmlText"), Function() OnlineService.LastRequest, "gameid=")
+
+        Assert.Contains("status=Playing", posted)
+        Assert.Contains("gameid=0&isactivegame=1", posted)
+    End Sub
+
+    <Fact>
+    Public Sub Filelist_PostsTheFolderAndTheFileOfAFolder()
+        Dim media As String = Path.Combine(Path.GetTempPath(), "FrontEndTests_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(media, "tables"))
+        File.WriteAllText(Path.Combine(media, "intro.mp4"), "")
+        Dim folder As String = Path.GetDirectoryName(media) & "\" & Path.GetFileName(media)
+        Server.Command = "filelist||" & folder
+        Dim posted As String = RunSession(Nothing, Function() Server.LastPost, "mediapath=")
+        Directory.Delete(media, True)
+
+        Dim listing As String = WebUtility.UrlDecode(posted.Substring(posted.IndexOf("mediapath=") + 10))
+        Assert.Contains("videos-||-" & media & "/intro.mp4-||-intro", listing)
+        Assert.Contains("videos-||-" & media & "/tables-||-[\] tables", listing)
+    End Sub
+
+    <Fact>
+    Public Sub Playmedia_PostsThePictureSizedToTheScreenToThePublishAddress()
+        Dim picture As String = Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "..", "005_part", "sample", "media", "visual pinball", "table images", "attack from mars.png")
+        Server.Command = "playmedia||" & Path.GetFullPath(picture) & "@@-@@picture"
+        OnlineService.LastRequest = ""
+        Dim posted As String = RunSession(Nothing, Function() OnlineService.LastRequest, "filename=gxtmp.jpg")
+
+        Dim data As String = WebUtility.UrlDecode(posted.Substring(posted.IndexOf("streamdata=") + 11).Split("&"c)(0))
+        Using sized As Image = Image.FromStream(New MemoryStream(Convert.FromBase64String(data)))
+            Assert.Equal(New Size(1920, 1080), sized.Size)
+        End Using
+    End Sub
+
+    ' Runs the status session on an application folder with a stored login until the post that read
+    ' gives back holds lookFor (or 15 s pass), and gives back that post. Server.Command is sent once.
+    Private Shared Function RunSession(ByVal prepare As Action(Of MainForm), ByVal read As Func(Of String), ByVal lookFor As String) As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "FrontEndTests_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(folder, "config"))
         File.WriteAllText(Path.Combine(folder, "config", "PinballX.ini"),
@@ -24,8 +65,9 @@ Public Class StatusAndBackgroundTests
         SetField(window, "logLock", New Object())
         SetField(window, "configIni", New IniFile3(Path.Combine(folder, "config", "PinballX.ini")))
         SetField(window, "iniStatistics", New IniFile3(Path.Combine(folder, "Statistics.ini")))
-        Invoke(window, "ReadXmlText")
+        If prepare IsNot Nothing Then prepare(window)
 
+        WebRequest.RegisterPrefix(Server.Address, New Server())
         Dim savedUser As Object = Registry.GetValue(LoginKey, "U", Nothing)
         Dim savedPass As Object = Registry.GetValue(LoginKey, "pass", Nothing)
         Registry.SetValue(LoginKey, "U", "player@example.org")
@@ -36,23 +78,62 @@ Public Class StatusAndBackgroundTests
         Try
             session.Start()
             Dim until As DateTime = DateTime.Now.AddSeconds(15)
-            Do Until posted.Contains("gameid=") OrElse DateTime.Now > until
+            Do Until posted.Contains(lookFor) OrElse DateTime.Now > until
                 Thread.Sleep(5)
-                posted = OnlineService.LastRequest
+                posted = read()
             Loop
         Finally
             AppState.QuitRequested = True
             session.Join(10000)
             AppState.QuitRequested = False
             AppState.AppPath = savedPath
+            Server.Command = Nothing
             Restore("U", savedUser)
             Restore("pass", savedPass)
             Directory.Delete(folder, True)
         End Try
+        Return posted
+    End Function
 
-        Assert.Contains("status=Playing", posted)
-        Assert.Contains("gameid=0&isactivegame=1", posted)
-    End Sub
+    ' Plays the server for the session's posts while Command is set (the stand-in takes them
+    ' otherwise): it answers the first poll with Command and keeps the last post in LastPost.
+    Private Class Server
+        Implements IWebRequestCreate
+
+        Public Const Address As String = "https://online.example/pinballxpublish3.aspx"
+        Public Shared Command As String
+        Public Shared LastPost As String = ""
+        Private Shared ReadOnly listener As HttpListener = Listen()
+
+        Public Function Create(ByVal uri As Uri) As WebRequest Implements IWebRequestCreate.Create
+            If Command Is Nothing Then Return New OnlineService().Create(uri)
+            Return WebRequest.Create(listener.Prefixes.First())
+        End Function
+
+        Private Shared Function Listen() As HttpListener
+            Dim free As New TcpListener(IPAddress.Loopback, 0)
+            free.Start()
+            Dim result As New HttpListener()
+            result.Prefixes.Add("http://127.0.0.1:" & CType(free.LocalEndpoint, IPEndPoint).Port & "/")
+            free.Stop()
+            result.Start()
+            Dim answer As New Thread(Sub()
+                                         Do
+                                             Dim context As HttpListenerContext = result.GetContext()
+                                             LastPost = New StreamReader(context.Request.InputStream).ReadToEnd()
+                                             Dim reply As String = "ok||1||0"
+                                             If LastPost.Contains("status=ping") AndAlso Command <> "" Then reply = "ok||1||" & Command
+                                             If reply <> "ok||1||0" Then Command = ""
+                                             Dim bytes As Byte() = Encoding.UTF8.GetBytes(reply)
+                                             context.Response.OutputStream.Write(bytes, 0, bytes.Length)
+                                             context.Response.Close()
+                                         Loop
+                                     End Sub)
+            answer.IsBackground = True
+            answer.Start()
+            Return result
+        End Function
+    End Class
 
     <Fact>
     Public Sub Slideshow_StepsThroughTheBackgroundImagesOfTheList()
