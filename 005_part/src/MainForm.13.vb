@@ -131,10 +131,11 @@ Partial Public Class MainForm
                                 Dim cachedFile As New FileInfo(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png")
                                 Dim sourceFile As New FileInfo(gameList(i).i)
                                 ' The cache counts as current only when its write time equals the
-                                ' source's exactly. This holds because every write below copies
+                                ' source's to the microsecond (Mono keeps no finer part of a time
+                                ' it sets). This holds because every write below copies
                                 ' the source's time onto the cache file. Replacing the source with
                                 ' either an older or a newer file triggers a rebuild.
-                                If cachedFile.LastWriteTime = sourceFile.LastWriteTime Then
+                                If cachedFile.LastWriteTime.Ticks \ 10 = sourceFile.LastWriteTime.Ticks \ 10 Then
                                     gameList(i).i = akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png"
                                 Else
                                     rebuildCache = True
@@ -151,7 +152,7 @@ Partial Public Class MainForm
                                     If ana = 0 Then
                                         If cachingAnnounced = False Then WriteLog("Also Creating and Caching Wheels for Overlays") : cachingAnnounced = True
                                         Dim wheel As Bitmap = fc(gameList(i).i)
-                                        wheel.Save(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
+                                        BitmapToFile(wheel, akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
                                         wheel.Dispose() : wheel = Nothing
                                         ' The source FileInfo is built from li(i).i before the
                                         ' next line points li(i).i at the cache. If these were
@@ -213,7 +214,7 @@ Partial Public Class MainForm
                                             If anb = True Then
                                                 If cachingAnnounced = False Then WriteLog("Also Creating and Caching Wheels for Overlays") : cachingAnnounced = True
                                                 Dim plainWheel As Bitmap = fc(gameList(i).i)
-                                                plainWheel.Save(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
+                                                BitmapToFile(plainWheel, akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
                                                 plainWheel.Dispose() : plainWheel = Nothing
                                                 Dim cachedInfo As New FileInfo(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png")
                                                 Dim sourceInfo As New FileInfo(gameList(i).i)
@@ -290,7 +291,7 @@ Partial Public Class MainForm
                                                 Dim secondLogoScale As Double = logoDrawnHeight / secondLogo.Height
                                                 canvasGraphics.DrawImage(secondLogo, 0, 0, Convert.ToInt32(secondLogo.Width * secondLogoScale), Convert.ToInt32(secondLogo.Height * secondLogoScale))
                                             End If
-                                            canvas.Save(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
+                                            BitmapToFile(canvas, akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png", Imaging.ImageFormat.Png)
                                             Dim cachedInfo As New FileInfo(akt & AppState.be(gameList(i).t & gameList(i).aa) & Path.GetFileNameWithoutExtension(gameList(i).i) & ana.ToString() & ".png")
                                             Dim sourceInfo As New FileInfo(gameList(i).i)
                                             cachedInfo.LastWriteTime = sourceInfo.LastWriteTime

@@ -78,6 +78,13 @@ Partial Public Class MainForm
         Return New Bitmap(New MemoryStream(File.ReadAllBytes(fileName)))
     End Function
 
+    ''' <summary>Saves an image into the file through its stream, as BitmapFromFile reads one.</summary>
+    Private Shared Sub BitmapToFile(ByVal image As Image, ByVal fileName As String, ByVal format As Imaging.ImageFormat)
+        Using stream As FileStream = File.Create(fileName)
+            image.Save(stream, format)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' Runs a WMI command line query ("cpu get NumberOfCores") and returns its first value.
     ''' </summary>

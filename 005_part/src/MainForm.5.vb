@@ -807,6 +807,8 @@ Partial Public Class MainForm
             Input.Release()
 
             WriteLog("Saving Settings")
+            ' The file as SettingStore's writes left it, so that this save keeps them.
+            configIni.Load()
 
             ' Partner launches and exits do not overwrite the saved filters or the last selected
             ' table.
