@@ -75,10 +75,10 @@ Partial Public Class MainForm
         ' Each folder is listed once, and later calls answer from logoFileIndex without touching the disk.
         If hu.TryGetValue(tFolder & "|", tValue) Then
             ' logoFileIndex holds full lowercase trimmed paths as returned by GetFiles for the lowercased
-            ' folder, so iFile must spell the same path apart from case.
-            Return logoFileIndex.TryGetValue(LCase(Trim(iFile)), tValue)
+            ' folder, so iFile is looked up as the folder joined with its name, as GetFiles joins them.
+            Return logoFileIndex.TryGetValue(Path.Combine(tFolder, AppState.au(Path.GetFileName(iFile))), tValue)
         Else
-            iFile = AppState.au(Path.GetFileName(iFile))
+            iFile = Path.Combine(tFolder, AppState.au(Path.GetFileName(iFile)))
 
             If cm(tFolder) Then
                 agk = Directory.GetFiles(tFolder)
