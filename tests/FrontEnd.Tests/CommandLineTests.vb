@@ -7,7 +7,7 @@ Imports Xunit
 ''' </summary>
 Public Class CommandLineTests
 
-    Friend ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "FrontEndTests_" & Guid.NewGuid().ToString("N"))
+    Friend ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "frontendtests_" & Guid.NewGuid().ToString("N"))
 
     ''' <summary>Copies the sample, plays tables with a script and puts the ffmpeg script beside it.</summary>
     Friend Sub NewAppFolder()

@@ -146,13 +146,20 @@ Public Class ScreenAndScoreTests
     ' Sub Main on a copy of the sample (as the command line tests run it) with 4 x 4 images under the
     ' given names in one of its media folders; watch gets the main window as soon as it exists.
     Private Sub RunSampleWith(ByVal mediaFolder As String, ByVal watch As Action(Of MainForm), ParamArray names As String())
+        RunSample(Sub(folder)
+                      For Each name As String In names
+                          Using b As New Bitmap(4, 4)
+                              b.Save(Path.Combine(folder, "Media", mediaFolder, name), Imaging.ImageFormat.Png)
+                          End Using
+                      Next
+                  End Sub, watch)
+    End Sub
+
+    ' Sub Main on a copy of the sample into which prepare has put its files.
+    Private Sub RunSample(ByVal prepare As Action(Of String), ByVal watch As Action(Of MainForm))
         Dim run As New CommandLineTests()
         run.NewAppFolder()
-        For Each name As String In names
-            Using b As New Bitmap(4, 4)
-                b.Save(Path.Combine(run.folder, "Media", mediaFolder, name), Imaging.ImageFormat.Png)
-            End Using
-        Next
+        prepare(run.folder)
         DisplayOptions.frmMain = Nothing
         Dim watcher As New Threading.Thread(Sub()
                                                 Dim until As Integer = Environment.TickCount + 60000
@@ -189,6 +196,45 @@ Public Class ScreenAndScoreTests
                                             AppState.QuitRequested = True
                                         End Sub, "intro.mp4", "intro_backglass.mp4")
         Assert.True(played)
+    End Sub
+
+    ' A copy of the sample with [Interface] WheelOverlay, Attack from Mars' wheel (100 x 100, a 60 x 60
+    ' red square on a transparent border) and a 70 x 30 system overlay logo: the entry's wheel once it
+    ' is a file of the wheel cache.
+    Private Function CachedWheel(ByVal overlay As Integer) As String
+        Dim wheel As String = ""
+        RunSample(Sub(folder)
+                      File.AppendAllText(Path.Combine(folder, "config", "PinballX.ini"), "[Interface]" & vbCrLf & "WheelOverlay=" & overlay & vbCrLf)
+                      Directory.CreateDirectory(Path.Combine(folder, "Media", "visual pinball", "wheel images"))
+                      Using b As New Bitmap(100, 100), g As Graphics = Graphics.FromImage(b), logo As New Bitmap(70, 30), l As Graphics = Graphics.FromImage(logo)
+                          g.FillRectangle(Brushes.Red, 20, 20, 60, 60)
+                          b.Save(Path.Combine(folder, "Media", "visual pinball", "wheel images", "attack from mars.png"), Imaging.ImageFormat.Png)
+                          l.Clear(Color.Blue)
+                          logo.Save(Path.Combine(folder, "Media", "System Overlay Logos", "visual pinball.png"), Imaging.ImageFormat.Png)
+                      End Using
+                  End Sub, Sub(w)
+                               Dim until As Integer = Environment.TickCount + 30000
+                               Do Until wheel.Contains("WheelCache") OrElse Environment.TickCount > until
+                                   Dim games As GameEntry() = CType(GetField(w, "gameList"), GameEntry())
+                                   If games IsNot Nothing Then wheel = "" & Array.Find(games, Function(e) e.GameName = "Attack from Mars").i
+                                   Threading.Thread.Sleep(10)
+                               Loop
+                               AppState.QuitRequested = True
+                           End Sub)
+        Return wheel
+    End Function
+
+    <Fact>
+    Public Sub WheelAutoCrop_CachesTheCroppedWheelThatTheEntryShows()
+        Dim wheel As String = CachedWheel(0)
+        Assert.StartsWith(Path.GetTempPath() & "\PinballX\WheelCache\", wheel)
+        Assert.Equal(New Size(70, 70), Image.FromStream(New MemoryStream(File.ReadAllBytes(wheel))).Size)
+    End Sub
+
+    ' The logo is drawn a quarter of the wheel wide (17.5 x 7.5), in a band of 4/3 its height.
+    <Fact>
+    Public Sub WheelOverlay1_PutsTheSystemLogoInABandAboveTheCachedWheel()
+        Assert.Equal(New Size(70, 80), Image.FromStream(New MemoryStream(File.ReadAllBytes(CachedWheel(1)))).Size)
     End Sub
 
     <Fact>
