@@ -64,13 +64,21 @@ Public NotInheritable Class AppState
     Public Shared SkipTopper As Boolean
 
     ' Run state.
-    Public Shared ExitRequested As Boolean
     Public Shared QuitRequested As Boolean
     Public Shared ShutdownRequested As Boolean
-    ' The quit request, as the online status session tests it.
-    Public Shared ReadOnly Property ShuttingDown As Boolean
+    ' The quit request, as the online session's exit and the upload threads name it.
+    Public Shared Property ExitRequested As Boolean
         Get
             Return QuitRequested
+        End Get
+        Set(ByVal value As Boolean)
+            QuitRequested = value
+        End Set
+    End Property
+    ' A quit or a remote shutdown, as the online status session tests it.
+    Public Shared ReadOnly Property ShuttingDown As Boolean
+        Get
+            Return QuitRequested OrElse ShutdownRequested
         End Get
     End Property
     Public Shared ShowSplash As Boolean

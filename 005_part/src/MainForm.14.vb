@@ -438,7 +438,7 @@ Partial Class MainForm
                                                     ucsleep = 750
                                                     ExitRequested = True
                                                     RemoteActionPending = True
-                                                    RemoteSettingsData = dat(3)
+                                                    strSelfRestart = dat(3)
                                                     activeCommand.Action = dat(2)
                                                     Me.QueueClear()
                                                     b64get = "s=" & SessionKey
@@ -518,6 +518,7 @@ Partial Class MainForm
                                                 If StringHelper.LowerText(activeCommand.Action) = "shutdown" Then
                                                     ucsleep = 750
                                                     ShutdownRequested = True
+                                                    ShutdownOnExit = True
                                                     RemoteActionPending = True
                                                 ElseIf StringHelper.LowerText(activeCommand.Action) = "exitapp" Then
                                                     ucsleep = 750

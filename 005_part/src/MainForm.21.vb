@@ -478,11 +478,30 @@ Partial Public Class MainForm
         IsRenderActive = False
         Dim started As DateTime = DateTime.Now
         If appSection = "" Then AddGameEntry("Playing", gameList(selectedIndex).GameName, gameList(selectedIndex).Description, gameList(selectedIndex).SystemName, started, gameList(selectedIndex).PlayCount, gameList(selectedIndex).PlaySeconds, True)
-        tableProcess = LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), executable, False, args, Not recordingClips)
+        tableProcess = LaunchProcess(SettingStore.ReadValue(section, "WorkingPath", ""), executable, False, args, False)
+        If Not recordingClips Then WaitForTable(tableProcess)
         If appSection = "" Then AddGameEntry("In Menu", gameList(selectedIndex).GameName, gameList(selectedIndex).Description, gameList(selectedIndex).SystemName, DateTime.Now, gameList(selectedIndex).PlayCount, gameList(selectedIndex).PlaySeconds + CLng((DateTime.Now - started).TotalSeconds), False)
         If appSection = "" Then SavePlayStatistics(started)
         IsRenderActive = True
         appLaunched = False
+    End Sub
+
+    ''' <summary>
+    ''' Waits for the program that ReadXmlText started, looking between short waits for an
+    ''' exitgame command of the online session, which ends the program and is cleared.
+    ''' </summary>
+    Private Sub WaitForTable(ByVal program As Process)
+        Try
+            Do Until program.WaitForExit(100)
+                If LCase(activeCommand.Action) = "exitgame" Then
+                    program.Kill()
+                    activeCommand.Action = "ignore"
+                    QueueClear()
+                End If
+            Loop
+            program.Dispose()
+        Catch
+        End Try
     End Sub
 
     ''' <summary>

@@ -830,9 +830,9 @@ Partial Public Class MainForm
             End If
             If strSelfRestart <> "" Then
 
-                ' The restart section is removed before the single Save, so it is not written
-                ' back.
-                configIni.DeleteSection(strSelfRestart)
+                ' The settings that an applysettings command received are merged before the
+                ' single Save.
+                configIni.ParseText(strSelfRestart)
 
             End If
 

@@ -380,7 +380,7 @@ Partial Public Class MainForm
                     InputState.Keys = New Boolean(255) {}
                     ProcessManager.ButtonLatch = New Boolean() {}
                     statusMessage = Trim(entry.Description + " " + Labels.Loading)
-                    AddSimpleEntry("", "", entry.Description)
+                    AddSimpleEntry("", "", "")
                     activeCommand.Action = "launchgame"
                     Dim matchIndex As Integer = -1
                     For i As Integer = listTop + 5 To UBound(gameList)

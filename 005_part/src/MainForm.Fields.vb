@@ -534,7 +534,13 @@ Partial Public Class MainForm
     Private listFilters As String()
     Private ListName As String
     Private ListTitle As Object
-    Private listTop As Object
+    ' The selected entry, where the remote launch's scan starts (five entries on, as the wheel
+    ' starts five entries back).
+    Private ReadOnly Property listTop As Integer
+        Get
+            Return SelectedIndex
+        End Get
+    End Property
     Private lj As Object()
     Private lk As Object
     Private ll As Integer
@@ -824,7 +830,6 @@ Partial Public Class MainForm
     Private reloadVideo As Boolean
     Private reloadWithOptions As Object
     Private RemoteActionPending As Boolean
-    Private RemoteSettingsData As Object
 
     ' The main window draws its media and menus (the sub-screen windows read IsRenderActive).
     Private ReadOnly Property renderActive As Boolean

@@ -1,12 +1,19 @@
 Imports System.IO
+Imports System.Net
 Imports System.Runtime.Serialization
 Imports System.Threading
 Imports Microsoft.Win32
 Imports Xunit
 
 Public Class StatusAndBackgroundTests
+    Implements IDisposable
 
     Private Const LoginKey As String = "HKEY_CURRENT_USER\Software\PinballX"
+    Private ReadOnly run As New CommandLineTests()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Directory.Exists(run.folder) Then Directory.Delete(run.folder, True)
+    End Sub
 
     <Fact>
     Public Sub StatusSession_PostsTheGameEventQueuedByALaunch()
@@ -87,6 +94,119 @@ Public Class StatusAndBackgroundTests
         shown()
         Assert.True(secondImage.Frame.FlipX)
         Assert.NotSame(firstImage, secondImage)
+    End Sub
+
+    ' Plays the online service's server for the status session's posts: registered for a longer
+    ' prefix of the service's address, it hands each post to the stand-in and answers with the
+    ' stand-in's reply, except the first post holding the next trigger, which gets the reply given
+    ' with it (in the stand-in's response).
+    Private Class Server
+        Inherits WebRequest
+        Implements IWebRequestCreate
+
+        Public Shared ReadOnly Replies As New Queue(Of String())
+        Private standIn As WebRequest
+
+        Public Overloads Function Create(ByVal uri As Uri) As WebRequest Implements IWebRequestCreate.Create
+            Return New Server With {.standIn = New OnlineService().Create(uri)}
+        End Function
+
+        Public Overrides Property Method As String
+        Public Overrides Property Headers As New WebHeaderCollection()
+        Public Overrides Property ContentType As String
+        Public Overrides Property ContentLength As Long
+        Public Overrides Property Timeout As Integer
+
+        Public Overrides ReadOnly Property RequestUri As Uri
+            Get
+                Return standIn.RequestUri
+            End Get
+        End Property
+
+        Public Overrides Function BeginGetRequestStream(ByVal callback As AsyncCallback, ByVal state As Object) As IAsyncResult
+            Return standIn.BeginGetRequestStream(callback, state)
+        End Function
+
+        Public Overrides Function EndGetRequestStream(ByVal result As IAsyncResult) As Stream
+            Return standIn.EndGetRequestStream(result)
+        End Function
+
+        Public Overrides Function BeginGetResponse(ByVal callback As AsyncCallback, ByVal state As Object) As IAsyncResult
+            Return standIn.BeginGetResponse(callback, state)
+        End Function
+
+        Public Overrides Function EndGetResponse(ByVal result As IAsyncResult) As WebResponse
+            Dim response As WebResponse = standIn.EndGetResponse(result)
+            SyncLock Replies
+                If Replies.Count = 0 OrElse Not OnlineService.LastRequest.Contains(Replies.Peek()(0)) Then Return response
+                Return CType(Activator.CreateInstance(GetType(OnlineService).GetNestedType("Response", Reflection.BindingFlags.NonPublic), RequestUri, Replies.Dequeue()(1)), WebResponse)
+            End SyncLock
+        End Function
+    End Class
+
+    ' Sub Main on a copy of the sample (as the command line tests run it; one made here unless the
+    ' test made it) with a stored login, no startup sound (which skips the login) and the server's
+    ' replies (trigger, reply, ...); asserts that the front end ended by itself, before the run's
+    ' quit after a minute, and gives its log.
+    Private Function RunWithServer(ParamArray replies As String()) As String
+        If Not Directory.Exists(run.folder) Then run.NewAppFolder()
+        File.AppendAllText(Path.Combine(run.folder, "config", "PinballX.ini"), "[Startup]" & vbCrLf & "PlaySound=False" & vbCrLf)
+        WebRequest.RegisterPrefix(OnlineService.Address & "pinballxpublish3", New Server())
+        For i As Integer = 0 To replies.Length - 1 Step 2
+            Server.Replies.Enqueue({replies(i), replies(i + 1)})
+        Next
+        Dim savedUser As Object = Registry.GetValue(LoginKey, "U", Nothing)
+        Dim savedPass As Object = Registry.GetValue(LoginKey, "pass", Nothing)
+        Registry.SetValue(LoginKey, "U", "player@example.org")
+        Registry.SetValue(LoginKey, "pass", "secret|||EE")
+        AppState.bExitFadePoint = False
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        Try
+            run.RunMain()
+        Finally
+            Restore("U", savedUser)
+            Restore("pass", savedPass)
+            Server.Replies.Clear()
+            AppState.ShutdownRequested = False
+        End Try
+        Assert.InRange(watch.ElapsedMilliseconds, 0, 59000)
+        Return File.ReadAllText(Path.Combine(run.folder, "log", "log.txt"))
+    End Function
+
+    <Fact>
+    Public Sub RemoteExitApp_EndsTheFrontEnd()
+        Assert.Contains("Bye", RunWithServer("ping=1", "ok||1||exitapp||"))
+    End Sub
+
+    <Fact>
+    Public Sub RemoteShutdown_EndsTheFrontEndAndAsksForThePowerOff()
+        Assert.Contains("PowerControl: One, force True (not run here)", RunWithServer("ping=1", "ok||1||shutdown||"))
+    End Sub
+
+    <Fact>
+    Public Sub RemoteApplySettings_LeavesTheSentSettingsForTheNextStart()
+        RunWithServer("ping=1", "ok||1||applysettings||[Display]" & vbCrLf & "WindowWidth=800" & vbCrLf)
+
+        Assert.Equal("800", New IniFile3(Path.Combine(run.folder, "config", "PinballX.ini")).GetString("Display", "WindowWidth", ""))
+    End Sub
+
+    <Fact>
+    Public Sub RemotePlayGame_PlaysTheChosenTable()
+        RunWithServer("ping=1", "ok||1||playgame||3", "status=In", "cleared||1||exitapp||")
+
+        Assert.StartsWith("/tables/Medieval Madness", File.ReadAllText(Path.Combine(run.folder, "played.txt")).Trim())
+    End Sub
+
+    ' The table's program runs for a minute unless it is ended.
+    <Fact>
+    Public Sub RemoteExitGame_EndsTheRunningTablesProgram()
+        run.NewAppFolder()
+        Dim settings As String = Path.Combine(run.folder, "config", "PinballX.ini")
+        File.WriteAllText(settings, File.ReadAllText(settings).Replace("played.txt'", "played.txt; exec sleep 60'"))
+
+        Dim log As String = RunWithServer("ping=1", "ok||1||playgame||0", "status=Playing", "cleared||1||exitgame||", "status=In", "cleared||1||exitapp||")
+
+        Assert.Contains("Played: Attack from Mars", log)
     End Sub
 
     Private Shared Sub Restore(ByVal name As String, ByVal value As Object)
