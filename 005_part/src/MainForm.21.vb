@@ -494,7 +494,7 @@ Partial Public Class MainForm
         Try
             Do Until program.WaitForExit(100)
                 If LCase(activeCommand.Action) = "exitgame" Then
-                    program.Kill()
+                    KillProcessWithRetries(program)
                     activeCommand.Action = "ignore"
                     QueueClear()
                 End If
