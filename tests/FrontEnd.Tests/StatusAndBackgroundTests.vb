@@ -1,16 +1,20 @@
 Imports System.Drawing
 Imports System.IO
 Imports System.Net
-Imports System.Net.Sockets
 Imports System.Runtime.Serialization
-Imports System.Text
 Imports System.Threading
 Imports Microsoft.Win32
 Imports Xunit
 
 Public Class StatusAndBackgroundTests
+    Implements IDisposable
 
     Private Const LoginKey As String = "HKEY_CURRENT_USER\Software\PinballX"
+    Private ReadOnly run As New CommandLineTests()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Directory.Exists(run.folder) Then Directory.Delete(run.folder, True)
+    End Sub
 
     <Fact>
     Public Sub StatusSession_PostsTheGameEventQueuedByALaunch()
@@ -26,8 +30,8 @@ Public Class StatusAndBackgroundTests
         Directory.CreateDirectory(Path.Combine(media, "tables"))
         File.WriteAllText(Path.Combine(media, "intro.mp4"), "")
         Dim folder As String = Path.GetDirectoryName(media) & "\" & Path.GetFileName(media)
-        Server.Command = "filelist||" & folder
-        Dim posted As String = RunSession(Nothing, Function() Server.LastPost, "mediapath=")
+        Server.Replies.Enqueue({"ping=1", "ok||1||filelist||" & folder})
+        Dim posted As String = RunSession(Nothing, Function() OnlineService.LastRequest, "mediapath=")
         Directory.Delete(media, True)
 
         Dim listing As String = WebUtility.UrlDecode(posted.Substring(posted.IndexOf("mediapath=") + 10))
@@ -38,7 +42,7 @@ Public Class StatusAndBackgroundTests
     <Fact>
     Public Sub Playmedia_PostsThePictureSizedToTheScreenToThePublishAddress()
         Dim picture As String = Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "..", "005_part", "sample", "media", "visual pinball", "table images", "attack from mars.png")
-        Server.Command = "playmedia||" & Path.GetFullPath(picture) & "@@-@@picture"
+        Server.Replies.Enqueue({"ping=1", "ok||1||playmedia||" & Path.GetFullPath(picture) & "@@-@@picture"})
         OnlineService.LastRequest = ""
         Dim posted As String = RunSession(Nothing, Function() OnlineService.LastRequest, "filename=gxtmp.jpg")
 
@@ -49,7 +53,7 @@ Public Class StatusAndBackgroundTests
     End Sub
 
     ' Runs the status session on an application folder with a stored login until the post that read
-    ' gives back holds lookFor (or 15 s pass), and gives back that post. Server.Command is sent once.
+    ' gives back holds lookFor (or 15 s pass), and gives back that post, with the server's replies queued.
     Private Shared Function RunSession(ByVal prepare As Action(Of MainForm), ByVal read As Func(Of String), ByVal lookFor As String) As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "FrontEndTests_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(folder, "config"))
@@ -67,7 +71,7 @@ Public Class StatusAndBackgroundTests
         SetField(window, "iniStatistics", New IniFile3(Path.Combine(folder, "Statistics.ini")))
         If prepare IsNot Nothing Then prepare(window)
 
-        WebRequest.RegisterPrefix(Server.Address, New Server())
+        WebRequest.RegisterPrefix(OnlineService.Address & "pinballxpublish3", New Server())
         Dim savedUser As Object = Registry.GetValue(LoginKey, "U", Nothing)
         Dim savedPass As Object = Registry.GetValue(LoginKey, "pass", Nothing)
         Registry.SetValue(LoginKey, "U", "player@example.org")
@@ -87,53 +91,13 @@ Public Class StatusAndBackgroundTests
             session.Join(10000)
             AppState.QuitRequested = False
             AppState.AppPath = savedPath
-            Server.Command = Nothing
+            Server.Replies.Clear()
             Restore("U", savedUser)
             Restore("pass", savedPass)
             Directory.Delete(folder, True)
         End Try
         Return posted
     End Function
-
-    ' Plays the server for the session's posts while Command is set (the stand-in takes them
-    ' otherwise): it answers the first poll with Command and keeps the last post in LastPost.
-    Private Class Server
-        Implements IWebRequestCreate
-
-        Public Const Address As String = "https://online.example/pinballxpublish3.aspx"
-        Public Shared Command As String
-        Public Shared LastPost As String = ""
-        Private Shared ReadOnly listener As HttpListener = Listen()
-
-        Public Function Create(ByVal uri As Uri) As WebRequest Implements IWebRequestCreate.Create
-            If Command Is Nothing Then Return New OnlineService().Create(uri)
-            Return WebRequest.Create(listener.Prefixes.First())
-        End Function
-
-        Private Shared Function Listen() As HttpListener
-            Dim free As New TcpListener(IPAddress.Loopback, 0)
-            free.Start()
-            Dim result As New HttpListener()
-            result.Prefixes.Add("http://127.0.0.1:" & CType(free.LocalEndpoint, IPEndPoint).Port & "/")
-            free.Stop()
-            result.Start()
-            Dim answer As New Thread(Sub()
-                                         Do
-                                             Dim context As HttpListenerContext = result.GetContext()
-                                             LastPost = New StreamReader(context.Request.InputStream).ReadToEnd()
-                                             Dim reply As String = "ok||1||0"
-                                             If LastPost.Contains("status=ping") AndAlso Command <> "" Then reply = "ok||1||" & Command
-                                             If reply <> "ok||1||0" Then Command = ""
-                                             Dim bytes As Byte() = Encoding.UTF8.GetBytes(reply)
-                                             context.Response.OutputStream.Write(bytes, 0, bytes.Length)
-                                             context.Response.Close()
-                                         Loop
-                                     End Sub)
-            answer.IsBackground = True
-            answer.Start()
-            Return result
-        End Function
-    End Class
 
     <Fact>
     Public Sub Slideshow_StepsThroughTheBackgroundImagesOfTheList()
@@ -168,6 +132,119 @@ Public Class StatusAndBackgroundTests
         shown()
         Assert.True(secondImage.Frame.FlipX)
         Assert.NotSame(firstImage, secondImage)
+    End Sub
+
+    ' Plays the online service's server for the status session's posts: registered for a longer
+    ' prefix of the service's address, it hands each post to the stand-in and answers with the
+    ' stand-in's reply, except the first post holding the next trigger, which gets the reply given
+    ' with it (in the stand-in's response).
+    Private Class Server
+        Inherits WebRequest
+        Implements IWebRequestCreate
+
+        Public Shared ReadOnly Replies As New Queue(Of String())
+        Private standIn As WebRequest
+
+        Public Overloads Function Create(ByVal uri As Uri) As WebRequest Implements IWebRequestCreate.Create
+            Return New Server With {.standIn = New OnlineService().Create(uri)}
+        End Function
+
+        Public Overrides Property Method As String
+        Public Overrides Property Headers As New WebHeaderCollection()
+        Public Overrides Property ContentType As String
+        Public Overrides Property ContentLength As Long
+        Public Overrides Property Timeout As Integer
+
+        Public Overrides ReadOnly Property RequestUri As Uri
+            Get
+                Return standIn.RequestUri
+            End Get
+        End Property
+
+        Public Overrides Function BeginGetRequestStream(ByVal callback As AsyncCallback, ByVal state As Object) As IAsyncResult
+            Return standIn.BeginGetRequestStream(callback, state)
+        End Function
+
+        Public Overrides Function EndGetRequestStream(ByVal result As IAsyncResult) As Stream
+            Return standIn.EndGetRequestStream(result)
+        End Function
+
+        Public Overrides Function BeginGetResponse(ByVal callback As AsyncCallback, ByVal state As Object) As IAsyncResult
+            Return standIn.BeginGetResponse(callback, state)
+        End Function
+
+        Public Overrides Function EndGetResponse(ByVal result As IAsyncResult) As WebResponse
+            Dim response As WebResponse = standIn.EndGetResponse(result)
+            SyncLock Replies
+                If Replies.Count = 0 OrElse Not OnlineService.LastRequest.Contains(Replies.Peek()(0)) Then Return response
+                Return CType(Activator.CreateInstance(GetType(OnlineService).GetNestedType("Response", Reflection.BindingFlags.NonPublic), RequestUri, Replies.Dequeue()(1)), WebResponse)
+            End SyncLock
+        End Function
+    End Class
+
+    ' Sub Main on a copy of the sample (as the command line tests run it; one made here unless the
+    ' test made it) with a stored login, no startup sound (which skips the login) and the server's
+    ' replies (trigger, reply, ...); asserts that the front end ended by itself, before the run's
+    ' quit after a minute, and gives its log.
+    Private Function RunWithServer(ParamArray replies As String()) As String
+        If Not Directory.Exists(run.folder) Then run.NewAppFolder()
+        File.AppendAllText(Path.Combine(run.folder, "config", "PinballX.ini"), "[Startup]" & vbCrLf & "PlaySound=False" & vbCrLf)
+        WebRequest.RegisterPrefix(OnlineService.Address & "pinballxpublish3", New Server())
+        For i As Integer = 0 To replies.Length - 1 Step 2
+            Server.Replies.Enqueue({replies(i), replies(i + 1)})
+        Next
+        Dim savedUser As Object = Registry.GetValue(LoginKey, "U", Nothing)
+        Dim savedPass As Object = Registry.GetValue(LoginKey, "pass", Nothing)
+        Registry.SetValue(LoginKey, "U", "player@example.org")
+        Registry.SetValue(LoginKey, "pass", "secret|||EE")
+        AppState.bExitFadePoint = False
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        Try
+            run.RunMain()
+        Finally
+            Restore("U", savedUser)
+            Restore("pass", savedPass)
+            Server.Replies.Clear()
+            AppState.ShutdownRequested = False
+        End Try
+        Assert.InRange(watch.ElapsedMilliseconds, 0, 59000)
+        Return File.ReadAllText(Path.Combine(run.folder, "log", "log.txt"))
+    End Function
+
+    <Fact>
+    Public Sub RemoteExitApp_EndsTheFrontEnd()
+        Assert.Contains("Bye", RunWithServer("ping=1", "ok||1||exitapp||"))
+    End Sub
+
+    <Fact>
+    Public Sub RemoteShutdown_EndsTheFrontEndAndAsksForThePowerOff()
+        Assert.Contains("PowerControl: One, force True (not run here)", RunWithServer("ping=1", "ok||1||shutdown||"))
+    End Sub
+
+    <Fact>
+    Public Sub RemoteApplySettings_LeavesTheSentSettingsForTheNextStart()
+        RunWithServer("ping=1", "ok||1||applysettings||[Display]" & vbCrLf & "WindowWidth=800" & vbCrLf)
+
+        Assert.Equal("800", New IniFile3(Path.Combine(run.folder, "config", "PinballX.ini")).GetString("Display", "WindowWidth", ""))
+    End Sub
+
+    <Fact>
+    Public Sub RemotePlayGame_PlaysTheChosenTable()
+        RunWithServer("ping=1", "ok||1||playgame||3", "status=In", "cleared||1||exitapp||")
+
+        Assert.StartsWith("/tables/Medieval Madness", File.ReadAllText(Path.Combine(run.folder, "played.txt")).Trim())
+    End Sub
+
+    ' The table's program runs for a minute unless it is ended.
+    <Fact>
+    Public Sub RemoteExitGame_EndsTheRunningTablesProgram()
+        run.NewAppFolder()
+        Dim settings As String = Path.Combine(run.folder, "config", "PinballX.ini")
+        File.WriteAllText(settings, File.ReadAllText(settings).Replace("played.txt'", "played.txt; exec sleep 60'"))
+
+        Dim log As String = RunWithServer("ping=1", "ok||1||playgame||0", "status=Playing", "cleared||1||exitgame||", "status=In", "cleared||1||exitapp||")
+
+        Assert.Contains("Played: Attack from Mars", log)
     End Sub
 
     Private Shared Sub Restore(ByVal name As String, ByVal value As Object)
