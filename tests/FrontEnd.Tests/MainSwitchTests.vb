@@ -5,6 +5,16 @@ Imports Xunit
 ''' folder next to the test host and ends at once.
 ''' </summary>
 Public Class MainSwitchTests
+    Implements IDisposable
+
+    ' The switches stay set in AppState; a later test's front end must start without them.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        AppState.LaunchRequested = False
+        AppState.CreateVideos = False
+        AppState.CreateVideosAll = False
+        AppState.SkipPlayfield = False
+        AppState.SkipTopper = False
+    End Sub
 
     <Fact>
     Public Sub Launch_NeedsTitleAndGame()
