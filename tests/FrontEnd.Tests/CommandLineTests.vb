@@ -31,10 +31,8 @@ Public Class CommandLineTests
         End Using
     End Sub
 
-    ''' <summary>Runs Sub Main in the application folder with fresh switches.</summary>
-    Friend Sub RunMain(ParamArray args As String())
-        Dim savedPath As String = AppState.AppPath
-        Dim savedFolder As String = Environment.CurrentDirectory
+    ''' <summary>Clears the switches that Sub Main sets, which stay in AppState.</summary>
+    Friend Shared Sub ClearSwitches()
         AppState.LaunchRequested = False
         AppState.CreateVideos = False
         AppState.CreateVideosAll = False
@@ -43,6 +41,13 @@ Public Class CommandLineTests
         AppState.SkipBackglass = False
         AppState.SkipDmd = False
         AppState.SkipTopper = False
+    End Sub
+
+    ''' <summary>Runs Sub Main in the application folder with fresh switches.</summary>
+    Friend Sub RunMain(ParamArray args As String())
+        Dim savedPath As String = AppState.AppPath
+        Dim savedFolder As String = Environment.CurrentDirectory
+        ClearSwitches()
         AppState.QuitRequested = False
         ' A front end that does not end by itself is told to quit after a minute.
         Dim quit As New Threading.Timer(Sub(state) AppState.QuitRequested = True, Nothing, 60000, Threading.Timeout.Infinite)

@@ -9,11 +9,7 @@ Public Class MainSwitchTests
 
     ' The switches stay set in AppState; a later test's front end must start without them.
     Public Sub Dispose() Implements IDisposable.Dispose
-        AppState.LaunchRequested = False
-        AppState.CreateVideos = False
-        AppState.CreateVideosAll = False
-        AppState.SkipPlayfield = False
-        AppState.SkipTopper = False
+        CommandLineTests.ClearSwitches()
     End Sub
 
     <Fact>

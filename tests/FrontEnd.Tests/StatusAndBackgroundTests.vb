@@ -71,11 +71,7 @@ Public Class StatusAndBackgroundTests
         SetField(window, "iniStatistics", New IniFile3(Path.Combine(folder, "Statistics.ini")))
         If prepare IsNot Nothing Then prepare(window)
 
-        WebRequest.RegisterPrefix(OnlineService.Address & "pinballxpublish3", New Server())
-        Dim savedUser As Object = Registry.GetValue(LoginKey, "U", Nothing)
-        Dim savedPass As Object = Registry.GetValue(LoginKey, "pass", Nothing)
-        Registry.SetValue(LoginKey, "U", "player@example.org")
-        Registry.SetValue(LoginKey, "pass", "secret|||EE")
+        Dim savedLogin As Object() = StoreLogin()
         Dim session As New Thread(Sub() Invoke(window, "RunStatusSession"))
         session.IsBackground = True
         Dim posted As String = ""
@@ -91,9 +87,7 @@ Public Class StatusAndBackgroundTests
             session.Join(10000)
             AppState.QuitRequested = False
             AppState.AppPath = savedPath
-            Server.Replies.Clear()
-            Restore("U", savedUser)
-            Restore("pass", savedPass)
+            RestoreLogin(savedLogin)
             Directory.Delete(folder, True)
         End Try
         Return posted
@@ -189,22 +183,16 @@ Public Class StatusAndBackgroundTests
     Private Function RunWithServer(ParamArray replies As String()) As String
         If Not Directory.Exists(run.folder) Then run.NewAppFolder()
         File.AppendAllText(Path.Combine(run.folder, "config", "PinballX.ini"), "[Startup]" & vbCrLf & "PlaySound=False" & vbCrLf)
-        WebRequest.RegisterPrefix(OnlineService.Address & "pinballxpublish3", New Server())
         For i As Integer = 0 To replies.Length - 1 Step 2
             Server.Replies.Enqueue({replies(i), replies(i + 1)})
         Next
-        Dim savedUser As Object = Registry.GetValue(LoginKey, "U", Nothing)
-        Dim savedPass As Object = Registry.GetValue(LoginKey, "pass", Nothing)
-        Registry.SetValue(LoginKey, "U", "player@example.org")
-        Registry.SetValue(LoginKey, "pass", "secret|||EE")
+        Dim savedLogin As Object() = StoreLogin()
         AppState.bExitFadePoint = False
         Dim watch As Stopwatch = Stopwatch.StartNew()
         Try
             run.RunMain()
         Finally
-            Restore("U", savedUser)
-            Restore("pass", savedPass)
-            Server.Replies.Clear()
+            RestoreLogin(savedLogin)
             AppState.ShutdownRequested = False
         End Try
         Assert.InRange(watch.ElapsedMilliseconds, 0, 59000)
@@ -245,6 +233,23 @@ Public Class StatusAndBackgroundTests
         Dim log As String = RunWithServer("ping=1", "ok||1||playgame||0", "status=Playing", "cleared||1||exitgame||", "status=In", "cleared||1||exitapp||")
 
         Assert.Contains("Played: Attack from Mars", log)
+    End Sub
+
+    ' Stores the login that starts the status session and registers the server for its posts;
+    ' gives back the values it replaced.
+    Private Shared Function StoreLogin() As Object()
+        WebRequest.RegisterPrefix(OnlineService.Address & "pinballxpublish3", New Server())
+        Dim saved As Object() = {Registry.GetValue(LoginKey, "U", Nothing), Registry.GetValue(LoginKey, "pass", Nothing)}
+        Registry.SetValue(LoginKey, "U", "player@example.org")
+        Registry.SetValue(LoginKey, "pass", "secret|||EE")
+        Return saved
+    End Function
+
+    ' Puts back what StoreLogin replaced and drops the server's replies that were not sent.
+    Private Shared Sub RestoreLogin(ByVal saved As Object())
+        Server.Replies.Clear()
+        Restore("U", saved(0))
+        Restore("pass", saved(1))
     End Sub
 
     Private Shared Sub Restore(ByVal name As String, ByVal value As Object)
