@@ -72,14 +72,13 @@ Partial Public Class MainForm
     Private Function cl(ByVal iFile As String) As Boolean
         Dim tFolder As String = Path.GetDirectoryName(iFile).ToLower
         Dim tValue As Integer = 0
+        ' logoFileIndex holds full lowercase trimmed paths as returned by GetFiles for the lowercased
+        ' folder, so iFile is looked up as the folder joined with its name, as GetFiles joins them.
+        iFile = Path.Combine(tFolder, AppState.au(Path.GetFileName(iFile)))
         ' Each folder is listed once, and later calls answer from logoFileIndex without touching the disk.
         If hu.TryGetValue(tFolder & "|", tValue) Then
-            ' logoFileIndex holds full lowercase trimmed paths as returned by GetFiles for the lowercased
-            ' folder, so iFile is looked up as the folder joined with its name, as GetFiles joins them.
-            Return logoFileIndex.TryGetValue(Path.Combine(tFolder, AppState.au(Path.GetFileName(iFile))), tValue)
+            Return logoFileIndex.TryGetValue(iFile, tValue)
         Else
-            iFile = Path.Combine(tFolder, AppState.au(Path.GetFileName(iFile)))
-
             If cm(tFolder) Then
                 agk = Directory.GetFiles(tFolder)
                 For i As Integer = 0 To UBound(agk)
