@@ -93,7 +93,7 @@ Public Partial Class MainForm
                     canvas.DrawImage(original, New Rectangle(0, 0, Convert.ToInt32(original.Width * ratio), Convert.ToInt32(original.Height * ratio)))
                     original.Dispose()
                     original = Nothing
-                    resized.Save(Path.GetTempPath() & "gxonlinesegmented\gxtmp" & page.ToString & ".png", ImageFormat.Jpeg)
+                    resized.Save(Path.Combine(Path.GetTempPath(), "gxonlinesegmented", "gxtmp" & page.ToString & ".png"), ImageFormat.Jpeg)
                     canvas.Dispose()
                     resized.Dispose()
                     resized = Nothing
@@ -146,8 +146,8 @@ Public Partial Class MainForm
                     File.Delete(oldFile)
                 Next
 
-                ghostscript.StartInfo.FileName = Path.Combine(System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles), "gs\gs\bin\gswin32c.exe")
-                ghostscript.StartInfo.Arguments = "-dNOPAUSE -dQUIET -dGraphicsAlphaBits=4 -dTextAlphaBits=4 -dFirstPage=" & (1).ToString & " -dLastPage=" & pages.ToString & " -sDEVICE=png16m -r160x160 -o """ & Path.GetTempPath() & "gxonlinesegmented\gxtmp%d.png"" """ & StreamSource & """"
+                ghostscript.StartInfo.FileName = Path.Combine(System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles), "gs", "gs", "bin", "gswin32c.exe")
+                ghostscript.StartInfo.Arguments = "-dNOPAUSE -dQUIET -dGraphicsAlphaBits=4 -dTextAlphaBits=4 -dFirstPage=" & (1).ToString & " -dLastPage=" & pages.ToString & " -sDEVICE=png16m -r160x160 -o """ & Path.Combine(Path.GetTempPath(), "gxonlinesegmented", "gxtmp%d.png") & """ """ & StreamSource & """"
 
                 Try
                     Dim retries As Integer
@@ -437,6 +437,7 @@ Public Partial Class MainForm
                                                 Exit Do
                                             End If
                                         Next
+                                        Exit For
                                     End If
                                 Next
                             Catch
@@ -570,7 +571,7 @@ Public Partial Class MainForm
                 If Not Directory.Exists(Path.GetTempPath() & "gxonlinesegmented") Then
                     EnsureDirectory(Path.GetTempPath() & "gxonlinesegmented")
                 End If
-                outputFile = Path.GetTempPath() & "gxonlinesegmented\gxtmp"
+                outputFile = Path.Combine(Path.GetTempPath(), "gxonlinesegmented", "gxtmp")
             End If
             Dim firstChunk As Boolean = True
             Dim fileType As String = "video"
@@ -593,12 +594,12 @@ Public Partial Class MainForm
                 rateOption = ""
                 audioBitrate = " -ab 128000"
                 encoder.StartInfo.Arguments = "-i """ & StreamSource & """ -f mp4 -strict experimental -bufsize 3000k -flags +global_header -movflags frag_keyframe+empty_moov -ac 2 -ar 44100 -acodec aac -ab 128000" & rateOption & " -vcodec " & VideoCodec & " -preset veryfast -crf 31 -y """ & outputFile & """ -f flv -strict experimental -bufsize 3000k -flags +global_header -movflags frag_keyframe+empty_moov -ac 2 -ar 44100 -acodec aac -ab 128000" & rateOption & " -vcodec " & VideoCodec & " -preset veryfast -crf 31 -y """ & outputFile & ".flv"""
-                extraInput = " -i """ & AppState.AppFolder & "\media\ralverix logo.mp4"""
+                extraInput = " -i """ & Path.Combine(AppState.AppFolder, "media", "ralverix logo.mp4") & """"
                 inputPrefix = ""
                 If StreamType <> "ts" Then
                     probe.StartInfo.FileName = EncoderPath
                     probe.StartInfo.WorkingDirectory = AppState.AppFolder
-                    probe.StartInfo.Arguments = "-i """ & AppState.AppFolder & "\media\ralverix logo.mp4"""
+                    probe.StartInfo.Arguments = "-i """ & Path.Combine(AppState.AppFolder, "media", "ralverix logo.mp4") & """"
                     probe.StartInfo.UseShellExecute = False
                     probe.StartInfo.RedirectStandardOutput = True
                     probe.StartInfo.CreateNoWindow = True
@@ -634,6 +635,7 @@ Public Partial Class MainForm
                                                         Exit Do
                                                     End If
                                                 Next
+                                                Exit For
                                             End If
                                         Next
                                     Catch

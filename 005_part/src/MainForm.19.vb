@@ -2771,8 +2771,8 @@ Partial Public Class MainForm
             MyProc.StartInfo.UseShellExecute = False
             MyProc.StartInfo.RedirectStandardOutput = True
             MyProc.StartInfo.WorkingDirectory = AppState.BasePath
-            MyProc.StartInfo.FileName = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles), "gs\gs\bin\gswin32c.exe")
-            MyProc.StartInfo.Arguments = String.Format("-q -sPDFname=""{0}"" ""{1}""", PDFName, Path.Combine(AppState.BasePath, "media\PDFPageCount.ps"))
+            MyProc.StartInfo.FileName = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles), "gs", "gs", "bin", "gswin32c.exe")
+            MyProc.StartInfo.Arguments = String.Format("-q -sPDFname=""{0}"" ""{1}""", PDFName, Path.Combine(AppState.BasePath, "media", "PDFPageCount.ps"))
             MyProc.Start()
             ' Output is read fully before waiting, so the child cannot block on a full pipe while
             ' this thread waits for it to exit.

@@ -1261,7 +1261,7 @@ Partial Public Class MainForm
         If firstRun Then
             ahp = IsSettingOff(SettingStore.a("Display", "ShowDateAndTime", "False"))
 
-            aiv = SettingStore.a("Login", "StreamQuality", 0)
+            StreamQuality = SettingStore.a("Login", "StreamQuality", 0)
 
             ajt.Clear()
 

@@ -1080,7 +1080,7 @@ Partial Public Class MainForm
     Private VideoCaptureCodecBackup As String
     Private VideoCaptureCRF As Integer
     Private VideoCaptureCRFLow As Integer
-    Private VideoCodec As String
+    Private VideoCodec As String = "libx264"
     Private videoLayout As Object
     Private videoLoading As Object
     Public VideoPlayer As NetVideoPlayer.CaptureVideoPlayer

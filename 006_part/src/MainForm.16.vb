@@ -634,6 +634,7 @@ Partial Public Class MainForm
                                                 GoTo line100
                                             End If
                                         Next
+                                        Exit For
                                     End If
                                 Next
                             Catch
@@ -884,6 +885,7 @@ line100:
                                                         GoTo line110
                                                     End If
                                                 Next
+                                                Exit For
                                             End If
                                         Next
                                     Catch

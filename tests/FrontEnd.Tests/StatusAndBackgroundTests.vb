@@ -52,6 +52,26 @@ Public Class StatusAndBackgroundTests
         End Using
     End Sub
 
+    ' A stand-in ffmpeg.exe prints the probe line of an H.264 clip (its codec tag holds an x before the
+    ' size), records its arguments and writes the file that it is given last.
+    <Fact>
+    Public Sub Playmedia_PostsTheVideoEncodedAtItsProbedSizeWithTheH264Encoder()
+        run.NewAppFolder()
+        File.WriteAllText(Path.Combine(run.folder, "ffmpeg.exe"), "#!/bin/sh" & vbLf & "echo ""$*"" >> " & Path.Combine(run.folder, "ffmpeg.txt") & vbLf &
+            "echo 'Stream #0:0: Video: h264 (High) (avc1 / 0x31637661), yuv420p(progressive), 320x240 [SAR 1:1 DAR 4:3], 25 fps, 25 tbr' >&2" & vbLf &
+            "for a in ""$@""; do :; done; printf 'encoded clip' > ""$a""" & vbLf)
+        File.AppendAllText(Path.Combine(run.folder, "config", "PinballX.ini"), "[Login]" & vbCrLf & "StreamQuality=3" & vbCrLf)
+        Server.Published.Clear()
+
+        RunWithServer("ping=1", "ok||1||playmedia||" & Path.Combine(run.folder, "table.mp4") & "@@-@@mp4", "ping=1", "cleared||1||0", "ping=1", "ok||1||exitapp||")
+
+        Dim encoder As String = File.ReadAllText(Path.Combine(run.folder, "ffmpeg.txt"))
+        Assert.Contains("-vf scale=640:480 -f mp4", encoder)
+        Assert.Contains("-vcodec libx264 -preset veryfast -pix_fmt yuv420p -crf 31", encoder)
+        Dim clip As String = WebUtility.UrlEncode(Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes("encoded clip")))
+        Assert.Contains(Server.Published, Function(post) post.Contains("filetype=video") AndAlso post.Contains("streamdata=" & clip))
+    End Sub
+
     ' Runs the status session on an application folder with a stored login until the post that read
     ' gives back holds lookFor (or 15 s pass), and gives back that post, with the server's replies queued.
     Private Shared Function RunSession(ByVal prepare As Action(Of MainForm), ByVal read As Func(Of String), ByVal lookFor As String) As String
@@ -137,6 +157,7 @@ Public Class StatusAndBackgroundTests
         Implements IWebRequestCreate
 
         Public Shared ReadOnly Replies As New Queue(Of String())
+        Public Shared ReadOnly Published As New List(Of String)
         Private standIn As WebRequest
 
         Public Overloads Function Create(ByVal uri As Uri) As WebRequest Implements IWebRequestCreate.Create
@@ -161,6 +182,17 @@ Public Class StatusAndBackgroundTests
 
         Public Overrides Function EndGetRequestStream(ByVal result As IAsyncResult) As Stream
             Return standIn.EndGetRequestStream(result)
+        End Function
+
+        ' The publish posts (sent and answered at once) are kept in Published.
+        Public Overrides Function GetRequestStream() As Stream
+            Return standIn.GetRequestStream()
+        End Function
+
+        Public Overrides Function GetResponse() As WebResponse
+            Dim response As WebResponse = standIn.GetResponse()
+            Published.Add(OnlineService.LastRequest)
+            Return response
         End Function
 
         Public Overrides Function BeginGetResponse(ByVal callback As AsyncCallback, ByVal state As Object) As IAsyncResult
@@ -239,6 +271,7 @@ Public Class StatusAndBackgroundTests
     ' gives back the values it replaced.
     Private Shared Function StoreLogin() As Object()
         WebRequest.RegisterPrefix(OnlineService.Address & "pinballxpublish3", New Server())
+        WebRequest.RegisterPrefix(OnlineService.PublishAddress & "PublishStream", New Server())
         Dim saved As Object() = {Registry.GetValue(LoginKey, "U", Nothing), Registry.GetValue(LoginKey, "pass", Nothing)}
         Registry.SetValue(LoginKey, "U", "player@example.org")
         Registry.SetValue(LoginKey, "pass", "secret|||EE")
