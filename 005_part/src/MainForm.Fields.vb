@@ -50,7 +50,6 @@ Partial Public Class MainForm
     Private aib As Boolean
     Private aih As Object
     Private aio As Object
-    Private aiv As Object
     Private aji As String()
     Private ajo As Boolean
     Private ajq As SystemEntry() = {}
