@@ -37,6 +37,7 @@ Public Class CRegistry
                 Case RootKey.HKEY_CLASSES_ROOT
                     newKey = Registry.ClassesRoot.CreateSubKey(SubKey)
             End Select
+            If Not newKey Is Nothing Then newKey.Close()
             bReturnValue = True
 
             'error handling
@@ -46,6 +47,7 @@ Public Class CRegistry
             If Key = RootKey.HKEY_LOCAL_MACHINE Then
                 Try
                     newKey = Registry.CurrentUser.CreateSubKey(SubKey)
+                    If Not newKey Is Nothing Then newKey.Close()
                     bReturnValue = True
                     Return bReturnValue
 
@@ -128,6 +130,8 @@ Public Class CRegistry
                                     SetKey = Registry.Users.OpenSubKey(SubKey, True)
                                 Case RootKey.HKEY_CURRENT_CONFIG
                                     SetKey = Registry.CurrentConfig.OpenSubKey(SubKey, True)
+                                Case RootKey.HKEY_CLASSES_ROOT
+                                    SetKey = Registry.ClassesRoot.OpenSubKey(SubKey, True)
                             End Select
 
 
@@ -140,6 +144,11 @@ Public Class CRegistry
                 End If
             End If
         End Try
+        If SetKey Is Nothing And CreateIfNotExist Then
+            If ForceCurrentUser Then Key = RootKey.HKEY_CURRENT_USER
+            If CreateKey(Key, SubKey) = False Then Return False
+            Return SetValue(Key, SubKey, Item, Value, False)
+        End If
         'set value
         Try
             ' A missing key or a Nothing value returns False without writing anything.
@@ -148,6 +157,7 @@ Public Class CRegistry
                 SetKey.Close()
                 Return True
             End If
+            If Not SetKey Is Nothing Then SetKey.Close()
         Catch ex As Exception
             'error handling
             Try 'try catch just incase the close() function also throws an error
