@@ -1054,7 +1054,7 @@ Partial Module Module1
     rom(nextfree) = "potc_600ai" : nextfree = nextfree + 1
     rom(nextfree) = "potc_600as" : nextfree = nextfree + 1
     ' Prints after the "potc_" names that precede it, since the loop does not reorder anything.
-    rom(nextfree) = "pot_600gf" : nextfree = nextfree + 1
+    rom(nextfree) = "potc_600gf" : nextfree = nextfree + 1
     rom(nextfree) = "poto_a32" : nextfree = nextfree + 1
     rom(nextfree) = "princefp" : nextfree = nextfree + 1
     rom(nextfree) = "princess" : nextfree = nextfree + 1
