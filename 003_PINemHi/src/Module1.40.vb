@@ -128,9 +128,9 @@ Partial Module Module1
                 Console.WriteLine("LAP TIME RECORD")
                 Console.WriteLine(z)
                 ' The high nibble is printed as the whole part and the second hex digit as the
-                ' tenths, followed by a fixed zero, so byte &H45 prints "4.50". GetChar is 1-based
-                ' and needs Hex to return two digits, which holds only for bytes &H10 and above.
-                Console.WriteLine((num(0) >> 4) & "." & GetChar(Hex(num(0)), 2) & "0")
+                ' tenths, followed by a fixed zero, so byte &H45 prints "4.50". The tenths digit
+                ' is taken from the low nibble, so bytes below &H10 print as well.
+                Console.WriteLine((num(0) >> 4) & "." & Hex(num(0) And &HF) & "0")
                 Continue For
             End If
 
@@ -255,7 +255,7 @@ Partial Module Module1
                 ' A zero byte gives Hex "0", which has no second character. The tenths digit
                 ' therefore falls back to "0", and the line reads "0.00".
                 If num(0) <> 0 Then
-                    w = GetChar(Hex(num(0)), 2)
+                    w = Hex(num(0) And &HF)
                 Else w = num(0)
                 End If
                 Console.WriteLine("LAP TIME RECORD")
