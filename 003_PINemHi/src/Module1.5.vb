@@ -245,13 +245,14 @@ Partial Module Module1
                     Case 12
                         monthstring = "DEC"
                 End Select
-                ' The hour is stored as 0 to 23. Only 13 to 23 are reduced, to 1 PM through 11 PM.
-                ' Anything 12 or below prints as stored with AM.
-                If Buffer2(4) > 12 Then
+                ' The hour is stored as 0 to 23. 12 to 23 print as 12 PM and 1 PM through 11 PM.
+                ' 0 to 11 print as 12 AM and 1 AM through 11 AM.
+                If Buffer2(4) >= 12 Then
                     ' Changing Buffer2 here is safe because every pass reads it again before use.
-                    Buffer2(4) -= 12
+                    If Buffer2(4) > 12 Then Buffer2(4) -= 12
                     ampmstring = " PM"
                 Else
+                    If Buffer2(4) = 0 Then Buffer2(4) = 12
                     ampmstring = " AM"
                 End If
                 ' Minutes below 10 get a leading zero, so 5 prints as "05".
@@ -492,10 +493,11 @@ Partial Module Module1
                     Case 12
                         monthstring = "DEC"
                 End Select
-                If Buffer2(4) > 12 Then
-                    Buffer2(4) -= 12
+                If Buffer2(4) >= 12 Then
+                    If Buffer2(4) > 12 Then Buffer2(4) -= 12
                     ampmstring = " PM"
                 Else
+                    If Buffer2(4) = 0 Then Buffer2(4) = 12
                     ampmstring = " AM"
                 End If
                 If Buffer2(5) < 10 Then
