@@ -41,6 +41,7 @@ Public Class CRegistry
             ' throws.
             If (Key = RootKey.HKEY_LOCAL_MACHINE) Then
                 Try
+                    CloseKey(objRegistrySubKey)
                     objRegistrySubKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(SubKey)
                     ' The flag is set as soon as HKCU opens, even if the value read next fails. It
                     ' stays set for the life of this object, so later "gameex" calls skip HKLM.
@@ -53,6 +54,8 @@ Public Class CRegistry
             End If
 
             Return DefaultValue
+        Finally
+            CloseKey(objRegistrySubKey)
         End Try
     End Function
 
@@ -82,6 +85,8 @@ Public Class CRegistry
 
         Catch
             Return New String() {}
+        Finally
+            CloseKey(objRegistrySubKey)
         End Try
     End Function
 
@@ -91,8 +96,7 @@ Public Class CRegistry
             If (ForceCurrentUser And InStr(LCase(SubKey), "gameex") > 0) Then
                 objRegistrySubKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(SubKey)
             Else
-                ' There is no HKEY_CLASSES_ROOT case, so that hive leaves the key Nothing and
-                ' yields DefaultValue.
+                ' HKEY_CLASSES_ROOT is opened like the other hives.
                 Select Case Key
                     Case RootKey.HKEY_CURRENT_USER
                         objRegistrySubKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(SubKey)
@@ -102,6 +106,8 @@ Public Class CRegistry
                         objRegistrySubKey = Microsoft.Win32.Registry.Users.OpenSubKey(SubKey)
                     Case RootKey.HKEY_CURRENT_CONFIG
                         objRegistrySubKey = Microsoft.Win32.Registry.CurrentConfig.OpenSubKey(SubKey)
+                    Case RootKey.HKEY_CLASSES_ROOT
+                        objRegistrySubKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(SubKey)
                 End Select
             End If
 
@@ -112,6 +118,7 @@ Public Class CRegistry
         Catch
             If (Key = RootKey.HKEY_LOCAL_MACHINE) Then
                 Try
+                    CloseKey(objRegistrySubKey)
                     objRegistrySubKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(SubKey)
                     If (InStr(LCase(SubKey), "gameex") > 0) Then ForceCurrentUser = True
                     Return CInt(objRegistrySubKey.GetValue(Entry, DefaultValue))
@@ -120,6 +127,8 @@ Public Class CRegistry
             End If
 
             Return DefaultValue
+        Finally
+            CloseKey(objRegistrySubKey)
         End Try
     End Function
     Public Function KeyExists(ByVal Key As RootKey, ByVal SubKey As String) As Boolean
@@ -127,7 +136,7 @@ Public Class CRegistry
 
         Try
 
-            ' This ignores ForceCurrentUser. HKEY_CLASSES_ROOT has no case and reports False.
+            ' This ignores ForceCurrentUser. HKEY_CLASSES_ROOT is checked like the other hives.
             Select Case Key
                 Case RootKey.HKEY_CURRENT_USER
                     objRegistrySubKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(SubKey)
@@ -137,6 +146,8 @@ Public Class CRegistry
                     objRegistrySubKey = Microsoft.Win32.Registry.Users.OpenSubKey(SubKey)
                 Case RootKey.HKEY_CURRENT_CONFIG
                     objRegistrySubKey = Microsoft.Win32.Registry.CurrentConfig.OpenSubKey(SubKey)
+                Case RootKey.HKEY_CLASSES_ROOT
+                    objRegistrySubKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(SubKey)
 
             End Select
 
@@ -154,6 +165,8 @@ Public Class CRegistry
             End If
 
             Return False
+        Finally
+            CloseKey(objRegistrySubKey)
         End Try
     End Function
 
@@ -164,15 +177,15 @@ Public Class CRegistry
             ' True.
             Select Case Key
                 Case RootKey.HKEY_CURRENT_USER
-                    Microsoft.Win32.Registry.CurrentUser.CreateSubKey(SubKey)
+                    CloseKey(Microsoft.Win32.Registry.CurrentUser.CreateSubKey(SubKey))
                 Case RootKey.HKEY_LOCAL_MACHINE
-                    Microsoft.Win32.Registry.LocalMachine.CreateSubKey(SubKey)
+                    CloseKey(Microsoft.Win32.Registry.LocalMachine.CreateSubKey(SubKey))
                 Case RootKey.HKEY_USERS
-                    Microsoft.Win32.Registry.Users.CreateSubKey(SubKey)
+                    CloseKey(Microsoft.Win32.Registry.Users.CreateSubKey(SubKey))
                 Case RootKey.HKEY_CURRENT_CONFIG
-                    Microsoft.Win32.Registry.CurrentConfig.CreateSubKey(SubKey)
+                    CloseKey(Microsoft.Win32.Registry.CurrentConfig.CreateSubKey(SubKey))
                 Case RootKey.HKEY_CLASSES_ROOT
-                    Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(SubKey)
+                    CloseKey(Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(SubKey))
             End Select
 
             Return True
@@ -180,7 +193,7 @@ Public Class CRegistry
         Catch
             If (Key = RootKey.HKEY_LOCAL_MACHINE) Then
                 Try
-                    Microsoft.Win32.Registry.CurrentUser.CreateSubKey(SubKey)
+                    CloseKey(Microsoft.Win32.Registry.CurrentUser.CreateSubKey(SubKey))
                     Return True
                 Catch
                 End Try
@@ -219,8 +232,8 @@ Public Class CRegistry
 
         Try
 
-            ' Here the flag redirects every write to HKCU, whatever the subkey.
-            If (ForceCurrentUser) Then
+            ' Here the flag redirects writes of "gameex" paths to HKCU, as the reads do.
+            If (ForceCurrentUser And InStr(LCase(SubKey), "gameex") > 0) Then
                 objRegistrySubKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(SubKey, True)
             Else
                 Select Case Key
@@ -234,6 +247,23 @@ Public Class CRegistry
                         objRegistrySubKey = Microsoft.Win32.Registry.CurrentConfig.OpenSubKey(SubKey, True)
                     Case RootKey.HKEY_CLASSES_ROOT
                         objRegistrySubKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(SubKey, True)
+                End Select
+            End If
+
+            ' A missing key is created in the hive chosen above when CreateIfNotExist is set.
+            If objRegistrySubKey Is Nothing And CreateIfNotExist Then
+                If (ForceCurrentUser And InStr(LCase(SubKey), "gameex") > 0) Then Key = RootKey.HKEY_CURRENT_USER
+                Select Case Key
+                    Case RootKey.HKEY_CURRENT_USER
+                        objRegistrySubKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(SubKey)
+                    Case RootKey.HKEY_LOCAL_MACHINE
+                        objRegistrySubKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(SubKey)
+                    Case RootKey.HKEY_USERS
+                        objRegistrySubKey = Microsoft.Win32.Registry.Users.CreateSubKey(SubKey)
+                    Case RootKey.HKEY_CURRENT_CONFIG
+                        objRegistrySubKey = Microsoft.Win32.Registry.CurrentConfig.CreateSubKey(SubKey)
+                    Case RootKey.HKEY_CLASSES_ROOT
+                        objRegistrySubKey = Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(SubKey)
                 End Select
             End If
 
@@ -263,6 +293,8 @@ Public Class CRegistry
                             objRegistrySubKey = Microsoft.Win32.Registry.Users.OpenSubKey(SubKey, True)
                         Case RootKey.HKEY_CURRENT_CONFIG
                             objRegistrySubKey = Microsoft.Win32.Registry.CurrentConfig.OpenSubKey(SubKey, True)
+                        Case RootKey.HKEY_CLASSES_ROOT
+                            objRegistrySubKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(SubKey, True)
                     End Select
 
                 Catch
@@ -293,6 +325,11 @@ Public Class CRegistry
             Return False
         End Try
 
+        CloseKey(objRegistrySubKey)
         Return False
     End Function
+
+    Private Sub CloseKey(ByVal objKey As RegistryKey)
+        If Not objKey Is Nothing Then objKey.Close()
+    End Sub
 End Class
