@@ -141,6 +141,7 @@ Partial Public Class Form1
                                     If MsgBox("New or missing tables have been detected." & vbNewLine & "Do you wish to add them?", MsgBoxStyle.YesNo, "Add new tables") <> MsgBoxResult.Yes Then
                                         ' Answering No returns before any controls are built, so
                                         ' the panel stays cleared.
+                                        Timer1.Enabled = True
                                         Exit Sub
                                     End If
                                     Timer1.Enabled = True
