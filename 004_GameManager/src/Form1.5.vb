@@ -114,7 +114,8 @@ Partial Public Class Form1
             file1.Close()
             For Each s As String In Split(line, vbCrLf)
                 arrLines = Split(s, "|||")
-                ' A qualifying line is read up to field 5 (the rating). Field 4 is never read.
+                ' A qualifying line has at least four fields; field 5 (the rating) is read when
+                ' present. Field 4 is never read.
                 If Ubound(arrLines) > 2 Then
                     LineCount = LineCount + 1
                     ' IPDBList is written without resizing, so it must already hold at least as
@@ -124,7 +125,7 @@ Partial Public Class Form1
                     IPDBList(LineCount).Manufacturer = arrLines(1)
                     IPDBList(LineCount).Year = arrLines(2)
                     IPDBList(LineCount).GameType = arrLines(3)
-                    IPDBList(LineCount).Rating = arrLines(5)
+                    IPDBList(LineCount).Rating = If(Ubound(arrLines) > 4, arrLines(5), "")
                     IPDBList(LineCount).MatchString = LCase(Replace(ReplaceInvalidChars(arrLines(0) & arrLines(1) & arrLines(2)), " ", ""))
                 End If
             Next
@@ -389,7 +390,10 @@ Partial Public Class Form1
                                 End If
                             Next
 
-                        Catch : End Try
+                        Catch ex As Exception
+                            MsgBox("Cannot import this media pack: " & ex.Message)
+                            Exit Sub
+                        End Try
 
 
                         Application.DoEvents()
@@ -701,6 +705,8 @@ Partial Public Class Form1
             Extract7ZIP = True
         Catch
             Extract7ZIP = False
+        Finally
+            newProcess.Dispose()
         End Try
     End Function
 End Class
