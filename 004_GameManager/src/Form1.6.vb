@@ -280,7 +280,7 @@ Partial Public Class Form1
         End If
 
         Try
-            For Each x As UserControl1 In PanelList.Controls
+            For Each x As UserControl1 In PanelList.Controls.OfType(Of UserControl1)()
                 x.DropImport.SelectedIndex = 0
                 ImportFile_(x, False, True)
                 If BandWidthExceeded = True Then
@@ -296,7 +296,7 @@ Partial Public Class Form1
 
             Next
         Catch
-
+            CalviroVB.MsgBox("Error downloading media")
         End Try
 
         If Me.Created = True Then
