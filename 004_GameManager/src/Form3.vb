@@ -601,7 +601,10 @@ Public Class Form3
         ' DropSystem so it cannot be added twice.
         SaveSelectedGroup()
 
-        DropSystem.Items.RemoveAt(DropSystem.SelectedIndex)
+        Dim SelIndex As Integer = DropSystem.SelectedIndex
+        ArrSystemNames.RemoveAt(SelIndex)
+        ArrCustomSystemNames.RemoveAt(SelIndex)
+        DropSystem.Items.RemoveAt(SelIndex)
 
         If DropSystem.Items.Count > 0 Then DropSystem.SelectedIndex = 0
 
@@ -635,6 +638,8 @@ Public Class Form3
                     For I As Integer = 0 To DropSystem.Items.Count - 1
                         Dim A As String() = Split(LCase(DropSystem.Items(I).ToString), "\")
                         If Trim(A(0)) & "\" & Trim(A(1)) = LCase(E.lbltxt.Text) Then
+                            ArrSystemNames.RemoveAt(I)
+                            ArrCustomSystemNames.RemoveAt(I)
                             DropSystem.Items.RemoveAt(I)
                             Exit For
                         End If
@@ -658,14 +663,15 @@ Public Class Form3
 
     Public Function ReplaceAllCase(ByVal s As String, ByVal find As String, ByVal rep As String) As String
         Dim X As Integer = 0
-        ' Each pass replaces one case variant found in s. Example: ("Abc abc", "ABC", "x") gives
-        ' "x abc", then "x x". The loop stops after 5001 passes even if matches remain.
-        Do While InStr(LCase(s), LCase(find)) > 0
+        ' Each pass replaces one match, ignoring case, and the search goes on after the inserted
+        ' text. Example: ("Abc abc", "ABC", "x") gives "x abc", then "x x". The loop stops after
+        ' 5001 passes even if matches remain.
+        Dim Start As Integer = InStr(LCase(s), LCase(find))
+        Do While Start > 0 AndAlso Len(find) > 0
             X += 1
-            Dim Start As Integer = InStr(LCase(s), LCase(find))
-            Dim Find2 As String = Mid(s, Start, Len(find))
 
-            s = Replace(s, Find2, rep)
+            s = Microsoft.VisualBasic.Left(s, Start - 1) & rep & Mid(s, Start + Len(find))
+            Start = InStr(Start + Len(rep), LCase(s), LCase(find))
 
             If X > 5000 Then Exit Do
         Loop
@@ -831,6 +837,8 @@ Public Class Form3
                         For I As Integer = 0 To DropSystem.Items.Count - 1
                             Dim A As String() = Split(LCase(DropSystem.Items(I).ToString), "\")
                             If Trim(A(0)) & "\" & Trim(A(1)) = LCase(Mid(R, StartPos, EndPos - StartPos)) Then
+                                ArrSystemNames.RemoveAt(I)
+                                ArrCustomSystemNames.RemoveAt(I)
                                 DropSystem.Items.RemoveAt(I)
                                 Exit For
                             End If
