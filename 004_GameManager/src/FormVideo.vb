@@ -57,11 +57,11 @@ Public Class FormVideo
         p.StartInfo.FileName = "pinballx.exe"
         Try
             p.Start()
-            ' This blocks the dialog until the frontend exits. A failed start is ignored and the
+            ' This blocks the dialog until the frontend exits. A failed start is reported and the
             ' dialog still closes.
             p.WaitForExit()
         Catch ex As Exception
-
+            MsgBox("pinballx.exe could not be started: " & ex.Message, MsgBoxStyle.Exclamation, "Create videos")
         End Try
         Try
             p.Dispose()
