@@ -176,6 +176,8 @@ Module Module1
                             Form1Ref.PanelList.Enabled = True
                         End If
                         ArrFileMatchFiles.Clear()
+                        ArrFileMatchNamesStrDictionaryDir.Clear()
+                        ArrFileMatchNamesStrDictionary.Clear()
                         ArrFileMatchFilesForSearching.Clear()
                         ArrFileMatchNames.Clear()
                         ArrFileMatchNamesStr = New String() {}
@@ -244,6 +246,8 @@ Module Module1
                 Try
                     'copy asset
                     ArrFileMatchFiles.Clear()
+                    ArrFileMatchNamesStrDictionaryDir.Clear()
+                    ArrFileMatchNamesStrDictionary.Clear()
                     ArrFileMatchFilesForSearching.Clear()
                     ArrFileMatchNames.Clear()
                     ArrFileMatchNamesStr = New String() {}
@@ -253,7 +257,7 @@ Module Module1
                         Form2.loadform(False, False, True, False, False)
                         Form2.ShowDialog()
                         If SelecteFile = "" Then Exit Sub
-                        If File.Exists(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + Ref.txtDesc.Text + ".png") Or File.Exists(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + Ref.txtDesc.Text + ".swf") Then
+                        If File.Exists(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + ReplaceInvalidFileChars(Ref.txtDesc.Text) + ".png") Or File.Exists(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + ReplaceInvalidFileChars(Ref.txtDesc.Text) + ".swf") Then
                             If MsgBox(AssetType + " already exists." & vbNewLine & vbNewLine & "Do you wish to overwrite?", MsgBoxStyle.OkCancel, "Confirm Overwrite") = MsgBoxResult.Cancel Then
                                 'overwrite declined.
                                 Exit Sub
@@ -262,12 +266,12 @@ Module Module1
                         'copy main instruction
                         If File.Exists(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + SelecteFile + ".png") Then
                             Try
-                                System.IO.File.Copy(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + SelecteFile + ".png", ApplicationStartupPath + "\MEDIA\Instruction Cards\" + Ref.txtDesc.Text + ".png", True)
+                                System.IO.File.Copy(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + SelecteFile + ".png", ApplicationStartupPath + "\MEDIA\Instruction Cards\" + ReplaceInvalidFileChars(Ref.txtDesc.Text) + ".png", True)
                             Catch : End Try
                         End If
                         If File.Exists(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + SelecteFile + ".swf") Then
                             Try
-                                System.IO.File.Copy(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + SelecteFile + ".swf", ApplicationStartupPath + "\MEDIA\Instruction Cards\" + Ref.txtDesc.Text + ".swf", True)
+                                System.IO.File.Copy(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + SelecteFile + ".swf", ApplicationStartupPath + "\MEDIA\Instruction Cards\" + ReplaceInvalidFileChars(Ref.txtDesc.Text) + ".swf", True)
                             Catch : End Try
                         End If
                         'copy additonal instructions
@@ -275,12 +279,12 @@ Module Module1
                         For tmpint = 1 To 20
                             If File.Exists(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + SelecteFile + " " + tmpint.ToString + ".png") Then
                                 Try
-                                    System.IO.File.Copy(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + SelecteFile + " " + tmpint.ToString + ".png", ApplicationStartupPath + "\MEDIA\Instruction Cards\" + Ref.txtDesc.Text + " " + tmpint.ToString + ".png", True)
+                                    System.IO.File.Copy(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + SelecteFile + " " + tmpint.ToString + ".png", ApplicationStartupPath + "\MEDIA\Instruction Cards\" + ReplaceInvalidFileChars(Ref.txtDesc.Text) + " " + tmpint.ToString + ".png", True)
                                 Catch : End Try
                             End If
                             If File.Exists(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + SelecteFile + " " + tmpint.ToString + ".swf") Then
                                 Try
-                                    System.IO.File.Copy(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + SelecteFile + " " + tmpint.ToString + ".swf", ApplicationStartupPath + "\MEDIA\Instruction Cards\" + Ref.txtDesc.Text + " " + tmpint.ToString + ".swf", True)
+                                    System.IO.File.Copy(ApplicationStartupPath + "\MEDIA\Instruction Cards\" + SelecteFile + " " + tmpint.ToString + ".swf", ApplicationStartupPath + "\MEDIA\Instruction Cards\" + ReplaceInvalidFileChars(Ref.txtDesc.Text) + " " + tmpint.ToString + ".swf", True)
                                 Catch : End Try
                             End If
                         Next
@@ -318,7 +322,7 @@ Module Module1
                 If SelecteFile = "" Then Exit Sub
 
                 Dim tmpstr As String = SelecteFile
-                Dim tmpstr2 As String = Ref.txtDesc.Text
+                Dim tmpstr2 As String = ReplaceInvalidFileChars(Ref.txtDesc.Text)
                 Dim FlyerTypes As New ArrayList
                 FlyerTypes.Add("Back")
                 FlyerTypes.Add("Front")
@@ -346,16 +350,18 @@ Module Module1
                             Catch : End Try
                         End If
                         Try
-                            System.IO.File.Copy(ApplicationStartupPath + "\MEDIA\Flyer Images\" + S + "\" + tmpstr + ".jpg", ApplicationStartupPath + "\MEDIA\Flyer Images\" + S + "\" + tmpstr2 + ".jpg")
+                            System.IO.File.Copy(ApplicationStartupPath + "\MEDIA\Flyer Images\" + S + "\" + tmpstr + ".jpg", ApplicationStartupPath + "\MEDIA\Flyer Images\" + S + "\" + tmpstr2 + ".jpg", True)
                         Catch : End Try
                     End If
                     If File.Exists(ApplicationStartupPath + "\MEDIA\Flyer Images\" + S + "\" + tmpstr + ".png") Then
                         Try
-                            System.IO.File.Copy(ApplicationStartupPath + "\MEDIA\Flyer Images\" + S + "\" + tmpstr + ".png", ApplicationStartupPath + "\MEDIA\Flyer Images\" + S + "\" + tmpstr2 + ".png")
+                            System.IO.File.Copy(ApplicationStartupPath + "\MEDIA\Flyer Images\" + S + "\" + tmpstr + ".png", ApplicationStartupPath + "\MEDIA\Flyer Images\" + S + "\" + tmpstr2 + ".png", True)
                         Catch : End Try
                     End If
                 Next
                 ArrFileMatchFiles.Clear()
+                ArrFileMatchNamesStrDictionaryDir.Clear()
+                ArrFileMatchNamesStrDictionary.Clear()
                 ArrFileMatchFilesForSearching.Clear()
                 ArrFileMatchNames.Clear()
                 ArrFileMatchNamesStr = New String() {}
@@ -520,11 +526,14 @@ Module Module1
                     Dim iBMP2 As New Bitmap(CInt(tmpbmp.Width / 4.2), CInt(tmpbmp.Height / 4.2))
                     Dim g As Graphics = Graphics.FromImage(iBMP2)
                     g.DrawImage(tmpbmp, New Rectangle(0, 0, iBMP2.Width, iBMP2.Height))
-                    If Ref.PictureBox1.Image IsNot Nothing Then
-                        Ref.PictureBox1.Image.Dispose()
-                        Ref.PictureBox1.Image = Nothing
-                    End If
-                    Ref.PictureBox1.Image = iBMP2
+                    Dim RefCtl As UserControl1 = Ref
+                    RefCtl.BeginInvoke(New MethodInvoker(Sub()
+                                                             If RefCtl.PictureBox1.Image IsNot Nothing Then
+                                                                 RefCtl.PictureBox1.Image.Dispose()
+                                                                 RefCtl.PictureBox1.Image = Nothing
+                                                             End If
+                                                             RefCtl.PictureBox1.Image = iBMP2
+                                                         End Sub))
                     g.Dispose()
                     tmpbmp.Dispose()
                     tmpbmp = Nothing
@@ -615,6 +624,7 @@ Module Module1
             End If
         Else
             Dim I As Int32
+            ArrFileMatchLastDirForSearching = Nothing
             If SafeDirectoryExists(Dir) Then
                 FindFileMatch_tmpfiles = Directory.GetFiles(Dir)
                 For I = 0 To Ubound(FindFileMatch_tmpfiles)
@@ -1012,7 +1022,8 @@ Module Module1
                 Try
                     Process.Start()
                     Process.WaitForExit()
-                Catch
+                Catch ex As Exception
+                    MsgBox("pinballx.exe could not be started: " & ex.Message, MsgBoxStyle.Exclamation, "Create video")
                 End Try
                 Try
                     Process.Dispose()
@@ -1075,7 +1086,8 @@ Module Module1
             Try
                 Process.Start()
                 Process.WaitForExit()
-            Catch
+            Catch ex As Exception
+                MsgBox("pinballx.exe could not be started: " & ex.Message, MsgBoxStyle.Exclamation, "Launch")
             End Try
             Try
                 Process.Dispose()
