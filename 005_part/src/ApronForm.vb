@@ -165,10 +165,13 @@ Public Class ApronForm
             ' Reading all the bytes first means the file handle is not held open while the bitmap
             ' decodes.
             Using strm As IO.MemoryStream = New IO.MemoryStream(IO.File.ReadAllBytes(the_file))
-                Me.the_background = New Bitmap(strm)
+                Using tmp As New Bitmap(strm)
+                    Me.the_background = New Bitmap(tmp)
+                End Using
             End Using
         Catch ex As OutOfMemoryException
             ' e.g. if we try to load a 60mb BMP file
+            Me.i_count += 1
             If Me.i_count > 10 Then
                 Me.i_count = 0
                 Try
