@@ -123,7 +123,7 @@ Public Class AudioEngine
     ''' </summary>
     Public Shared SfxPluginHandle As Integer
     ''' <summary>
-    ''' Set only by InitSfx, once BASS_SFX_Init returns without throwing.
+    ''' Set only by InitSfx, once BASS_SFX_Init returns True.
     ''' </summary>
     Public Shared SfxInitialized As Boolean = False
 
@@ -453,8 +453,8 @@ Public Class AudioEngine
     Public Const BASS_SLIDE_PAN As Integer = 4
     Public Const BASS_DATA_AVAILABLE As Integer = 0
     Public Const BASS_DATA_FFT512 As Integer = &H80000001
-    Public Const BASS_DATA_FFT1024 As Integer = &H80000001
-    Public Const BASS_DATA_FFT2048 As Integer = &H80000002
+    Public Const BASS_DATA_FFT1024 As Integer = &H80000002
+    Public Const BASS_DATA_FFT2048 As Integer = &H80000003
     Public Const BASS_DATA_FFT_INDIVIDUAL As Integer = 16
     Public Const BASS_DATA_FFT_NOWINDOW As Integer = 32
     ''' <summary>
@@ -622,8 +622,7 @@ Public Class AudioEngine
     ''' buffer is filled with up to length bytes taken from WasapiChannel.
     ''' </summary>
     Public Shared Function WasapiOutput(ByRef buffer As Byte, ByVal length As Integer, ByVal user As Integer) As Integer
-        BASS_ChannelGetData(WasapiChannel, buffer, length)
-        Return 1
+        Return BASS_ChannelGetData(WasapiChannel, buffer, length)
     End Function
 
     Public Sub WasapiNotifyProc(ByVal notify As Integer, ByVal device As Integer, ByVal user As Integer)
@@ -672,8 +671,8 @@ Public Class AudioEngine
     End Function
 
     ''' <summary>
-    ''' BASS_SFX_Init is called only until it first returns without throwing. The flag is set only
-    ''' after that, so a missing bass_sfx.dll makes this return False and the next call tries again.
+    ''' BASS_SFX_Init is called only until it first returns True. The flag is set only after that,
+    ''' so a failed init or a missing bass_sfx.dll makes this return False and the next call tries again.
     ''' </summary>
     Public Shared Function InitSfx(ByVal instance As IntPtr, ByVal window As IntPtr) As Boolean
         Dim result As Boolean
@@ -681,9 +680,10 @@ Public Class AudioEngine
             result = True
         Else
             Try
-                BASS_SFX_Init(instance, window)
-                SfxInitialized = True
-                result = True
+                If BASS_SFX_Init(instance, window) Then
+                    SfxInitialized = True
+                    result = True
+                End If
             Catch
                 result = False
             End Try
@@ -709,7 +709,7 @@ Public Class AudioEngine
     Public Declare Function BASS_WINAMP_GetFileInfoPtr Lib "bass_winamp.dll" (ByRef file As String, ByRef title As String, ByRef length As Integer) As Integer
     Public Declare Function BASS_WINAMP_InfoDlg Lib "bass_winamp.dll" (ByRef file As String, ByRef window As Integer) As Integer
     Public Declare Sub BASS_WINAMP_ConfigPlugin Lib "bass_winamp.dll" (ByVal handle As Integer, ByVal window As Integer)
-    Public Declare Sub BASS_WINAMP_AboutPlugin Lib "bass_winamp.dll" (ByVal handle As Long, ByVal window As Long)
+    Public Declare Sub BASS_WINAMP_AboutPlugin Lib "bass_winamp.dll" (ByVal handle As Integer, ByVal window As Integer)
     Public Declare Function BASS_WINAMP_StreamCreate Lib "bass_winamp.dll" (ByVal file As String, ByVal flags As Integer) As Integer
     Public Declare Function BASS_WINAMP_GetConfig Lib "bass_winamp.dll" (ByVal configOption As Integer) As Integer
     Public Declare Sub BASS_WINAMP_SetConfig Lib "bass_winamp.dll" (ByVal configOption As Integer, ByVal value As Integer)
@@ -777,11 +777,11 @@ Public Class AudioEngine
             Dim plugin As Integer = BASS_SFX_PluginCreate(pluginFile, renderWindow, width, height, 0)
             ' A result of -1 from the create call means failure. The remembered file, width and
             ' height change only for other values.
+            SfxPluginHandle = plugin
             If plugin <> -1 Then
                 sfxPluginFile = pluginFile
                 sfxWidth = width
                 sfxHeight = height
-                SfxPluginHandle = plugin
                 BASS_SFX_PluginStart(plugin)
             End If
             Return plugin
@@ -1588,7 +1588,7 @@ Public Class AudioEngine
     Public Enum TagType As Integer
         Id3v1 = 0
         Id3v2 = 1
-        Ogg = 3
+        Ogg = 2
         Ape = 4
         Wma = 5
     End Enum
@@ -1604,9 +1604,9 @@ Public Class AudioEngine
 
     Public Enum InitFlags As Integer
         None = 0
-        Mono = 1
-        Stereo = 2
-        Latency = 4
+        Mono = 2
+        Stereo = 32768
+        Latency = 256
         Device = 256
         Speakers = 2048
     End Enum
@@ -1669,14 +1669,14 @@ Public Class AudioEngine
     End Enum
 
     Public Enum SyncFlags As Integer
-        Mixtime = 536870912
-        Onetime = 1073741824
-        Thread = &H80000000
+        Mixtime = 1073741824
+        Onetime = &H80000000
+        Thread = 536870912
         None = 0
-        Position = 2
-        [End] = 1
-        Meta = 3
-        Free = 4
+        Position = 0
+        [End] = 2
+        Meta = 4
+        Free = 8
         Tags = 5
         Device = 6
         Freq = 7
@@ -1828,7 +1828,7 @@ Public Class AudioEngine
         Public Data1 As Integer
         Public Data2 As Short
         Public Data3 As Short
-        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=7)>
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=8)>
         Public Data4() As Byte
     End Structure
 
