@@ -74,10 +74,6 @@ Partial Public Class BackGlassForm
 
             cancelRequested = False
             loading = True
-
-            fitToScreen = keepAR
-
-            mediaPath = bgPath
             ' Block until the previous worker has exited, re-setting stopRequested on each 2 ms
             ' poll. The caller waits here for as long as the old playback takes to notice the
             ' flag.
@@ -91,6 +87,9 @@ Partial Public Class BackGlassForm
                 End If
 
             End If
+            fitToScreen = keepAR
+
+            mediaPath = bgPath
             Dim fExtension As String
             fExtension = StringHelper.ToLowerText(IO.Path.GetExtension(mediaPath))
 
@@ -244,7 +243,7 @@ doMP4:
             FPSInt = Convert.ToInt32((1000 / FPSInt)) - 4
 
             ReleaseRenderer(activeRenderer)
-            If Display.Visible Then Display.Visible = False
+            If Display.Visible Then Display.BeginInvoke(New System.Windows.Forms.MethodInvoker(Sub() Display.Visible = False))
             canvasSurface.ResetState()
             ' The video's frame size goes into the shared RenderState before the renderer below is
             ' built from it.
@@ -291,7 +290,7 @@ doMP4:
                             proTime = 4
                         End If
                         If proTime < 4 Then proTime = 4
-                        Threading.Thread.Sleep(7)
+                        Threading.Thread.Sleep(proTime)
                         renderSurface.Render()
                     End If
 
@@ -518,8 +517,8 @@ doImage:
                 Catch ex As Exception
 
                 End Try
-                ' Painting is enabled only for this synchronous refresh, then suppressed again, so
-                ' only this finished buffer gets drawn.
+                ' Painting is enabled for this synchronous refresh and stays enabled, so later
+                ' paints redraw this finished buffer until the next media load.
                 If Display.Visible Then
                     suppressPaint = False
 
@@ -540,7 +539,7 @@ doImage:
 
                 End If
 
-                suppressPaint = True
+                suppressPaint = False
 
                 Threading.Thread.Sleep(40)
 
@@ -638,9 +637,12 @@ skipVid:
 
             End Try
             Using imageStream As New IO.MemoryStream(IO.File.ReadAllBytes(imageFilename))
-                currentImage = New Bitmap(imageStream)
+                Using tmp As New Bitmap(imageStream)
+                    currentImage = New Bitmap(tmp)
+                End Using
             End Using
         Catch oomEx As OutOfMemoryException
+            gcCounter += 1
             If gcCounter > 10 Then
                 gcCounter = 0
                 Try
