@@ -111,7 +111,7 @@ Friend NotInheritable Class CachedTextRenderer
         If _DirectXObj.Is3D = False Then
             ' The GDI font is 1.25 pixels smaller than the requested size, while the Direct3D font
             ' height is one pixel larger.
-            _Font = New System.Drawing.Font(fontDescValue, Convert.ToSingle(fontSize - 1.25), fontStyle, GraphicsUnit.Pixel)
+            _Font = New System.Drawing.Font(fontName, Convert.ToSingle(fontSize - 1.25), fontStyle, GraphicsUnit.Pixel)
 
             Dim fontDescription As SharpDX.Direct3D9.FontDescription = New SharpDX.Direct3D9.FontDescription()
             fontDescription.Height = System.Convert.ToInt32(fontSize + 1)
@@ -193,8 +193,8 @@ Friend NotInheritable Class CachedTextRenderer
         _Chars = New System.Collections.ArrayList
 
         If _DirectXObj.Is3D = False Then
-            ' If we're using Direct3D to draw the score
-            If (IsFullScreen = True) Or (IsFullScreen = False And UseSharpDX = False) Then
+            ' The Direct3D font is needed whenever text falls through to the vector path
+            If _D3DFont2 Is Nothing Then
                 Try
                     Dim fontDescription As SharpDX.Direct3D9.FontDescription = New SharpDX.Direct3D9.FontDescription()
                     fontDescription.Height = System.Convert.ToInt32(_Font.Size + 1)
@@ -351,7 +351,6 @@ Friend NotInheritable Class CachedTextRenderer
                 ' Past 75 cached sizes it stops caching: all atlases are released and fontToDraw
                 ' ends up Nothing, so this call goes on to the vector path below.
                 If _Fonts.Count > 75 Then
-                    MessageBox.Show("")
                     _UseVector = True
 
                     For index As Integer = 0 To _Fonts.Count - 1
@@ -408,14 +407,13 @@ Friend NotInheritable Class CachedTextRenderer
             _CropToRectCache = MeasureText(text)
             _drawLayout.SetPrimaryIndex(_CropToRectCache.Width)
             _drawLayout.SetSecondaryIndex(_CropToRectCache.Height)
+            _SuspendString = text
 
             If useFixedSize Then
                 ' Width is scaled to the requested height, so a 120x30 measure at size 15 returns
                 ' 60.
                 Return Convert.ToInt32(_CropToRectCache.Width * (size / _CropToRectCache.Height) / 1)
             End If
-
-            _SuspendString = text
         End If
 
         ' The font draw below uses this sprite batch, so it has to sit between this Begin and the
