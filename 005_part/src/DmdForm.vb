@@ -70,8 +70,6 @@ Public Class DmdForm
 
             ThreadPlaying = True
 
-            DMDImage = DMD_Image
-
             ' Waits for any earlier worker before starting a new one. ThreadStop is set again on
             ' every 2 ms pass, and the loop ends only once the thread has exited and has cleared
             ' ThreadActive itself.
@@ -90,6 +88,7 @@ Public Class DmdForm
                 End If
             End If
 
+            DMDImage = DMD_Image
             ThreadStop = False
             ImageThread = Nothing
             ImageThread = New System.Threading.Thread(AddressOf RunPlaybackLoop)
@@ -258,7 +257,7 @@ Public Class DmdForm
                                     ReleaseRenderer(Renderer)
 
                                     If Display.Visible Then
-                                        Display.Visible = False
+                                        Display.BeginInvoke(New MethodInvoker(Sub() Display.Visible = False))
                                     End If
 
                                     DisplayState.ResetState()
@@ -357,7 +356,7 @@ Public Class DmdForm
                                                     ' height and the secondary index its width. The band
                                                     ' always spans the full form width and is centred
                                                     ' vertically.
-                                                    Dim Height As Integer = Convert.ToInt32(Renderer.ImageRenderSettings.GetSecondaryIndex() * (Me.Width / Renderer.ImageRenderSettings.GetPrimaryIndex()))
+                                                    Dim Height As Integer = Convert.ToInt32(Renderer.ImageRenderSettings.GetPrimaryIndex() * (Me.Width / Renderer.ImageRenderSettings.GetSecondaryIndex()))
                                                     Renderer.Draw(New Rectangle(0, Convert.ToInt32((Me.Height / 2) - (Height / 2)), Me.Width, Height), StringHelper.ColorAlpha(255))
                                                 Else
                                                     Renderer.Draw(New Rectangle(0, 0, Me.Width, Me.Height), StringHelper.ColorAlpha(255))
@@ -373,7 +372,7 @@ Public Class DmdForm
                                                     cEnd = 4
                                                 End If
 
-                                                Thread.Sleep(7)
+                                                Thread.Sleep(cEnd)
 
                                                 Me.DisplayFX.Flip()
 
@@ -642,7 +641,7 @@ Public Class DmdForm
                             If Display.Visible Then
 
                                 ' Paint draws the overlay only while ImageSet is False. It is
-                                ' cleared just for this refresh and set back to True below.
+                                ' cleared for this refresh and stays clear until the next load.
                                 ImageSet = False
 
                                 Try
@@ -664,7 +663,7 @@ Public Class DmdForm
                                 End Try
                             End If
 
-                            ImageSet = True
+                            ImageSet = False
                             Thread.Sleep(40)
 
 #End Region
@@ -761,11 +760,14 @@ StopNow:
             ' Reading the whole file into memory first means no file handle stays open once the
             ' load finishes.
             Using ms = New System.IO.MemoryStream(File.ReadAllBytes(imageFile))
-                Image1 = New System.Drawing.Bitmap(ms)
+                Using tmp As New System.Drawing.Bitmap(ms)
+                    Image1 = New System.Drawing.Bitmap(tmp)
+                End Using
             End Using
 
         Catch ex As OutOfMemoryException
             ' Image's file format is not known.
+            ReloadCurrentImageCache += 1
             If ReloadCurrentImageCache > 10 Then
                 ReloadCurrentImageCache = 0
                 Try
