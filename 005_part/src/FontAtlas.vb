@@ -233,7 +233,7 @@ Friend NotInheritable Class FontAtlas 'defines a font engine for D2D
 
                     Dim startAlpha, startRed, startGreen As Integer
                     startAlpha = alpha
-                    startRed = green
+                    startRed = red
                     startGreen = green
                     ' Each start channel is divided by 130, so the top of the gradient is nearly
                     ' transparent and dark. For example, alpha 255 becomes 2.
