@@ -26,7 +26,7 @@ Friend Interface IComStorageContainer
     Function OpenSubStorage(<[In](), MarshalAs(UnmanagedType.LPWStr)> ByVal name As String, <[In]()> ByVal priority As IComStorageContainer, <[In]()> ByVal mode As Integer, <[In]()> ByVal exclude As Integer, <[In]()> ByVal reserved As Integer, <Out()> ByRef storage As IComStorageContainer) As Integer
 
     <MethodImpl(MethodImplOptions.PreserveSig)>
-    Function CopyEntriesTo(<[In]()> ByVal excludeCount As Integer, <[In]()> ByVal excludeIids As Guid(), <[In]()> ByVal excludeNames As String(), <[In]()> ByVal destination As IComStorageContainer) As Integer
+    Function CopyEntriesTo(<[In]()> ByVal excludeCount As Integer, <[In](), MarshalAs(UnmanagedType.LPArray)> ByVal excludeIids As Guid(), <[In](), MarshalAs(UnmanagedType.LPArray, ArraySubType:=UnmanagedType.LPWStr)> ByVal excludeNames As String(), <[In]()> ByVal destination As IComStorageContainer) As Integer
 
     <MethodImpl(MethodImplOptions.PreserveSig)>
     Function MoveEntryTo(<[In](), MarshalAs(UnmanagedType.LPWStr)> ByVal name As String, <[In]()> ByVal destination As IComStorageContainer, <[In](), MarshalAs(UnmanagedType.LPWStr)> ByVal newName As String, <[In]()> ByVal flags As Integer) As Integer
@@ -50,7 +50,7 @@ Friend Interface IComStorageContainer
     Function RenameEntry(<[In](), MarshalAs(UnmanagedType.LPWStr)> ByVal oldName As String, <[In](), MarshalAs(UnmanagedType.LPWStr)> ByVal newName As String) As Integer
 
     <MethodImpl(MethodImplOptions.PreserveSig)>
-    Function SetEntryTimes(<[In](), MarshalAs(UnmanagedType.LPWStr)> ByVal name As String, <[In]()> ByVal created As ComTypes.FILETIME, <[In]()> ByVal accessed As ComTypes.FILETIME, <[In]()> ByVal modified As ComTypes.FILETIME) As Integer
+    Function SetEntryTimes(<[In](), MarshalAs(UnmanagedType.LPWStr)> ByVal name As String, <[In]()> ByRef created As ComTypes.FILETIME, <[In]()> ByRef accessed As ComTypes.FILETIME, <[In]()> ByRef modified As ComTypes.FILETIME) As Integer
 
     ''' <summary>
     ''' LPStruct passes the Guid as a pointer to it.
