@@ -164,6 +164,15 @@ Partial Public Class MainForm
                                         FrameGrabber.StopWait()
                                         FrameGrabber.InternalCleanup()
 
+                                    Else
+                                        frameGraphics.ReleaseHdc(frameDC)
+                                        frameGraphics.Dispose()
+                                        frameGraphics = Nothing
+
+                                        frame.Dispose()
+                                        frame = Nothing
+                                        FrameGrabber.StopWait()
+                                        FrameGrabber.InternalCleanup()
                                     End If
 
                                 End If
@@ -565,7 +574,7 @@ Partial Public Class MainForm
                         ' selected into it and copied onto the form.
                         FadeDC = CreateCompatibleDC(screenDC)
 
-                        DeleteDC(screenDC)
+                        ReleaseScreenDC(IntPtr.Zero, screenDC)
                         Dim hdc As IntPtr = g.GetHdc
 
                         StartTime = Environment.TickCount
@@ -580,16 +589,19 @@ Partial Public Class MainForm
                             StartTime = Environment.TickCount
 
                             tmpGraphics2.DrawImageUnscaled(tmpImage2, 0, 0)
-                            tmpGraphics2.FillRectangle(New SolidBrush(Color.FromArgb(eF, 0, 0, 0)), 0, 0, intW, intH)
+                            Using fadeBrush As New SolidBrush(Color.FromArgb(eF, 0, 0, 0))
+                                tmpGraphics2.FillRectangle(fadeBrush, 0, 0, intW, intH)
+                            End Using
 
                             ' GetHbitmap creates a new GDI bitmap on every frame, and DeleteObject
                             ' frees it after the copy. &HCC0020 is SRCCOPY.
                             Dim kv As IntPtr = tmpImage4.GetHbitmap
 
-                            SelectObject(FadeDC, kv)
+                            Dim oldBitmap As IntPtr = SelectObject(FadeDC, kv)
 
                             BitBlt(hdc, 0, 0, intW, intH, FadeDC, 0, 0, &HCC0020)
 
+                            SelectObject(FadeDC, oldBitmap)
                             DeleteObject(kv)
 
                             ElapsedTime = Environment.TickCount - StartTime
@@ -603,16 +615,17 @@ Partial Public Class MainForm
 
                         Loop While eF >= 0
 
-                        If eF > 0 Then
+                        If eF < 0 Then
 
                             tmpGraphics2.DrawImageUnscaled(tmpImage2, 0, 0)
 
                             Dim kv As IntPtr = tmpImage4.GetHbitmap
 
-                            SelectObject(FadeDC, kv)
+                            Dim oldBitmap As IntPtr = SelectObject(FadeDC, kv)
 
                             BitBlt(hdc, 0, 0, intW, intH, FadeDC, 0, 0, &HCC0020)
 
+                            SelectObject(FadeDC, oldBitmap)
                             DeleteObject(kv)
 
                         End If
@@ -623,6 +636,7 @@ Partial Public Class MainForm
 
                         tmpGraphics2.Dispose()
                         tmpImage4.Dispose()
+                        tmpMask.Dispose()
                         tmpImage2.Dispose()
                         tmpImage.Dispose()
 
@@ -653,5 +667,7 @@ Partial Public Class MainForm
     Private Function EncodeXmlApostrophes(a As String) As String
         Return Replace(Replace(StringHelper.HtmlEncode(a), "&#39;", "&apos;"), "'", "&apos;")
     End Function
+
+    Private Declare Function ReleaseScreenDC Lib "user32" Alias "ReleaseDC" (ByVal hWnd As IntPtr, ByVal hDC As IntPtr) As Integer
 
 End Class
