@@ -4,6 +4,7 @@ Partial Class MainForm
     Private Sub RunStatusSession()
         Dim device As Integer
         Dim gamexml() As MediaFileEntry = New MediaFileEntry(100000) {}
+        Dim sock As HttpSession = Nothing
 
         Try
 
@@ -33,7 +34,6 @@ Partial Class MainForm
                 Return
             End If
 
-            Dim sock As HttpSession = Nothing
             System.Threading.Thread.Sleep(50)
 
             Dim b64get As String = "id=" & StringHelper.UrlEncode(UserId) & "&requestk=1"
@@ -550,8 +550,14 @@ Partial Class MainForm
             Catch
 
             End Try
+            If sock IsNot Nothing Then
+                sock.Dispose()
+            End If
 
         Catch
+            If sock IsNot Nothing Then
+                sock.Dispose()
+            End If
             OnlineStatus = 4
         End Try
 
@@ -600,10 +606,10 @@ Partial Class MainForm
             Return False
         End If
 
-        If cposx < ltx Then
+        If cposx < 0 Then
             Return False
         End If
-        If cposy < lty Then
+        If cposy < 0 Then
             Return False
         End If
 
@@ -744,12 +750,12 @@ Partial Class MainForm
             Return False
         End If
 
-        If cposx < ltx Then
+        If cposx < 0 Then
             Return False
         End If
 
 
-        If cposy < lty Then
+        If cposy < 0 Then
             Return False
         End If
 

@@ -870,6 +870,7 @@ Partial Public Class MainForm
         oe = ""
         [of] = False
         og = False
+        Dim ownClient As Boolean = client Is Nothing
         If client Is Nothing Then
             ' Handlers are attached only to a client made here. A passed-in client needs
             ' OnUploadStringCompleted attached already, or the loop below ends only through aio,
@@ -895,6 +896,7 @@ Partial Public Class MainForm
 
         Catch
         End Try
+        If ownClient Then client.Dispose()
         If og Then
             ' Details of e.Error are not passed on; every failure surfaces as this one message.
             Throw New Exception("Upload Exception")
