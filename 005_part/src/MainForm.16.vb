@@ -126,6 +126,7 @@ Public Partial Class MainForm
                     Loop
                 Next
             Catch ex As Exception
+                StreamAborted = True
             End Try
 
         ElseIf StreamType = "pdf" Then
@@ -320,12 +321,13 @@ Public Partial Class MainForm
             End If
             If InStr(LCase(StreamSource), "http://") > 0 Then
 
+                Dim webResponse As Net.WebResponse = Nothing
                 Try
                     Dim request As Net.WebRequest = Net.WebRequest.Create(StreamSource)
                     If TypeOf request Is Net.HttpWebRequest Then
                         CType(request, Net.HttpWebRequest).UserAgent = "RalveRix"
                     End If
-                    Dim webResponse As Net.WebResponse = request.GetResponse()
+                    webResponse = request.GetResponse()
                     Dim lastModified As Date
                     Dim contentLength As Long
                     Dim downloaded As Long
@@ -360,7 +362,7 @@ Public Partial Class MainForm
                                 Else
                                     urlEnd -= 1
                                 End If
-                                StreamSource = Mid(response, urlStart, urlEnd - urlStart)
+                                StreamSource = Mid(response, urlStart, urlEnd - urlStart + 1)
                                 If InStr(LCase(StreamSource), "http://") > 0 And InStr(StreamSource, "?") > 1 Then
                                     StreamSource &= "#XsZZfQ__WiiPFD.anx"
                                 End If
@@ -371,6 +373,10 @@ Public Partial Class MainForm
                         End If
                     End If
                 Catch
+                Finally
+                    If webResponse IsNot Nothing Then
+                        webResponse.Close()
+                    End If
                 End Try
             End If
 
@@ -711,6 +717,9 @@ Public Partial Class MainForm
                     End If
                     If mediaInfo(0) <> 0.0 Then
                         videoHeight = Convert.ToInt32(videoHeight / mediaInfo(0))
+                    End If
+                    If videoWidth <= 0 Then
+                        Exit Sub
                     End If
                     Dim logoScale As Double = 640.0 / videoWidth
                     If videoHeight * logoScale > 480.0 Then
