@@ -540,7 +540,7 @@ Partial Public Class MainForm
                     Next
                 End If
             End If
-            If Directory.Exists(AppState.aqf & "\Databases\Future Pinball") Then
+            If Directory.Exists(AppState.aqf & "\Databases\Future Pinball") AndAlso IsSettingOff(SettingStore.a("FuturePinball", "Enabled", "true")) Then
                 Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Future Pinball", "*.xml")
                 For Each xmlPath As String In xmlFiles
                     Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -568,7 +568,7 @@ Partial Public Class MainForm
                     End If
                 Next
             End If
-            If Directory.Exists(AppState.aqf & "\Databases\Visual Pinball") Then
+            If Directory.Exists(AppState.aqf & "\Databases\Visual Pinball") AndAlso IsSettingOff(SettingStore.a("VisualPinball", "Enabled", "true")) Then
                 Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Visual Pinball", "*.xml")
                 For Each xmlPath As String In xmlFiles
                     Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
