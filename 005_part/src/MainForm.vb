@@ -133,7 +133,11 @@ Partial Public Class MainForm
                     AppState.CreateVideos = True
                     If LCase(args(0)) = "-createvideosall" Then
                         AppState.CreateVideosAll = True
-                        AppState.VideoFilter = args(5)
+                        If UBound(args) >= 5 Then
+                            AppState.VideoFilter = args(5)
+                        Else
+                            AppState.VideoFilter = ""
+                        End If
                         ' "-na-" in any case stands for an empty filter.
                         If LCase(AppState.VideoFilter) = "-na-" Then
                             AppState.VideoFilter = ""
