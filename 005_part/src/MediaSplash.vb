@@ -116,8 +116,8 @@ Public Class MediaSplash
 
                 If Not Me.dontUseBackglassMediaAsBackground Then
                     Try
-                        SizeOfImageFiles = CInt(System.BitConverter.ToInt64(WholeGIF.GetPropertyItem(&H5100).Value, 0) * numFrames)
                         DefaultFrameRate = (System.BitConverter.ToInt32(WholeGIF.GetPropertyItem(&H5100).Value, 0)) * 10
+                        SizeOfImageFiles = CInt(System.BitConverter.ToInt64(WholeGIF.GetPropertyItem(&H5100).Value, 0) * numFrames)
                     Catch
                     End Try
 
@@ -370,8 +370,6 @@ Public Class MediaSplash
                     ' copied to the screen.
                     DisplayOptions.AppSettings.BackgroundMediaDC = MainForm.CreateCompatibleDC(BitmapPointer2)
 
-                    MainForm.DeleteDC(BitmapPointer2)
-
                     GrFx2.ReleaseHdc(BitmapPointer2)
 
                     Dim StartTime2 As Integer = Environment.TickCount
@@ -386,7 +384,7 @@ Public Class MediaSplash
                     ' run on their own.
                     Me.DontNotifyThatFormIsReadyForOperations = True
 
-                    MainForm.SelectObject(DisplayOptions.AppSettings.BackgroundMediaDC, ImgAorg)
+                    Dim FadePrevBitmap As IntPtr = MainForm.SelectObject(DisplayOptions.AppSettings.BackgroundMediaDC, ImgAorg)
 
                     Dim fadeLevel As Integer
 
@@ -443,6 +441,7 @@ Public Class MediaSplash
                         End If
                     End If
 
+                    MainForm.SelectObject(DisplayOptions.AppSettings.BackgroundMediaDC, FadePrevBitmap)
                     MainForm.DeleteObject(ImgAorg)
 
                     'Nearest Neighbor --> best balance for us
@@ -522,7 +521,7 @@ Public Class MediaSplash
                                     ' deleted after the copy, so handles do not build up over the
                                     ' 40 s loop.
                                     ImgAorg = BitmapDest.GetHbitmap()
-                                    MainForm.SelectObject(DisplayOptions.AppSettings.BackgroundMediaDC, ImgAorg)
+                                    Dim PrevBitmapOfDC As IntPtr = MainForm.SelectObject(DisplayOptions.AppSettings.BackgroundMediaDC, ImgAorg)
 
                                     'Windows 10 HDR Tablemode-Workaround & support
 
@@ -534,6 +533,7 @@ Public Class MediaSplash
                                         MainForm.BitBlt(ImageSurface2, 0, 0, freeWidth, freeheight, DisplayOptions.AppSettings.BackgroundMediaDC, 0, 0, 13369376)
                                     End If
 
+                                    MainForm.SelectObject(DisplayOptions.AppSettings.BackgroundMediaDC, PrevBitmapOfDC)
                                     MainForm.DeleteObject(ImgAorg)
                                     'MilliSecondsPerFrame
                                     Dim nachher As Integer = Environment.TickCount - ImageZoomDelay
@@ -587,7 +587,7 @@ Public Class MediaSplash
                     NewBitmap1.Dispose()
                     brushie.Dispose()
 
-                    Me.PictureBox.Visible = False
+                    Me.PictureBox.BeginInvoke(New MethodInvoker(Sub() Me.PictureBox.Visible = False))
                 Catch
                 End Try
 
@@ -734,7 +734,7 @@ Public Class MediaSplash
                             Catch
                             End Try
 
-                            PictureBox.Visible = False
+                            PictureBox.BeginInvoke(New MethodInvoker(Sub() PictureBox.Visible = False))
 
                         End If
                     End If
