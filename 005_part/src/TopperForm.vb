@@ -46,7 +46,6 @@ Public Class TopperForm
             If Me.Visible = False Then Exit Sub
             AfterAnimation = False
             BeforeAnimation = True
-            m_workfilename = a
             If m_workthread Is Nothing = False Then
                 If m_workthread.IsAlive OrElse m_workbusy Then
                     'request to halt
@@ -63,6 +62,7 @@ Public Class TopperForm
             End If
             ' The stop request is cleared only after the old worker is gone, so the new worker
             ' does not see it and quit at once.
+            m_workfilename = a
             m_workqueued = False
             m_workthread = Nothing
             ' RunPlayback takes an Object, so this is a parameterized start; Start with no
@@ -133,7 +133,7 @@ Public Class TopperForm
                                         'success
                                         BeforeAnimation = False
                                         ReleaseRenderer(m_movieB)
-                                        If Display.Visible Then Display.Visible = False
+                                        If Display.Visible Then Display.BeginInvoke(New MethodInvoker(Sub() Display.Visible = False))
                                         m_myspr.ResetState()
                                         m_myspr.SetPrimaryIndex(m_vid.VideoWidth())
                                         m_myspr.SetSecondaryIndex(m_vid.VideoHeight())
@@ -183,7 +183,7 @@ Public Class TopperForm
                                                     End If
 
                                                     If swStop_v < 4 Then swStop_v = 4
-                                                    Thread.Sleep(7)
+                                                    Thread.Sleep(swStop_v)
                                                     m_game.Present()
                                                 End If
                                             Loop
@@ -316,16 +316,17 @@ Public Class TopperForm
                         Try : m_img.Dispose() : Catch : End Try
                         Try : m_img = Nothing : Catch : End Try
                         ' Display_Paint copies _buffer only while m_drawing is False, so it is
-                        ' lowered just for this refresh and raised again after.
-                        If Display.Visible Then
-                            m_drawing = False
-                            Try : Display.Refresh() : Catch : End Try
-                        Else
-                            Display.Visible = True
-                            m_drawing = False
-                            Try : Me.Refresh() : Catch : End Try
-                        End If
-                        m_drawing = True
+                        ' lowered for this refresh and stays low until the next load.
+                        Me.BeginInvoke(New MethodInvoker(Sub()
+                                                             If Display.Visible Then
+                                                                 m_drawing = False
+                                                                 Try : Display.Refresh() : Catch : End Try
+                                                             Else
+                                                                 Display.Visible = True
+                                                                 m_drawing = False
+                                                                 Try : Me.Refresh() : Catch : End Try
+                                                             End If
+                                                         End Sub))
 
                         Thread.Sleep(40)
                     Catch
@@ -375,7 +376,9 @@ Public Class TopperForm
             '/////-----/////-----/////-----
             'load an image as the background
             Using ms As New IO.MemoryStream(IO.File.ReadAllBytes(filename))
-                m_img = New Drawing.Bitmap(ms)
+                Using tmp As New Drawing.Bitmap(ms)
+                    m_img = New Drawing.Bitmap(tmp)
+                End Using
             End Using
         Catch ex1 As OutOfMemoryException
             ' Every 11th out-of-memory failure resets the count and forces a full collection.
