@@ -173,15 +173,17 @@ Public NotInheritable Class VideoPlayer
             Me.lastFrameTime = Long.MinValue
         End If
 
-        If Me.readyToPlay Then
-            Me.playPending = False
-            Me.mediaEngineEx.Play()
-            Me.playing = True
-        Else
-            ' The media cannot play yet, so the request is remembered and carried out by the
-            ' CanPlay handler.
-            Me.playPending = True
-        End If
+        SyncLock Me.syncRoot
+            If Me.readyToPlay Then
+                Me.playPending = False
+                Me.mediaEngineEx.Play()
+                Me.playing = True
+            Else
+                ' The media cannot play yet, so the request is remembered and carried out by the
+                ' CanPlay handler.
+                Me.playPending = True
+            End If
+        End SyncLock
 
         If Me.dxgiSurface Is Nothing Then
             ' False means no frame can be presented yet, even when a Play request was issued or
@@ -255,8 +257,7 @@ Public NotInheritable Class VideoPlayer
             Me.lastFrameTime = Long.MinValue
         End SyncLock
 
-        ' Runs outside the lock. The shared texture only changes if the engine reports a new
-        ' frame.
+        ' Runs outside the lock, and pushes the frame at the start of the media.
         Me.TransferFrame()
     End Sub
 
@@ -304,7 +305,7 @@ Public NotInheritable Class VideoPlayer
             target.c()
             target = New FrameRenderer(state, Me.renderContext, False, True)
         Else
-            If Not Me.dxgiSurface.Description.Width = Me.RawVideoSize().Width Or Not Me.dxgiSurface.Description.Height = Me.RawVideoSize().Height Then
+            If Me.dxgiSurface Is Nothing OrElse (Not Me.dxgiSurface.Description.Width = Me.RawVideoSize().Width Or Not Me.dxgiSurface.Description.Height = Me.RawVideoSize().Height) Then
                 Me.ReleaseSharedResources()
                 Me.EnsureSharedTexture(Me.RawVideoSize().Width, Me.RawVideoSize().Height)
 
@@ -376,7 +377,7 @@ Public NotInheritable Class VideoPlayer
             Me.lastFrameTime = CLng(frameTime)
             Return True
         Else
-            If Me.readyToPlay AndAlso Me.lastFrameTime = Long.MinValue And isNewFrame Then
+            If Me.readyToPlay AndAlso Me.lastFrameTime = Long.MinValue Then
                 ' Probe the first frame after playback starts.
                 Me.mediaEngineEx.TransferVideoFrame(Me.dxgiSurface, Nothing, rectangle, Nothing)
                 Me.renderContext.ayp.ImmediateContext.Flush()
@@ -536,6 +537,7 @@ Public NotInheritable Class VideoPlayer
                 Me.nativeHeight = height
                 Me.videoWidth = width
                 Me.videoHeight = height
+                Me.hasVideoInfo = True
             End If
         Catch
             ' Keep the sampled size if native size is not available yet.
@@ -703,6 +705,8 @@ Public NotInheritable Class VideoPlayer
                     Me.lastError = "Media Foundation reported a playback error while opening or decoding the source."
                     errorText = Me.lastError
                 Case MediaEngineEvent.Ended
+                    Me.restartPending = True
+                    raiseEnded = True
 
             End Select
         End SyncLock
@@ -839,7 +843,9 @@ Public NotInheritable Class VideoPlayer
         ' Safe to call more than once; the constructor also calls it on a failed start.
         If Me.disposed Then Return
 
-        Me.disposed = True
+        SyncLock Me.syncRoot
+            Me.disposed = True
+        End SyncLock
         Me.loaded = False
         Me.readyToPlay = False
         Me.playing = False
