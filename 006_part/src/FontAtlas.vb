@@ -183,7 +183,7 @@ Friend NotInheritable Class FontAtlas
 
                 If GradiantFont Then
                     Dim ir As Integer = r
-                    Dim ig As Integer = b
+                    Dim ig As Integer = g
                     Dim ib As Integer = b
 
                     ' The gradient's top colour is the target divided by 130, so each row runs
