@@ -14,7 +14,7 @@ Imports System.Runtime.InteropServices.ComTypes
     <PreserveSig()> Function OpenStream(<InAttribute()> <MarshalAs(UnmanagedType.LPWStr)> ByVal name As String, <InAttribute()> ByVal reserved1 As IntPtr, <InAttribute()> ByVal mode As Integer, <InAttribute()> ByVal reserved2 As Integer, <Out()> ByRef stream As IStream) As Integer
     <PreserveSig()> Function CreateStorage(<InAttribute()> <MarshalAs(UnmanagedType.LPWStr)> ByVal name As String, <InAttribute()> ByVal mode As Integer, <InAttribute()> ByVal reserved1 As Integer, <InAttribute()> ByVal reserved2 As Integer, <Out()> ByRef storage As IDocumentStorage) As Integer
     <PreserveSig()> Function OpenStorage(<InAttribute()> <MarshalAs(UnmanagedType.LPWStr)> ByVal name As String, <InAttribute()> ByVal priority As IDocumentStorage, <InAttribute()> ByVal mode As Integer, <InAttribute()> ByVal exclude As Integer, <InAttribute()> ByVal reserved As Integer, <Out()> ByRef storage As IDocumentStorage) As Integer
-    <PreserveSig()> Function CopyTo(<InAttribute()> ByVal excludeCount As Integer, <InAttribute()> ByVal excludeIds As Guid(), <InAttribute()> ByVal excludeNames As String(), <InAttribute()> ByVal destination As IDocumentStorage) As Integer
+    <PreserveSig()> Function CopyTo(<InAttribute()> ByVal excludeCount As Integer, <InAttribute()> <MarshalAs(UnmanagedType.LPArray)> ByVal excludeIds As Guid(), <InAttribute()> <MarshalAs(UnmanagedType.LPArray, ArraySubType:=UnmanagedType.LPWStr)> ByVal excludeNames As String(), <InAttribute()> ByVal destination As IDocumentStorage) As Integer
     <PreserveSig()> Function MoveElementTo(<InAttribute()> <MarshalAs(UnmanagedType.LPWStr)> ByVal name As String, <InAttribute()> ByVal destination As IDocumentStorage, <InAttribute()> <MarshalAs(UnmanagedType.LPWStr)> ByVal newName As String, <InAttribute()> ByVal flags As Integer) As Integer
     ''' <summary>
     ''' In transacted mode, changes become visible only after Commit. Revert discards them.
@@ -27,7 +27,7 @@ Imports System.Runtime.InteropServices.ComTypes
     <PreserveSig()> Function EnumElements(<InAttribute()> ByVal reserved1 As Integer, <InAttribute()> ByVal reserved2 As IntPtr, <InAttribute()> ByVal reserved3 As Integer, <Out()> <MarshalAs(UnmanagedType.Interface)> ByRef enumerator As Object) As Integer
     <PreserveSig()> Function DestroyElement(<InAttribute()> <MarshalAs(UnmanagedType.LPWStr)> ByVal name As String) As Integer
     <PreserveSig()> Function RenameElement(<InAttribute()> <MarshalAs(UnmanagedType.LPWStr)> ByVal oldName As String, <InAttribute()> <MarshalAs(UnmanagedType.LPWStr)> ByVal newName As String) As Integer
-    <PreserveSig()> Function SetElementTimes(<InAttribute()> <MarshalAs(UnmanagedType.LPWStr)> ByVal name As String, <InAttribute()> ByVal created As FILETIME, <InAttribute()> ByVal accessed As FILETIME, <InAttribute()> ByVal modified As FILETIME) As Integer
+    <PreserveSig()> Function SetElementTimes(<InAttribute()> <MarshalAs(UnmanagedType.LPWStr)> ByVal name As String, <InAttribute()> ByRef created As FILETIME, <InAttribute()> ByRef accessed As FILETIME, <InAttribute()> ByRef modified As FILETIME) As Integer
     ''' <summary>
     ''' LPStruct passes the Guid by pointer, as the native REFCLSID expects.
     ''' </summary>
