@@ -241,13 +241,16 @@ Partial Public Class IniFile3
                 Return False
             Else
                 'construct section's key line beginning
-                sTemp = key & "="
+                sTemp = Replace(Replace(key.ToLower, vbTab, ""), " ", "") & "="
 
                 'find the key
                 Dim y As Integer
-                ' The search runs up to and including the start index of entry x + 1. After Exit
-                ' For, x still holds the matched entry.
+                ' The search runs up to the start index of entry x + 1 and stops at the next section
+                ' header. After Exit For, x still holds the matched entry.
                 For y = lngSection To Convert.ToInt32(Me._sectionStartIndices(x + 1)) Step 1
+                    If Left(Me._keyPrefixes(y), 1) = "[" And Right(Me._keyPrefixes(y), 1) = "]" Then
+                        Exit For
+                    End If
                     If Me._keyPrefixes(y) = sTemp Then
                         'found key. place value in to array
                         Me._lines(y) = key & "=" & value
@@ -690,6 +693,7 @@ Partial Public Class IniFile3
                     oWriter.Write(String.Join(vbCrLf, Me._lines) & vbCrLf)
                     oWriter.Flush()
                     oWriter.Close()
+                    blnResult = True
                     Try
                         oWriter.Dispose()
                     Catch
@@ -705,6 +709,7 @@ Partial Public Class IniFile3
                 Catch
                     ' oWriter is Nothing when File.Create threw; these inner Try blocks absorb the
                     ' resulting exception.
+                    Me._isDirty = True
                     Try
                         oWriter.Close()
                     Catch
@@ -798,6 +803,7 @@ Partial Public Class IniFile3
             Me._sectionNameList.Add("ZZZZZZZZZ")
             Me._sectionStartIndices.Add(lngCount - 1)
             Me.SyncSectionNames()
+            blnResult = True
         End If
         Return blnResult
     End Function
@@ -822,11 +828,11 @@ Partial Public Class IniFile3
             If Me._lines(x).IndexOf("=") > 0 Then
                 If sSection <> "" Then
                     Try
-                        ' The cache key is the lowercased header plus the lowercased text before
-                        ' "=" exactly as stored. A repeated key makes Add throw, and the empty
+                        ' The cache key is the lowercased header plus the lowercased, trimmed text
+                        ' before "=". A repeated key makes Add throw, and the empty
                         ' Catch keeps the first occurrence. Keys above the first header are not
                         ' cached.
-                        Me._valueCache.Add(sSection & LCase(Mid(Me._lines(x), 1, InStr(Me._lines(x), "=") - 1)), Mid(Me._lines(x), InStr(Me._lines(x), "=") + 1))
+                        Me._valueCache.Add(sSection & LCase(Mid(Me._lines(x), 1, InStr(Me._lines(x), "=") - 1).Trim), Mid(Me._lines(x), InStr(Me._lines(x), "=") + 1))
                     Catch
                     End Try
                 End If
