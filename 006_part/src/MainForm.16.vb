@@ -120,13 +120,14 @@ Partial Public Class MainForm
             End While
 
             ' Any exception in this loop, such as an unreadable image, ends the page uploads
-            ' without setting threadCloseFlag.
+            ' and sets threadCloseFlag.
             Try
                 For fileIndex As Integer = 1 To UBound(files) + 1
                     ' Work continues only while no close is requested, demo mode is off,
                     ' threadCloseFlag is clear and the clock is within 5 seconds of dCreated. Any
                     ' other case ends the session, and the same check guards every loop below.
                     If Not CloseThreadNow AndAlso Not AppPaths.DemoMode AndAlso Not threadCloseFlag AndAlso Math.Abs(DateDiff(DateInterval.Second, dCreated, Now())) <= 5 Then
+                        dCreated = Now()
                     Else
                         threadCloseFlag = True
                         Exit Sub
@@ -203,6 +204,7 @@ Partial Public Class MainForm
 
                 Next
             Catch ex As Exception
+                threadCloseFlag = True
             End Try
 
         ElseIf ProfileHasHDVideo = "pdf" Then
@@ -310,6 +312,7 @@ Partial Public Class MainForm
                         System.Threading.Thread.Sleep(50)
                     End While
                     If Not CloseThreadNow AndAlso Not AppPaths.DemoMode AndAlso Not threadCloseFlag AndAlso Math.Abs(DateDiff(DateInterval.Second, dCreated, Now())) <= 5 Then
+                        dCreated = Now()
                     Else
                         Try
 
@@ -482,13 +485,14 @@ Partial Public Class MainForm
             End If
 
             If InStr(LCase(VideoFileToLoad), "http://") > 0 Then
+                Dim response As WebResponse = Nothing
                 Try
                     Dim server As WebRequest = WebRequest.Create(VideoFileToLoad)
                     If TypeOf server Is HttpWebRequest Then
                         'This is some contact info for the download provider
                         CType(server, HttpWebRequest).UserAgent = "RalveRix"
                     End If
-                    Dim response As WebResponse = server.GetResponse
+                    response = server.GetResponse
                     If TypeOf response Is HttpWebResponse Then
                         Dim dModified As Date = CType(response, HttpWebResponse).LastModified
                         contentLength = CType(response, HttpWebResponse).ContentLength()
@@ -535,7 +539,7 @@ Partial Public Class MainForm
                                     iPos2 -= 1
                                 End If
 
-                                VideoFileToLoad = Mid(s, iPos, (iPos2 - iPos))
+                                VideoFileToLoad = Mid(s, iPos, (iPos2 - iPos) + 1)
                                 If InStr(LCase(VideoFileToLoad), "http://") > 0 And InStr(VideoFileToLoad, "?") > 1 Then
                                     VideoFileToLoad &= "#XsZZfQ__WiiPFD.anx"
                                 End If
@@ -551,6 +555,8 @@ Partial Public Class MainForm
                     End If
 
                 Catch ex As Exception
+                Finally
+                    If response IsNot Nothing Then response.Close()
                 End Try
             End If
 
@@ -973,6 +979,7 @@ line110:
                     If videoDataLoop(0) <> 0 Then
                         videoHeight = Convert.ToInt32(videoHeight / videoDataLoop(0))
                     End If
+                    If videoWidth <= 0 Then Exit Sub
                     Dim vz4 As Double = 640 / videoWidth
                     If videoHeight * vz4 > 480 Then
                         vz4 = 480 / videoHeight
@@ -1109,6 +1116,7 @@ line110:
                     Threading.Thread.Sleep(100)
                     If MyVideoFileProcess.HasExited Then Exit For
                     If Not CloseThreadNow AndAlso Not AppPaths.DemoMode AndAlso Not threadCloseFlag AndAlso Math.Abs(DateDiff(DateInterval.Second, dCreated, Now())) <= 5 Then
+                        dCreated = Now()
                     Else
                         Try
                             MyVideoFileProcess.Kill()
@@ -1141,6 +1149,7 @@ line110:
                     While Not MyVideoFileProcess.HasExited
 
                         If Not CloseThreadNow AndAlso Not AppPaths.DemoMode AndAlso Not threadCloseFlag AndAlso Math.Abs(DateDiff(DateInterval.Second, dCreated, Now())) <= 5 Then
+                            dCreated = Now()
                         Else
                             Try
                                 MyVideoFileProcess.Kill()
@@ -1238,6 +1247,7 @@ line110:
                             End If
 
                             If Not CloseThreadNow AndAlso Not AppPaths.DemoMode AndAlso Not threadCloseFlag AndAlso Math.Abs(DateDiff(DateInterval.Second, dCreated, Now())) <= 5 Then
+                                dCreated = Now()
                             Else
                                 Try
                                     MyVideoFileProcess.Kill()
@@ -1402,6 +1412,7 @@ line110:
                         End If
 
                         If Not CloseThreadNow AndAlso Not AppPaths.DemoMode AndAlso Not threadCloseFlag AndAlso Math.Abs(DateDiff(DateInterval.Second, dCreated, Now())) <= 5 Then
+                            dCreated = Now()
                         Else
                             Try
                                 MyVideoFileProcess.Kill()
@@ -1529,6 +1540,7 @@ line110:
                     Threading.Thread.Sleep(100)
                     If MyVideoFileProcess.HasExited Then Exit For
                     If Not CloseThreadNow AndAlso Not AppPaths.DemoMode AndAlso Not threadCloseFlag AndAlso Math.Abs(DateDiff(DateInterval.Second, dCreated, Now())) <= 5 Then
+                        dCreated = Now()
                     Else
                         Try
                             MyVideoFileProcess.Kill()
@@ -1564,6 +1576,7 @@ line110:
                         While Not MyVideoFileProcess.HasExited
 
                             If Not CloseThreadNow AndAlso Not AppPaths.DemoMode AndAlso Not threadCloseFlag AndAlso Math.Abs(DateDiff(DateInterval.Second, dCreated, Now())) <= 5 Then
+                                dCreated = Now()
                             Else
                                 Try
                                     MyVideoFileProcess.Kill()
@@ -1683,6 +1696,7 @@ line110:
                             ' A chunk that gave up above has set threadCloseFlag, which ends this
                             ' loop at its first check.
                             If Not CloseThreadNow AndAlso Not AppPaths.DemoMode AndAlso Not threadCloseFlag AndAlso Math.Abs(DateDiff(DateInterval.Second, dCreated, Now())) <= 5 Then
+                                dCreated = Now()
                             Else
                                 Try
                                     MyVideoFileProcess.Kill()
