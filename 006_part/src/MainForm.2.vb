@@ -600,7 +600,7 @@ Partial Public Class MainForm
                 End If
 
             End If
-            If Directory.Exists(AppPaths.StartupPath & "\Databases\Future Pinball") Then
+            If Directory.Exists(AppPaths.StartupPath & "\Databases\Future Pinball") AndAlso IsSettingOff(_settings.GetString("FuturePinball", "Enabled", "true")) Then
 
                 For Each d As String In Directory.GetFiles(AppPaths.StartupPath & "\Databases\Future Pinball", "*.xml")
                     Dim fullfilenamepath As String = d
@@ -631,7 +631,7 @@ Partial Public Class MainForm
                     End If
                 Next
             End If
-            If Directory.Exists(AppPaths.StartupPath & "\Databases\Visual Pinball") Then
+            If Directory.Exists(AppPaths.StartupPath & "\Databases\Visual Pinball") AndAlso IsSettingOff(_settings.GetString("VisualPinball", "Enabled", "true")) Then
 
                 For Each d As String In Directory.GetFiles(AppPaths.StartupPath & "\Databases\Visual Pinball", "*.xml")
                     Dim fullfilenamepath As String = d
