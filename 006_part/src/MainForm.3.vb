@@ -257,9 +257,10 @@ Partial Public Class MainForm
 
             Return proc
         Catch
+            Return Nothing
         End Try
-        ' The Process object is returned even when Start threw, so a failed launch gives back an
-        ' unstarted object, never Nothing.
+        ' When Start throws, Nothing is returned, so a failed launch can be told apart from a
+        ' started process.
         Return proc
     End Function
 
@@ -290,6 +291,7 @@ Partial Public Class MainForm
 
             Return proc
         Catch
+            Return Nothing
         End Try
         Return proc
     End Function
