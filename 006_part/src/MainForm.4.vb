@@ -42,7 +42,8 @@ Partial Public Class MainForm
             ' Adds the HIGHDPIAWARE compatibility layer for this executable only when it is
             ' missing. The check ignores case, so a value that is already set is never rewritten.
             ' Registry errors are ignored.
-            If Not (InStr(UCase(registry.GetValue(GlobalData.RegistryContext.CurrentUser, "Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers", Application.ExecutablePath, "").ToString()), "HIGHDPIAWARE") > 0) Then registry.SetValue(GlobalData.RegistryContext.CurrentUser, "Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers", Application.ExecutablePath, "~ HIGHDPIAWARE", True)
+            Dim dpiLayers As String = registry.GetValue(GlobalData.RegistryContext.CurrentUser, "Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers", Application.ExecutablePath, "").ToString()
+            If Not (InStr(UCase(dpiLayers), "HIGHDPIAWARE") > 0) Then registry.SetValue(GlobalData.RegistryContext.CurrentUser, "Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers", Application.ExecutablePath, If(dpiLayers.Trim() = "", "~ HIGHDPIAWARE", dpiLayers.TrimEnd() & " HIGHDPIAWARE"), True)
         Catch
         End Try
         AppState.MainWindow = Me
