@@ -68,9 +68,9 @@ Partial Public Class MainForm
     End Function
     Private Sub PaintLoginBanner()
         Dim zfi As Double = Menu_Font.a(wms(wml).a, CInt(wmsu), wmf.f * 2, CInt(bbtnui.u.b() * 0.8), False, Color.White)
-        ' At 60 fps this 21.25 equals 255 / 12, so a fully opaque banner sits centred on zfi and
+        ' This 21.25 equals 255 / 12, so a fully opaque banner sits centred on zfi and
         ' lower alpha shifts it sideways.
-        zfi -= 21.25 * (60 / FrameRate)
+        zfi -= 21.25
 
         If wms(wml).b < 255 And wms(wml).c = 0 Then
             ' Scaling by 60 / FrameRate keeps the fade-in near 51 frames at 60 fps; at 30 fps each
