@@ -84,13 +84,13 @@ Partial Public Class MainForm
             If Not TryOpenDirectory(PinTemp) Then EnsureDirectory(Path.GetTempPath() & "\PinballX")
             If Not TryOpenDirectory(WheelCache) Then EnsureDirectory(WheelCache)
 
+            AppPaths.CpuCorrectCountPhysical = 1
+            AppPaths.CpuCorrectCountLogical = 1
+
             If ProgramParameters Then
                 AppPaths.CpuCorrectCountPhysical = SaveCpuInfo()
                 AppPaths.CpuCorrectCountLogical = GetProcessorCount()
             End If
-
-            AppPaths.CpuCorrectCountPhysical = 1
-            AppPaths.CpuCorrectCountLogical = 1
         End If
 
         ' On a reinit, this waits up to 1400 × 10 ms, about 14 seconds, for ourThread to end
