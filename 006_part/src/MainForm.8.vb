@@ -126,6 +126,14 @@ Partial Public Class MainForm
                                                         previewFrame = Nothing
                                                         afe.StopWait()
                                                         afe.InternalCleanup()
+                                                    Else
+                                                        previewGraphics.ReleaseHdc(previewHdc)
+                                                        previewGraphics.Dispose()
+                                                        previewGraphics = Nothing
+                                                        previewFrame.Dispose()
+                                                        previewFrame = Nothing
+                                                        afe.StopWait()
+                                                        afe.InternalCleanup()
                                                     End If
                                                 End If
                                             End If
@@ -431,21 +439,24 @@ Partial Public Class MainForm
 
                 Dim desktopDc As IntPtr = ar(IntPtr.Zero)
                 ajb = [as](desktopDc)
-                au(desktopDc)
+                ReleaseScreenDC(IntPtr.Zero, desktopDc)
                 Dim frameStart As Integer = Environment.TickCount
                 ' Alpha runs 244, 233, … down to 2, which is 23 frames. The first frame already
                 ' shows the picture slightly, and the last leaves a black overlay of 2 out of 255.
                 For alpha = 244 To 0 Step -11 ' 255 / 11 = 23.18..
                     frameStart = Environment.TickCount
                     fadeGraphics.DrawImageUnscaled(backdrop, 0, 0)
-                    fadeGraphics.FillRectangle(New SolidBrush(Color.FromArgb(alpha, 0, 0, 0)), 0, 0, areaWidth, areaHeight)
+                    Using fadeBrush As New SolidBrush(Color.FromArgb(alpha, 0, 0, 0))
+                        fadeGraphics.FillRectangle(fadeBrush, 0, 0, areaWidth, areaHeight)
+                    End Using
                     ' GetHbitmap creates a new GDI bitmap every frame, and the caller owns it. It
                     ' is passed to aq after the copy so that one per frame does not pile up.
                     Dim frameBitmap As IntPtr = fadeFrame.GetHbitmap()
-                    av(ajb, frameBitmap)
+                    Dim oldBitmap As IntPtr = av(ajb, frameBitmap)
 
                     ax(screenHdc, 0, 0, areaWidth, areaHeight, ajb, 0, 0, &HCC0020)
 
+                    av(ajb, oldBitmap)
                     aq(frameBitmap)
                     elapsed = Environment.TickCount - frameStart
                     ' Each frame is padded to 16 ms, and frames that take longer are not delayed.
@@ -453,13 +464,14 @@ Partial Public Class MainForm
                     If elapsed < 16 Then Threading.Thread.Sleep(16 - elapsed) '//' 60fps
                     gb()
                 Next
-                If alpha > 0 Then '//' Left over delay
+                If alpha <> 0 Then '//' Left over delay
                     fadeGraphics.DrawImageUnscaled(backdrop, 0, 0)
                     Dim frameBitmap As IntPtr = fadeFrame.GetHbitmap()
-                    av(ajb, frameBitmap)
+                    Dim oldBitmap As IntPtr = av(ajb, frameBitmap)
 
                     ax(screenHdc, 0, 0, areaWidth, areaHeight, ajb, 0, 0, &HCC0020)
 
+                    av(ajb, oldBitmap)
                     aq(frameBitmap)
 
                 End If
@@ -471,6 +483,7 @@ Partial Public Class MainForm
                 fadeGraphics.Dispose()
                 fadeFrame.Dispose()
                 backdrop.Dispose()
+                backdropCopy.Dispose()
                 picture.Dispose()
 
                 Return
@@ -495,4 +508,5 @@ Partial Public Class MainForm
         Return TextHelper.ag(TextHelper.ag(TextHelper.t(value), "&#39;", "&apos;"), "'", "&apos;")
     End Function
 
+    Private Declare Function ReleaseScreenDC Lib "user32" Alias "ReleaseDC" (ByVal hWnd As IntPtr, ByVal hDC As IntPtr) As Integer
 End Class
