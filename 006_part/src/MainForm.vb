@@ -139,7 +139,7 @@ Partial Public Class MainForm
                         AppPaths.CreateVideos = True
                         If LCase(args(0)) = "-createvideosall" Then
                             AppPaths.CreateVideosAll = True
-                            AppPaths.CreateVideosAllCommand = args(5)
+                            If UBound(args) >= 5 Then AppPaths.CreateVideosAllCommand = args(5) Else AppPaths.CreateVideosAllCommand = ""
                             ' "-na-" stands for an empty command.
                             If LCase(AppPaths.CreateVideosAllCommand) = "-na-" Then AppPaths.CreateVideosAllCommand = ""
                             ' The pfalse, bfalse, dfalse and tfalse flags may appear anywhere in
