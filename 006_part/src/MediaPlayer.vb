@@ -167,8 +167,8 @@ Public NotInheritable Class MediaPlayer
         Me.CreateEngine()
         Me.ReleaseTextures()
         ' The reader sizes the shared texture before Load, so the first transfer already has a
-        ' target. _hasVideoInfo is set only inside ReadSourceInfo, so if the reader fails,
-        ' TransferFrame returns False for this source.
+        ' target. _hasVideoInfo is set by ReadSourceInfo, and again when the engine reports the
+        ' native size, so a source the reader fails on is shown once its metadata loads.
         Me.ReadSourceInfo(normalized)
 
         Dim width As Integer = Me._width
@@ -257,15 +257,17 @@ Public NotInheritable Class MediaPlayer
             Me._lastFrameTime = Long.MinValue
         End If
 
-        If Me._isReady Then
-            Me._playPending = False
-            Me._engineEx.Play()
-            Me._isPlaying = True
-        Else
-            ' If the engine is not ready yet, the play is queued, and the CanPlay handler starts
-            ' it.
-            Me._playPending = True
-        End If
+        SyncLock Me._syncLock
+            If Me._isReady Then
+                Me._playPending = False
+                Me._engineEx.Play()
+                Me._isPlaying = True
+            Else
+                ' If the engine is not ready yet, the play is queued, and the CanPlay handler starts
+                ' it.
+                Me._playPending = True
+            End If
+        End SyncLock
 
         If Me._dxgiSurface Is Nothing Then
             If Me._width <= 0 OrElse Me._height <= 0 Then
@@ -332,7 +334,7 @@ Public NotInheritable Class MediaPlayer
             options.SetOffsetY(Me.FrameSize().Height)
             surface.c()
             surface = New DisplaySurface(options, Me._context, False, True)
-        ElseIf Me._dxgiSurface.Description.Width <> Me.FrameSize().Width Or Me._dxgiSurface.Description.Height <> Me.FrameSize().Height Then
+        ElseIf Me._dxgiSurface Is Nothing OrElse (Me._dxgiSurface.Description.Width <> Me.FrameSize().Width Or Me._dxgiSurface.Description.Height <> Me.FrameSize().Height) Then
             Me.ReleaseTextures()
             Me.EnsureSharedTexture(Me.FrameSize().Width, Me.FrameSize().Height)
             Dim options As New RenderOptions()
@@ -385,7 +387,7 @@ Public NotInheritable Class MediaPlayer
             Me._context.auc.ImmediateContext.Flush()
             Me._lastFrameTime = pts
             Return True
-        ElseIf (Me._isReady AndAlso Me._lastFrameTime = Long.MinValue) And frameTaken Then
+        ElseIf Me._isReady AndAlso Me._lastFrameTime = Long.MinValue Then
             Me._engineEx.TransferVideoFrame(Me._dxgiSurface, Nothing, rect, Nothing)
             Me._context.auc.ImmediateContext.Flush()
             Me._lastFrameTime = 0L
@@ -535,6 +537,7 @@ Public NotInheritable Class MediaPlayer
                     Me._nativeHeight = nativeHeight
                     Me._width = nativeWidth
                     Me._height = nativeHeight
+                    Me._hasVideoInfo = True
                 End If
             Catch
             End Try
@@ -698,6 +701,8 @@ Public NotInheritable Class MediaPlayer
                     Me._errorMessage = "Media Foundation reported a playback error while opening or decoding the source."
                     errorText = Me._errorMessage
                 Case MediaEngineEvent.Ended
+                    Me._needsRewind = True
+                    ended = True
             End Select
 
         End SyncLock
@@ -809,7 +814,9 @@ Public NotInheritable Class MediaPlayer
         End If
         ' The flag is set first so that engine callbacks arriving during teardown return early.
         ' The engine is released before the textures it writes into.
-        Me._disposed = True
+        SyncLock Me._syncLock
+            Me._disposed = True
+        End SyncLock
         Me._isOpened = False
         Me._isReady = False
         Me._isPlaying = False
