@@ -148,8 +148,8 @@ Partial Public Class MediaSplashForm
                     ' entry becomes XDelay, the fallback for frames whose own delay is 0.
                     Try
                         Dim loadingimageFrames() As Byte = img.GetPropertyItem(&H5100).Value
-                        MaxFramesAllowed = Convert.ToInt32((BitConverter.ToInt64(loadingimageFrames, 0) * FCount))
                         XDelay = BitConverter.ToInt32(img.GetPropertyItem(&H5100).Value, 0) * 10
+                        MaxFramesAllowed = Convert.ToInt32((BitConverter.ToInt64(loadingimageFrames, 0) * FCount))
                     Catch
                     End Try
 
@@ -373,7 +373,6 @@ Partial Public Class MediaSplashForm
                         ' it just before the blit.
                         AppState.AppState2.CW_INTERNAL = MainForm.CreateCompatibleDC(XteD)
 
-                        MainForm.DeleteDC(XteD)
                         FadeOut.ReleaseHdc(XteD)
 
 
@@ -392,7 +391,7 @@ Partial Public Class MediaSplashForm
                         ' before the fade is drawn.
                         LoadedClosed = True
 
-                        MainForm.SelectObject(AppState.AppState2.CW_INTERNAL, XDDD)
+                        Dim FadeOldBmp As IntPtr = MainForm.SelectObject(AppState.AppState2.CW_INTERNAL, XDDD)
 
                         If GifFile = False Then
                             For XFade = 244 To 0 Step SelectedSpeed
@@ -449,6 +448,7 @@ Partial Public Class MediaSplashForm
 
                         ' Every GetHbitmap creates a new GDI bitmap that must be deleted after its
                         ' blit, or a GDI handle leaks per frame.
+                        MainForm.SelectObject(AppState.AppState2.CW_INTERNAL, FadeOldBmp)
                         MainForm.DeleteObject(XDDD)
 
                         ' After the fade, the per-frame redraw uses the fastest settings.
@@ -545,7 +545,7 @@ Partial Public Class MediaSplashForm
 
                                     XDDD = FadeFX.GetHbitmap
 
-                                    MainForm.SelectObject(AppState.AppState2.CW_INTERNAL, XDDD)
+                                    Dim OldBmp As IntPtr = MainForm.SelectObject(AppState.AppState2.CW_INTERNAL, XDDD)
 
                                     If Not (TargetWidth = BigScreenWidth) Then
                                         ' 0xCC0020 is the GDI plain source-copy raster operation.
@@ -555,6 +555,7 @@ Partial Public Class MediaSplashForm
                                     End If
 
 
+                                    MainForm.SelectObject(AppState.AppState2.CW_INTERNAL, OldBmp)
                                     MainForm.DeleteObject(XDDD)
 
                                     ' Sleeps only the part of the frame delay not already spent
@@ -633,7 +634,7 @@ GOTORLOOP:
                         FadeOut.Dispose()
                         FadeFX.Dispose()
                         FadeIn.Dispose()
-                        MediaBox.Visible = False
+                        MediaBox.BeginInvoke(New MethodInvoker(Sub() MediaBox.Visible = False))
 
                     Catch
 
@@ -787,7 +788,7 @@ GOTORLOOP:
                             End Try
 
 
-                            MediaBox.Visible = False
+                            MediaBox.BeginInvoke(New MethodInvoker(Sub() MediaBox.Visible = False))
 
                         End If
                     End If
@@ -966,7 +967,7 @@ GOTORLOOP:
                     End Try
 
 
-                    MediaBox.Visible = False
+                    MediaBox.BeginInvoke(New MethodInvoker(Sub() MediaBox.Visible = False))
 
                 End If
             End If
