@@ -102,7 +102,7 @@ Partial Friend NotInheritable Class SpriteTextRenderer
         If Me._context.avb = False Then
             ' The GDI font is 1.25 px smaller while the hardware font is 1 px taller, e.g. size 16
             ' gives 14.75 and 17.
-            Me.c = New System.Drawing.Font(fontName, Convert.ToSingle(size - 1.25), style, System.Drawing.GraphicsUnit.Pixel)
+            Me.c = New System.Drawing.Font(faceName, Convert.ToSingle(size - 1.25), style, System.Drawing.GraphicsUnit.Pixel)
 
             Dim fontDescription As New SharpDX.Direct3D9.FontDescription()
             fontDescription.Height = System.Convert.ToInt32(size + 1.0F)
@@ -181,9 +181,9 @@ Partial Friend NotInheritable Class SpriteTextRenderer
 
         If Me._context.avb = False Then
 
-            ' The hardware font is left unset only when smoothing is off and a single atlas is
-            ' requested.
-            If (_smoothFont = True) Or ((_smoothFont = False) And (singleAtlas = False)) Then
+            ' The hardware font is always created, since heights at or above the atlas cutoff
+            ' draw through it even when a single atlas is requested.
+            If Me._dxFont Is Nothing Then
                 Try
                     Dim fontDescription As New SharpDX.Direct3D9.FontDescription()
                     ' The hardware height comes from the GDI font size, e.g. size 16 gives 14.75,
@@ -315,7 +315,6 @@ Partial Friend NotInheritable Class SpriteTextRenderer
                 ' From the 76th distinct height on, atlases are dropped and smoothing is switched
                 ' on for good, so later calls never enter this branch again.
                 If Me._atlases.Count > 75 Then
-                    System.Windows.Forms.MessageBox.Show("")
                     Me._smoothFont = True
                     ' Count is read once before the loop, so removing index 0 on each pass empties
                     ' the list.
@@ -373,6 +372,7 @@ nextstep:
             If freeScale = True Then
                 ' Width scaled to the requested height without drawing, e.g. a 120x20 measure at
                 ' height 30 returns 180.
+                Me._lastDrawnText = text
                 Return Convert.ToInt32(((Me.awo.Width * (height / Me.awo.Height)) / 1.0F))
             Else
                 ' awo now holds the metrics of _lastDrawnText; anything that changes one must
