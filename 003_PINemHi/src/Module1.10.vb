@@ -294,12 +294,12 @@ Partial Module Module1
 					Case 12
 						Ibuf = "DEC"
 				End Select
-				' Hours 13 to 23 become 1 to 11 PM. Hours 0 and 12 are printed as they are, with
-				' AM.
-				If I(4) > 12 Then
-					I(4) = I(4) - 12
+				' Hours 12 to 23 print as 12 PM and 1 to 11 PM, hour 0 as 12 AM.
+				If I(4) >= 12 Then
+					If I(4) > 12 Then I(4) = I(4) - 12
 					AMPM = " PM"
 				Else
+					If I(4) = 0 Then I(4) = 12
 					AMPM = " AM"
 				End If
 				If I(5) < 10 Then
@@ -619,10 +619,11 @@ Partial Module Module1
 					Case 12
 						Ibuf = "DEC"
 				End Select
-				If I(4) > 12 Then
-					I(4) = I(4) - 12
+				If I(4) >= 12 Then
+					If I(4) > 12 Then I(4) = I(4) - 12
 					AMPM = " PM"
 				Else
+					If I(4) = 0 Then I(4) = 12
 					AMPM = " AM"
 				End If
 				If I(5) < 10 Then

@@ -98,11 +98,13 @@ outstring = "DEC"
 End Select 'switch month output
 
 Dim minline As String: minline = " AM"
-' Only hours 13 and up become PM. 12 prints as 12 AM and 0 prints as 0 AM. score(4) is changed in
+' Hours 12 to 23 print as 12 PM and 1 to 11 PM, hour 0 as 12 AM. score(4) is changed in
 ' place, which only affects this pass because the next pass reads it again.
-If score(4) > 12 Then
-score(4) = score(4) - 12
+If score(4) >= 12 Then
+If score(4) > 12 Then score(4) = score(4) - 12
 minline = " PM"
+ElseIf score(4) = 0 Then
+score(4) = 12
 End If
 Dim minchar As String: minchar = ""
 ' Pads the minute to two digits so that 5 prints as ":05".
@@ -226,9 +228,11 @@ outstring = "DEC"
 End Select 'switch month output
 
 Dim minline As String: minline = " AM"
-If score(4) > 12 Then
-score(4) = score(4) - 12
+If score(4) >= 12 Then
+If score(4) > 12 Then score(4) = score(4) - 12
 minline = " PM"
+ElseIf score(4) = 0 Then
+score(4) = 12
 End If
 Dim minchar As String: minchar = ""
 If score(5) < 10 Then
