@@ -340,7 +340,7 @@ Partial Class MainForm
                                                         activeCommand.Action = ""
                                                         If MediaThread IsNot Nothing Then
                                                             While MediaThread.IsAlive = True
-                                                                CancelMediaUpload = True
+                                                                StopStreaming = True
                                                                 System.Threading.Thread.Sleep(10)
                                                             End While
                                                         End If
@@ -483,12 +483,13 @@ Partial Class MainForm
                                                     Dim dll As String
                                                     If MediaThread IsNot Nothing Then
                                                         While MediaThread.IsAlive = True
-                                                            CancelMediaUpload = True
+                                                            StopStreaming = True
                                                             System.Threading.Thread.Sleep(10)
                                                         End While
                                                     End If
                                                     MediaThread = Nothing
-                                                    CancelMediaUpload = False
+                                                    StopStreaming = False
+                                                    StreamAborted = False
                                                     StreamSessionId = SessionKey
                                                     dll = dat(3)
                                                     Dim dlsp() As String = StringHelper.SplitText(dll, "@@-@@")

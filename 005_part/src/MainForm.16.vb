@@ -80,6 +80,7 @@ Public Partial Class MainForm
                         StreamAborted = True
                         Exit Sub
                     End If
+                    startTime = Now
                     Dim original As New Bitmap(files(page - 1))
                     Dim ratio As Double = 1920.0 / original.Width
                     If original.Height * ratio > 1080.0 Then ratio = 1080.0 / original.Height
@@ -210,6 +211,7 @@ Public Partial Class MainForm
                             StreamAborted = True
                             Exit Sub
                         End If
+                        startTime = Now
                         Threading.Thread.Sleep(500)
                         inputFile = File.Open(Path.GetTempPath() & "gxonlinesegmented\gxtmp" & page.ToString & ".png", FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                         ReDim buffer(Convert.ToInt32(inputFile.Length - 1))
@@ -840,6 +842,7 @@ Public Partial Class MainForm
                         StreamAborted = True
                         Exit Sub
                     End If
+                    startTime = Now
                 Next
 
                 If File.Exists(currentSegment) Then
@@ -863,6 +866,7 @@ Public Partial Class MainForm
                             StreamAborted = True
                             Exit Sub
                         End If
+                        startTime = Now
 
                         If File.Exists(nextSegment) Then
                             readCount = 0
@@ -944,6 +948,7 @@ Public Partial Class MainForm
                                 StreamAborted = True
                                 Exit Sub
                             End If
+                            startTime = Now
 
                             inputFile = File.Open(outputFile & ".m3u8", FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                             ReDim buffer(Convert.ToInt32(inputFile.Length - 1))
@@ -1086,6 +1091,7 @@ Public Partial Class MainForm
                             StreamAborted = True
                             Exit Sub
                         End If
+                        startTime = Now
 
                         inputFile = File.Open(outputFile & ".m3u8", FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                         ReDim buffer(Convert.ToInt32(inputFile.Length - 1))
@@ -1188,6 +1194,7 @@ Public Partial Class MainForm
                         StreamAborted = True
                         Exit Sub
                     End If
+                    startTime = Now
                 Next
                 Try
                     If File.Exists(outputFile) Then
@@ -1211,6 +1218,7 @@ Public Partial Class MainForm
                                 StreamAborted = True
                                 Exit Do
                             End If
+                            startTime = Now
                             If streamPosition + 40002 < inputFile.Length Then
                                 ReDim buffer(153605)
                                 chunkSize = 34 * 1024
@@ -1297,6 +1305,7 @@ Public Partial Class MainForm
                                     Exit Do
                                 End Try
                             End If
+                            startTime = Now
                             ReDim buffer(153605)
                             chunkSize = 70 * 1024
                             readCount = 0

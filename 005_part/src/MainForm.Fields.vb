@@ -184,7 +184,6 @@ Partial Public Class MainForm
     Private bWaitForPinballFX2 As Boolean
     Private bWaitForPinballFX3 As Boolean
     Private CacheFadeImage As Boolean
-    Private CancelMediaUpload As Boolean
     Private CaptureCancelled As Boolean
     Private CaptureFailureCount As Integer
     Private CECArr As String()

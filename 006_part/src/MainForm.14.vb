@@ -339,7 +339,7 @@ Partial Public Class MainForm
 
                                                         If vGameWatcherThread Is Nothing = False Then
                                                             Do While vGameWatcherThread.IsAlive = True
-                                                                vGameWatcherThreadDoExit = True
+                                                                CloseThreadNow = True
                                                                 Thread.Sleep(10)
                                                             Loop
                                                         End If
@@ -489,13 +489,14 @@ Partial Public Class MainForm
 
                                                         If vGameWatcherThread Is Nothing = False Then
                                                             Do While vGameWatcherThread.IsAlive = True
-                                                                vGameWatcherThreadDoExit = True
+                                                                CloseThreadNow = True
                                                                 Thread.Sleep(10)
                                                             Loop
                                                         End If
 
                                                         vGameWatcherThread = Nothing
-                                                        vGameWatcherThreadDoExit = False
+                                                        CloseThreadNow = False
+                                                        threadCloseFlag = False
 
                                                         vGameWatcherThreadSession = sCODE_STEAM_VERIF
 
