@@ -1,7 +1,7 @@
 Partial Public Class MainForm : Inherits Form
 
     ''' <summary>
-    ''' Failed starts are swallowed: the unstarted Process is returned instead of an exception. With
+    ''' Failed starts are swallowed: Nothing is returned instead of an exception. With
     ''' wait True the call blocks until the program exits and returns an object already disposed.
     ''' </summary>
     Private Function LaunchProcess(ByVal path As String, ByVal file As String, ByVal hide As Boolean, ByVal args As String, ByVal wait As Boolean) As Process
@@ -23,7 +23,7 @@ Partial Public Class MainForm : Inherits Form
                 Return cmdProcess
             End If
         Catch
-            Return cmdProcess
+            Return Nothing
         End Try
         Return cmdProcess
     End Function
@@ -49,7 +49,7 @@ Partial Public Class MainForm : Inherits Form
                 Return cmdProcess
             End If
         Catch
-            Return cmdProcess
+            Return Nothing
         End Try
         Return cmdProcess
     End Function
