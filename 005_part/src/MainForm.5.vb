@@ -61,11 +61,12 @@ Partial Public Class MainForm
 
         Try
             ' The compatibility layer value is keyed by the full executable path and matched
-            ' case-insensitively. When the flag is absent, the whole value is replaced by "~
-            ' HIGHDPIAWARE", so other layer flags stored for this path are not kept. Writing under
+            ' case-insensitively. When the flag is absent, it is appended, keeping the other layer
+            ' flags stored for this path, or the value becomes "~ HIGHDPIAWARE". Writing under
             ' LocalMachine normally needs elevation, and a failure here is ignored.
-            If InStr(UCase(RegistryTool.GetRegValue(RegistryAccess2.RegistryRoots.LocalMachine, "Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers", Application.ExecutablePath, "").ToString), "HIGHDPIAWARE") <= 0 Then
-                RegistryTool.SetRegValue(RegistryAccess2.RegistryRoots.LocalMachine, "Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers", Application.ExecutablePath, "~ HIGHDPIAWARE", True)
+            Dim layers As String = RegistryTool.GetRegValue(RegistryAccess2.RegistryRoots.LocalMachine, "Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers", Application.ExecutablePath, "").ToString
+            If InStr(UCase(layers), "HIGHDPIAWARE") <= 0 Then
+                RegistryTool.SetRegValue(RegistryAccess2.RegistryRoots.LocalMachine, "Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers", Application.ExecutablePath, If(layers.Trim = "", "~ HIGHDPIAWARE", layers.TrimEnd & " HIGHDPIAWARE"), True)
             End If
         Catch
         End Try
