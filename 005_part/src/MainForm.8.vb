@@ -74,10 +74,10 @@ Partial Public Class MainForm
 
     Private Sub DrawLoggedInNotice()
         Dim Height As Double = MODEL.MeasureText(LoginTextList(DMDTLogin).Text, CSng(CInt(TextAreaWidth)), CSng(DisplaySettings.Height * 2), CSng(CInt(RowImage.Bounds.Height() * 0.8)), False, Color.White)
-        ' Height serves as the text width for horizontal centring below. At 60 FPS this subtracts
-        ' 21.25, and the fade-in term adds back TextR / 12, which is 21.25 at 255. The text
-        ' therefore slides left until it is centred at full opacity.
-        Height -= (21.25 * (60 / GameDisplay_FPS))
+        ' Height serves as the text width for horizontal centring below. This subtracts 21.25,
+        ' and the fade-in term adds back TextR / 12, which is 21.25 at 255. The text therefore
+        ' slides left until it is centred at full opacity.
+        Height -= (21.25)
 
         ' TextTime = 0 marks the fade-in phase. Afterwards it holds the tick at which TextR
         ' reached 255.
