@@ -605,7 +605,7 @@ Partial Public Class MainForm
         Else
             FM_GestureProtection = True
 
-            If DisplaySettings.RemoteDelay = True OrElse dir1 < dir1l OrElse dir2 < dir2l _
+            If DisplaySettings.RemoteDelay = True OrElse dir1 < 0 OrElse dir2 < 0 _
         OrElse dir2 < dir2w / 4 OrElse dir2 > dir2w * 0.8 Then Return False
 
 
@@ -733,7 +733,7 @@ Partial Public Class MainForm
         Else
             FM_GestureProtectionA = True
 
-            If DisplaySettings.RemoteDelay = True OrElse dir1 < dir1l OrElse dir2 < dir2l _
+            If DisplaySettings.RemoteDelay = True OrElse dir1 < 0 OrElse dir2 < 0 _
            OrElse Not (dir2 > dir2w * 0.8) Then Return False
 
 
