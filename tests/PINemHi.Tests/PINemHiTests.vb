@@ -110,4 +110,17 @@ Public Class PINemHiTests
         Dim output As String = Run(file).Replace(vbCr, "")
         Assert.Contains("BUY-IN HIGHEST SCORES" & vbLf & "1) XYZ           500,000", output)
     End Sub
+
+    <Fact> Public Sub LapTimeOfAFreshFilePrints()
+        Dim output As String = Run("""" & WriteFile("andretti.nv", 8192) & """")
+        Assert.Contains("LAP TIME RECORD", output)
+        Assert.Contains("0.00", output)
+        Assert.Contains("HIGHEST BALL SCORE", output)
+    End Sub
+
+    ' afm_113: the ruler of the universe's hour at offset 7417, stored 0 to 23.
+    <Fact> Public Sub NoonAndMidnightPrintAsTwelve()
+        Assert.Contains("0 0, 0 12:00 AM", Run("""" & WriteFile("afm_113.nv", 8192) & """"))
+        Assert.Contains("0 0, 0 12:00 PM", Run("""" & WriteFile("afm_113.nv", 8192, 7417, New Byte() {12}) & """"))
+    End Sub
 End Class
