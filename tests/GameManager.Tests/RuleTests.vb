@@ -43,4 +43,16 @@ Public Class RuleTests
                    End Sub)
     End Sub
 
+    <Fact>
+    Public Sub IpdbLineWithoutRatingIsKeptWithAnEmptyRating()
+        AppRun.Run(Sub(R)
+                       File.AppendAllText(R.AppDir & "/Databases/IPDB List.txt", "Funhouse|||Williams|||1990|||SS" & vbCrLf)
+                       ' An earlier start in this process trims the list to its lines.
+                       ReDim IPDBList(7000)
+                       R.Start()
+                       Assert.Equal("Funhouse", IPDBList(4).Name)
+                       Assert.Equal("", IPDBList(4).Rating)
+                   End Sub)
+    End Sub
+
 End Class
