@@ -41,4 +41,12 @@ Public Class MainSwitchTests
         Assert.True(AppState.CommandOption)
     End Sub
 
+    <Fact>
+    Public Sub CreateVideosAll_WithoutAListTakesEveryTable()
+        MainForm.Main(New String() {"-createvideosall", "Visual Pinball", "90", "Attack from Mars", "Yes"})
+
+        Assert.True(AppState.CreateVideosAll)
+        Assert.Equal("", AppState.VideoFilter)
+    End Sub
+
 End Class

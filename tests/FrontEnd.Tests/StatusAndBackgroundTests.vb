@@ -248,6 +248,25 @@ Public Class StatusAndBackgroundTests
         Assert.Equal("800", New IniFile3(Path.Combine(run.folder, "config", "PinballX.ini")).GetString("Display", "WindowWidth", ""))
     End Sub
 
+    ' Sent settings go through ParseText and SetValue: a key with a space is changed in place, a
+    ' new key lands in its own section and not on the next one's first line, and a key written with
+    ' spaces around "=" is found.
+    <Fact>
+    Public Sub SentSettings_ChangeOnlyTheirOwnSectionsKeys()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".ini")
+        IO.File.WriteAllText(file, "[Display]" & vbCrLf & "My Key=1" & vbCrLf & "Speed = 5" & vbCrLf & "[VisualPinball]" & vbCrLf & "Enabled=True" & vbCrLf)
+        Dim ini As New IniFile3(file)
+        Assert.Equal("5", ini.GetString("Display", "Speed", ""))
+        ini.ParseText("[Display]" & vbCrLf & "My Key=2" & vbCrLf & "Enabled=False" & vbCrLf)
+        ini.Save()
+
+        Dim saved As New IniFile3(file)
+        Assert.Equal("2", saved.GetString("Display", "My Key", ""))
+        Assert.Equal("False", saved.GetString("Display", "Enabled", ""))
+        Assert.Equal("True", saved.GetString("VisualPinball", "Enabled", ""))
+        IO.File.Delete(file)
+    End Sub
+
     <Fact>
     Public Sub RemotePlayGame_PlaysTheChosenTable()
         RunWithServer("ping=1", "ok||1||playgame||3", "status=In", "cleared||1||exitapp||")
