@@ -360,14 +360,11 @@ Public NotInheritable Class VideoPlayer
         ' The transfer fills the full video size, so dxgiSurface must be at least videoWidth by
         ' videoHeight.
         Dim rectangle As SharpDX.Rectangle = New SharpDX.Rectangle(0, 0, Me.videoWidth, Me.videoHeight)
-        Dim isNewFrame As Boolean = False
         Dim frameTime As Long = 0
 
         ' OnVideoStreamTick returns True only when a frame newer than the last transferred one is
         ' available. On False the shared texture keeps its previous frame.
         If Me.mediaEngineEx.OnVideoStreamTick(frameTime) Then
-            isNewFrame = True
-
             Me.mediaEngineEx.TransferVideoFrame(Me.dxgiSurface, Nothing, rectangle, Nothing)
 
             ' Flushing submits the Direct3D11 copy so the frame is in the shared texture before

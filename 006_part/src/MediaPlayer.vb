@@ -376,11 +376,9 @@ Public NotInheritable Class MediaPlayer
         End If
 
         Dim rect As New SharpDX.Rectangle(0, 0, Me._width, Me._height)
-        Dim frameTaken As Boolean = False
         Dim pts As Long = 0L
         ' OnVideoStreamTick returns True only when a new frame is due, and it sets pts.
         If Me._engineEx.OnVideoStreamTick(pts) Then
-            frameTaken = True
             Me._engineEx.TransferVideoFrame(Me._dxgiSurface, Nothing, rect, Nothing)
             ' Flushing submits the Direct3D 11 writes to the shared texture before the Direct3D 9
             ' side reads it.
