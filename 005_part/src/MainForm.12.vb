@@ -15,7 +15,7 @@ Partial Public Class MainForm
             MenuItems(0).Command = "PLAY"
             ' The alternate play entry needs all of these: the visualpinball system, the
             ' EnableAltExe flag, and both an alternate executable and its parameters set.
-            If LCase(gameList(SelectedIndex).SystemName) = "visualpinball" AndAlso IsSettingOff(SettingStore.ReadValue("visualpinball", "EnableAltExe", "")) AndAlso SettingStore.ReadValue("visualpinball", "AltExecutable", "") <> "" AndAlso SettingStore.ReadValue("visualpinball", "AltParameters", "") <> "" Then
+            If LCase(gameList(SelectedIndex).SystemName) = "visualpinball" AndAlso IsSettingOn(SettingStore.ReadValue("visualpinball", "EnableAltExe", "")) AndAlso SettingStore.ReadValue("visualpinball", "AltExecutable", "") <> "" AndAlso SettingStore.ReadValue("visualpinball", "AltParameters", "") <> "" Then
                 itemIndex += 1
                 MenuItems(itemIndex).Caption = Labels.PlayAlternate
                 MenuItems(itemIndex).Command = "PLAYALT"
@@ -255,11 +255,11 @@ Partial Public Class MainForm
                     End If
                 Else
                     If InputState.IsPressed(InputState.KeyAction.ExitMenu) OrElse IsExitGestureActivated() OrElse AbortMonitor.IsTriggered(AbortMonitor.InputAction.ExitMenu) Then
-                        If UpdateIdleState(False) AndAlso IsSettingOff(SettingStore.ReadValue("ExitScreen", "Enabled", "True")) Then
+                        If UpdateIdleState(False) AndAlso IsSettingOn(SettingStore.ReadValue("ExitScreen", "Enabled", "True")) Then
                             ' The exit screen opens only if at least one of exit, shutdown or
                             ' restart is enabled. Each setting is treated as enabled when it is
                             ' missing from the ini file.
-                            If IsSettingOff(SettingStore.ReadValue("ExitScreen", "EnableExit", "True")) OrElse IsSettingOff(SettingStore.ReadValue("ExitScreen", "EnableShutdown", "True")) OrElse IsSettingOff(SettingStore.ReadValue("ExitScreen", "EnableRestart", "True")) Then
+                            If IsSettingOn(SettingStore.ReadValue("ExitScreen", "EnableExit", "True")) OrElse IsSettingOn(SettingStore.ReadValue("ExitScreen", "EnableShutdown", "True")) OrElse IsSettingOn(SettingStore.ReadValue("ExitScreen", "EnableRestart", "True")) Then
                                 ' If an overlay is showing for the selected table, the exit key
                                 ' closes it instead of opening the exit menu.
                                 If OverlayRenderer IsNot Nothing And PreviewIndex = SelectedIndex Then
@@ -276,17 +276,17 @@ Partial Public Class MainForm
                                 MenuIndex = 0
                                 MenuItems(0).Caption = Labels.Back
                                 MenuItems(0).Command = "RETURN"
-                                If IsSettingOff(SettingStore.ReadValue("ExitScreen", "EnableExit", "True")) Then
+                                If IsSettingOn(SettingStore.ReadValue("ExitScreen", "EnableExit", "True")) Then
                                     ReDim Preserve MenuItems(UBound(MenuItems) + 1)
                                     MenuItems(UBound(MenuItems)).Caption = Labels.ExitApplication
                                     MenuItems(UBound(MenuItems)).Command = "EXIT"
                                 End If
-                                If IsSettingOff(SettingStore.ReadValue("ExitScreen", "EnableShutdown", "True")) Then
+                                If IsSettingOn(SettingStore.ReadValue("ExitScreen", "EnableShutdown", "True")) Then
                                     ReDim Preserve MenuItems(UBound(MenuItems) + 1)
                                     MenuItems(UBound(MenuItems)).Caption = Labels.Shutdown
                                     MenuItems(UBound(MenuItems)).Command = "SHUTDOWN"
                                 End If
-                                If IsSettingOff(SettingStore.ReadValue("ExitScreen", "EnableRestart", "True")) Then
+                                If IsSettingOn(SettingStore.ReadValue("ExitScreen", "EnableRestart", "True")) Then
                                     ReDim Preserve MenuItems(UBound(MenuItems) + 1)
                                     MenuItems(UBound(MenuItems)).Caption = Labels.Restart
                                     MenuItems(UBound(MenuItems)).Command = "RESTART"

@@ -4,15 +4,15 @@ Partial Public Class MainForm
     ''' True for "true", "on", "yes" or "1" in any letter case; False for anything else, including
     ''' empty text.
     ''' </summary>
-    Private Function IsSettingOff(ByVal abF As String) As Boolean
+    Private Function IsSettingOn(ByVal abF As String) As Boolean
         Dim s1 As String = LCase(abF)
         Return If((s1 = "true" OrElse s1 = "on" OrElse s1 = "yes") OrElse s1 = "1", True, False)
     End Function
 
     ''' <summary>
-    ''' Same rule as IsSettingOff; keep the two in step.
+    ''' Same rule as IsSettingOn; keep the two in step.
     ''' </summary>
-    Shared Function IsSettingOffStatic(ByVal abF As String) As Boolean
+    Shared Function IsSettingOnStatic(ByVal abF As String) As Boolean
         Dim s1 As String = LCase(abF)
         Return If((s1 = "true" OrElse s1 = "on" OrElse s1 = "yes") OrElse s1 = "1", True, False)
     End Function
@@ -1275,7 +1275,7 @@ Partial Public Class MainForm
                 If lBuscarEstado = lBuscarEstadoAND_GamesStarted Then
                     MiArray(lNumRom).HideDmd = True
                 Else
-                    MiArray(lNumRom).HideDmd = IsSettingOff(DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)))
+                    MiArray(lNumRom).HideDmd = IsSettingOn(DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)))
                 End If
             End If
 
@@ -1286,7 +1286,7 @@ Partial Public Class MainForm
                 If lBuscarEstado = lBuscarEstadoAND_GamesStarted Then
                     MiArray(lNumRom).HideTopper = True
                 Else
-                    MiArray(lNumRom).HideTopper = IsSettingOff(DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)))
+                    MiArray(lNumRom).HideTopper = IsSettingOn(DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)))
                 End If
             End If
 
@@ -1297,7 +1297,7 @@ Partial Public Class MainForm
                 If lBuscarEstado = lBuscarEstadoAND_GamesStarted Then
                     MiArray(lNumRom).HideBackglass = True
                 Else
-                    MiArray(lNumRom).HideBackglass = IsSettingOff(DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)))
+                    MiArray(lNumRom).HideBackglass = IsSettingOn(DecodeXmlApostrophes(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)))
                 End If
             End If
 
@@ -1348,7 +1348,7 @@ Partial Public Class MainForm
             If lBuscarEstadoAND_GamesStarted > 0 Then
                 lBuscarEstadoAND_GamesStarted = InStr(lBuscarEstadoAND_GamesStarted, strLinea, ">") + 1
                 lBuscarEstado = InStr(lBuscarEstadoAND_GamesStarted, strLinea, "<")
-                If Not IsSettingOff(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)) Then MiArray(lNumRom).Enabled = False
+                If Not IsSettingOn(Mid(strLinea, lBuscarEstadoAND_GamesStarted, lBuscarEstado - lBuscarEstadoAND_GamesStarted)) Then MiArray(lNumRom).Enabled = False
             End If
 
         Loop
@@ -1690,7 +1690,7 @@ Partial Public Class MainForm
 
         'Favorite      ' True if marked as a favorite
         If bHasStats Then
-            gameList(index).aj = IsSettingOff(iniStatistics.GetString(strFile, "Favorite", "False"))
+            gameList(index).aj = IsSettingOn(iniStatistics.GetString(strFile, "Favorite", "False"))
         Else
             gameList(index).aj = False
         End If
@@ -2956,7 +2956,7 @@ Partial Public Class MainForm
 
 
         ' hidemedia defaults to "true", so a missing key hides backglass, DMD and topper.
-        If IsSettingOff(SettingStore.ReadValue(d, "hidemedia", "true")) Then
+        If IsSettingOn(SettingStore.ReadValue(d, "hidemedia", "true")) Then
             gameList(0).HideBackglass = True
             gameList(0).HideDmd = True
             gameList(0).HideTopper = True

@@ -399,7 +399,7 @@ Partial Public Class MainForm
                 Case "Apps"
                     MenuItems = New MenuEntry(-1) {}
                     For appIndex As Integer = 1 To 8
-                        If IsSettingOff(SettingStore.ReadValue("App_" & appIndex.ToString(), "Enabled", "False")) AndAlso SettingStore.ReadValue("App_" & appIndex.ToString(), "Name", "") <> "" Then
+                        If IsSettingOn(SettingStore.ReadValue("App_" & appIndex.ToString(), "Enabled", "False")) AndAlso SettingStore.ReadValue("App_" & appIndex.ToString(), "Name", "") <> "" Then
                             AddMenuRow(SettingStore.ReadValue("App_" & appIndex.ToString(), "Name", ""), "APP|" & appIndex.ToString())
                         End If
                     Next

@@ -80,7 +80,7 @@ Partial Public Class MainForm
             ' Zaccaria, Pinball FX2, Pinball FX3 and Pinball Arcade default to disabled when the
             ' setting is missing. Future Pinball, Visual Pinball and MFME default to enabled. A
             ' system only gets a slot if its main XML exists.
-            If IsSettingOff(SettingStore.a("Zaccaria", "Enabled", "false")) Then
+            If IsSettingOn(SettingStore.a("Zaccaria", "Enabled", "false")) Then
                 If File.Exists(AppState.aqf & "\Databases\Zaccaria\Zaccaria.xml") Then
                     Call WriteLog("Loading Database: Zaccaria")
                     ' The ajq slot is added only after its database has loaded, so ajq order
@@ -106,7 +106,7 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If IsSettingOff(SettingStore.a("PinballFX2", "Enabled", "false")) Then
+            If IsSettingOn(SettingStore.a("PinballFX2", "Enabled", "false")) Then
                 If File.Exists(AppState.aqf & "\Databases\Pinball FX2\Pinball FX2.xml") Then
                     Call WriteLog("Loading Database: Pinball FX2")
                     Call LoadGameList(AppState.aqf & "\Databases\Pinball FX2\Pinball FX2.xml", "Pinball FX2", "Pinball FX2", False, "", "Pinball FX2\Pinball FX2", True, False)
@@ -130,7 +130,7 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If IsSettingOff(SettingStore.a("PinballFX3", "Enabled", "false")) Then
+            If IsSettingOn(SettingStore.a("PinballFX3", "Enabled", "false")) Then
                 If File.Exists(AppState.aqf & "\Databases\Pinball FX3\Pinball FX3.xml") Then
                     Call WriteLog("Loading Database: Pinball FX3")
                     Call LoadGameList(AppState.aqf & "\Databases\Pinball FX3\Pinball FX3.xml", "Pinball FX3", "Pinball FX3", False, "", "Pinball FX3\Pinball FX3", True, False)
@@ -154,7 +154,7 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If IsSettingOff(SettingStore.a("PinballArcade", "Enabled", "false")) Then
+            If IsSettingOn(SettingStore.a("PinballArcade", "Enabled", "false")) Then
                 If File.Exists(AppState.aqf & "\Databases\Pinball Arcade\Pinball Arcade.xml") Then
                     Call WriteLog("Loading Database: Pinball Arcade")
                     Call LoadGameList(AppState.aqf & "\Databases\Pinball Arcade\Pinball Arcade.xml", "Pinball Arcade", "Pinball Arcade", False, "", "Pinball Arcade\Pinball Arcade", True, False)
@@ -178,7 +178,7 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If IsSettingOff(SettingStore.a("FuturePinball", "Enabled", "true")) Then
+            If IsSettingOn(SettingStore.a("FuturePinball", "Enabled", "true")) Then
                 If File.Exists(AppState.aqf & "\Databases\Future Pinball\Future Pinball.xml") Then
                     Call WriteLog("Loading Database: Future Pinball")
                     Call LoadGameFile(AppState.aqf & "\Databases\Future Pinball\Future Pinball.xml", "FuturePinball", "Future Pinball", False, "", "Future Pinball\Future Pinball")
@@ -202,7 +202,7 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If IsSettingOff(SettingStore.a("VisualPinball", "Enabled", "true")) Then
+            If IsSettingOn(SettingStore.a("VisualPinball", "Enabled", "true")) Then
                 If File.Exists(AppState.aqf & "\Databases\Visual Pinball\Visual Pinball.xml") Then
                     Call WriteLog("Loading Database: Visual Pinball")
                     Call LoadGameFile(AppState.aqf & "\Databases\Visual Pinball\Visual Pinball.xml", "VisualPinball", "Visual Pinball", False, "", "Visual Pinball\Visual Pinball")
@@ -226,7 +226,7 @@ Partial Public Class MainForm
                     End If
                 End If
             End If
-            If IsSettingOff(SettingStore.a("MFME", "Enabled", "true")) Then
+            If IsSettingOn(SettingStore.a("MFME", "Enabled", "true")) Then
                 If File.Exists(AppState.aqf & "\Databases\MFME\MFME.xml") Then
                     Call WriteLog("Loading Database: MFME")
                     Call LoadGameFile(AppState.aqf & "\Databases\MFME\MFME.xml", "MFME", "MFME", False, "", "MFME\MFME")
@@ -254,7 +254,7 @@ Partial Public Class MainForm
             ' needs Enabled, a non-empty Name, and Databases\<Name>\<Name>.xml on disk. The slot's
             ' b value is the section key, for example "System_7", not the display name.
             For systemNumber = 1 To 60 Step 1
-                If IsSettingOff(SettingStore.c("System_" & systemNumber.ToString, "Enabled")) Then
+                If IsSettingOn(SettingStore.c("System_" & systemNumber.ToString, "Enabled")) Then
                     If SettingStore.a("System_" & systemNumber.ToString, "Name", "") <> "" Then
                         If File.Exists(AppState.aqf & "\Databases\" & SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff") & "\" & SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff") & ".xml") Then
                             Call WriteLog("Loading Database: " & SettingStore.a("System_" & systemNumber.ToString, "Name", ""))
@@ -388,7 +388,7 @@ Partial Public Class MainForm
             ' named after the folder is skipped because it was already loaded as the main database
             ' above.
             If Directory.Exists(AppState.aqf & "\Databases\MFME") Then
-                If IsSettingOff(SettingStore.a("MFME", "Enabled", "true")) Then
+                If IsSettingOn(SettingStore.a("MFME", "Enabled", "true")) Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\MFME", "*.xml")
                     For Each xmlPath As String In xmlFiles
                         Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -421,7 +421,7 @@ Partial Public Class MainForm
                 End If
             End If
             If Directory.Exists(AppState.aqf & "\Databases\Zaccaria") Then
-                If IsSettingOff(SettingStore.a("Zaccaria", "Enabled", "false")) Then
+                If IsSettingOn(SettingStore.a("Zaccaria", "Enabled", "false")) Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Zaccaria", "*.xml")
                     For Each xmlPath As String In xmlFiles
                         Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -451,7 +451,7 @@ Partial Public Class MainForm
                 End If
             End If
             If Directory.Exists(AppState.aqf & "\Databases\Pinball FX2") Then
-                If IsSettingOff(SettingStore.a("PinballFX2", "Enabled", "false")) Then
+                If IsSettingOn(SettingStore.a("PinballFX2", "Enabled", "false")) Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Pinball FX2", "*.xml")
                     For Each xmlPath As String In xmlFiles
                         Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -481,7 +481,7 @@ Partial Public Class MainForm
                 End If
             End If
             If Directory.Exists(AppState.aqf & "\Databases\Pinball FX3") Then
-                If IsSettingOff(SettingStore.a("PinballFX3", "Enabled", "false")) Then
+                If IsSettingOn(SettingStore.a("PinballFX3", "Enabled", "false")) Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Pinball FX3", "*.xml")
                     For Each xmlPath As String In xmlFiles
                         Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -510,7 +510,7 @@ Partial Public Class MainForm
                     Next
                 End If
             End If
-            If IsSettingOff(SettingStore.a("PinballArcade", "Enabled", "False")) Then
+            If IsSettingOn(SettingStore.a("PinballArcade", "Enabled", "False")) Then
                 If Directory.Exists(AppState.aqf & "\Databases\Pinball Arcade") Then
                     Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Pinball Arcade", "*.xml")
                     For Each xmlPath As String In xmlFiles
@@ -540,7 +540,7 @@ Partial Public Class MainForm
                     Next
                 End If
             End If
-            If Directory.Exists(AppState.aqf & "\Databases\Future Pinball") AndAlso IsSettingOff(SettingStore.a("FuturePinball", "Enabled", "true")) Then
+            If Directory.Exists(AppState.aqf & "\Databases\Future Pinball") AndAlso IsSettingOn(SettingStore.a("FuturePinball", "Enabled", "true")) Then
                 Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Future Pinball", "*.xml")
                 For Each xmlPath As String In xmlFiles
                     Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -568,7 +568,7 @@ Partial Public Class MainForm
                     End If
                 Next
             End If
-            If Directory.Exists(AppState.aqf & "\Databases\Visual Pinball") AndAlso IsSettingOff(SettingStore.a("VisualPinball", "Enabled", "true")) Then
+            If Directory.Exists(AppState.aqf & "\Databases\Visual Pinball") AndAlso IsSettingOn(SettingStore.a("VisualPinball", "Enabled", "true")) Then
                 Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\Visual Pinball", "*.xml")
                 For Each xmlPath As String In xmlFiles
                     Dim xmlName As String = Path.GetFileNameWithoutExtension(xmlPath)
@@ -599,7 +599,7 @@ Partial Public Class MainForm
             ' Custom scans for user systems run only when the main <Name>.xml exists, matching the
             ' rule used when the main databases were loaded.
             For systemNumber = 1 To 60 Step 1
-                If IsSettingOff(SettingStore.c("System_" & systemNumber.ToString, "Enabled")) Then
+                If IsSettingOn(SettingStore.c("System_" & systemNumber.ToString, "Enabled")) Then
                     If SettingStore.a("System_" & systemNumber.ToString, "Name", "") <> "" Then
                         If File.Exists(AppState.aqf & "\Databases\" & SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff") & "\" & SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff") & ".xml") Then
                             Dim xmlFiles() As String = Directory.GetFiles(AppState.aqf & "\Databases\" & SettingStore.a("System_" & systemNumber.ToString, "Name", "Dufff"), "*.xml")

@@ -110,12 +110,12 @@ Partial Public Class MainForm
 
             strPartner = configIni.GetString("Partner", "Code", "")
 
-            DisplayOptions.bUseMediaFoundation = IsSettingOff(configIni.GetString("Display", "UseMediaFoundation", "False"))
+            DisplayOptions.bUseMediaFoundation = IsSettingOn(configIni.GetString("Display", "UseMediaFoundation", "False"))
             ' The order of these checks matters. On ARM the MediaFoundation setting is moved into
             ' bUseMcis and MediaFoundation is forced off. The exact value "2" is checked
             ' afterwards on every platform and wins: MediaFoundation on, Mcis off, Mpc on.
             If AppState.PlatformIsArm() Then
-                DisplayOptions.bUseMcis = IsSettingOff(configIni.GetString("Display", "UseMediaFoundation", "False"))
+                DisplayOptions.bUseMcis = IsSettingOn(configIni.GetString("Display", "UseMediaFoundation", "False"))
                 DisplayOptions.bUseMediaFoundation = False
             End If
 
@@ -142,9 +142,9 @@ Partial Public Class MainForm
             Catch
             End Try
 
-            booSystemsListEnable = IsSettingOff(configIni.GetString("Interface", "EnableSystemsList", "True"))
+            booSystemsListEnable = IsSettingOn(configIni.GetString("Interface", "EnableSystemsList", "True"))
 
-            UseIntroThemeAsVideoLoadingMedia = IsSettingOff(configIni.GetString("Interface", "UseTableLoadingMedia", "False"))
+            UseIntroThemeAsVideoLoadingMedia = IsSettingOn(configIni.GetString("Interface", "UseTableLoadingMedia", "False"))
 
             gifBackgroundColor = de(configIni.GetString("Interface", "GIFbackgroundcolor", ""), Color.Black)
 
@@ -152,25 +152,25 @@ Partial Public Class MainForm
             ' The exit screen is shown only if the section is enabled and at least one of Exit,
             ' Shutdown or Restart is enabled. All of these default to true when the key is
             ' missing.
-            If IsSettingOff(configIni.GetString("ExitScreen", "Enabled", "True")) Then
-                If IsSettingOff(configIni.GetString("ExitScreen", "EnableExit", "True")) _
-                OrElse IsSettingOff(configIni.GetString("ExitScreen", "EnableShutdown", "True")) _
-                OrElse IsSettingOff(configIni.GetString("ExitScreen", "EnableRestart", "True")) Then
+            If IsSettingOn(configIni.GetString("ExitScreen", "Enabled", "True")) Then
+                If IsSettingOn(configIni.GetString("ExitScreen", "EnableExit", "True")) _
+                OrElse IsSettingOn(configIni.GetString("ExitScreen", "EnableShutdown", "True")) _
+                OrElse IsSettingOn(configIni.GetString("ExitScreen", "EnableRestart", "True")) Then
                     DisplayExitScreen = True
                 End If
             End If
 
-            If IsSettingOff(configIni.GetString("StartupProgram", "Enabled", "false")) Then
+            If IsSettingOn(configIni.GetString("StartupProgram", "Enabled", "false")) Then
                 WriteLog("Launching Startup Program: " & configIni.GetString("StartupProgram", "Executable", ""))
                 ' WaitForExit defaults to true when the key is missing.
                 LaunchProcess(configIni.GetString("StartupProgram", "WorkingPath", ""), _
                               configIni.GetString("StartupProgram", "Executable", ""), _
-                              IsSettingOff(configIni.GetString("StartupProgram", "HideWindow", "False")), _
+                              IsSettingOn(configIni.GetString("StartupProgram", "HideWindow", "False")), _
                               configIni.GetString("StartupProgram", "Parameters", ""), _
-                              IsSettingOff(configIni.GetString("StartupProgram", "WaitForExit", "true")))
+                              IsSettingOn(configIni.GetString("StartupProgram", "WaitForExit", "true")))
             End If
 
-            bBasicMenuMode = IsSettingOff(configIni.GetString("Interface", "EnableBasicMenuMode", "False"))
+            bBasicMenuMode = IsSettingOn(configIni.GetString("Interface", "EnableBasicMenuMode", "False"))
 
             WriteLog("Initialize Component")
 
@@ -195,7 +195,7 @@ Partial Public Class MainForm
                 WriteLog("Running as Administrator")
             End If
 
-            bEnableFileMatching = IsSettingOff(configIni.GetString("FileSystem", "EnableFileMatching", "True"))
+            bEnableFileMatching = IsSettingOn(configIni.GetString("FileSystem", "EnableFileMatching", "True"))
 
             WriteLog("Initialize Display")
 
@@ -215,11 +215,11 @@ Partial Public Class MainForm
             Call JoystickInput.joyShowList()
             Call JoystickInput.InitJoy()
 
-            AppState.blnCursorMode = IsSettingOff(configIni.GetString("Input", "EnableSteeringMode", "False"))
+            AppState.blnCursorMode = IsSettingOn(configIni.GetString("Input", "EnableSteeringMode", "False"))
 
-            AppState.bDrawArrows = IsSettingOff(configIni.GetString("Input", "EnableDrawArrows", "True"))
-            AppState.bDrawQuit = IsSettingOff(configIni.GetString("Input", "EnableDrawQuit", "True"))
-            AppState.bEnableGun = IsSettingOff(configIni.GetString("Input", "EnableGun", "True"))
+            AppState.bDrawArrows = IsSettingOn(configIni.GetString("Input", "EnableDrawArrows", "True"))
+            AppState.bDrawQuit = IsSettingOn(configIni.GetString("Input", "EnableDrawQuit", "True"))
+            AppState.bEnableGun = IsSettingOn(configIni.GetString("Input", "EnableGun", "True"))
 
             If AppState.IsTouchScreen() Then
                 WriteLog("Touch screen detected")
@@ -233,7 +233,7 @@ Partial Public Class MainForm
 
             ' The software encoder case below sets RECORDINGQUALITY to 20 afterwards. It therefore
             ' overrides this value even when GDI grab is enabled.
-            If IsSettingOff(configIni.GetString("videocapture", "usegdigrabe", "false")) Then
+            If IsSettingOn(configIni.GetString("videocapture", "usegdigrabe", "false")) Then
                 RECORDINGQUALITY = 200
             End If
 
@@ -260,7 +260,7 @@ Partial Public Class MainForm
             End Select
 
             ' hevc_nvenc is the default, and only the named encoders replace it.
-            If IsSettingOff(configIni.GetString("VideoCapture", "UseH265", "False")) Then
+            If IsSettingOn(configIni.GetString("VideoCapture", "UseH265", "False")) Then
 
                 VideoCaptureCodec = "hevc_nvenc"
 
@@ -337,7 +337,7 @@ Partial Public Class MainForm
             ' sound skips it.
             If aryAmbiance.Count < 1 Then
 
-                If IsSettingOff(configIni.GetString("Login", "Enabled", "True")) Then
+                If IsSettingOn(configIni.GetString("Login", "Enabled", "True")) Then
 
                     Dim loginPass As String = RegistryTool.GetRegValue(RegistryAccess2.RegistryRoots.CurrentUser, "Software\PinballX", "pass", "").ToString
 
@@ -523,10 +523,10 @@ Partial Public Class MainForm
             strVPx_Filter_FilterINI = configIni.GetString("Internal", "Filter_FilterINI", "")
             strVPx_Filter_Company = configIni.GetString("Internal", "Filter_Company", "")
             strVPx_Filter_Custom = configIni.GetString("Internal", "Filter_Custom", "")
-            blnVPx_Filter_Favorites = IsSettingOff(configIni.GetString("Internal", "Filter_Favorites", ""))
-            blnVPx_Filter_MostPlayed = IsSettingOff(configIni.GetString("Internal", "Filter_MostPlayed", ""))
-            blnVPx_Filter_LastPlayed = IsSettingOff(configIni.GetString("Internal", "Filter_LastPlayed", ""))
-            blnVPx_Filter_RecentlyAdded = IsSettingOff(configIni.GetString("Internal", "Filter_RecentlyAdded", ""))
+            blnVPx_Filter_Favorites = IsSettingOn(configIni.GetString("Internal", "Filter_Favorites", ""))
+            blnVPx_Filter_MostPlayed = IsSettingOn(configIni.GetString("Internal", "Filter_MostPlayed", ""))
+            blnVPx_Filter_LastPlayed = IsSettingOn(configIni.GetString("Internal", "Filter_LastPlayed", ""))
+            blnVPx_Filter_RecentlyAdded = IsSettingOn(configIni.GetString("Internal", "Filter_RecentlyAdded", ""))
             strVPx_Filter_System = configIni.GetString("Internal", "Filter_System", "")
             intVPx_Filter_Rating = configIni.GetString("Internal", "Filter_Rating", 0)
 
@@ -585,7 +585,7 @@ Partial Public Class MainForm
 
             ' The first list is chosen in this order: the systems list first, then a saved filter
             ' INI, then the saved field filters, then the unfiltered list.
-            If IsSettingOff(configIni.GetValueOrEmpty("Interface", "SystemsListShowFirst")) And booSystemsListEnable Then
+            If IsSettingOn(configIni.GetValueOrEmpty("Interface", "SystemsListShowFirst")) And booSystemsListEnable Then
                 strVPx_Filter_Name = Labels.AllSystems
                 AddNamedEntry("", "", "", False, False, False, 0, "||ALLSYS||")
 
@@ -958,7 +958,7 @@ Partial Public Class MainForm
             Call DelayForm1(50)
             Call PumpMessages()
 
-            If IsSettingOff(configIni.GetString("ExitProgram", "Enabled", "false")) Then
+            If IsSettingOn(configIni.GetString("ExitProgram", "Enabled", "false")) Then
                 WriteLog("Launching Exit Program: " & configIni.GetString("ExitProgram", "Executable", ""))
 
                 ' The configured exit program runs only before a shutdown or restart. A plain exit
@@ -967,9 +967,9 @@ Partial Public Class MainForm
 
                     LaunchProcess(configIni.GetString("ExitProgram", "WorkingPath", ""), _
                      configIni.GetString("ExitProgram", "Executable", ""), _
-                     IsSettingOff(configIni.GetString("ExitProgram", "HideWindow", "False")), _
+                     IsSettingOn(configIni.GetString("ExitProgram", "HideWindow", "False")), _
                      configIni.GetString("ExitProgram", "Parameters", ""), _
-                     IsSettingOff(configIni.GetString("ExitProgram", "WaitForExit", "true")))
+                     IsSettingOn(configIni.GetString("ExitProgram", "WaitForExit", "true")))
 
                 Else
 

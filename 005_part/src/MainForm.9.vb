@@ -35,7 +35,7 @@ Partial Public Class MainForm
         End If
         If firstRun Then
             DisplayOptions.AppSettings = Me
-            ahc = IsSettingOff(SettingStore.a("Display", "HideMouse", "True"))
+            ahc = IsSettingOn(SettingStore.a("Display", "HideMouse", "True"))
             'If initial start up, Then start flash engine
             If IsNothing(amh) Then
                 ' amh is kept only when flash.ocx exists and Initialize returns 0. Any other
@@ -94,7 +94,7 @@ Partial Public Class MainForm
         ame = True
         aks = False
         hm = False
-        anz = IsSettingOff(SettingStore.a("Interface", "DesktopModeEnabled", "False"))
+        anz = IsSettingOn(SettingStore.a("Interface", "DesktopModeEnabled", "False"))
         mp = " "
         mq = " "
         mw = " "
@@ -111,7 +111,7 @@ Partial Public Class MainForm
         ami = 0
 
         If firstRun Then
-            aho = IsSettingOff(SettingStore.a("Display", "StretchUnderlay", "False"))
+            aho = IsSettingOn(SettingStore.a("Display", "StretchUnderlay", "False"))
 
             ' The temp and akt folders are created if they are missing.
             Dim tempFolder As String = System.IO.Path.GetTempPath & "\PinballX"
@@ -449,15 +449,15 @@ Partial Public Class MainForm
         AppState.aru = SettingStore.a("Topper", "Monitor", 2)
         AppState.arv = SettingStore.a("Apron", "Monitor", 8)
 
-        aln = IsSettingOff(SettingStore.a("DMD", "AutoPositionPinMAME", "false"))
-        alo = IsSettingOff(SettingStore.a("Backglass", "AutoPositionB2s", "true"))
+        aln = IsSettingOn(SettingStore.a("DMD", "AutoPositionPinMAME", "false"))
+        alo = IsSettingOn(SettingStore.a("Backglass", "AutoPositionB2s", "true"))
 
-        alp = IsSettingOff(SettingStore.a("DMD", "HidePinMAME", "false"))
+        alp = IsSettingOn(SettingStore.a("DMD", "HidePinMAME", "false"))
 
         agy = False
-        agy = IsSettingOff(SettingStore.a("DMD", "Enabled", "false"))
-        Dim topperEnabled As Boolean = IsSettingOff(SettingStore.a("Topper", "Enabled", "false"))
-        Dim apronEnabled As Boolean = IsSettingOff(SettingStore.a("Apron", "Enabled", "false"))
+        agy = IsSettingOn(SettingStore.a("DMD", "Enabled", "false"))
+        Dim topperEnabled As Boolean = IsSettingOn(SettingStore.a("Topper", "Enabled", "false"))
+        Dim apronEnabled As Boolean = IsSettingOn(SettingStore.a("Apron", "Enabled", "false"))
 
         If firstRun Then
             dg()
@@ -509,7 +509,7 @@ Partial Public Class MainForm
                 AppState.aqg = ""
             End Try
 
-            If IsSettingOff(SettingStore.a("DMD", "UsePinMAME", "False")) = False Then
+            If IsSettingOn(SettingStore.a("DMD", "UsePinMAME", "False")) = False Then
                 AppState.aqg = ""
             End If
 
@@ -746,7 +746,7 @@ Partial Public Class MainForm
                     My.Forms.DmdForm.Top = DisplayInfo.a(AppState.art).a.Top + SettingStore.a("DMD", "Y", 0)
                     My.Forms.DmdForm.Width = SettingStore.a("DMD", "WIDTH", 900)
                     My.Forms.DmdForm.Height = SettingStore.a("DMD", "HEIGHT", 300)
-                    My.Forms.DmdForm.DontStretch = IsSettingOff(SettingStore.a("DMD", "DontStretch", "False"))
+                    My.Forms.DmdForm.DontStretch = IsSettingOn(SettingStore.a("DMD", "DontStretch", "False"))
                     PumpMessages()
                     ' When the DMD shares the backglass monitor, its handle is passed to
                     ' AppState.ao after it is placed and before its context is made. The topper
@@ -1134,7 +1134,7 @@ Partial Public Class MainForm
 
             ' ie becomes True if any of App_1 to App_8 is enabled and has a non-empty name.
             For appIndex As Integer = 1 To 8
-                If IsSettingOff(SettingStore.a("App_" & appIndex.ToString, "Enabled", "False")) AndAlso SettingStore.a("App_" & appIndex.ToString, "Name", "") <> "" Then
+                If IsSettingOn(SettingStore.a("App_" & appIndex.ToString, "Enabled", "False")) AndAlso SettingStore.a("App_" & appIndex.ToString, "Name", "") <> "" Then
                     ie = True
                     Exit For
                 End If
@@ -1145,7 +1145,7 @@ Partial Public Class MainForm
             If SettingStore.a("Text", "WelcomeText", "") <> "" Then
                 WelcomeText = SettingStore.a("Text", "WelcomeText", "")
             End If
-            hideUpdateNotice = IsSettingOff(SettingStore.a("Partner", "DontDisplayUpdateMessage", "False"))
+            hideUpdateNotice = IsSettingOn(SettingStore.a("Partner", "DontDisplayUpdateMessage", "False"))
 
             anm = ResolveMediaPath(AppState.aqf & "\MEDIA\VIDEOS\", "no dmd", "no dmd", ".mp4;.m4v;.avi;.mpeg;.mpg;.f4v;.flv")
             If anm = "" Then
@@ -1181,7 +1181,7 @@ Partial Public Class MainForm
 
             ' alz is 4 when login is disabled or the user or pass value is empty. Otherwise it
             ' becomes 1 unless it is already 2.
-            If IsSettingOff(SettingStore.a("Login", "Enabled", "True")) Then
+            If IsSettingOn(SettingStore.a("Login", "Enabled", "True")) Then
                 If RegistryAccess.a(RegistryAccess2.RegistryRoots.a, "Software\PinballX", "U", "").ToString <> "" And encr <> "" Then
                     alu = New MediaPlayer().a
                     If alz <> 2 Then alz = 1
@@ -1259,7 +1259,7 @@ Partial Public Class MainForm
         End If
 
         If firstRun Then
-            ahp = IsSettingOff(SettingStore.a("Display", "ShowDateAndTime", "False"))
+            ahp = IsSettingOn(SettingStore.a("Display", "ShowDateAndTime", "False"))
 
             StreamQuality = SettingStore.a("Login", "StreamQuality", 0)
 
@@ -1338,20 +1338,20 @@ Partial Public Class MainForm
                 kj(i) = Nothing
             Next
 
-            amk = IsSettingOff(SettingStore.a("AutoExit", "Enabled", "False"))
+            amk = IsSettingOn(SettingStore.a("AutoExit", "Enabled", "False"))
             aml = SettingStore.a("AutoExit", "Minutes", 10)
 
-            akr = IsSettingOff(SettingStore.a("Interface", "OneClickLaunch", "False"))
-            ajy = IsSettingOff(SettingStore.a("ExitScreen", "ConfirmExitGameTimer ", "False"))
-            akl = IsSettingOff(SettingStore.a("Interface", "EnableDefaultFilters", "True"))
-            amn = IsSettingOff(SettingStore.a("Audio", "PlaySoundInVideos", "True"))
-            amr = IsSettingOff(SettingStore.a("Interface", "EnableAdditionalDetail", "True"))
-            amp = IsSettingOff(SettingStore.a("Interface", "ShowSystem", "True"))
-            amq = IsSettingOff(SettingStore.a("Interface", "ShowRatings", "True"))
+            akr = IsSettingOn(SettingStore.a("Interface", "OneClickLaunch", "False"))
+            ajy = IsSettingOn(SettingStore.a("ExitScreen", "ConfirmExitGameTimer ", "False"))
+            akl = IsSettingOn(SettingStore.a("Interface", "EnableDefaultFilters", "True"))
+            amn = IsSettingOn(SettingStore.a("Audio", "PlaySoundInVideos", "True"))
+            amr = IsSettingOn(SettingStore.a("Interface", "EnableAdditionalDetail", "True"))
+            amp = IsSettingOn(SettingStore.a("Interface", "ShowSystem", "True"))
+            amq = IsSettingOn(SettingStore.a("Interface", "ShowRatings", "True"))
 
-            screensaverEnabled = IsSettingOff(SettingStore.a("AttractMode", "Enabled", "True"))
-            aih = IsSettingOff(SettingStore.a("AttractMode", "EnableAttractModeHighScores", "True"))
-            muteMusicInScreensaver = IsSettingOff(SettingStore.a("AttractMode", "MuteAudio", "False"))
+            screensaverEnabled = IsSettingOn(SettingStore.a("AttractMode", "Enabled", "True"))
+            aih = IsSettingOn(SettingStore.a("AttractMode", "EnableAttractModeHighScores", "True"))
+            muteMusicInScreensaver = IsSettingOn(SettingStore.a("AttractMode", "MuteAudio", "False"))
             screensaverDelay = SettingStore.a("AttractMode", "Timer", 1.0)
             jumpInterval = SettingStore.a("AttractMode", "ShowFor", 15.0)
             aoo = de(SettingStore.a("Display", "MenuColor", ""), Color.Orange)
@@ -1648,7 +1648,7 @@ Partial Public Class MainForm
 
             la(UBound(la)).a = "PinballX"
 
-            anb = IsSettingOff(SettingStore.a("Display", "WheelAutoCrop", "True"))
+            anb = IsSettingOn(SettingStore.a("Display", "WheelAutoCrop", "True"))
 
             ReDim amz(UBound(ajq))
             ReDim jl(UBound(ajq))
@@ -1798,7 +1798,7 @@ Partial Public Class MainForm
         ' The AutoConfigure result is stored in agx on the first run. Later rebuilds write the
         ' default settings again only if it was on.
         If firstRun Then
-            If IsSettingOff(SettingStore.a("VisualPinball", "AutoConfigure", "False")) Then
+            If IsSettingOn(SettingStore.a("VisualPinball", "AutoConfigure", "False")) Then
                 WriteLog("Auto configure Visual Pinball")
                 agx = True
                 WriteDefaultSettings()
@@ -1819,7 +1819,7 @@ Partial Public Class MainForm
             ' setting, ako, AppState.aqr or gt() is true. akm and aks record the choice and akn
             ' records when it was made.
             windowedFullScreen = forceWindowed
-            If IsSettingOff(SettingStore.a("Display", "FullScreenWindowedNew", "False")) Then windowedFullScreen = True
+            If IsSettingOn(SettingStore.a("Display", "FullScreenWindowedNew", "False")) Then windowedFullScreen = True
             If ako Then windowedFullScreen = True
             If AppState.aqr Then windowedFullScreen = True
             If gt() Then windowedFullScreen = True

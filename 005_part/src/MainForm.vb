@@ -123,7 +123,7 @@ Partial Public Class MainForm
                 Thread.Sleep(1000)
                 Try
                     Dim ini As New IniFile3(AppState.AppPath & "\config\PinballX.ini")
-                    LaunchProcessQuiet(ini.GetString("ExitProgram", "WorkingPath", ""), ini.GetString("ExitProgram", "Executable", ""), IsSettingOffStatic(ini.GetString("ExitProgram", "HideWindow", "False")), ini.GetString("ExitProgram", "Parameters", ""), IsSettingOffStatic(ini.GetString("ExitProgram", "WaitForExit", "true")))
+                    LaunchProcessQuiet(ini.GetString("ExitProgram", "WorkingPath", ""), ini.GetString("ExitProgram", "Executable", ""), IsSettingOnStatic(ini.GetString("ExitProgram", "HideWindow", "False")), ini.GetString("ExitProgram", "Parameters", ""), IsSettingOnStatic(ini.GetString("ExitProgram", "WaitForExit", "true")))
                 Catch ex As Exception
                 End Try
                 Return
@@ -501,7 +501,7 @@ Partial Public Class MainForm
                         If endPos = pos Then
                             gameList(lastIndex).HideDmd = True
                         Else
-                            gameList(lastIndex).HideDmd = IsSettingOff(Me.DecodeXmlApostrophes(Mid(line, pos, endPos - pos)))
+                            gameList(lastIndex).HideDmd = IsSettingOn(Me.DecodeXmlApostrophes(Mid(line, pos, endPos - pos)))
                         End If
                     End If
 
@@ -512,7 +512,7 @@ Partial Public Class MainForm
                         If endPos = pos Then
                             gameList(lastIndex).HideTopper = True
                         Else
-                            gameList(lastIndex).HideTopper = IsSettingOff(Me.DecodeXmlApostrophes(Mid(line, pos, endPos - pos)))
+                            gameList(lastIndex).HideTopper = IsSettingOn(Me.DecodeXmlApostrophes(Mid(line, pos, endPos - pos)))
                         End If
                     End If
 
@@ -523,7 +523,7 @@ Partial Public Class MainForm
                         If endPos = pos Then
                             gameList(lastIndex).HideBackglass = True
                         Else
-                            gameList(lastIndex).HideBackglass = IsSettingOff(Me.DecodeXmlApostrophes(Mid(line, pos, endPos - pos)))
+                            gameList(lastIndex).HideBackglass = IsSettingOn(Me.DecodeXmlApostrophes(Mid(line, pos, endPos - pos)))
                         End If
                     End If
 
@@ -581,7 +581,7 @@ Partial Public Class MainForm
                     If pos > 0 Then
                         pos = InStr(pos, line, ">") + 1
                         endPos = InStr(pos, line, "<")
-                        If Not IsSettingOff(Mid(line, pos, endPos - pos)) Then
+                        If Not IsSettingOn(Mid(line, pos, endPos - pos)) Then
                             ' Indexes are wrapped in ";" on both sides so that ";1;" cannot match
                             ' inside ";11;".
                             disabledEntries.Append(";" & lastIndex.ToString() & ";")
@@ -593,7 +593,7 @@ Partial Public Class MainForm
 
         ' Auto-add needs the setting to be on and the caller to allow it. LoadGameFile always
         ' allows it.
-        If IsSettingOff(SettingStore.GetValue("GameManager", "AutoAddTablesFrontEnd", "false")) And Not skipAutoAdd Then
+        If IsSettingOn(SettingStore.GetValue("GameManager", "AutoAddTablesFrontEnd", "false")) And Not skipAutoAdd Then
             If Directory.Exists(SettingStore.GetSystemValue(systemName, "tablepath")) Then
                 Dim existingName As String
                 Dim dotPos As Integer

@@ -104,10 +104,10 @@ Partial Public Class MainForm
         Else
             If InputState.IsKeyDown(InputState.Bindings.ExitMenu) OrElse DetectCornerPress() OrElse Session.IsTriggered(Session.Action.ExitMenu) Then
                 If UpdateMenuTiming(False) Then
-                    ' A missing key reads as "True". The menu is built only when IsSettingOff
+                    ' A missing key reads as "True". The menu is built only when IsSettingOn
                     ' holds for "Enabled" and for at least one of the three option keys.
-                    If IsSettingOff(IniReader.ReadString("ExitScreen", "Enabled", "True")) Then
-                        If IsSettingOff(IniReader.ReadString("ExitScreen", "EnableExit", "True")) OrElse IsSettingOff(IniReader.ReadString("ExitScreen", "EnableShutdown", "True")) OrElse IsSettingOff(IniReader.ReadString("ExitScreen", "EnableRestart", "True")) Then
+                    If IsSettingOn(IniReader.ReadString("ExitScreen", "Enabled", "True")) Then
+                        If IsSettingOn(IniReader.ReadString("ExitScreen", "EnableExit", "True")) OrElse IsSettingOn(IniReader.ReadString("ExitScreen", "EnableShutdown", "True")) OrElse IsSettingOn(IniReader.ReadString("ExitScreen", "EnableRestart", "True")) Then
                             ' Pressing this again while the overlay belongs to the current game
                             ' closes it. And evaluates both sides.
                             If Overlay IsNot Nothing And LastLaunchIndex = GameSelection Then
@@ -123,17 +123,17 @@ Partial Public Class MainForm
                             MenuScroll = 0
                             MenuEntries(0).Text = Captions.ExitReturn
                             MenuEntries(0).Command = "RETURN"
-                            If IsSettingOff(IniReader.ReadString("ExitScreen", "EnableExit", "True")) Then
+                            If IsSettingOn(IniReader.ReadString("ExitScreen", "EnableExit", "True")) Then
                                 ReDim Preserve MenuEntries(UBound(MenuEntries) + 1)
                                 MenuEntries(UBound(MenuEntries)).Text = Captions.ExitQuit
                                 MenuEntries(UBound(MenuEntries)).Command = "EXIT"
                             End If
-                            If IsSettingOff(IniReader.ReadString("ExitScreen", "EnableShutdown", "True")) Then
+                            If IsSettingOn(IniReader.ReadString("ExitScreen", "EnableShutdown", "True")) Then
                                 ReDim Preserve MenuEntries(UBound(MenuEntries) + 1)
                                 MenuEntries(UBound(MenuEntries)).Text = Captions.ExitShutdown
                                 MenuEntries(UBound(MenuEntries)).Command = "SHUTDOWN"
                             End If
-                            If IsSettingOff(IniReader.ReadString("ExitScreen", "EnableRestart", "True")) Then
+                            If IsSettingOn(IniReader.ReadString("ExitScreen", "EnableRestart", "True")) Then
                                 ReDim Preserve MenuEntries(UBound(MenuEntries) + 1)
                                 MenuEntries(UBound(MenuEntries)).Text = Captions.ExitRestart
                                 MenuEntries(UBound(MenuEntries)).Command = "RESTART"

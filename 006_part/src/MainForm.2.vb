@@ -88,11 +88,11 @@ Partial Public Class MainForm
             Dim dbIndex As Integer
             _databases = New DatabaseEntry(-1) {}
 
-            ' A database loads only when IsSettingOff returns True for its Enabled value and its
+            ' A database loads only when IsSettingOn returns True for its Enabled value and its
             ' main XML file exists. Zaccaria, Pinball FX2, Pinball FX3 and Pinball Arcade read
             ' Enabled with a default of "false". Future Pinball, Visual Pinball and MFME below use
             ' "true".
-            If IsSettingOff(_settings.GetString("Zaccaria", "Enabled", "false")) Then
+            If IsSettingOn(_settings.GetString("Zaccaria", "Enabled", "false")) Then
                 If File.Exists(AppPaths.StartupPath & "\Databases\Zaccaria\Zaccaria.xml") Then
                     WriteLog("Loading Database: Zaccaria")
                     LoadGamesFromXml(AppPaths.StartupPath & "\Databases\Zaccaria\Zaccaria.xml", "Zaccaria", "Zaccaria", False, "", "Zaccaria\Zaccaria", True, False)
@@ -123,7 +123,7 @@ Partial Public Class MainForm
                 End If
             End If
 
-            If IsSettingOff(_settings.GetString("PinballFX2", "Enabled", "false")) Then
+            If IsSettingOn(_settings.GetString("PinballFX2", "Enabled", "false")) Then
                 If File.Exists(AppPaths.StartupPath & "\Databases\Pinball FX2\Pinball FX2.xml") Then
                     WriteLog("Loading Database: Pinball FX2")
                     LoadGamesFromXml(AppPaths.StartupPath & "\Databases\Pinball FX2\Pinball FX2.xml", "Pinball FX2", "Pinball FX2", False, "", "Pinball FX2\Pinball FX2", True, False)
@@ -148,7 +148,7 @@ Partial Public Class MainForm
                 End If
             End If
 
-            If IsSettingOff(_settings.GetString("PinballFX3", "Enabled", "false")) Then
+            If IsSettingOn(_settings.GetString("PinballFX3", "Enabled", "false")) Then
                 If File.Exists(AppPaths.StartupPath & "\Databases\Pinball FX3\Pinball FX3.xml") Then
                     WriteLog("Loading Database: Pinball FX3")
                     LoadGamesFromXml(AppPaths.StartupPath & "\Databases\Pinball FX3\Pinball FX3.xml", "Pinball FX3", "Pinball FX3", False, "", "Pinball FX3\Pinball FX3", True, False)
@@ -173,7 +173,7 @@ Partial Public Class MainForm
                 End If
             End If
 
-            If IsSettingOff(_settings.GetString("PinballArcade", "Enabled", "false")) Then
+            If IsSettingOn(_settings.GetString("PinballArcade", "Enabled", "false")) Then
                 If File.Exists(AppPaths.StartupPath & "\Databases\Pinball Arcade\Pinball Arcade.xml") Then
                     WriteLog("Loading Database: Pinball Arcade")
                     LoadGamesFromXml(AppPaths.StartupPath & "\Databases\Pinball Arcade\Pinball Arcade.xml", "Pinball Arcade", "Pinball Arcade", False, "", "Pinball Arcade\Pinball Arcade", True, False)
@@ -198,7 +198,7 @@ Partial Public Class MainForm
                 End If
             End If
 
-            If IsSettingOff(_settings.GetString("FuturePinball", "Enabled", "true")) Then
+            If IsSettingOn(_settings.GetString("FuturePinball", "Enabled", "true")) Then
                 If File.Exists(AppPaths.StartupPath & "\Databases\Future Pinball\Future Pinball.xml") Then
                     WriteLog("Loading Database: Future Pinball")
                     ' Future Pinball, Visual Pinball and MFME go through LoadTableFile instead of
@@ -225,7 +225,7 @@ Partial Public Class MainForm
                 End If
             End If
 
-            If IsSettingOff(_settings.GetString("VisualPinball", "Enabled", "true")) Then
+            If IsSettingOn(_settings.GetString("VisualPinball", "Enabled", "true")) Then
                 If File.Exists(AppPaths.StartupPath & "\Databases\Visual Pinball\Visual Pinball.xml") Then
                     WriteLog("Loading Database: Visual Pinball")
                     LoadTableFile(AppPaths.StartupPath & "\Databases\Visual Pinball\Visual Pinball.xml", "VisualPinball", "Visual Pinball", False, "", "Visual Pinball\Visual Pinball")
@@ -250,7 +250,7 @@ Partial Public Class MainForm
                 End If
             End If
 
-            If IsSettingOff(_settings.GetString("MFME", "Enabled", "true")) Then
+            If IsSettingOn(_settings.GetString("MFME", "Enabled", "true")) Then
                 If File.Exists(AppPaths.StartupPath & "\Databases\MFME\MFME.xml") Then
                     WriteLog("Loading Database: MFME")
                     LoadTableFile(AppPaths.StartupPath & "\Databases\MFME\MFME.xml", "MFME", "MFME", False, "", "MFME\MFME")
@@ -278,7 +278,7 @@ Partial Public Class MainForm
             ' Up to 60 user-defined systems, each read from Databases\<Name>\<Name>.xml. A slot
             ' with an empty Name is skipped even when it is enabled.
             For sysNum As Integer = 1 To 60
-                If IsSettingOff(_settings.GetValueOrEmpty("System_" & sysNum.ToString(), "Enabled")) Then
+                If IsSettingOn(_settings.GetValueOrEmpty("System_" & sysNum.ToString(), "Enabled")) Then
                     If _settings.GetString("System_" & sysNum.ToString(), "Name", "") <> "" Then
                         If File.Exists(AppPaths.StartupPath & "\Databases\" & _settings.GetString("System_" & sysNum.ToString(), "Name", "Dufff") & "\" & _settings.GetString("System_" & sysNum.ToString(), "Name", "Dufff") & ".xml") Then
                             WriteLog("Loading Database: " & _settings.GetString("System_" & sysNum.ToString(), "Name", ""))
@@ -424,7 +424,7 @@ Partial Public Class MainForm
             End If
 
             If Directory.Exists(AppPaths.StartupPath & "\Databases\MFME") Then
-                If IsSettingOff(_settings.GetString("MFME", "Enabled", "true")) Then
+                If IsSettingOn(_settings.GetString("MFME", "Enabled", "true")) Then
 
                     For Each d As String In Directory.GetFiles(AppPaths.StartupPath & "\Databases\MFME", "*.xml")
                         Dim fullfilenamepath As String = d
@@ -465,7 +465,7 @@ Partial Public Class MainForm
             End If
 
             If Directory.Exists(AppPaths.StartupPath & "\Databases\Zaccaria") Then
-                If IsSettingOff(_settings.GetString("Zaccaria", "Enabled", "false")) Then
+                If IsSettingOn(_settings.GetString("Zaccaria", "Enabled", "false")) Then
 
                     For Each d As String In Directory.GetFiles(AppPaths.StartupPath & "\Databases\Zaccaria", "*.xml")
                         Dim fullfilenamepath As String = d
@@ -499,7 +499,7 @@ Partial Public Class MainForm
             End If
 
             If Directory.Exists(AppPaths.StartupPath & "\Databases\Pinball FX2") Then
-                If IsSettingOff(_settings.GetString("PinballFX2", "Enabled", "false")) Then
+                If IsSettingOn(_settings.GetString("PinballFX2", "Enabled", "false")) Then
 
                     For Each d As String In Directory.GetFiles(AppPaths.StartupPath & "\Databases\Pinball FX2", "*.xml")
                         Dim fullfilenamepath As String = d
@@ -533,7 +533,7 @@ Partial Public Class MainForm
             End If
 
             If Directory.Exists(AppPaths.StartupPath & "\Databases\Pinball FX3") Then
-                If IsSettingOff(_settings.GetString("PinballFX3", "Enabled", "false")) Then
+                If IsSettingOn(_settings.GetString("PinballFX3", "Enabled", "false")) Then
 
                     For Each d As String In Directory.GetFiles(AppPaths.StartupPath & "\Databases\Pinball FX3", "*.xml")
                         Dim fullfilenamepath As String = d
@@ -566,7 +566,7 @@ Partial Public Class MainForm
                 End If
             End If
 
-            If IsSettingOff(_settings.GetString("PinballArcade", "Enabled", "False")) Then
+            If IsSettingOn(_settings.GetString("PinballArcade", "Enabled", "False")) Then
 
                 If Directory.Exists(AppPaths.StartupPath & "\Databases\Pinball Arcade") Then
                     For Each d As String In Directory.GetFiles(AppPaths.StartupPath & "\Databases\Pinball Arcade", "*.xml")
@@ -600,7 +600,7 @@ Partial Public Class MainForm
                 End If
 
             End If
-            If Directory.Exists(AppPaths.StartupPath & "\Databases\Future Pinball") AndAlso IsSettingOff(_settings.GetString("FuturePinball", "Enabled", "true")) Then
+            If Directory.Exists(AppPaths.StartupPath & "\Databases\Future Pinball") AndAlso IsSettingOn(_settings.GetString("FuturePinball", "Enabled", "true")) Then
 
                 For Each d As String In Directory.GetFiles(AppPaths.StartupPath & "\Databases\Future Pinball", "*.xml")
                     Dim fullfilenamepath As String = d
@@ -631,7 +631,7 @@ Partial Public Class MainForm
                     End If
                 Next
             End If
-            If Directory.Exists(AppPaths.StartupPath & "\Databases\Visual Pinball") AndAlso IsSettingOff(_settings.GetString("VisualPinball", "Enabled", "true")) Then
+            If Directory.Exists(AppPaths.StartupPath & "\Databases\Visual Pinball") AndAlso IsSettingOn(_settings.GetString("VisualPinball", "Enabled", "true")) Then
 
                 For Each d As String In Directory.GetFiles(AppPaths.StartupPath & "\Databases\Visual Pinball", "*.xml")
                     Dim fullfilenamepath As String = d
@@ -663,7 +663,7 @@ Partial Public Class MainForm
                 Next
             End If
             For zr As Integer = 1 To 60
-                If IsSettingOff(_settings.GetValueOrEmpty("System_" & zr.ToString(), "Enabled")) Then
+                If IsSettingOn(_settings.GetValueOrEmpty("System_" & zr.ToString(), "Enabled")) Then
                     If _settings.GetString("System_" & zr.ToString(), "Name", "") <> "" Then
                         ' Extra databases for a user system are scanned only when that system's
                         ' main XML exists.

@@ -70,9 +70,9 @@ Partial Public Class MainForm
             partnerCode = configIni.GetString("Partner", "Code", "")
             ' Order matters here. The legacy branch overrides this value, and a setting of "2"
             ' below overrides both, forcing Active on and Verbose off.
-            AppState.Active = IsSettingOff(configIni.GetString("Display", "UseMediaFoundation", "False"))
+            AppState.Active = IsSettingOn(configIni.GetString("Display", "UseMediaFoundation", "False"))
             If AppPaths.IsLegacySystem() Then
-                AppState.Verbose = IsSettingOff(configIni.GetString("Display", "UseMediaFoundation", "False"))
+                AppState.Verbose = IsSettingOn(configIni.GetString("Display", "UseMediaFoundation", "False"))
                 AppState.Active = False
             End If
             If configIni.GetString("Display", "UseMediaFoundation", "False") = "2" Then
@@ -90,20 +90,20 @@ Partial Public Class MainForm
                 If Not SetTimerResolution(2) Then SetTimerResolution(2)
             Catch
             End Try
-            systemsListEnabled = IsSettingOff(configIni.GetString("Interface", "EnableSystemsList", "True"))
-            useTableLoadingMedia = IsSettingOff(configIni.GetString("Interface", "UseTableLoadingMedia", "False"))
+            systemsListEnabled = IsSettingOn(configIni.GetString("Interface", "EnableSystemsList", "True"))
+            useTableLoadingMedia = IsSettingOn(configIni.GetString("Interface", "UseTableLoadingMedia", "False"))
             gifBackgroundColor = ParseHexColor(configIni.GetString("Interface", "GIFbackgroundcolor", ""), Color.Black)
             exitScreenEnabled = False
-            If IsSettingOff(configIni.GetString("ExitScreen", "Enabled", "True")) Then
+            If IsSettingOn(configIni.GetString("ExitScreen", "Enabled", "True")) Then
                 ' Not (Not A AndAlso Not B) is A OrElse B. The exit screen is on when any of
-                ' EnableExit, EnableShutdown or EnableRestart passes IsSettingOff.
-                If Not (Not IsSettingOff(configIni.GetString("ExitScreen", "EnableExit", "True")) AndAlso Not IsSettingOff(configIni.GetString("ExitScreen", "EnableShutdown", "True"))) OrElse IsSettingOff(configIni.GetString("ExitScreen", "EnableRestart", "True")) Then exitScreenEnabled = True
+                ' EnableExit, EnableShutdown or EnableRestart passes IsSettingOn.
+                If Not (Not IsSettingOn(configIni.GetString("ExitScreen", "EnableExit", "True")) AndAlso Not IsSettingOn(configIni.GetString("ExitScreen", "EnableShutdown", "True"))) OrElse IsSettingOn(configIni.GetString("ExitScreen", "EnableRestart", "True")) Then exitScreenEnabled = True
             End If
-            If IsSettingOff(configIni.GetString("StartupProgram", "Enabled", "false")) Then
+            If IsSettingOn(configIni.GetString("StartupProgram", "Enabled", "false")) Then
                 WriteLog("Launching Startup Program: " & configIni.GetString("StartupProgram", "Executable", ""))
-                Me.StartProcessWithLog(configIni.GetString("StartupProgram", "WorkingPath", ""), configIni.GetString("StartupProgram", "Executable", ""), IsSettingOff(configIni.GetString("StartupProgram", "HideWindow", "False")), configIni.GetString("StartupProgram", "Parameters", ""), IsSettingOff(configIni.GetString("StartupProgram", "WaitForExit", "true")))
+                Me.StartProcessWithLog(configIni.GetString("StartupProgram", "WorkingPath", ""), configIni.GetString("StartupProgram", "Executable", ""), IsSettingOn(configIni.GetString("StartupProgram", "HideWindow", "False")), configIni.GetString("StartupProgram", "Parameters", ""), IsSettingOn(configIni.GetString("StartupProgram", "WaitForExit", "true")))
             End If
-            basicMenuMode = IsSettingOff(configIni.GetString("Interface", "EnableBasicMenuMode", "False"))
+            basicMenuMode = IsSettingOn(configIni.GetString("Interface", "EnableBasicMenuMode", "False"))
             WriteLog("Initialize Component")
             Try
                 ' The clone outlives the Using block that disposes the extracted icon.
@@ -117,7 +117,7 @@ Partial Public Class MainForm
             savedCursorPosition = System.Windows.Forms.Cursor.Position
             Randomize()
             If IsRunningAsAdministrator() Then WriteLog("Running as Administrator")
-            fileMatchingEnabled = IsSettingOff(configIni.GetString("FileSystem", "EnableFileMatching", "True"))
+            fileMatchingEnabled = IsSettingOn(configIni.GetString("FileSystem", "EnableFileMatching", "True"))
             WriteLog("Initialize Display")
             Me.InitializeDisplay(False, True, False, False)
             WriteLog("Initialize Audio")
@@ -127,10 +127,10 @@ Partial Public Class MainForm
             WriteLog("Initialize Joystick")
             joystickManager.Initialize()
             joystickManager.Acquire()
-            AppPaths.SteeringMode = IsSettingOff(configIni.GetString("Input", "EnableSteeringMode", "False"))
-            AppPaths.DrawArrows = IsSettingOff(configIni.GetString("Input", "EnableDrawArrows", "True"))
-            AppPaths.DrawQuit = IsSettingOff(configIni.GetString("Input", "EnableDrawQuit", "True"))
-            AppPaths.GunEnabled = IsSettingOff(configIni.GetString("Input", "EnableGun", "True"))
+            AppPaths.SteeringMode = IsSettingOn(configIni.GetString("Input", "EnableSteeringMode", "False"))
+            AppPaths.DrawArrows = IsSettingOn(configIni.GetString("Input", "EnableDrawArrows", "True"))
+            AppPaths.DrawQuit = IsSettingOn(configIni.GetString("Input", "EnableDrawQuit", "True"))
+            AppPaths.GunEnabled = IsSettingOn(configIni.GetString("Input", "EnableGun", "True"))
             If AppPaths.IsTouchScreen() Then WriteLog("Touch screen detected")
             captureCrf = configIni.GetInt("VideoCapture", "crf", 20)
             ' Clamped to 0..48 before any H.265 adjustment.
@@ -138,7 +138,7 @@ Partial Public Class MainForm
             If captureCrf < 0 Then captureCrf = 0
             ' The "software" case below replaces this buffer size with 20, so it must stay after
             ' this line.
-            If IsSettingOff(configIni.GetString("videocapture", "usegdigrabe", "false")) Then captureFrameBuffer = 200
+            If IsSettingOn(configIni.GetString("videocapture", "usegdigrabe", "false")) Then captureFrameBuffer = 200
             captureEncoder = configIni.GetString("VideoCapture", "Encoder", "Nvidia")
             ' Any encoder not listed, including the default value, leaves the codec and rate
             ' arguments as they were.
@@ -157,7 +157,7 @@ Partial Public Class MainForm
                     EncoderRateArgs = "-cq:v 1 -b:v 0"
                     EncoderExtraArgs = " "
             End Select
-            If IsSettingOff(configIni.GetString("VideoCapture", "UseH265", "False")) Then
+            If IsSettingOn(configIni.GetString("VideoCapture", "UseH265", "False")) Then
                 ' Fallback for encoders not matched below. The matched ones also add -pix_fmt
                 ' yuv420p.
                 videoCodecArgs = "hevc_nvenc"
@@ -212,7 +212,7 @@ Partial Public Class MainForm
             ' Runs only when nothing is queued yet, that is, when no startup sound was added
             ' above.
             If mediaQueue.Count < 1 Then
-                If IsSettingOff(configIni.GetString("Login", "Enabled", "True")) Then
+                If IsSettingOn(configIni.GetString("Login", "Enabled", "True")) Then
                     savedPass = registry.GetValue(GlobalData.RegistryContext.CurrentUser, "Software\PinballX", "pass", "").ToString()
                     If savedPass <> "" Then
                         ' The "|||EE" suffix marks a stored value as already encrypted. A plain
@@ -272,10 +272,10 @@ Partial Public Class MainForm
             filterIniFile = configIni.GetString("Internal", "Filter_FilterINI", "")
             filterCompany = configIni.GetString("Internal", "Filter_Company", "")
             filterCustom = configIni.GetString("Internal", "Filter_Custom", "")
-            filterFavorites = IsSettingOff(configIni.GetString("Internal", "Filter_Favorites", ""))
-            filterMostPlayed = IsSettingOff(configIni.GetString("Internal", "Filter_MostPlayed", ""))
-            filterLastPlayed = IsSettingOff(configIni.GetString("Internal", "Filter_LastPlayed", ""))
-            filterRecentlyAdded = IsSettingOff(configIni.GetString("Internal", "Filter_RecentlyAdded", ""))
+            filterFavorites = IsSettingOn(configIni.GetString("Internal", "Filter_Favorites", ""))
+            filterMostPlayed = IsSettingOn(configIni.GetString("Internal", "Filter_MostPlayed", ""))
+            filterLastPlayed = IsSettingOn(configIni.GetString("Internal", "Filter_LastPlayed", ""))
+            filterRecentlyAdded = IsSettingOn(configIni.GetString("Internal", "Filter_RecentlyAdded", ""))
             filterSystem = configIni.GetString("Internal", "Filter_System", "")
             filterRating = configIni.GetInt("Internal", "Filter_Rating", 0)
             ' Only a non-empty saved name replaces the current one.
@@ -303,7 +303,7 @@ Partial Public Class MainForm
             If InStr(LCase(configIni.GetString("PinballArcade", "Parameters", "")), LCase("[table")) <= 0 AndAlso InStr(LCase(configIni.GetString("PinballArcade", "Executable", "")), LCase("TPAFreeCamMod")) <= 0 AndAlso (InStr(LCase(configIni.GetString("PinballArcade", "Executable", "")), LCase("steam")) > 0 OrElse InStr(LCase(configIni.GetString("PinballArcade", "Executable", "")), LCase("pinballarcade")) > 0) Then arcadeSteamLaunch = True
             ' Priority: systems list first, then a filter INI, then any saved filter value, then
             ' the unfiltered list.
-            If IsSettingOff(configIni.GetValueOrEmpty("Interface", "SystemsListShowFirst")) And systemsListEnabled Then
+            If IsSettingOn(configIni.GetValueOrEmpty("Interface", "SystemsListShowFirst")) And systemsListEnabled Then
                 currentFilterName = languageText.SystemsTitle
                 Me.AddFilterWithSort("", "", "", False, False, False, 0, "||ALLSYS||")
             ElseIf filterIniFile <> "" Then
@@ -439,12 +439,12 @@ Partial Public Class MainForm
                 ' Cleared so the mode is not restored a second time.
                 DisplayHelper.ModeChanged = False
             End If
-            If IsSettingOff(configIni.GetString("ExitProgram", "Enabled", "false")) Then
+            If IsSettingOn(configIni.GetString("ExitProgram", "Enabled", "false")) Then
                 WriteLog("Launching Exit Program: " & configIni.GetString("ExitProgram", "Executable", ""))
                 ' On shutdown or restart the configured exit program runs. On a plain exit the app
                 ' relaunches itself with -launchonexit, hidden and without waiting.
                 If shutdownRequested Or restartRequested Then
-                    Me.StartProcessWithLog(configIni.GetString("ExitProgram", "WorkingPath", ""), configIni.GetString("ExitProgram", "Executable", ""), IsSettingOffStatic(configIni.GetString("ExitProgram", "HideWindow", "False")), configIni.GetString("ExitProgram", "Parameters", ""), IsSettingOffStatic(configIni.GetString("ExitProgram", "WaitForExit", "true")))
+                    Me.StartProcessWithLog(configIni.GetString("ExitProgram", "WorkingPath", ""), configIni.GetString("ExitProgram", "Executable", ""), IsSettingOnStatic(configIni.GetString("ExitProgram", "HideWindow", "False")), configIni.GetString("ExitProgram", "Parameters", ""), IsSettingOnStatic(configIni.GetString("ExitProgram", "WaitForExit", "true")))
                 Else
                     Me.StartProcessWithLog(Application.StartupPath, "pinballx.exe", True, "-launchonexit", False)
                 End If

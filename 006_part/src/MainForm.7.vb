@@ -33,7 +33,7 @@ Partial Public Class MainForm
         End If
         If ProgramParameters Then
             AppState.CurrentForm = Me
-            HideCursor = IsSettingOff(IniReader.Read("Display", "HideMouse", "True"))
+            HideCursor = IsSettingOn(IniReader.Read("Display", "HideMouse", "True"))
 
             ' The Flash engine is created only when flash.ocx sits next to the executable. A
             ' non-zero Initialize result counts as failure. Dispose and clearing the field are in
@@ -73,12 +73,12 @@ Partial Public Class MainForm
         PlaySignalTone = True
         SuccesfullyLoadedInFullScreen = False
         TurningOff = False
-        DesktopMode = IsSettingOff(IniReader.Read("Interface", "DesktopModeEnabled", "False"))
+        DesktopMode = IsSettingOn(IniReader.Read("Interface", "DesktopModeEnabled", "False"))
         Table_ReadOnly2 = " "
         countersw = 0
         WheelOverlayTextLoadTime = 0
         If ProgramParameters Then
-            UnderlayStretchToggle = IsSettingOff(IniReader.Read("Display", "StretchUnderlay", "False"))
+            UnderlayStretchToggle = IsSettingOn(IniReader.Read("Display", "StretchUnderlay", "False"))
 
             Dim PinTemp As String = Path.GetTempPath() & "\PinballX"
             If Not TryOpenDirectory(PinTemp) Then EnsureDirectory(Path.GetTempPath() & "\PinballX")
@@ -460,7 +460,7 @@ Partial Public Class MainForm
             ' Apps appear in the menu once any of App_1 to App_8 is enabled and has a non-empty
             ' name.
             For i As Integer = 1 To 8
-                If IsSettingOff(IniReader.Read("App_" & i.ToString(), "Enabled", "False")) Then
+                If IsSettingOn(IniReader.Read("App_" & i.ToString(), "Enabled", "False")) Then
                     If IniReader.Read("App_" & i.ToString(), "Name", "") <> "" Then
                         AppsInMenuEnabled = True
                         Exit For
@@ -474,7 +474,7 @@ Partial Public Class MainForm
                 WelcomeText = IniReader.Read("Text", "WelcomeText", "")
             End If
 
-            DontShowUpdateMessage = IsSettingOff(IniReader.Read("Partner", "DontDisplayUpdateMessage", "False"))
+            DontShowUpdateMessage = IsSettingOn(IniReader.Read("Partner", "DontDisplayUpdateMessage", "False"))
 
             Dim Temp As String
             Temp = RegistryAccess.ReadValue(GlobalData.RegistryContext.Root, "Software\PinballX", "pass", "").ToString()
@@ -491,7 +491,7 @@ Partial Public Class MainForm
 
             ' UserType is 4 when login is off or no stored user or pass exists. Otherwise it
             ' becomes 1 unless it is already 2.
-            If IsSettingOff(IniReader.Read("Login", "Enabled", "True")) Then
+            If IsSettingOn(IniReader.Read("Login", "Enabled", "True")) Then
                 If RegistryAccess.ReadValue(GlobalData.RegistryContext.Root, "Software\PinballX", "U", "").ToString() <> "" And Temp <> "" Then
                     LoginDisplayText = CType(AppContext.CurrentSession(), Session2).DisplayText
                     If Not (UserType = 2) Then
@@ -518,7 +518,7 @@ Partial Public Class MainForm
         End If
 
         If ProgramParameters Then
-            ShowDateAndTime = IsSettingOff(IniReader.Read("Display", "ShowDateAndTime", "False"))
+            ShowDateAndTime = IsSettingOn(IniReader.Read("Display", "ShowDateAndTime", "False"))
             LoginTabStreamQuality = IniReader.Read("Login", "StreamQuality", 0)
 
             ScreenSaverAudioList.Clear()
@@ -585,19 +585,19 @@ Partial Public Class MainForm
                 ScreenMirroring(i) = Nothing
             Next
 
-            AutoExitWhenIdle = IsSettingOff(IniReader.Read("AutoExit", "Enabled", "False"))
+            AutoExitWhenIdle = IsSettingOn(IniReader.Read("AutoExit", "Enabled", "False"))
             AutoExitWhenIdleTimer_Length = IniReader.Read("AutoExit", "Minutes", 10)
-            LaunchGameNow = IsSettingOff(IniReader.Read("Interface", "OneClickLaunch", "False"))
+            LaunchGameNow = IsSettingOn(IniReader.Read("Interface", "OneClickLaunch", "False"))
             ' The key name includes a trailing space and is read under exactly that name.
-            ask_to_quit_game = IsSettingOff(IniReader.Read("ExitScreen", "ConfirmExitGameTimer ", "False"))
-            ShowDefaultFilters = IsSettingOff(IniReader.Read("Interface", "EnableDefaultFilters", "True"))
-            PlaySoundInVideo = IsSettingOff(IniReader.Read("Audio", "PlaySoundInVideos", "True"))
-            inDepthDetails = IsSettingOff(IniReader.Read("Interface", "EnableAdditionalDetail", "True"))
-            displaySystem = IsSettingOff(IniReader.Read("Interface", "ShowSystem", "True"))
-            ShowRatings = IsSettingOff(IniReader.Read("Interface", "ShowRatings", "True"))
-            AttractMode_Enabled = IsSettingOff(IniReader.Read("AttractMode", "Enabled", "True"))
-            AttractModeHighScores = IsSettingOff(IniReader.Read("AttractMode", "EnableAttractModeHighScores", "True"))
-            Attractmode_MuteSound = IsSettingOff(IniReader.Read("AttractMode", "MuteAudio", "False"))
+            ask_to_quit_game = IsSettingOn(IniReader.Read("ExitScreen", "ConfirmExitGameTimer ", "False"))
+            ShowDefaultFilters = IsSettingOn(IniReader.Read("Interface", "EnableDefaultFilters", "True"))
+            PlaySoundInVideo = IsSettingOn(IniReader.Read("Audio", "PlaySoundInVideos", "True"))
+            inDepthDetails = IsSettingOn(IniReader.Read("Interface", "EnableAdditionalDetail", "True"))
+            displaySystem = IsSettingOn(IniReader.Read("Interface", "ShowSystem", "True"))
+            ShowRatings = IsSettingOn(IniReader.Read("Interface", "ShowRatings", "True"))
+            AttractMode_Enabled = IsSettingOn(IniReader.Read("AttractMode", "Enabled", "True"))
+            AttractModeHighScores = IsSettingOn(IniReader.Read("AttractMode", "EnableAttractModeHighScores", "True"))
+            Attractmode_MuteSound = IsSettingOn(IniReader.Read("AttractMode", "MuteAudio", "False"))
             attractmode = IniReader.Read("AttractMode", "Timer", 1.0)
             GapBetweenImages = IniReader.Read("AttractMode", "ShowFor", 15.0)
             Default_Menu_Color = ParseHexColor(IniReader.Read("Display", "MenuColor", ""), Color.Orange)
@@ -863,7 +863,7 @@ Partial Public Class MainForm
             ReDim Preserve TwoLinerString(UBound(TwoLinerString) + 1)
             TwoLinerString(UBound(TwoLinerString)).String1 = "PinballX"
 
-            WheelAutoCrop = IsSettingOff(IniReader.Read("Display", "WheelAutoCrop", "True"))
+            WheelAutoCrop = IsSettingOn(IniReader.Read("Display", "WheelAutoCrop", "True"))
 
             gameWheelOverlayText = New String(UBound(Orca)) {}
             PassWheelImage = New Bitmap(UBound(Orca)) {}
@@ -943,7 +943,7 @@ Partial Public Class MainForm
         If ProgramParameters Then
             ' The auto-configure choice made at first start is remembered in UpdatingVPINMAME, and
             ' reinits sync again only when it was on.
-            If IsSettingOff(IniReader.Read("VisualPinball", "AutoConfigure", "False")) Then
+            If IsSettingOn(IniReader.Read("VisualPinball", "AutoConfigure", "False")) Then
                 WriteLog("Auto configure Visual Pinball")
                 UpdatingVPINMAME = True
                 SyncPinballSettings()
@@ -960,7 +960,7 @@ Partial Public Class MainForm
             ' Any one of these settings or flags forces full-screen windowed. The log line below
             ' confirms that InitFullScreen True means full-screen windowed, not exclusive mode.
             Dim InitFullScreen As Boolean = StartFullScreen
-            If IsSettingOff(IniReader.Read("Display", "FullScreenWindowedNew", "False")) Then
+            If IsSettingOn(IniReader.Read("Display", "FullScreenWindowedNew", "False")) Then
                 InitFullScreen = True
             End If
             If ForceFullScreen Then InitFullScreen = True

@@ -127,8 +127,8 @@ Partial Public Class MainForm
                     Thread.Sleep(1000)
                     Try
                         Dim ini As New IniFile3(AppPaths.AppFolder & "\config\PinballX.ini")
-                        StartProcess(ini.GetString("ExitProgram", "WorkingPath", ""), ini.GetString("ExitProgram", "Executable", ""), IsSettingOffStatic(ini.GetString("ExitProgram", "HideWindow", "False")),
-                           ini.GetString("ExitProgram", "Parameters", ""), IsSettingOffStatic(ini.GetString("ExitProgram", "WaitForExit", "true")))
+                        StartProcess(ini.GetString("ExitProgram", "WorkingPath", ""), ini.GetString("ExitProgram", "Executable", ""), IsSettingOnStatic(ini.GetString("ExitProgram", "HideWindow", "False")),
+                           ini.GetString("ExitProgram", "Parameters", ""), IsSettingOnStatic(ini.GetString("ExitProgram", "WaitForExit", "true")))
                     Catch
                     End Try
                     Return
@@ -448,12 +448,12 @@ Partial Public Class MainForm
                 endPos = InStr(startPos, line, "<")
                 ' Each index is stored between semicolons so that ";5;" cannot match 15 or 51.
                 ' Every recorded index is removed after the loop.
-                If Not IsSettingOff(Mid(line, startPos, endPos - startPos)) Then disabledList.Append(";" & current.ToString() & ";")
+                If Not IsSettingOn(Mid(line, startPos, endPos - startPos)) Then disabledList.Append(";" & current.ToString() & ";")
             End If
         Next
-        ' Auto-adding runs when IsSettingOff returns True for AutoAddTablesFrontEnd and the caller
+        ' Auto-adding runs when IsSettingOn returns True for AutoAddTablesFrontEnd and the caller
         ' did not ask to skip it.
-        If IsSettingOff(IniReader.GetString("GameManager", "AutoAddTablesFrontEnd", "false")) And Not skipAutoAdd Then
+        If IsSettingOn(IniReader.GetString("GameManager", "AutoAddTablesFrontEnd", "false")) And Not skipAutoAdd Then
             Dim tablePath As String = IniReader.GetSystemSetting(systemName, "tablepath")
             If TryOpenDirectory(tablePath) Then
                 Dim romName As String
