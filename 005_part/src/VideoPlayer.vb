@@ -48,7 +48,7 @@ Public NotInheritable Class VideoPlayer
     ''' <summary>
     ''' Gets whether Media Foundation has reported the first video frame as ready.
     ''' </summary>
-    Public Function IsEnded() As Boolean
+    Public Function IsFirstFrameReady() As Boolean
         Return Me.firstFrameReady
     End Function
 

@@ -108,7 +108,7 @@ Public NotInheritable Class MediaPlayer
         Return Me._isOpened
     End Function
 
-    Public Function HasEnded() As Boolean
+    Public Function IsFirstFrameReady() As Boolean
         Return Me._firstFrameReady
     End Function
 

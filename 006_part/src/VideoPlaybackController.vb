@@ -1159,7 +1159,7 @@ Public Class MediaDecoder
                     Return (False)
                 End If
                 Dim startTick = Environment.TickCount
-                Do While MediaFoundationPlayer.IsPlaying() = False Or MediaFoundationPlayer.CanPlay() = False Or MediaFoundationPlayer.RawVideoSize().Width <= 0 Or MediaFoundationPlayer.IsEnded() = False
+                Do While MediaFoundationPlayer.IsPlaying() = False Or MediaFoundationPlayer.CanPlay() = False Or MediaFoundationPlayer.RawVideoSize().Width <= 0 Or MediaFoundationPlayer.IsFirstFrameReady() = False
                     Thread.Sleep(0)
                     ' Media Foundation start is waited on for at most 6 s.
                     If Environment.TickCount - startTick > 6000 Then
