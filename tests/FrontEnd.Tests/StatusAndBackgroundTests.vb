@@ -72,6 +72,35 @@ Public Class StatusAndBackgroundTests
         Assert.Contains(Server.Published, Function(post) post.Contains("filetype=video") AndAlso post.Contains("streamdata=" & clip))
     End Sub
 
+    ' The upload's 5 s wait starts again at each check, so an encoding that takes longer is posted.
+    <Fact>
+    Public Sub Playmedia_PostsAVideoWhoseEncodingTakesLongerThanFiveSeconds()
+        run.NewAppFolder()
+        File.WriteAllText(Path.Combine(run.folder, "ffmpeg.exe"), "#!/bin/sh" & vbLf &
+            "echo 'Stream #0:0: Video: h264 (High) (avc1 / 0x31637661), yuv420p(progressive), 320x240 [SAR 1:1 DAR 4:3], 25 fps, 25 tbr' >&2" & vbLf &
+            "case ""$*"" in *-vcodec*) sleep 7;; esac" & vbLf &
+            "for a in ""$@""; do :; done; printf 'slow clip' > ""$a""" & vbLf)
+        Dim window As MainForm = NewWindow(New GameEntry() {})
+        SetField(window, "logLock", New Object())
+        SetField(window, "StreamSource", Path.Combine(run.folder, "table.mp4"))
+        SetField(window, "StreamType", "mp4")
+        SetField(window, "StreamSessionId", "1")
+        SetField(window, "strFFMPEG", "ffmpeg.exe")
+        Server.Published.Clear()
+        Dim savedLogin As Object() = StoreLogin()
+        Dim savedFolder As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = run.folder
+        Try
+            Invoke(window, "EncodeAndUpload")
+        Finally
+            Environment.CurrentDirectory = savedFolder
+            RestoreLogin(savedLogin)
+        End Try
+
+        Dim clip As String = WebUtility.UrlEncode(Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes("slow clip")))
+        Assert.Contains(Server.Published, Function(post) post.Contains("filetype=video") AndAlso post.Contains("streamdata=" & clip))
+    End Sub
+
     ' Runs the status session on an application folder with a stored login until the post that read
     ' gives back holds lookFor (or 15 s pass), and gives back that post, with the server's replies queued.
     Private Shared Function RunSession(ByVal prepare As Action(Of MainForm), ByVal read As Func(Of String), ByVal lookFor As String) As String
