@@ -25,6 +25,8 @@ Public Class ListTests
         File.AppendAllText(Path.Combine(folder, "config", "PinballX.ini"), settings & vbCrLf)
         Dim savedPath As String = AppState.AppPath
         Dim log As String = Path.Combine(folder, "log", "log.txt")
+        ' The log of an earlier run in this folder holds "Started" until the new run rewrites it.
+        If File.Exists(log) Then File.Delete(log)
         Dim started As Boolean = False
         Dim watcher As New Thread(Sub()
                                       For i As Integer = 1 To 600
