@@ -4,7 +4,6 @@ Partial Class MainForm
     Private Sub RunStatusSession()
         Dim device As Integer
         Dim gamexml() As MediaFileEntry = New MediaFileEntry(100000) {}
-        Dim sock As HttpSession = Nothing
 
         Try
 
@@ -34,6 +33,7 @@ Partial Class MainForm
                 Return
             End If
 
+            Dim sock As HttpSession = Nothing
             System.Threading.Thread.Sleep(50)
 
             Dim b64get As String = "id=" & StringHelper.UrlEncode(UserId) & "&requestk=1"
@@ -551,14 +551,8 @@ Partial Class MainForm
             Catch
 
             End Try
-            If sock IsNot Nothing Then
-                sock.Dispose()
-            End If
 
         Catch
-            If sock IsNot Nothing Then
-                sock.Dispose()
-            End If
             OnlineStatus = 4
         End Try
 
