@@ -84,9 +84,6 @@ Partial Public Class MainForm
             If Not TryOpenDirectory(PinTemp) Then EnsureDirectory(Path.GetTempPath() & "\PinballX")
             If Not TryOpenDirectory(WheelCache) Then EnsureDirectory(WheelCache)
 
-            AppPaths.CpuCorrectCountPhysical = 1
-            AppPaths.CpuCorrectCountLogical = 1
-
             If ProgramParameters Then
                 AppPaths.CpuCorrectCountPhysical = SaveCpuInfo()
                 AppPaths.CpuCorrectCountLogical = GetProcessorCount()
