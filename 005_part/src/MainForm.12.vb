@@ -345,10 +345,10 @@ Partial Public Class MainForm
                                     ' These checks wrap past the end of the list so the search can
                                     ' continue from the start.
                                     If forwardIndex > UBound(gameList) Then
-                                        forwardIndex = 0
+                                        forwardIndex -= UBound(gameList) + 1
                                     End If
                                     If forwardNextIndex > UBound(gameList) Then
-                                        forwardNextIndex = 1
+                                        forwardNextIndex -= UBound(gameList) + 1
                                     End If
                                     ' This counts entries from the selection to the first change
                                     ' of initial letter. For example, with Attack, Avatar and Baby
@@ -392,12 +392,12 @@ Partial Public Class MainForm
                                     backwardIndex = SelectedIndex - offset
                                     backwardNextIndex = backwardIndex - 1
                                     If backwardIndex < 0 Then
-                                        backwardIndex = UBound(gameList) - offset
+                                        backwardIndex += UBound(gameList) + 1
                                     End If
                                     If backwardNextIndex < 0 Then
-                                        ' When stepping back past index 0, both indices are taken
-                                        ' from the end of the list, shifted by the offset.
-                                        backwardNextIndex = UBound(gameList) - (1 + offset)
+                                        ' When stepping back past index 0, both indices continue
+                                        ' from the end of the list.
+                                        backwardNextIndex += UBound(gameList) + 1
                                     End If
                                     backwardSteps += 1
                                     backwardLetter = Asc(LCase(Mid(gameList(backwardIndex).Description, 1, 1)))

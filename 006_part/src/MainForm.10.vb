@@ -189,8 +189,8 @@ Partial Public Class MainForm
                         For stepIndex = 0 To lastStep
                             index = GameSelection + stepIndex
                             nextIndex = index + 1
-                            If index > UBound(Games) Then index = 0
-                            If nextIndex > UBound(Games) Then nextIndex = 1
+                            If index > UBound(Games) Then index -= UBound(Games) + 1
+                            If nextIndex > UBound(Games) Then nextIndex -= UBound(Games) + 1
                             steps += 1
                             ' Each description must be non-empty, because Asc of an empty string
                             ' throws.
@@ -225,10 +225,9 @@ Partial Public Class MainForm
                         For backStepIndex = 0 To backLastStep
                             backIndex = GameSelection - backStepIndex
                             previousIndex = backIndex - 1
-                            ' Negative indexes wrap to the end of the list, offset by the step
-                            ' count.
-                            If backIndex < 0 Then backIndex = UBound(Games) - backStepIndex
-                            If previousIndex < 0 Then previousIndex = UBound(Games) - (1 + backStepIndex)
+                            ' Negative indexes continue from the end of the list.
+                            If backIndex < 0 Then backIndex += UBound(Games) + 1
+                            If previousIndex < 0 Then previousIndex += UBound(Games) + 1
                             backSteps += 1
                             backLetter = Asc(LCase(Mid(Games(backIndex).Description, 1, 1)))
                             previousLetter = Asc(LCase(Mid(Games(previousIndex).Description, 1, 1)))

@@ -188,6 +188,39 @@ Public Class ListTests
         Directory.Delete(folder, True)
     End Sub
 
+    ' From the last entry the next letter starts at the first entry; from the first entry the
+    ' previous letter is the last entry's.
+    <Fact>
+    Public Sub LetterJumps_ContinueAcrossTheEndsOfTheList()
+        Dim folder As String = SampleCopy()
+        Dim window As MainForm = ListWindow(folder)
+        SetField(window, "gameState", 10)
+        SetField(window, "ItemHeight", 10)
+        SetField(window, "jk", FormatterServices.GetUninitializedObject(GetType(RenderContext)))
+        Dim jump = Function(names As String(), selected As Integer, key As Integer) As String
+                       Dim games(11) As GameEntry
+                       For i As Integer = 0 To 11
+                           games(i) = Entry(names(i Mod 3), "VisualPinball", "")
+                       Next
+                       SetField(window, "gameList", games)
+                       SetField(window, "SelectedIndex", selected)
+                       GetType(InputState).GetField("previousKeys", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, New Boolean(255) {})
+                       InputState.Keys = New Boolean(255) {}
+                       InputState.Keys(key) = True
+                       Try
+                           Invoke(window, "HandleNavigationKey")
+                       Finally
+                           InputState.Keys = New Boolean(255) {}
+                       End Try
+                       Invoke(window, "FinishFrame")
+                       Return games(CInt(GetField(window, "SelectedIndex"))).Description
+                   End Function
+
+        Assert.Equal("Alpha", jump({"Alpha", "Beta", "Bravo"}, 11, InputState.KeyAction.JumpNext))
+        Assert.Equal("Beta", jump({"Alpha", "Avocado", "Beta"}, 0, InputState.KeyAction.JumpPrevious))
+        Directory.Delete(folder, True)
+    End Sub
+
     <Fact>
     Public Sub FilterFile_UnderARootedPathOfThisPlatform_IsRead()
         Dim folder As String = SampleCopy()
