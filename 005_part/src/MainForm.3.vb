@@ -644,9 +644,9 @@ Partial Public Class MainForm
         End If
         ' Every filter pass uses the same pattern. li is copied to source, re-dimensioned to the
         ' same size, kept entries are packed from index 0, and li is shrunk to kept, or emptied
-        ' when nothing matched. The pass only runs when li's last index is above 0.
+        ' when nothing matched. The pass only runs when li holds an entry.
         If systemMask <> "" Then
-            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(gameList)
                 Dim source() As GameEntry
                 ReDim source(lastIndex)
@@ -700,7 +700,7 @@ Partial Public Class MainForm
             End If
         End If
         If yearFilter <> "" Then
-            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(gameList)
                 Dim source() As GameEntry
                 ReDim source(lastIndex)
@@ -727,7 +727,7 @@ Partial Public Class MainForm
         ' bd marks these entries as system entries. Their media comes from each system's "- system
         ' -" files instead of table files.
         If systemFilter = "||ALLSYS||" Then
-            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 ReDim gameList(StringHelper.detectVarOccurranceFromString(ajq))
                 Dim systemCount As Integer = -1
                 For sysIdx = 0 To StringHelper.detectVarOccurranceFromString(ajq) Step 1
@@ -863,7 +863,7 @@ Partial Public Class MainForm
             End If
         Else
             If systemFilter <> "" Then
-                If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+                If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                     Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(gameList)
                     Dim source() As GameEntry
                     ReDim source(lastIndex)
@@ -888,7 +888,7 @@ Partial Public Class MainForm
             End If
         End If
         If favoritesOnly = True Then
-            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(gameList)
                 Dim source() As GameEntry
                 ReDim source(lastIndex)
@@ -912,7 +912,7 @@ Partial Public Class MainForm
         ' A rating filter of -2 keeps unrated entries, those with ar = 0. Any other non-zero value
         ' keeps entries whose ar equals it exactly.
         If ratingFilter <> 0 Then
-            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 Dim lastIndex As Integer = StringHelper.detectVarOccurranceFromString(gameList)
                 Dim source() As GameEntry
                 ReDim source(lastIndex)
@@ -939,7 +939,7 @@ Partial Public Class MainForm
         ' Most played keeps only entries with a play count above 0. They are ordered by count,
         ' highest first, and cut to the top 20.
         If mostPlayed = True Then
-            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 Dim source() As GameEntry
                 ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim sortKeys() As String
@@ -982,7 +982,7 @@ Partial Public Class MainForm
             End If
         End If
         If recentlyPlayed = True Then
-            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 Dim source() As GameEntry
                 ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim sortKeys() As String
@@ -1022,7 +1022,7 @@ Partial Public Class MainForm
             End If
         End If
         If recentlyAdded = True Then
-            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 Dim source() As GameEntry
                 ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
                 Dim sortKeys() As String
@@ -1062,7 +1062,7 @@ Partial Public Class MainForm
             End If
         End If
         If manufacturerFilter <> "" Then
-            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 Dim source() As GameEntry
                 ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
                 Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
@@ -1086,7 +1086,7 @@ Partial Public Class MainForm
             End If
         End If
         If listFilter <> "" Then
-            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 Dim source() As GameEntry
                 ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
                 Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
@@ -1299,7 +1299,7 @@ Partial Public Class MainForm
         ' Without a list filter, entries carrying an af value are dropped. This runs after the hp
         ' snapshot, so hp keeps them for later list filters.
         If listFilter = "" Then
-            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 Dim source() As GameEntry
                 ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
                 Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)
@@ -1320,7 +1320,7 @@ Partial Public Class MainForm
             End If
         End If
         If anx = True Then
-            If StringHelper.detectVarOccurranceFromString(gameList) > 0 Then
+            If StringHelper.detectVarOccurranceFromString(gameList) >= 0 Then
                 Dim source() As GameEntry
                 ReDim source(StringHelper.detectVarOccurranceFromString(gameList))
                 Array.Copy(gameList, source, StringHelper.detectVarOccurranceFromString(gameList) + 1)

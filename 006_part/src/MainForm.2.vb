@@ -717,7 +717,7 @@ Partial Public Class MainForm
         End If
 
         If gSystem <> "" Then
-            If TextHelper.XMLSize(_gameList) > 0 Then
+            If TextHelper.XMLSize(_gameList) >= 0 Then
                 Dim tempGamesList(TextHelper.XMLSize(_gameList)) As GameEntry
                 Array.Copy(_gameList, tempGamesList, TextHelper.XMLSize(_gameList) + 1)
                 Dim tmpGamesCount As Integer = -1
@@ -771,7 +771,7 @@ Partial Public Class MainForm
         End If
 
         If yearFilter <> "" Then
-            If TextHelper.XMLSize(_gameList) > 0 Then
+            If TextHelper.XMLSize(_gameList) >= 0 Then
                 ' Every filter follows this pattern. It copies the list, refills _gameList in
                 ' order with the entries that pass, and trims it. When nothing passes, the list
                 ' becomes empty, and every later filter sees an empty list and skips.
@@ -797,7 +797,7 @@ Partial Public Class MainForm
         ' "||ALLSYS||" replaces the games with one entry per loaded database, marked
         ' IsSystemEntry, and gives them their name, key, logo, audio and table media.
         If systemFilter = "||ALLSYS||" Then
-            If TextHelper.XMLSize(_gameList) > 0 Then
+            If TextHelper.XMLSize(_gameList) >= 0 Then
                 ' The new list is sized by the database count, not the game count. It is trimmed
                 ' to the named systems at the end.
                 ReDim _gameList(TextHelper.XMLSize(_databases))
@@ -910,7 +910,7 @@ Partial Public Class MainForm
                 ReDim Preserve _gameList(tmpGamesCount)
             End If
         ElseIf systemFilter <> "" Then
-            If TextHelper.XMLSize(_gameList) > 0 Then
+            If TextHelper.XMLSize(_gameList) >= 0 Then
                 Dim tempGamesList(TextHelper.XMLSize(_gameList)) As GameEntry
                 Array.Copy(_gameList, tempGamesList, TextHelper.XMLSize(_gameList) + 1)
                 Dim tmpGamesCount As Integer = -1
@@ -933,7 +933,7 @@ Partial Public Class MainForm
         End If
 
         If favoritesOnly Then
-            If TextHelper.XMLSize(_gameList) > 0 Then
+            If TextHelper.XMLSize(_gameList) >= 0 Then
                 Dim tempGamesList(TextHelper.XMLSize(_gameList)) As GameEntry
                 Array.Copy(_gameList, tempGamesList, TextHelper.XMLSize(_gameList) + 1)
                 Dim tmpGamesCount As Integer = -1
@@ -954,7 +954,7 @@ Partial Public Class MainForm
 
 
         If releaseYear <> 0 Then
-            If TextHelper.XMLSize(_gameList) > 0 Then
+            If TextHelper.XMLSize(_gameList) >= 0 Then
                 Dim tempGamesList(TextHelper.XMLSize(_gameList)) As GameEntry
                 Array.Copy(_gameList, tempGamesList, TextHelper.XMLSize(_gameList) + 1)
                 Dim tmpGamesCount As Integer = -1
@@ -979,7 +979,7 @@ Partial Public Class MainForm
             End If
         End If
         If mostPlayed Then
-            If TextHelper.XMLSize(_gameList) > 0 Then
+            If TextHelper.XMLSize(_gameList) >= 0 Then
                 Dim tempGamesList(TextHelper.XMLSize(_gameList)) As GameEntry
                 Dim tempGames2(TextHelper.XMLSize(_gameList)) As String
                 Array.Copy(_gameList, tempGamesList, TextHelper.XMLSize(_gameList) + 1)
@@ -1023,7 +1023,7 @@ Partial Public Class MainForm
         End If
 
         If recentlyPlayed Then
-            If TextHelper.XMLSize(_gameList) > 0 Then
+            If TextHelper.XMLSize(_gameList) >= 0 Then
                 Dim tempGamesList(TextHelper.XMLSize(_gameList)) As GameEntry
                 Dim tempGames2(TextHelper.XMLSize(_gameList)) As String
                 Array.Copy(_gameList, tempGamesList, TextHelper.XMLSize(_gameList) + 1)
@@ -1067,7 +1067,7 @@ Partial Public Class MainForm
         End If
 
         If recentScores Then
-            If TextHelper.XMLSize(_gameList) > 0 Then
+            If TextHelper.XMLSize(_gameList) >= 0 Then
                 Dim tempGamesList(TextHelper.XMLSize(_gameList)) As GameEntry
                 Dim tempGames2(TextHelper.XMLSize(_gameList)) As String
                 Array.Copy(_gameList, tempGamesList, TextHelper.XMLSize(_gameList) + 1)
@@ -1115,7 +1115,7 @@ Partial Public Class MainForm
         End If
 
         If manufacturerFilter <> "" Then
-            If TextHelper.XMLSize(_gameList) > 0 Then
+            If TextHelper.XMLSize(_gameList) >= 0 Then
                 Dim tempGamesList(TextHelper.XMLSize(_gameList)) As GameEntry
                 Array.Copy(_gameList, tempGamesList, TextHelper.XMLSize(_gameList) + 1)
                 Dim tmpGamesCount As Integer = -1
@@ -1139,7 +1139,7 @@ Partial Public Class MainForm
         End If
 
         If groupName <> "" Then
-            If TextHelper.XMLSize(_gameList) > 0 Then
+            If TextHelper.XMLSize(_gameList) >= 0 Then
                 Dim tempGamesList(TextHelper.XMLSize(_gameList)) As GameEntry
                 Array.Copy(_gameList, tempGamesList, TextHelper.XMLSize(_gameList) + 1)
                 Dim tmpGamesCount As Integer = -1
@@ -1352,7 +1352,7 @@ Partial Public Class MainForm
         ' removed. Those tables reach the wheel only through a group filter. This step runs after
         ' _allGames has been captured, so the stored list still holds them.
         If groupName = "" Then
-            If TextHelper.XMLSize(_gameList) > 0 Then
+            If TextHelper.XMLSize(_gameList) >= 0 Then
                 Dim tempGamesList(TextHelper.XMLSize(_gameList)) As GameEntry
                 Array.Copy(_gameList, tempGamesList, TextHelper.XMLSize(_gameList) + 1)
                 Dim tmpGamesCount As Integer = -1
@@ -1374,7 +1374,7 @@ Partial Public Class MainForm
         ' Video-only mode keeps just the entries with a TableVideo path. It runs on every call,
         ' after the group step.
         If _videoOnly Then
-            If TextHelper.XMLSize(_gameList) > 0 Then
+            If TextHelper.XMLSize(_gameList) >= 0 Then
                 Dim tempGamesList(TextHelper.XMLSize(_gameList)) As GameEntry
                 Array.Copy(_gameList, tempGamesList, TextHelper.XMLSize(_gameList) + 1)
                 Dim tmpGamesCount As Integer = -1

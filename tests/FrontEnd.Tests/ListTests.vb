@@ -229,6 +229,9 @@ Public Class ListTests
         Invoke(window, "AppPaths", "", "", "", False, False, False, 0, "", False, False, Path.Combine(folder, "Databases", "Visual Pinball", "Williams.ini"))
 
         Assert.Equal(New String() {"Medieval Madness (Williams 1997)"}, Descriptions(window))
+        ' With favourites only, the one table that the file leaves is not a favourite.
+        Invoke(window, "AppPaths", "", "", "", True, False, False, 0, "", False, False, Path.Combine(folder, "Databases", "Visual Pinball", "Williams.ini"))
+        Assert.Empty(Descriptions(window))
         Directory.Delete(folder, True)
     End Sub
 
