@@ -61,8 +61,7 @@ Partial Public Class MainForm
 
             ' Removes an old clip so the existence and size checks below reflect this run only.
             If File.Exists(videoPath) Then File.Delete(videoPath)
-            ' A remainder left at zero by an earlier pass, for example from 60 seconds, is read
-            ' again from settings before being split again.
+            ' A length of zero or less is read again from settings.
             If second <= 0 Then second = SettingStore.ReadInt("VideoCapture", "Seconds", 45)
 
             ' Builds a new .mp4 name from a temp file name, for example "...\tmpA1B2.tmp" becomes
@@ -78,9 +77,7 @@ Partial Public Class MainForm
             End Try
 
 
-            ' Splits the duration into hh:mm:ss for -t, for example 125 becomes 00:02:05. From
-            ' here second holds only the remainder below 60, and the timeouts below use that
-            ' remainder.
+            ' Splits the duration into hh:mm:ss for -t, for example 125 becomes 00:02:05.
             Dim minute As Integer = 0
 
             While second >= 60
@@ -97,6 +94,9 @@ Partial Public Class MainForm
             Dim h1 As String = StringHelper.Right("000" + second1.ToString, 2)
             Dim m1 As String = StringHelper.Right("000" + minute.ToString, 2)
             Dim s1 As String = StringHelper.Right("000" + second.ToString, 2)
+            ' The timeouts below and a retry take the whole duration again.
+            second += (second1 * 60 + minute) * 60
+            second1 = 0
 
 
             Dim embH As Integer = 30
@@ -178,8 +178,8 @@ Partial Public Class MainForm
                 While Environment.TickCount - ticks < 7000
 
                     ' The timeout is twice the clip length in milliseconds, for example 45 s gives
-                    ' 90000 ms. Inside the 7000 ms window it can only fire when second is 3 or
-                    ' less.
+                    ' 90000 ms. Inside the 7000 ms window it can only fire when the clip is 3 s
+                    ' or shorter.
                     If Environment.TickCount - dticks > second * 2000 Then
                         WriteLog("ffmpeg timeout")
                         Try

@@ -74,7 +74,7 @@ retryCapture:
             End While
             Dim hours As Integer
             While minutes >= 60
-                minutes -= 1
+                minutes -= 60
                 hours += 1
             End While
             Dim hoursText As String = Strings.Right("000" & hours.ToString, 2)
@@ -132,7 +132,7 @@ retryCapture:
                 While Environment.TickCount - startTick < 7000
                     ' The limit is twice the clip length in milliseconds, so 45 seconds gives
                     ' 90000 ms.
-                    If Environment.TickCount - waitStart > (seconds * 2000) Then
+                    If Environment.TickCount - waitStart > (((hours * 60 + minutes) * 60 + seconds) * 2000) Then
                         WriteLog("ffmpeg timeout")
                         Try
                             captureProcess.Kill()

@@ -119,6 +119,31 @@ Public Class CommandLineTests
         Directory.Delete(folder, True)
     End Sub
 
+    ' A length of a minute or more is recorded whole: a minute is not cut off at the start, and
+    ' the full-screen retry after desktop duplication keeps a minute and a half.
+    <Fact>
+    Public Sub CreateVideos_RecordsTheWholeLengthOfAMinuteOrMore()
+        NewAppFolder()
+        Dim calls As String = Path.Combine(folder, "ffmpeg-calls.txt")
+        File.WriteAllText(Path.Combine(folder, "ffmpeg.exe"), "#!/bin/sh" & vbLf & "sleep 1; printf '%s\n' ""$*"" >> " & calls & vbLf)
+        Dim settings As String = File.ReadAllText(Path.Combine(folder, "config", "PinballX.ini"))
+        File.WriteAllText(Path.Combine(folder, "config", "PinballX.ini"), settings & "[VideoCapture]" & vbCrLf & "Seconds=60" & vbCrLf)
+
+        RunMain("-createvideos", "Attack from Mars", "Attack from Mars (Bally 1995)", "Visual Pinball", "True")
+
+        Assert.Contains(File.ReadAllLines(calls), Function(c) c.Contains("Table Videos"))
+        Assert.Contains(File.ReadAllLines(calls), Function(c) c.Contains("Backglass Videos"))
+        File.Delete(calls)
+        File.WriteAllText(Path.Combine(folder, "config", "PinballX.ini"), settings.Replace("Windowed=True", "Windowed=False") & "[VideoCapture]" & vbCrLf & "Seconds=90" & vbCrLf)
+
+        RunMain("-createvideos", "Attack from Mars", "Attack from Mars (Bally 1995)", "Visual Pinball", "True")
+
+        Dim tableCalls As String() = File.ReadAllLines(calls).Where(Function(c) c.Contains("Table Videos")).ToArray()
+        Assert.Contains(tableCalls, Function(c) c.StartsWith("-f gdigrab"))
+        Assert.All(tableCalls, Sub(c) Assert.Contains(" -t 00:01:30 ", c))
+        Directory.Delete(folder, True)
+    End Sub
+
     <Fact>
     Public Sub CreateVideosAll_SkipsThePlayfieldAndGoesThroughEachTable()
         NewAppFolder()
