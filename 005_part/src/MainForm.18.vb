@@ -309,7 +309,7 @@ retryCapture:
                     arguments = "-i """ & tempFile & """"
                 End If
             End If
-            arguments = arguments & " -c:v " & FFMPEG_Codec_Video & " -an" & FFMPEG_pixfmt_Video & "-cq:v " & FFMPEG_CQ_Video.ToString & " -b:v 0 -f mp4 -movflags +faststart"
+            arguments = arguments & " -c:v " & FFMPEG_Codec_Video & " -an" & FFMPEG_pixfmt_Video & " -cq:v " & FFMPEG_CQ_Video.ToString & " -b:v 0 -f mp4 -movflags +faststart"
             arguments = arguments & " """ & filePath & """"
 
             If FfmpegFailureCount > 5 Then
