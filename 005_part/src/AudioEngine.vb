@@ -1589,8 +1589,8 @@ Public Class AudioEngine
         Id3v1 = 0
         Id3v2 = 1
         Ogg = 2
-        Ape = 4
-        Wma = 5
+        Ape = 6
+        Wma = 8
     End Enum
 
     ''' <summary>
