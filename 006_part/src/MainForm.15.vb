@@ -123,6 +123,7 @@ Partial Public Class MainForm
             writer.Dispose()
             Dim p As Process = New Process()
             p.StartInfo.FileName = strDesktopPath
+            p.StartInfo.UseShellExecute = True
             p.Start()
         Catch
 
