@@ -1365,6 +1365,8 @@ Public Class MediaDecoder
         If AppState.Verbose Then
             If IsPlaying = False Then Exit Sub
             MediaFoundationPlayer.Pause2()
+            IsPaused = True
+            IsPlaying = False
         End If
 
         ' Pausing the graph needs a frame of at least 5x5, a presenter, and not being paused
@@ -1478,6 +1480,9 @@ Public Class MediaDecoder
         mediaControl.GetState(0, state)
         If state = FilterState.Paused Then
             mediaControl.Run()
+            presenter.Paused = False
+            IsPlaying = True
+            IsPaused = False
         End If
     End Sub
 
@@ -1933,8 +1938,8 @@ Public Class MediaDecoder
                     position = CurrentPosition()
                     ' Streams opened from an http: path move in 17-second hops (170,000,000 units
                     ' of 100 ns) instead of one jump, with audio muted meanwhile. Hopping stops
-                    ' once the position is within 17 s of the target, so from 0 to a 60 s target
-                    ' it seeks to 17, 34 and 51 s and stops there.
+                    ' once the position is within 17 s of the target, and a last seek lands on it,
+                    ' so from 0 to a 60 s target it seeks to 17, 34, 51 and 60 s.
                     Do While position < target - 170000001
                         steps += 1
                         hr = mediaSeeking.SetPositions(position + 170000000, AMSeekingSeekingFlags.AbsolutePositioning, Nothing, AMSeekingSeekingFlags.NoPositioning)
@@ -1962,6 +1967,7 @@ Public Class MediaDecoder
                         End If
 
                     Loop
+                    hr = mediaSeeking.SetPositions(target, AMSeekingSeekingFlags.AbsolutePositioning, Nothing, AMSeekingSeekingFlags.NoPositioning)
                     SetMute(False)
                     steps = 0
                     ' The recorded position is the target, not the last hop reached.
@@ -2622,7 +2628,7 @@ Public Class MediaDecoder
 
         If isDisposed Then Exit Sub
 
-        If (IsPlayable() = False And IsIdle() = False) Then Exit Sub
+        If (IsPlayable() = False And IsIdle() = False) AndAlso filterGraph Is Nothing Then Exit Sub
 
         If AppState.Verbose Then
             If MediaFoundationPlayer IsNot Nothing Then
