@@ -165,6 +165,19 @@ Public Class ListTests
         Directory.Delete(folder, True)
     End Sub
 
+    ' Presses a key for one frame of the list screen and lets the frame end move the selection.
+    Private Shared Sub PressNavigationKey(ByVal window As MainForm, ByVal key As Integer)
+        GetType(InputState).GetField("previousKeys", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, New Boolean(255) {})
+        InputState.Keys = New Boolean(255) {}
+        InputState.Keys(key) = True
+        Try
+            Invoke(window, "HandleNavigationKey")
+        Finally
+            InputState.Keys = New Boolean(255) {}
+        End Try
+        Invoke(window, "FinishFrame")
+    End Sub
+
     <Fact>
     Public Sub JumpNext_LandsOnTheFirstTableOfTheNextLetter()
         Dim folder As String = SampleCopy()
@@ -173,15 +186,7 @@ Public Class ListTests
         SetField(window, "SelectedIndex", Array.IndexOf(Descriptions(window), "Medieval Madness (Williams 1997)"))
         SetField(window, "ItemHeight", 10)
         SetField(window, "jk", FormatterServices.GetUninitializedObject(GetType(RenderContext)))
-        GetType(InputState).GetField("previousKeys", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, New Boolean(255) {})
-        InputState.Keys = New Boolean(255) {}
-        InputState.Keys(InputState.KeyAction.JumpNext) = True
-        Try
-            Invoke(window, "HandleNavigationKey")
-        Finally
-            InputState.Keys = New Boolean(255) {}
-        End Try
-        Invoke(window, "FinishFrame")
+        PressNavigationKey(window, InputState.KeyAction.JumpNext)
 
         Dim games As GameEntry() = CType(GetField(window, "gameList"), GameEntry())
         Assert.Equal("Twilight Zone (Bally 1993)", games(CInt(GetField(window, "SelectedIndex"))).Description)
@@ -204,15 +209,7 @@ Public Class ListTests
                        Next
                        SetField(window, "gameList", games)
                        SetField(window, "SelectedIndex", selected)
-                       GetType(InputState).GetField("previousKeys", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, New Boolean(255) {})
-                       InputState.Keys = New Boolean(255) {}
-                       InputState.Keys(key) = True
-                       Try
-                           Invoke(window, "HandleNavigationKey")
-                       Finally
-                           InputState.Keys = New Boolean(255) {}
-                       End Try
-                       Invoke(window, "FinishFrame")
+                       PressNavigationKey(window, key)
                        Return games(CInt(GetField(window, "SelectedIndex"))).Description
                    End Function
 
